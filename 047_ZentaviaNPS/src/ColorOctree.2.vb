@@ -1,0 +1,93 @@
+''' <summary>
+''' Octree over the RGB cube. A leaf holds colours until it has more than MaxPointsPerNode, and then
+''' it splits into eight children.
+''' </summary>
+Public Class ColorOctree
+
+    ' Constants
+    Private Const MaxPointsPerNode As Integer = 8
+
+    ' Root of the octree
+    Private root As ColorOctreeNode
+
+    ' Constructor
+    Public Sub New(ByVal bounds As ColorBoundingBox)
+        Me.root = New ColorOctreeNode(bounds)
+    End Sub
+
+    ' Insert a point into the octree
+    Public Sub Insert(ByVal col As Color)
+        Me.InsertPoint(Me.root, col)
+    End Sub
+
+    ' Insert a point into a node
+    Private Sub InsertPoint(ByVal node As ColorOctreeNode, ByVal col As Color)
+        ' A colour outside this node's bounds is ignored here, so a colour outside the root bounds
+        ' is never stored.
+        If node.Bounds.Contains(col) Then ' If the point is within the node's bounds.
+
+            If node.IsLeaf Then ' If the node is a leaf node.
+
+                node.Points.Add(col) ' Add the point to the node.
+
+                ' The split happens on the ninth colour, not the eighth.
+                If node.Points.Count > MaxPointsPerNode Then ' If the node has more than the maximum number of points.
+                    Me.Subdivide(node) ' Subdivide the node.
+                    ' This must follow Subdivide, because redistribution needs the children to
+                    ' exist.
+                    Me.RedistributePoints(node) ' Redistribute the points to the children.
+                End If
+
+            Else
+                ' Every child is offered the colour, and ColorBoundingBox.Contains alone decides
+                ' which children keep it.
+                For Each child As ColorOctreeNode In node.Children
+                    Me.InsertPoint(child, col)
+                Next
+            End If
+
+        End If
+    End Sub
+
+    ' Subdivide a node into eight children
+    Private Sub Subdivide(ByVal node As ColorOctreeNode)
+        Dim minR As Double = node.Bounds.Min.R
+        ' CInt widens the Byte so the sum cannot overflow Byte arithmetic. For example, 0 and 255
+        ' give a midpoint of 127.5.
+        Dim midR As Double = (CInt(node.Bounds.Min.R) + node.Bounds.Max.R) / 2
+        Dim maxR As Double = node.Bounds.Max.R
+        Dim minG As Double = node.Bounds.Min.G
+        Dim midG As Double = (CInt(node.Bounds.Min.G) + node.Bounds.Max.G) / 2
+        Dim maxG As Double = node.Bounds.Max.G
+        Dim minB As Double = node.Bounds.Min.B
+        Dim midB As Double = (CInt(node.Bounds.Min.B) + node.Bounds.Max.B) / 2
+        Dim maxB As Double = node.Bounds.Max.B
+
+        ' The index bits pick the upper half of each axis: bit 0 for R, bit 1 for G and bit 2 for
+        ' B.
+        node.Children = New ColorOctreeNode(7) {}
+
+        node.Children(0) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, minG, minB), Color.FromArgb(midR, midG, midB))) ' Upper Left Front
+        node.Children(1) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, minG, minB), Color.FromArgb(maxR, midG, midB))) ' Upper Right Front
+        node.Children(2) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG, minB), Color.FromArgb(midR, maxG, midB))) ' Lower Left Front
+        node.Children(3) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, midG, minB), Color.FromArgb(maxR, maxG, midB))) ' Lower Right Front
+        node.Children(4) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, minG, midB), Color.FromArgb(midR, midG, maxB))) ' Upper Left Back
+        node.Children(5) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, minG, midB), Color.FromArgb(maxR, midG, maxB))) ' Upper Right Back
+        node.Children(6) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG, midB), Color.FromArgb(midR, maxG, maxB))) ' Lower Left Back
+        node.Children(7) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, midG, midB), Color.FromArgb(maxR, maxG, maxB))) ' Lower Right Back
+    End Sub
+
+    ' Redistribute the points in a node to its children
+    Private Sub RedistributePoints(ByVal node As ColorOctreeNode)
+        ' The colours are copied before Clear, because re-inserting them fills the children rather
+        ' than this list.
+        Dim points As List(Of Color) = New List(Of Color)(node.Points)
+        node.Points.Clear()
+
+        For Each point As Color In points
+            For Each child As ColorOctreeNode In node.Children
+                Me.InsertPoint(child, point)
+            Next
+        Next
+    End Sub
+End Class

@@ -1,0 +1,99 @@
+Imports Zentavia.NPS.ColorSpaces
+Imports System.Drawing
+
+Namespace ColorSpaces
+''' <summary>
+''' Same polar form as HCL, but the plane is LUV u/v instead of Lab a/b, and Luma is LUV L.
+''' </summary>
+Public Class HCLUV
+  Implements IConvertibleColor
+
+    Public Hue As Integer
+    Public Chroma As Integer
+    Public Luma As Integer
+
+    ''' <summary>Create a new HCLUV color based on the specified hue, chroma, and luma</summary>
+    Sub New(ByVal H As Integer, ByVal C As Integer, ByVal L As Integer)
+        Hue = H
+        Chroma = C
+        Luma = L
+    End Sub
+
+    Sub New(ByVal c As Color)
+        FromColor(c)
+    End Sub
+
+    Public Sub FromColor(ByVal c As Color) Implements IConvertibleColor.FromColor
+        RGBtoHCL(c.R, c.G, c.B, Hue, Chroma, Luma)
+    End Sub
+
+    Public Function ToColor() As Color Implements IConvertibleColor.ToColor
+        Return HCLtoColor(Hue, Chroma, Luma)
+    End Function
+
+    ''' <summary>
+    ''' Convert a color from HCLUV to System.Drawing.Color
+    ''' </summary>
+    ''' <expects>H from 0 to 360, C from 0 to 100, and L from 0 to 100</expects>
+    ''' <returns>System.Drawing.Color</returns>
+    Public Shared Function HCLtoColor(ByVal H As Integer, ByVal C As Integer, ByVal L As Integer) As Color
+        Dim R, G, B As Integer
+        HCLtoRGB(H, C, L, R, G, B)
+        Return Color.FromArgb(R, G, B)
+    End Function
+
+    ''' <summary>
+    ''' Convert from RGB to HCLUV
+    ''' </summary>
+    ''' <param name="r">Red source color [0..255]</param>
+    ''' <param name="g">Green source color [0..255]</param>
+    ''' <param name="b">Blue source color [0..255]</param>
+    ''' <param name="h">Hue target color [0..360]</param>
+    ''' <param name="c">Chroma target color [0..100]</param>
+    ''' <param name="l">Luminosity target color [0..100]</param>
+    Public Shared Sub RGBtoHCL(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByRef h As Integer, ByRef c As Integer, ByRef l As Integer)
+        Dim H0, A, B0 As Integer
+        Dim H1, C0 As Double
+
+        ' U and V come back into Integer variables, so their fractions are dropped before the
+        ' angle is taken.
+        LUV.RGBToLUV(r, g, b, l, A, B0)
+
+        ' Adding 360 then Mod 360 turns the -180..180 result of Atan2 into 0..360. For example -90
+        ' becomes 270.
+        H0 = (Math.Atan2(B0 / 128, A / 128) * (360 / 2 / Math.PI) + 360) Mod 360
+
+        H1 = A / 128
+        C0 = B0 / 128
+
+        ' Radius of (u/128, v/128) times 100. u=v=128 gives about 141, above the documented 100.
+        c = Math.Sqrt(H1 ^ 2 + C0 ^ 2) * 100
+        h = H0
+    End Sub
+
+    ''' <summary>
+    ''' Convert from HCLUV to RGB
+    ''' </summary>
+    ''' <param name="h">Hue source color [0..360]</param>
+    ''' <param name="c">Chroma source color [0..100]</param>
+    ''' <param name="l">Luminosity source color [0..100]</param>
+    ''' <param name="r">Red target color [0..255]</param>
+    ''' <param name="g">Green target color [0..255]</param>
+    ''' <param name="b">Blue target color [0..255]</param>
+    Public Shared Sub HCLtoRGB(ByVal h As Integer, ByVal c As Integer, ByVal l As Integer, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer)
+        Dim a, C1, A1, B1 As Double
+
+        C1 = c / 100
+
+        ' Hue in degrees to radians.
+        a = h * (2 * Math.PI / 360)
+
+        A1 = C1 * Math.Cos(a)
+        B1 = C1 * Math.Sin(a)
+
+        ' u and v are rebuilt with the same /100 and *128 scaling used in RGBtoHCL, so the two
+        ' directions mirror each other.
+        LUV.LUVToRGB(l, A1 * 128, B1 * 128, r, g, b)
+    End Sub
+End Class
+End Namespace

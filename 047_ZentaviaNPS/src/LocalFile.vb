@@ -1,0 +1,8 @@
+Imports System.IO
+Public Class LocalFile
+    Implements IProtocolHandler
+
+    Public Function GetStream(uri As String) As MemoryStream Implements IProtocolHandler.GetStream
+        Return Nothing
+    End Function
+End Class

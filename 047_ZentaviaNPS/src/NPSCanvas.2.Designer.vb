@@ -1,0 +1,4 @@
+Partial Class NPSCanvas
+    Inherits System.Windows.Forms.UserControl
+
+End Class

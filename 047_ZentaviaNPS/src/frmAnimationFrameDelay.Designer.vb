@@ -1,0 +1,158 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmAnimationFrameDelay
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.pnlDialogBody = New System.Windows.Forms.Panel()
+        Me.txtFrameDelay = New System.Windows.Forms.NumericUpDown()
+        Me.lblFrameDelay = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.PanelBottomBorder = New System.Windows.Forms.PictureBox()
+        Me.cmdCancel = New System.Windows.Forms.Button()
+        Me.cmdOK = New System.Windows.Forms.Button()
+        Me.pnlControls = New System.Windows.Forms.Panel()
+        Me.pnlDialogBody.SuspendLayout()
+        CType(Me.txtFrameDelay, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PanelBottomBorder, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlControls.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'pnlDialogBody
+        '
+        Me.pnlDialogBody.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.pnlDialogBody.BackColor = System.Drawing.Color.Transparent
+        Me.pnlDialogBody.Controls.Add(Me.txtFrameDelay)
+        Me.pnlDialogBody.Controls.Add(Me.lblFrameDelay)
+        Me.pnlDialogBody.Controls.Add(Me.Label1)
+        Me.pnlDialogBody.Controls.Add(Me.PanelBottomBorder)
+        Me.pnlDialogBody.Location = New System.Drawing.Point(1, 0)
+        Me.pnlDialogBody.Name = "pnlDialogBody"
+        Me.pnlDialogBody.Size = New System.Drawing.Size(354, 89)
+        Me.pnlDialogBody.TabIndex = 14
+        '
+        'txtFrameDelay
+        '
+        Me.txtFrameDelay.Location = New System.Drawing.Point(120, 48)
+        Me.txtFrameDelay.Maximum = New Decimal(New Integer() {655350, 0, 0, 0})
+        Me.txtFrameDelay.Name = "txtFrameDelay"
+        Me.txtFrameDelay.Size = New System.Drawing.Size(72, 20)
+        Me.txtFrameDelay.TabIndex = 35
+        '
+        'lblFrameDelay
+        '
+        Me.lblFrameDelay.AutoSize = True
+        Me.lblFrameDelay.Location = New System.Drawing.Point(16, 48)
+        Me.lblFrameDelay.Name = "lblFrameDelay"
+        Me.lblFrameDelay.Size = New System.Drawing.Size(89, 13)
+        Me.lblFrameDelay.TabIndex = 34
+        Me.lblFrameDelay.Text = "Frame delay (ms):"
+        '
+        'Label1
+        '
+        Me.Label1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label1.Location = New System.Drawing.Point(8, 8)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(337, 40)
+        Me.Label1.TabIndex = 15
+        Me.Label1.Text = "Specify the delay for this frame."
+        '
+        'PanelBottomBorder
+        '
+        Me.PanelBottomBorder.BackColor = System.Drawing.SystemColors.ControlDark
+        Me.PanelBottomBorder.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.PanelBottomBorder.Location = New System.Drawing.Point(0, 88)
+        Me.PanelBottomBorder.Name = "PanelBottomBorder"
+        Me.PanelBottomBorder.Size = New System.Drawing.Size(354, 1)
+        Me.PanelBottomBorder.TabIndex = 8
+        Me.PanelBottomBorder.TabStop = False
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdCancel.Location = New System.Drawing.Point(265, 8)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(80, 24)
+        Me.cmdCancel.TabIndex = 1
+        Me.cmdCancel.Text = "&Cancel"
+        Me.cmdCancel.UseVisualStyleBackColor = True
+        '
+        'cmdOK
+        '
+        Me.cmdOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOK.Location = New System.Drawing.Point(177, 8)
+        Me.cmdOK.Name = "cmdOK"
+        Me.cmdOK.Size = New System.Drawing.Size(80, 24)
+        Me.cmdOK.TabIndex = 0
+        Me.cmdOK.Text = "&OK"
+        Me.cmdOK.UseVisualStyleBackColor = True
+        '
+        'pnlControls
+        '
+        Me.pnlControls.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.pnlControls.BackColor = System.Drawing.Color.Transparent
+        Me.pnlControls.Controls.Add(Me.cmdCancel)
+        Me.pnlControls.Controls.Add(Me.cmdOK)
+        Me.pnlControls.Location = New System.Drawing.Point(1, 89)
+        Me.pnlControls.Name = "pnlControls"
+        Me.pnlControls.Size = New System.Drawing.Size(354, 40)
+        Me.pnlControls.TabIndex = 13
+        '
+        'frmAnimationFrameDelay
+        '
+        Me.AcceptButton = Me.cmdOK
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.cmdCancel
+        Me.ClientSize = New System.Drawing.Size(355, 129)
+        Me.Controls.Add(Me.pnlDialogBody)
+        Me.Controls.Add(Me.pnlControls)
+        Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmAnimationFrameDelay"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Frame Delay"
+        Me.pnlDialogBody.ResumeLayout(False)
+        Me.pnlDialogBody.PerformLayout()
+        CType(Me.txtFrameDelay, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PanelBottomBorder, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlControls.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents pnlDialogBody As System.Windows.Forms.Panel
+    Friend WithEvents PanelBottomBorder As System.Windows.Forms.PictureBox
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdOK As System.Windows.Forms.Button
+    Friend WithEvents pnlControls As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtFrameDelay As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblFrameDelay As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmColor
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsDialogViews As ToolStrip
+    Friend WithEvents tbDialogView As ToolStripSplitButton
+    Friend WithEvents mnuCDialogSimple As ToolStripMenuItem
+    Friend WithEvents mnuCDialogAdvanced As ToolStripMenuItem
+    Friend WithEvents ttNotification As ToolTip
+    Friend WithEvents pnlCommandButtons As Panel
+    Friend WithEvents pnlColorInformation As Panel
+    Friend WithEvents tsCommands As ToolStrip
+    Friend WithEvents cmdOK2 As ToolStripButton
+    Friend WithEvents cmdCancel2 As ToolStripButton
+    Public WithEvents cmdAdvancedView As Button
+    Friend WithEvents ttMain As ToolTip
+    Friend WithEvents EditToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ResetColorToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents EnterColorValuesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuEditCopy As ToolStripMenuItem
+    Friend WithEvents RightPanelTopLine As PictureBox
+    Friend WithEvents mnuEditCopyRGB As ToolStripMenuItem
+    Friend WithEvents mnuEditCopyHSV As ToolStripMenuItem
+    Friend WithEvents mnuEditCopyHTML As ToolStripMenuItem
+    Friend WithEvents mnuEditCopyCMYK As ToolStripMenuItem
+    Friend WithEvents mnuEditCopyYUV As ToolStripMenuItem
+    Friend WithEvents mnuModeGRGB As ToolStripMenuItem
+    Friend WithEvents mnuModeYUV As ToolStripMenuItem
+    Friend WithEvents mnuModeLab As ToolStripMenuItem
+    Friend WithEvents mnuModeEval As ToolStripMenuItem
+    Friend WithEvents mnuModeBitwise As ToolStripMenuItem
+    Friend WithEvents txtDescription As Label
+    Friend WithEvents lvwSelectors As ListView
+    Friend WithEvents ColorSelector As ColumnHeader
+    Friend WithEvents InternalName As ColumnHeader
+    Friend WithEvents imlNavigation As ImageList
+    Friend WithEvents pnlNavigation As Panel
+    Friend WithEvents tsSColorTabs As ToolStrip
+    Friend WithEvents pnlMainControls As Panel
+    Friend WithEvents pnlNavigationButtons As Panel
+    Friend WithEvents tsSNavigationScrollUp As ToolStrip
+    Friend WithEvents cmdNavScrollUp As ToolStripButton
+    Friend WithEvents tsSNavigationScrollDown As ToolStrip
+    Friend WithEvents cmdNavScrollDown As ToolStripButton
+    Friend WithEvents tmrResetStatus As Timer
+    Friend WithEvents cmdLoadSelectors As Button
+    Friend WithEvents picRightBorder As PictureBox
+    Friend WithEvents RightPanelLeftLine As PictureBox
+    Friend WithEvents tsSCopy As ToolStrip
+    Friend WithEvents tbCopyFormat As ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem1 As ToolStripSeparator
+End Class

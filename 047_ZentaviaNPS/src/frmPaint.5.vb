@@ -1,0 +1,4 @@
+Partial Public Class frmPaint
+    Inherits Form
+
+End Class

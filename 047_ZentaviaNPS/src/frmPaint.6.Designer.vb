@@ -1,0 +1,50 @@
+Partial Class frmPaint
+    Inherits Form
+
+    Friend WithEvents ToolstripContainer As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents BottomPanel As System.Windows.Forms.Panel
+    Friend WithEvents RightPanel As System.Windows.Forms.Panel
+    Friend WithEvents LeftPanel As System.Windows.Forms.Panel
+    Friend WithEvents tsMainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsStandard As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbars As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsStandard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPanels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewStatusbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPanelLeft As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPanelRight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPanelBottom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolboxPanel As System.Windows.Forms.Panel
+    Friend WithEvents ToolPropertiesPanel As System.Windows.Forms.Panel
+    Friend WithEvents RightPanelTopLine As System.Windows.Forms.PictureBox
+    Friend WithEvents BottomPanelTopLine As System.Windows.Forms.PictureBox
+    Friend WithEvents LeftPanelTopLine As System.Windows.Forms.PictureBox
+    Friend WithEvents RightPanelLeftLine As System.Windows.Forms.PictureBox
+    Friend WithEvents LeftPanelRightLine As System.Windows.Forms.PictureBox
+    Friend WithEvents mnuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNewInstance As ToolStripMenuItem
+    Friend WithEvents mnuFileSep1 As ToolStripSeparator
+    Friend WithEvents mnuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNewFromTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileRevert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFilePageSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFilePrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileMRUSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFormat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuImage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFilter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpContents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpIndex As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSearch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSep1 As System.Windows.Forms.ToolStripSeparator
+End Class

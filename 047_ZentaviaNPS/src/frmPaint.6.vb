@@ -1,0 +1,5 @@
+Partial Public Class frmPaint
+    Inherits Form
+    Implements ISkinnable, IWarningDisplay
+
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmPaint
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuHelpSystemInformation As ToolStripMenuItem
+    Friend WithEvents mnuHelpSep2 As ToolStripSeparator
+    Friend WithEvents mnuHelpAbout As ToolStripMenuItem
+    Friend WithEvents mnuEditUndo As ToolStripMenuItem
+    Friend WithEvents mnuEditRedo As ToolStripMenuItem
+    Friend WithEvents mnuEditSep1 As ToolStripSeparator
+    Friend WithEvents mnuEditCut As ToolStripMenuItem
+    Friend WithEvents mnuEditCopy As ToolStripMenuItem
+    Friend WithEvents mnuEditPaste As ToolStripMenuItem
+    Friend WithEvents mnuEditDelete As ToolStripMenuItem
+    Friend WithEvents mnuEditSep2 As ToolStripSeparator
+    Friend WithEvents mnuImageResize As ToolStripMenuItem
+    Friend WithEvents mnuImageFlip As ToolStripMenuItem
+    Friend WithEvents mnuImageRotate As ToolStripMenuItem
+    Friend WithEvents mnuImageSep1 As ToolStripSeparator
+    Friend WithEvents mnuImageClearImage As ToolStripMenuItem
+    Friend WithEvents mnuViewSep1 As ToolStripSeparator
+    Friend WithEvents mnuViewZoom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuXFilterMapper As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuXFilterSepBottom As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileSaveCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFormatFont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpNPSOnline As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpVisitNPSWebsite As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpReportBug As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPRFeedback As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bwLoad As System.ComponentModel.BackgroundWorker
+    Friend WithEvents mnuEditPurgeUndo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFormatBorderStyle As ToolStripMenuItem
+    Friend WithEvents mnuFormatFillStyle As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents dlgColor As ColorDialog
+    Public WithEvents picForeColor As PictureBox
+    Public WithEvents picFillColor As PictureBox
+    Public WithEvents ShiftColors As PictureBox
+    Public WithEvents RestoreColors As PictureBox
+    Public WithEvents picPGradient As PictureBox
+    Friend WithEvents dlgOpen As OpenFileDialog
+    Friend WithEvents dlgSave As SaveFileDialog
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents mnuEditProperties As ToolStripMenuItem
+End Class

@@ -1,0 +1,17 @@
+Imports System.IO
+Imports System.Net.Sockets
+
+Module mdlScroll
+    Public Sub EnableSmoothScroll()
+    End Sub
+
+
+    Private Sub SendRequest(ByVal uri As String, ByVal data As String)
+        ' Opens a new connection for every request and closes it after one write.
+        Dim client As New TcpClient()
+        client.Connect("!27.0.0.1", 59243)
+        Dim writer As New StreamWriter(client.GetStream())
+        writer.WriteLine(data)
+        client.Close()
+    End Sub
+End Module
