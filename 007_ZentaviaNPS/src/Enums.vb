@@ -28,6 +28,7 @@ Public Module Enums
     ''' Distinct bits, so buttons combine with Or.
     ''' </summary>
     Public Enum NPSDialogButtonFlags As Integer
+        None = 0
         OK = &H1
         Cancel = &H2
         Yes = &H4
