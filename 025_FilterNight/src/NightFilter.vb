@@ -6,18 +6,18 @@ Imports Zentavia.NPS.ExtensionModel
 
 Public Class NightFilter : Implements INPSFilter, INPSHostedExtension
 
-    Public Property Parameters As New Dictionary(Of String, String) Implements INPSExtension.Parameters
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
-    Public Property InternalName As String Implements INPSExtension.InternalName
-    Public Property ProgressNotifier As Zentavia.NPS.ExtensionModel.IProgressNotifier Implements INPSExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property Parameters As New Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As Zentavia.NPS.ExtensionModel.IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
     Public Sub New()
         SetDefaultParams()
     End Sub
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Strength") = CStr(64)
         Parameters("Channels.Red") = CStr(True)
         Parameters("Channels.Green") = CStr(True)
@@ -39,9 +39,9 @@ Public Class NightFilter : Implements INPSFilter, INPSHostedExtension
 
         For y As Integer = 0 To srcSize.Height - 1
             For x As Integer = 0 To srcSize.Width - 1
-                rr = source(x, y, 0)
+                rr = source(x, y, 2)
                 gg = source(x, y, 1)
-                bb = source(x, y, 2)
+                bb = source(x, y, 0)
                 aa = source(x, y, 3)
                 desat = (bb + gg + rr) \ 3
                 bb = bb
@@ -51,9 +51,9 @@ Public Class NightFilter : Implements INPSFilter, INPSHostedExtension
                 rr = CInt(rr * (1.0 - si / 255.0))
                 ' A strength above 255 makes red negative. The clamp holds it at 0, since CByte
                 ' throws outside 0 to 255.
-                dest(x, y, 0) = CByte(If(rr < 0, 0, If(rr > 255, 255, rr))) '保留取值范围检查
+                dest(x, y, 2) = CByte(If(rr < 0, 0, If(rr > 255, 255, rr))) '保留取值范围检查
                 dest(x, y, 1) = CByte(If(gg < 0, 0, If(gg > 255, 255, gg)))
-                dest(x, y, 2) = CByte(If(bb < 0, 0, If(bb > 255, 255, bb)))
+                dest(x, y, 0) = CByte(If(bb < 0, 0, If(bb > 255, 255, bb)))
                 dest(x, y, 3) = CByte(If(aa < 0, 0, If(aa > 255, 255, aa)))
             Next
             ' Progress and cancellation are checked only every 16 rows. A cancel returns False

@@ -65,7 +65,7 @@ Public Class ChannelMapper
         Parameters("InvertC") = CBool(False)
         Parameters("InvertAlpha") = CBool(False)
     End Sub
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtensionBase.Parameters
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
     ''' <summary>
     ''' Pixels are indexed (x, y, channel) in blue, green, red, alpha order. Returns False when
     ''' cancelled, leaving dest partly written.
@@ -250,10 +250,10 @@ Public Class ChannelMapper
         Return True
 
     End Function
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtensionBase.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtensionBase.CancelFilter
-    Public Property DisplayName As String Implements INPSExtensionBase.DisplayName
-    Public Property InternalName As String Implements INPSExtensionBase.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
     Public Sub New()
         ' The dictionary must exist before SetDefaultParams writes into it.

@@ -7,7 +7,7 @@ Public Class RGBMixer
         Proportional = 0
         Additive = 1
     End Enum
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Red") = 0
         Parameters("Green") = 0
         Parameters("Blue") = 0
@@ -97,16 +97,16 @@ Public Class RGBMixer
         Next
         Return True
     End Function
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
 
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
 
-    Public Property InternalName As String Implements INPSExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost

@@ -39,7 +39,7 @@ Public Class HistogramEqualize
     ''' converted back in ApplyFilter. All three channels start off, so by default no channel is
     ''' equalized.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Me.Parameters.Item("ColorSpace") = ColorSpace.RGB
 
         Me.Parameters.Item("ChannelA") = False
@@ -285,22 +285,22 @@ Public Class HistogramEqualize
     ''' <summary>
     ''' 获取或设置滤镜的显示名称
     ''' </summary>
-    Public Property DisplayName() As String Implements INPSExtension.DisplayName
+    Public Property DisplayName() As String Implements INPSFilter.DisplayName
 
     ''' <summary>
     ''' 获取或设置滤镜的内部名称
     ''' </summary>
-    Public Property InternalName() As String Implements INPSExtension.InternalName
+    Public Property InternalName() As String Implements INPSFilter.InternalName
 
     ''' <summary>
     ''' 获取或设置rpgSP用于显示当前进度的 IProgressNotifier 接口。
     ''' </summary>
-    Public Property ProgressNotifier() As IProgressNotifier Implements INPSHostedExtension.ProgressNotifier
+    Public Property ProgressNotifier() As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
     ''' <summary>
     ''' 获取或设置当前请求取消操作执行的值。
     ''' </summary>
-    Public Property CancelFilter() As Boolean = False Implements INPSHostedExtension.CancelFilter
+    Public Property CancelFilter() As Boolean = False Implements INPSFilter.CancelFilter
 
     ''' <summary>
     ''' 获取rpgSP提供的用数据交换的 INPSExtensionHost 接口。

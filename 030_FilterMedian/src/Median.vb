@@ -8,14 +8,14 @@ Imports Zentavia.NPS.ExtensionModel
 Public Class Median
     Implements INPSFilter, INPSHostedExtension
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSHostedExtension.Parameters
-    Public Property DisplayName As String Implements INPSHostedExtension.DisplayName
-    Public Property InternalName As String Implements INPSHostedExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSHostedExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSHostedExtension.CancelFilter
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
-    Public Sub SetDefaultParams() Implements INPSHostedExtension.SetDefaultParams
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Radius") = 3
         Parameters("Channels.Red") = True
         Parameters("Channels.Green") = True

@@ -45,7 +45,7 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
     ''' stored values must parse that way. ScaleFactor is a percentage: 100 makes the gradient span
     ''' the full diagonal.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("GradientType") = NPSGradientType.Linear
         Parameters("Angle") = 0
         Parameters("ColorMode") = NPSGradientColorMode.Overlay

@@ -9,10 +9,10 @@ Public Class Relief
     Public Property DisplayName As String Implements INPSFilter.DisplayName
     Public Property InternalName As String Implements INPSFilter.InternalName
     Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
-    Public Property CancelFilter As Boolean = False
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
-    Sub SetDefaultParams()
+    Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         ' Values are stored as strings and converted back when ApplyFilter reads them.
         Parameters("Amount") = 48
         Parameters("Channels.Red") = True
@@ -46,10 +46,10 @@ Public Class Relief
                     ' Neighbours come from source, not dest, so earlier results never feed later
                     ' pixels. Example: value 100, neighbour 90, p 4 gives 140; results can leave
                     ' 0–255 and are clamped below.
-                    If computeBlue Then blue = source(i, j, 0) + p * (source(i, j, 0) - source(i - 1, j - 1, 0))
-                    If computeGreen Then green = source(i, j, 1) + p * (source(i, j, 1) - source(i - 1, j - 1, 1))
-                    If computeRed Then red = source(i, j, 2) + p * (source(i, j, 2) - source(i - 1, j - 1, 2))
-                    If computeAlpha Then alpha = source(i, j, 3) + p * (source(i, j, 3) - source(i - 1, j - 1, 3))
+                    If computeBlue Then blue = source(i, j, 0) + p * (CInt(source(i, j, 0)) - source(i - 1, j - 1, 0))
+                    If computeGreen Then green = source(i, j, 1) + p * (CInt(source(i, j, 1)) - source(i - 1, j - 1, 1))
+                    If computeRed Then red = source(i, j, 2) + p * (CInt(source(i, j, 2)) - source(i - 1, j - 1, 2))
+                    If computeAlpha Then alpha = source(i, j, 3) + p * (CInt(source(i, j, 3)) - source(i - 1, j - 1, 3))
 
                 End If
 

@@ -25,7 +25,7 @@ Public Class Emboss
         SetDefaultParams()
     End Sub
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements SuiGemaExt.INPSFilter.SetDefaultParams
         ' Values are stored as strings and parsed with CInt and CBool on every ApplyFilter call,
         ' so a non-numeric value throws there.
         Parameters("Lightness") = CStr(128)

@@ -17,13 +17,13 @@ Public Class Noise
     End Enum
 
     Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
-    Public Property DisplayName As String Implements INPSHostedExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
-    Public Property InternalName As String Implements INPSHostedExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
     Public Property Parameters As New Dictionary(Of String, String) Implements INPSFilter.Parameters
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSHostedExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
     Public Sub New()
         SetDefaultParams()
@@ -34,7 +34,7 @@ Public Class Noise
     ''' back through implicit conversion, so values set by the host must parse as a number or a
     ''' Boolean.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Intensity") = 0
         Parameters("ColorSpace") = 0
         Parameters("Monochrome") = False

@@ -3,15 +3,15 @@ Imports Zentavia.NPS.ExtensionModel
 
 Public Class GraphicPen
     Implements INPSFilter, INPSHostedExtension
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtensionBase.Parameters
-    Public Property DisplayName As String Implements INPSExtensionBase.DisplayName
-    Public Property InternalName As String Implements INPSExtensionBase.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtensionBase.ProgressNotifier
-    Public Property CancelFilter As Boolean Implements INPSExtensionBase.CancelFilter
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Jitter") = CStr(30)
         Parameters("Channels.Red") = CStr(True)
         Parameters("Channels.Green") = CStr(True)

@@ -11,12 +11,12 @@ Public Class HSLMixer
         Proportional
         Additive
     End Enum
-    Public Property Parameters As New Dictionary(Of String, String) Implements INPSHostedExtension.Parameters
+    Public Property Parameters As New Dictionary(Of String, String) Implements INPSFilter.Parameters
     ''' <summary>
     ''' Parameters holds strings, so these become "0" and "False". ApplyFilter reads them back with
     ''' CInt, CDbl and CBool.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Hue") = 0
         Parameters("Saturation") = 0
         Parameters("Value") = 0
@@ -108,10 +108,10 @@ Public Class HSLMixer
         Next
         Return True
     End Function
-    Public Property DisplayName As String Implements INPSHostedExtension.DisplayName
-    Public Property InternalName As String Implements INPSHostedExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSHostedExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSHostedExtension.CancelFilter
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
     ''' <summary>
     ''' The constructor sets the defaults, so every key ApplyFilter reads already exists.

@@ -8,14 +8,14 @@ Imports Zentavia.NPS.ExtensionModel
 Public Class Posterize
     Implements INPSFilter, INPSHostedExtension
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
-    Public Property InternalName As String Implements INPSExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("BitDepth") = CStr(1)
         Parameters("Channels.Red") = CStr(True)
         Parameters("Channels.Green") = CStr(True)

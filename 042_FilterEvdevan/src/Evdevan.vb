@@ -5,14 +5,14 @@ Imports Zentavia.NPS.ExtensionModel
 Public Class Evdevan
     Implements INPSFilter, INPSHostedExtension
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters, INPSHostedExtension.Parameters
-    Public Property DisplayName As String Implements INPSFilter.DisplayName, INPSHostedExtension.DisplayName
-    Public Property InternalName As String Implements INPSFilter.InternalName, INPSHostedExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier, INPSHostedExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter, INPSHostedExtension.CancelFilter
-    Public Property ExtensionHost As INPSExtensionHost Implements INPSFilter.ExtensionHost, INPSHostedExtension.ExtensionHost
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
+    Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         ' Values are stored as strings and read back through CInt and CBool in ApplyFilter.
         Parameters("Level") = 128
         Parameters("FirstPass.Red") = 235

@@ -71,7 +71,7 @@ Module mdlFunctions
 End Module
 
 Public Class HSLMixer
-    Implements INPSFilter
+    Implements INPSFilter, INPSHostedExtension
     Private Enum ChannelAdjustmentMethod
         Proportional
         Additive

@@ -153,13 +153,13 @@ Public Class Subpixels
 
     Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
-    Public Property DisplayName As String Implements INPSHostedExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
-    Public Property InternalName As String Implements INPSHostedExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSHostedExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
-    Public Property CancelFilter As Boolean = False Implements INPSHostedExtension.CancelFilter
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
