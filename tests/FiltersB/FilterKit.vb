@@ -92,9 +92,12 @@ Public Module FilterKit
         End Function
     End Class
 
-    ''' <summary>Test double for NPS's FormsHost: the pixel conversions a filter calls in ApplyFilter.</summary>
+    ''' <summary>Test double for NPS's FormsHost: pixel conversions, and a record of what a plug-in's panel sends.</summary>
     Public Class TestFormsHost
         Implements INPSFormsHost
+        Public Sent As New Dictionary(Of String, String)
+        Public Applied As New List(Of INPSFilter)
+        Public F As INPSFilter
         Public Function GetPixels(source As Bitmap, ByRef bmd As BitmapData) As Byte(,,) Implements INPSFormsHost.GetPixels
             Dim a(source.Width - 1, source.Height - 1, 3) As Byte
             For y = 0 To source.Height - 1
@@ -118,6 +121,7 @@ Public Module FilterKit
             Return Nothing
         End Function
         Public Sub SetParameter(ParamName As String, Value As String) Implements INPSFormsHost.SetParameter
+            Sent(ParamName) = Value
         End Sub
         Public Function GetParameter(ParamName As String) As String Implements INPSFormsHost.GetParameter
             Return Nothing
@@ -125,13 +129,18 @@ Public Module FilterKit
         Public Sub Reset() Implements INPSFormsHost.Reset
         End Sub
         Public ReadOnly Property Filter As INPSFilter Implements INPSFormsHost.Filter
+            Get
+                Return F
+            End Get
+        End Property
         Public Function ApplyFilter(Filter As INPSFilter, Source As Bitmap) As Bitmap Implements INPSFormsHost.ApplyFilter
-            Return Nothing
+            Applied.Add(Filter)
+            Return Source
         End Function
         Public Sub RefreshPreview(Force As Boolean) Implements INPSFormsHost.RefreshPreview
         End Sub
         Public Function GetSourceThumbnail(Size As Size) As Bitmap Implements INPSFormsHost.GetSourceThumbnail
-            Return Nothing
+            Return New Bitmap(Size.Width, Size.Height)
         End Function
         Public Function GetPreviewThumbnail(Size As Size) As Bitmap Implements INPSFormsHost.GetPreviewThumbnail
             Return Nothing
