@@ -229,6 +229,7 @@ Partial Class frmStart
         '
         Me.cboOffline.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboOffline.FormattingEnabled = True
+        Me.cboOffline.Items.AddRange(New Object() {"(Choose a task)", "Optimize", "Re-optimize", "Un-optimize"})
         Me.cboOffline.Location = New System.Drawing.Point(19, 55)
         Me.cboOffline.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.cboOffline.Name = "cboOffline"

@@ -23,19 +23,22 @@ Module mdlMain
             param_key = LCase(UpUntil(arg, ":"))
             param_value = UpAfter(arg, ":")
             Select Case param_key
-                Case "" 'Ignore empty parameters
+                Case "", "/pid" 'Ignore empty parameters; "/pid:" is read by InstallUpdates
                 Case "/restart" 'Restarts NPS after a provided delay (Utility 2)
                     Dim frm As New frmRestart
+                    Dim npsPath As String = My.Application.Info.DirectoryPath & "\NPS.exe"
                     ' A leading "p" means the rest is a process id; otherwise the whole value is a
-                    ' delay. An empty value fails on the index and goes to ErrHandle.
-                    If param_value(0) = "p" Then
+                    ' delay. A bare "/restart" (NPS's updater) keeps the default delay and restarts the NPS path that follows it.
+                    If param_value = "" Then
+                        npsPath = My.Application.CommandLineArgs(My.Application.CommandLineArgs.IndexOf(arg) + 1)
+                    ElseIf param_value(0) = "p" Then
                         frm.PID = Integer.Parse(param_value.Substring(1))
                     Else
                         frm.DelayTime = Integer.Parse(param_value)
                     End If
                     frm.ShowDialog()
                     'Restart NPS
-                    Process.Start(New ProcessStartInfo With {.UseShellExecute = True, .WorkingDirectory = My.Application.Info.DirectoryPath, .FileName = My.Application.Info.DirectoryPath & "\NPS.exe"})
+                    Process.Start(New ProcessStartInfo With {.UseShellExecute = True, .WorkingDirectory = My.Application.Info.DirectoryPath, .FileName = npsPath})
                 Case "/optimize", "/optimizeall" 'Optimize component folder, "all" includes every assembly rather than the essentials (Utility 3)
                     'Not supported anymore
                     MsgBox("This version of NPS Image Editor does not support the .NET Framework", MsgBoxStyle.Exclamation, "NPS Installer")
