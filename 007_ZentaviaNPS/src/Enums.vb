@@ -22,6 +22,21 @@ Public Module Enums
         Exclamation = 2
         Information = 3
         Question = 4
+        ' Other names the callers use for the same icons.
+        NoIcon = None
+        [Error] = Critical
+        ErrorIcon = Critical
+        NPSDialogIcon_Message = Critical
+        Warning = Exclamation
+        NPSDialogWarningIcon = Exclamation
+        vbWarning = Exclamation
+        idExclamation = Exclamation
+        Info = Information
+        NPSDialogInformationIcon = Information
+        Check = Information
+        NPSDialogQuestionIcon = Question
+        QuestionMark = Question
+        Help = Question
     End Enum
 
     ''' <summary>
@@ -37,5 +52,49 @@ Public Module Enums
         Retry = &H20
         Ignore = &H40
         Help = &H80
+        ' Other names the callers use for the same buttons and sets of buttons.
+        btnNone = None
+        NPSDialogNoButtons = None
+        NPSDialogButtonNone = None
+        NA = None
+        OkButton = OK
+        btnOK = OK
+        btnOkay = OK
+        Okay = OK
+        nsOK = OK
+        OKOnly = OK
+        vbOKOnly = OK
+        NPSDialogButtonOK = OK
+        NPSDialogButton1 = OK
+        Button1 = OK
+        btnSingleClose = OK
+        Right = OK
+        [Default] = OK
+        CancelButton = Cancel
+        btnCancel = Cancel
+        Button2 = Cancel
+        NPSDialogButton2 = Cancel
+        Index2 = Cancel
+        [Exit] = Cancel
+        YesButton = Yes
+        btnYes = Yes
+        YesOnly = Yes
+        Button3 = Yes
+        NoButton = No
+        btnNo = No
+        Button4 = No
+        NPSDialogButton4 = No
+        Remind = No
+        AbortButton = Abort
+        OKCancel = OK Or Cancel
+        OK_Cancel = OK Or Cancel
+        NPSDialogYesNo = OK Or Cancel
+        YesNo = Yes Or No
+        YesNoButtonSet = Yes Or No
+        NPSDialogOverwriteNoButtons = Yes Or No
+        YesNoCancel = Yes Or No Or Cancel
+        Yes_No_Cancel = Yes Or No Or Cancel
+        NPSDialogButtonAbortRetryIgnore = Abort Or Retry Or Ignore
+        All = &HFF
     End Enum
 End Module

@@ -1,9 +1,6 @@
 Option Strict On
 Namespace My
     Partial Friend Class MyApplication
-        Private Sub MyApplication_ApplyApplicationDefaults(sender As Object, e As ApplicationServices.ApplyApplicationDefaultsEventArgs) Handles Me.ApplyApplicationDefaults
-        End Sub
-
         Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
         End Sub
 
