@@ -34,7 +34,7 @@ Public Class INIFile
         curKey = String.Join(".", splitStr, count, splitStr.Length - count)
     End Sub
 
-    Sub Load(IgnoreError As Boolean)
+    Sub Load(Optional IgnoreError As Boolean = True)
 
         Dim FS As FileStream
         Dim sReader As StreamReader

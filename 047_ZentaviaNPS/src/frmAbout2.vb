@@ -72,7 +72,7 @@ Public Class frmAbout2
         lblTitle.Text = GetAppTitle("", True, "")
         lblVersion.Text = GetAppVersion(VerType.N_Full)
         lblCopyright.Text = My.Application.Info.Copyright
-        If SkinColorTable IsNot Nothing AndAlso SkinColorTable.ModernBackground <> Color.Empty Then
+        If SkinColorTable.ModernBackground <> Color.Empty Then
             BackColor = SkinColorTable.ModernBackground
             ForeColor = SkinColorTable.ModernForeground
         End If

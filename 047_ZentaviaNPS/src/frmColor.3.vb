@@ -93,15 +93,15 @@ Partial Public Class frmColor
             ' At a scale factor of 1.25 this is 20x20.
             Dim IconSize = New Size(16 * FormScaleFactor.Width, 16 * FormScaleFactor.Height)
 
-            tbAddToFavorites.Image = mdlIcons.GetIcon("coloradd", IconSize, Dark, Colorful).ToBitmap
-            tbCopy.Image = mdlIcons.GetIcon("copy", IconSize, Dark, Colorful).ToBitmap
-            tbPaste.Image = mdlIcons.GetIcon("paste", IconSize, Dark, Colorful).ToBitmap
+            tbAddToFavorites.Image = mdlIcons.GetIcon("coloradd", IconSize, Dark, Colorful)
+            tbCopy.Image = mdlIcons.GetIcon("copy", IconSize, Dark, Colorful)
+            tbPaste.Image = mdlIcons.GetIcon("paste", IconSize, Dark, Colorful)
 
-            mnuColorLoadPalette.Image = mdlIcons.GetIcon("open", IconSize, Dark, Colorful).ToBitmap
+            mnuColorLoadPalette.Image = mdlIcons.GetIcon("open", IconSize, Dark, Colorful)
             ' Feedback icons are always light and colorful at the default size, whatever the
             ' theme.
-            mnuHelpSendFeedback.Image = mdlIcons.GetIcon("feedback", New Size(), Dark:=False, Colorful:=True).ToBitmap
-            mnuPRFeedback.Image = mdlIcons.GetIcon("feedback", Size.Empty, Dark:=False, Colorful:=True).ToBitmap
+            mnuHelpSendFeedback.Image = mdlIcons.GetIcon("feedback", New Size(), DarkMode:=False, Color:=True)
+            mnuPRFeedback.Image = mdlIcons.GetIcon("feedback", Size.Empty, DarkMode:=False, Color:=True)
         Catch ex As Exception
             mdlAppCore.ShowError("SetThemedIcons", ex, "", "")
         End Try

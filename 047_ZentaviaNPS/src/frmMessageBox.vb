@@ -231,6 +231,15 @@ Public Class frmMessageBox
         DrawPanelGradient(pnlMessageBody, e.Graphics, Drawing2D.LinearGradientMode.Vertical)
     End Sub
 
+    ''' <summary>
+    ''' The topic the Help button opens (MsgBoxEx HelpTopic).
+    ''' </summary>
+    Public HelpTopic As String = ""
+
+    Private Sub cmdHelp_Click(sender As Object, e As EventArgs) Handles cmdHelp.Click
+        ShowHelp(HelpTopic, HelpNavigator.Topic, Me, False, False)
+    End Sub
+
     Private Sub frmMessageBox_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
     End Sub

@@ -59,7 +59,7 @@ Public Class frmSplash
         Text = GetAppTitle("", True, "")
         lblTitle.Text = GetAppTitle("", True, "")
         lblVersion.Text = GetAppVersion(VerType.N_Full)
-        If SkinColorTable IsNot Nothing AndAlso SkinColorTable.ModernBackground <> Color.Empty Then
+        If SkinColorTable.ModernBackground <> Color.Empty Then
             BackColor = SkinColorTable.ModernBackground
             ForeColor = SkinColorTable.ModernForeground
         Else

@@ -146,7 +146,7 @@ Err_Proc:
         Dim RootDir, Subdir As String
         ' Only the first backslash splits the name: "Brushes\Basic\Soft" gives root "Brushes" and
         ' subfolder "Basic\Soft". Only the root is looked up in the path settings.
-        Dim tDir = NPSDirName.Split("\", 2)
+        Dim tDir = NPSDirName.Split(New String() {"\"}, 2, StringSplitOptions.None)
         RootDir = tDir(0)
         If tDir.Length >= 2 Then Subdir = tDir(1) Else Subdir = ""
         PrimaryPath = NPSDir(RootDir, False, False)
@@ -196,7 +196,7 @@ Err_Proc:
         If NPSDirName = "" Then Throw New ArgumentException("NPSDirName cannot be blank")
         Dim PrimaryPath, OverridePath As String
         Dim RootDir, Subdir As String
-        Dim tDir = NPSDirName.Split("\", 2)
+        Dim tDir = NPSDirName.Split(New String() {"\"}, 2, StringSplitOptions.None)
         RootDir = tDir(0)
         If tDir.Length >= 2 Then Subdir = tDir(1) & "\" Else Subdir = ""
         PrimaryPath = NPSDir(RootDir, False, False)
@@ -239,7 +239,7 @@ Err_Proc:
         OverridePath = ""
         Subdir = ""
         RootDir = ""
-        Dim sDir = NPSDirName.Split("\", 2)
+        Dim sDir = NPSDirName.Split(New String() {"\"}, 2, StringSplitOptions.None)
         RootDir = sDir(0)
         If sDir.Length >= 2 Then Subdir = sDir(1) & "\" Else Subdir = ""
         PrimaryPath = NPSDir(RootDir, False, False)
@@ -271,7 +271,7 @@ Err_Proc:
     End Function
     Public Sub DeleteUserFile(NPSDirName As String, FileName As String, Optional CheckExistence As Boolean = True)
         Dim PrimaryPath, OverridePath, Subdir, RootDir As String
-        Dim sDir = NPSDirName.Split("\", 2)
+        Dim sDir = NPSDirName.Split(New String() {"\"}, 2, StringSplitOptions.None)
         RootDir = sDir(0)
         If sDir.Length >= 2 Then Subdir = sDir(1) & "\" Else Subdir = ""
         PrimaryPath = NPSDir(RootDir, False, False)
@@ -304,7 +304,7 @@ Err_Proc:
     End Function
     Public Sub DuplicateUserFile(NPSDirName As String, FileName As String)
         Dim PrimaryPath, OverridePath, Subdir, RootDir As String
-        Dim sDir = NPSDirName.Split("\", 2)
+        Dim sDir = NPSDirName.Split(New String() {"\"}, 2, StringSplitOptions.None)
         RootDir = sDir(0)
         If sDir.Length >= 2 Then Subdir = sDir(1) & "\" Else Subdir = ""
         PrimaryPath = NPSDir(RootDir, False, False)

@@ -107,25 +107,25 @@ Friend Module mdlIcons
         Select Case Icon
             Case Enums.NPSDialogIcon.Information
                 Try
-                    iRet = SystemIcons.GetStockIcon(StockIconId.Info, StockIconOptions.Default).ToBitmap
+                    iRet = SystemIcons.Information.ToBitmap
                 Catch ex As Exception
                     iRet = SystemIcons.Information.ToBitmap
                 End Try
             Case Enums.NPSDialogIcon.Question
                 Try
-                    iRet = SystemIcons.GetStockIcon(StockIconId.Help, StockIconOptions.Default).ToBitmap
+                    iRet = SystemIcons.Question.ToBitmap
                 Catch ex As Exception
                     iRet = SystemIcons.Question.ToBitmap
                 End Try
             Case Enums.NPSDialogIcon.Warning
                 Try
-                    iRet = SystemIcons.GetStockIcon(StockIconId.Warning, StockIconOptions.Default).ToBitmap
+                    iRet = SystemIcons.Exclamation.ToBitmap
                 Catch ex As Exception
                     iRet = SystemIcons.Exclamation.ToBitmap
                 End Try
             Case Enums.NPSDialogIcon.Error
                 Try
-                    iRet = SystemIcons.GetStockIcon(StockIconId.Error, StockIconOptions.Default).ToBitmap
+                    iRet = SystemIcons.Error.ToBitmap
                 Catch ex As Exception
                     iRet = SystemIcons.Error.ToBitmap
                 End Try

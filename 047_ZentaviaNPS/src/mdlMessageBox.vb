@@ -63,6 +63,7 @@ Public Module mdlMessageBox
         If RetryText <> "" Then MsgBox.cmdRetry.Text = RetryText
         If IgnoreText <> "" Then MsgBox.cmdIgnore.Text = IgnoreText
         If HelpText <> "" Then MsgBox.cmdHelp.Text = HelpText
+        MsgBox.HelpTopic = HelpTopic
         If DialogTitle = "" Then DialogTitle = GetAppTitle("", False, "")
         ' Without this, a topmost owner or the splash form could cover the modal dialog.
         If Not Owner Is Nothing AndAlso TypeOf Owner Is Form Then

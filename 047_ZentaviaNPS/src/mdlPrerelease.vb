@@ -109,7 +109,7 @@ Module mdlPrerelease
     End Function
 
     Public Sub ShowFeedbackDialogLegacy()
-        MsgBoxEx(, "Unable to open the Feedback dialog", "Please send feedback manually to feedback@paint.example", "Feedback")
+        MsgBoxEx("", "Unable to open the Feedback dialog", "Please send feedback manually to feedback@paint.example", "Feedback")
     End Sub
 
 End Module

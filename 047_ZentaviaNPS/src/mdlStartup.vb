@@ -115,7 +115,6 @@ Module mdlStartup
             End If
 
             If Not StartupArgs.ValidationMode Then CheckAndInstallUpdates(True)
-            If NPSExitRequested Then Return
 
             OpenFirstInstance(WindowArgs)
         Catch ex As Exception
@@ -488,10 +487,9 @@ Module mdlStartup
     Public Sub HybridInstancingNotifyClose(frm As Form)
         If frm IsNot Nothing Then DebMsg("hybrid-instancing: " & frm.Name & " closed", NPSDebugMessageType.Instance)
         If TypeOf frm Is frmPaint Then NPSInstances.Remove(DirectCast(frm, frmPaint))
-        If NPSInstances.Count > 0 Then Return
-        NPSExitRequested = True
-        'During the start SecondMain ends the program itself
-        If Not StartupRunning Then EndProgram()
+        'During the start (dialogs, a feature switch) SecondMain decides whether the program ends
+        If StartupRunning OrElse NPSInstances.Count > 0 Then Return
+        EndProgram()
     End Sub
 
     Public Function IsInstanceOpen(InstanceID As String) As Boolean
@@ -555,10 +553,9 @@ Module mdlStartup
     Private Sub EndProgram()
         NPSExitRequested = True
         Dim MainForm As Form = Nothing
-        Try
-            MainForm = My.Application.MainForm
-        Catch
-        End Try
+        For Each frm As Form In Application.OpenForms
+            If TypeOf frm Is frmStartupHandler Then MainForm = frm
+        Next
         If MainForm Is Nothing OrElse MainForm.IsDisposed Then Return
         If MainForm.IsHandleCreated Then
             MainForm.BeginInvoke(New MethodInvoker(AddressOf MainForm.Close))
