@@ -32,6 +32,7 @@ Public Module Enums
         vbWarning = Exclamation
         idExclamation = Exclamation
         Info = Information
+        Asterisk = Information
         NPSDialogInformationIcon = Information
         Check = Information
         NPSDialogQuestionIcon = Question
