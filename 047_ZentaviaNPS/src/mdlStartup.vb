@@ -273,10 +273,8 @@ Module mdlStartup
         Select Case FeatureSwitch
             Case "/about"
                 ShowAboutBox(Nothing, True)
-            Case "/options"
-                GetSimpleConfigurationDialog("pagOptions", "Options", False).ShowDialog()
-            Case "/config"
-                ShowConfigurationDialog("Config", "pagOptions", "Configuration Panel")
+            Case "/options", "/config"
+                ShowConfigurationDialog("Options", "pagOptions", "Options")
             Case "/components"
                 ShowConfigurationDialog("Components", "pagGeneralExtensions", "Component Manager")
             Case "/color"
@@ -323,7 +321,7 @@ Module mdlStartup
             Case "/npsonline"
                 LaunchURL(NPSURL("portal"))
             Case "/viewer"
-                Dim View As New frmViewer With {.FileToLoad = If(Args.Count > 0, Args(0), "")}
+                Dim View As New frmImageViewer With {.FileToLoad = If(Args.Count > 0, Args(0), "")}
                 View.ShowDialog()
             Case "/reset"
                 If MsgBoxEx("", "Reset " & GetAppTitle("", True, "") & " to factory defaults?", "All settings will be deleted.", "", NPSDialogButtonFlags.Yes Or NPSDialogButtonFlags.No, NPSDialogButtonFlags.No, NPSDialogIcon.Question) = DialogResult.Yes Then
