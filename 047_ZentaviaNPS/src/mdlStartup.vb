@@ -546,7 +546,8 @@ Module mdlStartup
     End Sub
 
     ''' <summary>
-    ''' Ends the program by closing its hidden main form (frmStartupHandler).
+    ''' Ends the program: every form closes (the hidden main form frmStartupHandler and a hidden
+    ''' splash included) and the application's message loop ends.
     ''' </summary>
     Private Sub EndProgram()
         NPSExitRequested = True
@@ -554,11 +555,12 @@ Module mdlStartup
         For Each frm As Form In Application.OpenForms
             If TypeOf frm Is frmStartupHandler Then MainForm = frm
         Next
+        'Only a running NPS (started through its application model) has its hidden main form
         If MainForm Is Nothing OrElse MainForm.IsDisposed Then Return
         If MainForm.IsHandleCreated Then
-            MainForm.BeginInvoke(New MethodInvoker(AddressOf MainForm.Close))
+            MainForm.BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
         Else
-            MainForm.Close()
+            Application.Exit()
         End If
     End Sub
 #End Region
