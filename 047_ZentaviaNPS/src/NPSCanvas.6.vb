@@ -402,7 +402,7 @@ Partial Public Class NPSCanvas
                         If qx > 0 And qy > 0 And qx < ActiveLayer.ImageData.Width - 1 And qy < ActiveLayer.ImageData.Height - 1 Then
                             ' A round brush keeps only pixels closer than LineWidth/2 to the
                             ' centre.
-                            If DrawShape = NPSPaintDrawShape.Square OrElse (x - sX) ^ 2 + (y - sY) ^ 2 < (LineWidth / 2) ^ 2 Then
+                            If DrawShape = NPSDrawingShape.Square OrElse (x - sX) ^ 2 + (y - sY) ^ 2 < (LineWidth / 2) ^ 2 Then
                                 Dim c As Color = qBitmap.GetPixel(qx, qy)
                                 ActiveLayer.ImageData.SetPixel(x, y, c)
                             End If

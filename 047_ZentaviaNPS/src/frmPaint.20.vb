@@ -21,13 +21,13 @@ Partial Public Class frmPaint
         mnuFormatTransparencyNone.Checked = False
         ' The lower-cased text is matched. Canvas still receives the string exactly as passed.
         Select Case strTransparencyMode.ToLower()
-            Case "alpha", NPSTransparencyMode.Alpha
+            Case "alpha", NPSTransparencyEditingMode.Alpha
                 mnuFormatTransparencyAlpha.Checked = True
                 tbTransparencyEditingMode.Text = mnuFormatTransparencyAlpha.Text
-            Case "keyed", NPSTransparencyMode.Keyed
+            Case "keyed", NPSTransparencyEditingMode.Keyed
                 mnuFormatTransparencyKeyed.Checked = True
                 tbTransparencyEditingMode.Text = mnuFormatTransparencyKeyed.Text
-            Case "opaque", NPSTransparencyMode.Opaque
+            Case "opaque", NPSTransparencyEditingMode.Opaque
                 mnuFormatTransparencyNone.Checked = True
                 tbTransparencyEditingMode.Text = mnuFormatTransparencyNone.Text
             ' The three checks are already cleared at this point. An unknown mode leaves the menu

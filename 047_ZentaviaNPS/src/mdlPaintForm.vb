@@ -173,6 +173,13 @@ Public Module mdlPaintForm
         FillOnly = 3
     End Enum
 
+    ''' <summary>
+    ''' Hatch style of shape fills: None (-1) is a solid fill, the rest are the HatchStyle values.
+    ''' </summary>
+    Public Enum NPSPaintHatchStyle
+        None = -1
+    End Enum
+
     Public Enum NPSPaintCursor
         [Default] = 0
         Cross
