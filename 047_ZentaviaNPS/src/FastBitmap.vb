@@ -58,6 +58,12 @@ Public Class FastBitmap
         End Get
     End Property
 
+    ReadOnly Property Size As Size
+        Get
+            Return _ImageData.Size
+        End Get
+    End Property
+
     Sub New(Width As Integer, Height As Integer)
         AllocateMemory(Imaging.PixelFormat.Format32bppArgb, Width, Height)
     End Sub

@@ -112,7 +112,7 @@ Partial Public Class NPSCanvas
 
                     ' Copies the active layer's pixels under the clip into tImage in Normal mode
                     ' at full opacity.
-                    BlendPixels(dData, .Pixels, srcRect, srcPaddedRect, srcClipRect, dstRect, New Rectangle(), ActiveLayer.ImageDataFast.Stride, .Stride, ActiveLayer.Size.Width, NPSLayerBlendingMode.Normal, 255, NPSLayerColorMode.Normal, Nothing, Nothing, NPSLayerTransparencyMode.Normal, Nothing, Nothing, Nothing, NPSLayerTransparencyMode.Normal, Nothing)
+                    BlendPixels(dData, .Pixels, srcRect, srcPaddedRect, srcClipRect, dstRect, New Rectangle(), ActiveLayer.ImageDataFast.Stride, .Stride, ActiveLayer.Size.Width, NPSLayerBlendingMode.Normal, 255, NPSLayerColorMode.TrueColor, Nothing, Nothing, NPSLayerTransparencyMode.AlphaChannel, Nothing, Nothing, Nothing, NPSLayerTransparencyMode.AlphaChannel, Nothing)
 
                     ' The mask is cropped with the same offsets and size as tImage so the two line
                     ' up pixel for pixel.

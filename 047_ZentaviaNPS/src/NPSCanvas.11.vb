@@ -35,7 +35,7 @@ Partial Public Class NPSCanvas
         Dim tmpData1 As Bitmap = CurrentDocument.BackgroundLayer.ImageData
         ' The new background covers the visible client area in image pixels, which is the client
         ' size divided by ZoomLevel.
-        Dim tmpData As New Bitmap(picPaintArea.ClientRectangle.Width / ZoomLevel, picPaintArea.ClientRectangle.Height / ZoomLevel)
+        Dim tmpData As New Bitmap(CInt(picPaintArea.ClientRectangle.Width / ZoomLevel), CInt(picPaintArea.ClientRectangle.Height / ZoomLevel))
         Dim g As Graphics = Graphics.FromImage(tmpData)
         g.Clear(Color.Transparent)
         ' Fills only the right and bottom strips outside the old image: white in Alpha mode,
@@ -65,7 +65,7 @@ Partial Public Class NPSCanvas
         ' colour. Alpha layers other than the background become transparent. Mask layers always
         ' become white.
         Dim bgColor As Color = If(TransparencyEditingMode = mdlGraphics.NPSTransparencyEditingMode.Alpha, Color.Transparent, PaintBackgroundColor)
-        If ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaBit OrElse ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.Alpha Then
+        If ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaBit OrElse ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaChannel Then
             If Object.ReferenceEquals(ActiveLayer, CurrentDocument.BackgroundLayer) = False Then
                 bgColor = Color.Transparent
             End If

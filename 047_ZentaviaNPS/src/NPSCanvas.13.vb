@@ -333,7 +333,7 @@ Partial Public Class NPSCanvas
     ''' The current values for zoom levels.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim ZoomLevels() As Single = {0.1F, 0.125F, 0.25F, 0.5F, 0.75F, 0.9F, 1.0F, 1.25F, 1.5F, 2.0F, 4.0F, 8.0F, 12.0F, 16.0F, 32.0F}
+    Public ZoomLevels() As Single = {0.1F, 0.125F, 0.25F, 0.5F, 0.75F, 0.9F, 1.0F, 1.25F, 1.5F, 2.0F, 4.0F, 8.0F, 12.0F, 16.0F, 32.0F}
 
     Public Function GetMaxValidZoomLevel() As Single
         If IsDocumentOpen = False Then Return 1
@@ -510,8 +510,8 @@ Partial Public Class NPSCanvas
     ''' The current foreground and background colors of the drawing tools.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim PaintForegroundColor As Color = Color.Black
-    Dim PaintBackgroundColor As Color = Color.White
+    Public PaintForegroundColor As Color = Color.Black
+    Public PaintBackgroundColor As Color = Color.White
 
 
     ''' <summary>
@@ -533,42 +533,42 @@ Partial Public Class NPSCanvas
     ''' The current mode for the bucket fill tool.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim BucketFillMode As mdlBucketFill.NPSFillMode = mdlBucketFill.NPSFillMode.Contiguous
+    Public BucketFillMode As mdlBucketFill.NPSFillMode = mdlBucketFill.NPSFillMode.Contiguous
 
     ''' <summary>
     ''' The number of directions to scan in the bucket fill tool.
     ''' This is usually 4 (N,E,S,W), but can be set to 8 (N,NE,E,SE,S,SW,W,NW) as well.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim BucketFillDirections As Integer = 4
+    Public BucketFillDirections As Integer = 4
 
-    Dim MagicWandFillMode As mdlBucketFill.NPSFillMode = mdlBucketFill.NPSFillMode.Contiguous
+    Public MagicWandFillMode As mdlBucketFill.NPSFillMode = mdlBucketFill.NPSFillMode.Contiguous
 
     ''' <summary>
     ''' The number of directions to scan in the magic wand tool.
     ''' This is usually 4 (N,E,S,W), but can be set to 8 (N,NE,E,SE,S,SW,W,NW) as well.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim MagicWandFillDirections As Integer = 4
+    Public MagicWandFillDirections As Integer = 4
 
-    Dim TextEffect As mdlTextTool.NPSTextEffect = mdlTextTool.NPSTextEffect.None
-    Dim TextBackground As mdlTextTool.NPSTextBackground = mdlTextTool.NPSTextBackground.Transparent
+    Public TextEffect As mdlTextTool.NPSTextEffect = mdlTextTool.NPSTextEffect.None
+    Public TextBackground As mdlTextTool.NPSTextBackground = mdlTextTool.NPSTextBackground.Transparent
 
-    Dim CurrentTool As NPSDrawingTool = NPSDrawingTool.Pencil
-    Dim BrushShape As mdlPaintForm.NPSBrushShape = mdlPaintForm.NPSBrushShape.FilledSquare
-    Dim FillStyle As mdlPaintForm.NPSFillStyle = mdlPaintForm.NPSFillStyle.BorderOnly
-    Dim AirbrushShape As mdlPaintForm.NPSAirbrushShape = mdlPaintForm.NPSAirbrushShape.SquareNoise
-    Dim AirbrushIntensity As Integer = 50
+    Public CurrentTool As NPSDrawingTool = NPSDrawingTool.Pencil
+    Public BrushShape As mdlPaintForm.NPSBrushShape = mdlPaintForm.NPSBrushShape.FilledSquare
+    Public FillStyle As mdlPaintForm.NPSFillStyle = mdlPaintForm.NPSFillStyle.BorderOnly
+    Public AirbrushShape As mdlPaintForm.NPSAirbrushShape = mdlPaintForm.NPSAirbrushShape.SquareNoise
+    Public AirbrushIntensity As Integer = 50
     Dim BezierDrawing As Boolean = False
     Dim BezierPlaced As Boolean = False
 
 
     ' The points of the current selection, if any.
-    Dim SelectionPoints As New List(Of Point)
+    Public SelectionPoints As New List(Of Point)
     ' The current selection mask, if any. If this is not set to Nothing, then a selection has been made.
     ' The source copy of the current selection. This is a copy of the clipping surface of the image (the selected area).
     ' A copy of the selection mask.
-    Dim ResetSelectionCompositingMode As mdlGraphics.NPSCompositingMode = -1
+    Public ResetSelectionCompositingMode As mdlGraphics.NPSCompositingMode = -1
 
     Public _ZoomLevel As Single = 1
     'The default viewport.
@@ -612,8 +612,8 @@ Partial Public Class NPSCanvas
     ''' </summary>
     ''' <remarks></remarks>
     Dim UndoImagePixelsList As New Queue(Of KeyValuePair(Of String, Byte()))
-    Dim CurrentMultiUndoStep As String = ""
-    Dim CurrentMultiUndoStepFriendlyName As String = ""
+    Public CurrentMultiUndoStep As String = ""
+    Public CurrentMultiUndoStepFriendlyName As String = ""
 
     Public _UndoInProgress As Boolean = False
 

@@ -489,7 +489,7 @@ Partial Public Class NPSCanvas
         End If
         ' Screen bounds are divided by the zoom to get canvas pixels. At ZoomLevel 2, a box at
         ' 40,20 of size 100x60 covers 20,10 and 50x30.
-        Dim img As New Bitmap((Source.Width / ZoomLevel), (Source.Height / ZoomLevel))
+        Dim img As New Bitmap(CInt(Source.Width / ZoomLevel), CInt(Source.Height / ZoomLevel))
         Dim ScreenBounds = New Rectangle(Source.Location, Source.Size)
         ScreenBounds = New Rectangle(ScreenBounds.X / ZoomLevel, ScreenBounds.Y / ZoomLevel, ScreenBounds.Width / ZoomLevel, ScreenBounds.Height / ZoomLevel)
         Using g = Graphics.FromImage(img)

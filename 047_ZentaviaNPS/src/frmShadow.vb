@@ -5,6 +5,13 @@ Public Class frmShadow
         SetBitmap(BackgroundImage, 255)
     End Sub
 
+    ''' <summary>Shows Bitmap as the shadow at Opacity (0-255).</summary>
+    Public Sub SetBitmap(Bitmap As Image, Opacity As Integer)
+        BackgroundImage = Bitmap
+        If Bitmap IsNot Nothing Then ClientSize = Bitmap.Size
+        Me.Opacity = Opacity / 255.0
+    End Sub
+
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             ' Required to allow regions to pass through

@@ -23,8 +23,8 @@ Public Class frmSpriteWrap
         ' NumericUpDown throws for values outside 0 to 131072; the empty catch leaves that field
         ' unchanged, and a failure on X skips reading Y.
         Try
-            txtOffsetX.Value = ReadSettingInt("ImageOffset", "X", 0)
-            txtOffsetY.Value = ReadSettingInt("ImageOffset", "Y", 0)
+            txtOffsetX.Value = NPSSettings.ReadSettingInt("ImageOffset", "X", 0)
+            txtOffsetY.Value = NPSSettings.ReadSettingInt("ImageOffset", "Y", 0)
         Catch ex As Exception
 
         End Try

@@ -14,7 +14,7 @@ Public Module mdlCustomBrushes
     Public Sub LoadCustomBrushes()
         ' Blank image sized to the UI scale, so items without a thumbnail keep their text aligned
         ' with thumbnailed ones.
-        Spacer32 = New Bitmap(32 * PaintFormScaleFactor.Width, 32 * PaintFormScaleFactor.Height)
+        Spacer32 = New Bitmap(CInt(32 * PaintFormScaleFactor.Width), CInt(32 * PaintFormScaleFactor.Height))
 
         CustomBrushesMenu.DropDownItems.Clear()
 
@@ -137,7 +137,7 @@ Public Module mdlCustomBrushes
 
             Dim tmpimg As Bitmap
 
-            tmpimg = New Bitmap(32 * PaintFormScaleFactor.Width, 32 * PaintFormScaleFactor.Height)
+            tmpimg = New Bitmap(CInt(32 * PaintFormScaleFactor.Width), CInt(32 * PaintFormScaleFactor.Height))
 
             Using g As Graphics = Graphics.FromImage(tmpimg)
                 Dim H As Integer = 0

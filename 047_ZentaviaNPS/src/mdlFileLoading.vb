@@ -423,7 +423,7 @@ Public Module mdlFileLoading
                 bm = GetObsidianBrushImage(bm, -1)
             End If
 
-            If ImageInfo.BrushInfoHeader.ColorMode = NPSBrushColorMode.Grayscale Then
+            If ImageInfo.BrushInfoHeader.ColorMode = NPSBrushColorMode.Monochrome Then
                 ImageInfo.ColorMode = ImageColorMode.Grayscale
             End If
 

@@ -545,4 +545,53 @@ Public Module mdlGraphics
         Return ToNativeIndexed(New FastBitmap(Source), Palette, Force256)
     End Function
 
+    ''' <summary>The largest rectangle of Source's aspect ratio centred in Bounds.</summary>
+    Public Function FitToAspectRatio(Bounds As Rectangle, Source As Rectangle) As Rectangle
+        If Source.Width <= 0 OrElse Source.Height <= 0 Then Return Bounds
+        Dim f As Double = Math.Min(Bounds.Width / Source.Width, Bounds.Height / Source.Height)
+        Dim w As Integer = Math.Max(1, CInt(Source.Width * f)), h As Integer = Math.Max(1, CInt(Source.Height * f))
+        Return New Rectangle(Bounds.X + (Bounds.Width - w) \ 2, Bounds.Y + (Bounds.Height - h) \ 2, w, h)
+    End Function
+
+    ''' <summary>A transparent bitmap of Size with Source drawn into Target.</summary>
+    Public Function GetThumbnail(Source As Image, Size As Size, Target As Rectangle, Interpolation As InterpolationMode) As Bitmap
+        Dim result As Bitmap = NewLike(Size.Width, Size.Height)
+        Using g As Graphics = Graphics.FromImage(result)
+            g.InterpolationMode = Interpolation
+            g.DrawImage(Source, Target)
+        End Using
+        Return result
+    End Function
+
+    ''' <summary>Plain average of R, G and B in each channel; alpha kept.</summary>
+    Public Function ToGrayscale(Image As Image) As Bitmap
+        Dim fb As New FastBitmap(New Bitmap(Image))
+        For i = 0 To fb.Pixels.Length - 4 Step 4
+            Dim c As Byte = CByte((CInt(fb.Pixels(i + ImgFmt.RED)) + fb.Pixels(i + ImgFmt.GREEN) + fb.Pixels(i + ImgFmt.BLUE)) \ 3)
+            fb.Pixels(i + ImgFmt.RED) = c : fb.Pixels(i + ImgFmt.GREEN) = c : fb.Pixels(i + ImgFmt.BLUE) = c
+        Next
+        Return New Bitmap(fb.ImageData)
+    End Function
+
+    ''' <summary>Average above 127 becomes white, the rest black; alpha kept.</summary>
+    Public Function ToBlackAndWhite(Image As Image) As Bitmap
+        Dim fb As New FastBitmap(New Bitmap(Image))
+        For i = 0 To fb.Pixels.Length - 4 Step 4
+            Dim c As Integer = (CInt(fb.Pixels(i + ImgFmt.RED)) + fb.Pixels(i + ImgFmt.GREEN) + fb.Pixels(i + ImgFmt.BLUE)) \ 3
+            Dim b As Byte = If(c > 127, CByte(255), CByte(0))
+            fb.Pixels(i + ImgFmt.RED) = b : fb.Pixels(i + ImgFmt.GREEN) = b : fb.Pixels(i + ImgFmt.BLUE) = b
+        Next
+        Return New Bitmap(fb.ImageData)
+    End Function
+
+    ''' <summary>A copy of the part of Image inside Rect; parts outside the image stay transparent.</summary>
+    Public Function ClipImage(Image As Image, Rect As Rectangle) As Bitmap
+        Dim result As Bitmap = NewLike(Rect.Width, Rect.Height)
+        Using g As Graphics = Graphics.FromImage(result)
+            g.CompositingMode = CompositingMode.SourceCopy
+            g.DrawImage(Image, New Rectangle(0, 0, Rect.Width, Rect.Height), Rect, GraphicsUnit.Pixel)
+        End Using
+        Return result
+    End Function
+
 End Module

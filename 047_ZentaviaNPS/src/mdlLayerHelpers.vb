@@ -1080,7 +1080,7 @@ Public Module mdlLayerHelpers
 
     Public Function LayerBlendingEnabled() As Boolean
         ' Blending is on unless the renderer setting is GDI; the default is NPS.
-        Return NPSSettings.ReadSetting("Layers.Renderer", NPSLayerRenderer.NPS) <> NPSLayerRenderer.GDI
+        Return NPSSettings.ReadSetting("Layers.Renderer", NPSLayerRenderer.NPS) <> NPSLayerRenderer.DotNet
     End Function
 
 End Module

@@ -418,6 +418,7 @@ Module mdlMath
     ''' Min is checked first. When Min exceeds Max, values below Min give Min and all others give
     ''' Max.
     ''' </summary>
+    <Runtime.CompilerServices.Extension>
     Public Function ToBounds(ByVal Value As Integer, ByVal Min As Integer, ByVal Max As Integer) As Integer
 
         If Value < Min Then

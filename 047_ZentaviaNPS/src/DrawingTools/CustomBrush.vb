@@ -71,7 +71,7 @@ Public Class CustomBrush
         ' and does not advance the frame.
         If (Math.Sqrt((drawX - pX) ^ 2 + (drawY - pY) ^ 2) < CurCustomBrush.Spacing) And FirstDraw = False Then Return
 
-        If CurCustomBrush.ColorMode = NPSCustomBrushColorMode.Colorize Then
+        If CurCustomBrush.ColorMode = NPSCustomBrushColorMode.Monochrome Then
             Dim Colorize As New Bitmap(CurrentBrush.Width, CurrentBrush.Height)
             Dim nX, nY As Integer
             Dim Col As Color

@@ -10,7 +10,7 @@ Public Class PolygonZ
 
     Private PreviewGraphics As Graphics
     Private LastInvalidatedRectangle As Rectangle
-    Private rBrush As Brush
+    Private rBrush As System.Drawing.Brush
 
     Private DrawRect As Rectangle
 

@@ -8,7 +8,7 @@ Namespace DrawingTools
 
         Dim PreviewGraphics As Graphics
         Dim LastInvalidatedRectangle As Rectangle
-        Dim rBrush As Brush
+        Dim rBrush As System.Drawing.Brush
         Dim DrawRect As Rectangle
 
         Public Sub New()

@@ -29,7 +29,7 @@ Public Class Eyedropper
     Private Sub lblEyedropperColor_Paint(sender As Object, e As PaintEventArgs) Handles lblEyedropperColor.Paint
         ' Checkerboard first, then the color on top, so a translucent color shows the pattern
         ' through it.
-        Dim lblPaintBackTextureBrush As New TextureBrush(My.Resources.transparency_back)
+        Dim lblPaintBackTextureBrush As New System.Drawing.TextureBrush(My.Resources.transparency_back)
         e.Graphics.FillRectangle(lblPaintBackTextureBrush, e.ClipRectangle)
         e.Graphics.FillRectangle(New SolidBrush(lblEyedropperColor.BackColor), e.ClipRectangle)
     End Sub
