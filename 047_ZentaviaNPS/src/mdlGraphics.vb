@@ -136,6 +136,11 @@ Public Module mdlGraphics
         Public DialogResult As DialogResult = DialogResult.Cancel
     End Class
 
+    Public Class NPSColorMatrixArgs
+        Public ColorMatrix As New ColorMatrix()
+        Public DialogResult As DialogResult = DialogResult.Cancel
+    End Class
+
     ''' <summary>Offsets of the channels in a 32 bpp ARGB pixel as it lies in memory (B, G, R, A).</summary>
     Public Class ImgFmt
         Public Const BLUE As Integer = 0
