@@ -163,6 +163,9 @@ End Class
                     L.ResyncImageDataPointer()
                     Return L
                 End Using
+            ElseIf TypeOf _State Is FastBitmap Then
+                ' Kept in memory, it is handed out as a bitmap like the disk-stored kind.
+                Return DirectCast(_State, FastBitmap).ImageData
             Else
                 Return _State
             End If

@@ -1,0 +1,78 @@
+Imports System.Drawing
+Imports Xunit
+Imports Zentavia.NPS
+
+''' <summary>Rules the canvas jobs rest on: locked layers, masks, blending, disposal, selection bounds.</summary>
+Public Class CanvasRuleTests
+
+    <Fact>
+    Public Sub LockedLayer_RefusesDrawing()
+        Using c = NewCanvas(10, 10)
+            c.SetLayerLocked(c.ActiveLayer, True)
+            UseTool(c, NPSDrawingTool.Pencil, New DrawingTools.Pencil())
+            Drag(c, 1, 5, 8, 5)
+            Assert.Equal(Argb(Color.White), Px(c, 5, 5))
+            Assert.False(c.PromptCanEditLayer(c.ActiveLayer))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Mask_HidesLayerWhereBlackAndUndoes()
+        Using c = NewCanvas(4, 1)
+            Dim l = c.AddLayer()
+            c.SetActiveLayer(l)
+            Paint(c, New Rectangle(0, 0, 4, 1), Color.Blue)
+            c.CreateNewLayerMask(l, False)
+            Dim m As New Bitmap(l.Mask.ImageData)
+            m.SetPixel(0, 0, Color.Black)
+            c.SetLayerMask(l, New FastBitmap(m))
+            Dim flat = c.CurrentDocument.GetFlattenedImage()
+            Assert.Equal(Argb(Color.White), flat.GetPixel(0, 0).ToArgb())
+            Assert.Equal(Argb(Color.Blue), flat.GetPixel(1, 0).ToArgb())
+            c.Undo()
+            c.Undo()
+            Assert.Null(l.Mask)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Blending_MultiplyAndOpacity()
+        Using c = NewCanvas(2, 1)
+            Paint(c, New Rectangle(0, 0, 2, 1), Color.FromArgb(255, 200, 100, 50))
+            Dim l = c.AddLayer()
+            c.SetActiveLayer(l)
+            Paint(c, New Rectangle(0, 0, 2, 1), Color.FromArgb(255, 128, 128, 128))
+            c.SetLayerBlendingMode(l, NPSLayerBlendingMode.Multiply)
+            ' 200 * 128 / 255 = 100.4, 100 * 128 / 255 = 50.2, 50 * 128 / 255 = 25.1
+            Dim p = c.CurrentDocument.GetFlattenedImage().GetPixel(0, 0)
+            Assert.InRange(CInt(p.R), 99, 101) : Assert.InRange(CInt(p.G), 49, 51) : Assert.InRange(CInt(p.B), 24, 26)
+            c.SetLayerBlendingMode(l, NPSLayerBlendingMode.Normal)
+            c.SetLayerOpacity(l, 0)
+            Assert.Equal(Argb(Color.FromArgb(255, 200, 100, 50)), c.CurrentDocument.GetFlattenedImage().GetPixel(1, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnimationDisposal_DecidesWhatStays()
+        Using c = NewCanvas(4, 4)
+            c.AddLayer() : c.AddLayer()
+            Dim vis As New List(Of Boolean) From {True, False, False}
+            c.CurrentDocument.Layers(0).AnimationFrameDisposal = NPSLayerFrameDisposalMethod.Combine
+            c.AnimationCalculateStates(vis, 1, 0)
+            Assert.Equal({True, True, False}, vis.ToArray())
+            c.CurrentDocument.Layers(1).AnimationFrameDisposal = NPSLayerFrameDisposalMethod.Background
+            c.AnimationCalculateStates(vis, 2, 1)
+            Assert.Equal({False, False, True}, vis.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContentBounds_IgnoreTransparentAndKeyColour()
+        Dim bm As New Bitmap(10, 10)
+        bm.SetPixel(2, 3, Color.Red) : bm.SetPixel(6, 4, Color.White)
+        Assert.Equal(Rectangle.FromLTRB(2, 3, 7, 5), GetContentBounds(bm, Nothing))
+        Assert.Equal(New Rectangle(2, 3, 1, 1), GetContentBounds(bm, Color.White))
+        Assert.Equal(Rectangle.Empty, GetContentBounds(New Bitmap(3, 3), Nothing))
+    End Sub
+
+End Class

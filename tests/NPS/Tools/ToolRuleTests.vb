@@ -1,0 +1,70 @@
+Imports System.Drawing
+Imports Xunit
+Imports Zentavia.NPS
+
+''' <summary>Rules of the tools: fill tolerance and bounds, line widths, undo after the canvas tools.</summary>
+Public Class ToolRuleTests
+
+    <Fact>
+    Public Sub Fill_ToleranceDecidesHowFarItSpreads()
+        Using c = NewCanvas(10, 4)
+            Paint(c, New Rectangle(0, 0, 5, 4), Color.FromArgb(255, 100, 100, 100))
+            Paint(c, New Rectangle(5, 0, 5, 4), Color.FromArgb(255, 110, 110, 110))
+            UseTool(c, NPSDrawingTool.Fill)
+            c.BucketFillTolerance = 5
+            Mouse(c, "Down", 1, 1) : Mouse(c, "Up", 1, 1)
+            Assert.Equal(Argb(Color.Black), Px(c, 4, 3))
+            Assert.Equal(Argb(Color.FromArgb(255, 110, 110, 110)), Px(c, 5, 0))
+            c.Undo()
+            Assert.Equal(Argb(Color.FromArgb(255, 100, 100, 100)), Px(c, 4, 3))
+            c.BucketFillTolerance = 10
+            Mouse(c, "Down", 1, 1) : Mouse(c, "Up", 1, 1)
+            Assert.Equal(Argb(Color.Black), Px(c, 9, 3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Fill_StopsAtABorderAndOutsideTheLayer()
+        Using c = NewCanvas(10, 4)
+            Paint(c, New Rectangle(5, 0, 1, 4), Color.Blue)
+            UseTool(c, NPSDrawingTool.Fill)
+            c.BucketFillTolerance = 0
+            Mouse(c, "Down", 1, 1) : Mouse(c, "Up", 1, 1)
+            Assert.Equal(Argb(Color.Black), Px(c, 4, 0))
+            Assert.Equal(Argb(Color.White), Px(c, 6, 0))
+            Dim errors As Integer = 0
+            AddHandler c.PaintError, Sub(s, e) errors += 1
+            Mouse(c, "Down", 30, 1) : Mouse(c, "Up", 30, 1)
+            Assert.Equal(1, errors)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineWidth_NeverBelowOneAndWidensThePencil()
+        Using c = NewCanvas(20, 12)
+            c.LineWidth = 0
+            Assert.Equal(1, c.LineWidth)
+            c.LineWidth = 5
+            UseTool(c, NPSDrawingTool.Pencil, New DrawingTools.Pencil())
+            Drag(c, 2, 6, 16, 6)
+            ' Width 5 centred on row 6 covers rows 4 to 8.
+            Assert.Equal(Argb(Color.Black), Px(c, 9, 4))
+            Assert.Equal(Argb(Color.Black), Px(c, 9, 8))
+            Assert.Equal(Argb(Color.White), Px(c, 9, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Polygon_FillsTheClosedShape()
+        Using c = NewCanvas(20, 20)
+            c.FillStyle = NPSFillStyle.FillOnly
+            UseTool(c, NPSDrawingTool.Polygon)
+            Mouse(c, "Down", 2, 2) : Mouse(c, "Move", 16, 2) : Mouse(c, "Move", 16, 16) : Mouse(c, "Move", 2, 16) : Mouse(c, "Up", 2, 16)
+            Assert.Equal(Argb(Color.Red), Px(c, 9, 9))
+            Assert.Equal(Argb(Color.White), Px(c, 18, 18))
+            c.Undo()
+            Assert.Equal(Argb(Color.White), Px(c, 9, 9))
+        End Using
+    End Sub
+
+End Class
