@@ -454,6 +454,63 @@ Partial Public Class NPSCanvas
         RaiseEvent LayerPropertiesUpdated(Me, New LayerEventArgs(Layer))
     End Sub
 
+    ''' <summary>Moves a layer to an edge, the centre or an origin of the canvas, as MoveSelection does for a selection.</summary>
+    Public Sub MoveLayer(Layer As NPSLayer, MoveType As NPSObjectMoveType)
+        If Layer Is BackgroundLayer Then
+            RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.CannotMoveBackground, ""))
+            Return
+        End If
+        If Not PromptCanEditLayer(Layer) Then Return
+        Dim doc As Size = CurrentDocument.Size
+        Dim sz As Size = Layer.Size
+        Dim p As Point = Layer.Location
+        Select Case MoveType
+            Case NPSObjectMoveType.Left : p.X = 0
+            Case NPSObjectMoveType.Right : p.X = doc.Width - sz.Width
+            Case NPSObjectMoveType.Top : p.Y = 0
+            Case NPSObjectMoveType.Bottom : p.Y = doc.Height - sz.Height
+            Case NPSObjectMoveType.Center : p = New Point(doc.Width \ 2 - sz.Width \ 2, doc.Height \ 2 - sz.Height \ 2)
+            Case NPSObjectMoveType.CenterHorizontal : p.X = doc.Width \ 2 - sz.Width \ 2
+            Case NPSObjectMoveType.CenterVertical : p.Y = doc.Height \ 2 - sz.Height \ 2
+            Case NPSObjectMoveType.OriginCanvas, NPSObjectMoveType.OriginLayer : p = Point.Empty
+            Case NPSObjectMoveType.OriginViewport : p = GetScrollPosition()
+        End Select
+        SetLayerLocation(Layer, p)
+    End Sub
+
+    ''' <summary>
+    ''' GIF keeps one transparent palette entry: every entry with alpha below 255 takes the first
+    ''' such entry's colour, and the pixels using the others are pointed at it. With MultiPart the
+    ''' caller groups the undo steps.
+    ''' </summary>
+    Public Sub ConvertMultiPaletteTransparentColors(Layer As NPSLayer, Optional MultiPart As Boolean = False)
+        If Layer.Palette Is Nothing Then Return
+        Dim pal As New List(Of Color)(Layer.Palette)
+        Dim first As Integer = pal.FindIndex(Function(c) c.A < 255)
+        If first < 0 Then Return
+        Dim remap As New Dictionary(Of Integer, Integer)
+        For i = first + 1 To pal.Count - 1
+            If pal(i).A < 255 Then remap(i) = first : pal(i) = pal(first)
+        Next
+        If remap.Count = 0 Then Return
+        If Not MultiPart Then BeginMultiUndoStep("Fix Multiple Transparent Colors")
+        Try
+            Dim fb As New FastBitmap(New Bitmap(Layer.ImageData))
+            For i = 0 To fb.Pixels.Length - 4 Step 4
+                Dim target As Integer
+                If remap.TryGetValue(fb.Pixels(i + ImgFmt.BLUE), target) Then
+                    fb.Pixels(i + ImgFmt.BLUE) = CByte(target) : fb.Pixels(i + ImgFmt.GREEN) = CByte(target) : fb.Pixels(i + ImgFmt.RED) = CByte(target)
+                End If
+            Next
+            ReplaceLayer(New Bitmap(fb.ImageData), CurrentDocument.ResolvePosition(Layer), "Fix Multiple Transparent Colors.Replace", True)
+            SetLayerPalette(Layer, pal, False, "Fix Multiple Transparent Colors.Palette")
+            If Not MultiPart Then EndMultiUndoStep()
+        Catch
+            If Not MultiPart Then TryEndMultiUndoStep()
+            Throw
+        End Try
+    End Sub
+
     Public Sub SetActiveLayerLocation(Location As Point)
         If ActiveLayer Is BackgroundLayer Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.CannotMoveBackground, ""))

@@ -51,7 +51,7 @@ Partial Public Class NPSCanvas
         End If
     End Sub
 
-    Private Sub picPaintArea_MouseDown(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseDown
+    Public Sub picPaintArea_MouseDown(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseDown
         If CurrentDocument Is Nothing OrElse ActiveLayer Is Nothing Then Return
         If AnimationPlaying Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.CannotEditWhileAnimationPlaying, ""))
@@ -136,7 +136,7 @@ Partial Public Class NPSCanvas
         End Try
     End Sub
 
-    Private Sub picPaintArea_MouseMove(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseMove
+    Public Sub picPaintArea_MouseMove(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseMove
         If CurrentDocument Is Nothing OrElse ActiveLayer Is Nothing Then Return
         Dim p As Point = ToDocumentPoint(e.X, e.Y)
         Dim lp As Point = ToLayerPoint(p)
@@ -201,7 +201,7 @@ Partial Public Class NPSCanvas
         PrevX = p.X : PrevY = p.Y
     End Sub
 
-    Private Sub picPaintArea_MouseUp(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseUp
+    Public Sub picPaintArea_MouseUp(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseUp
         If Not IsMouseDown Then Return
         IsMouseDown = False
         If CurrentDocument Is Nothing OrElse ActiveLayer Is Nothing Then Return

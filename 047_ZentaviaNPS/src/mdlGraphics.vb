@@ -568,16 +568,6 @@ Public Module mdlGraphics
         Return result
     End Function
 
-    ''' <summary>Plain average of R, G and B in each channel; alpha kept.</summary>
-    Public Function ToGrayscale(Image As Image) As Bitmap
-        Dim fb As New FastBitmap(New Bitmap(Image))
-        For i = 0 To fb.Pixels.Length - 4 Step 4
-            Dim c As Byte = CByte((CInt(fb.Pixels(i + ImgFmt.RED)) + fb.Pixels(i + ImgFmt.GREEN) + fb.Pixels(i + ImgFmt.BLUE)) \ 3)
-            fb.Pixels(i + ImgFmt.RED) = c : fb.Pixels(i + ImgFmt.GREEN) = c : fb.Pixels(i + ImgFmt.BLUE) = c
-        Next
-        Return New Bitmap(fb.ImageData)
-    End Function
-
     ''' <summary>Average above 127 becomes white, the rest black; alpha kept.</summary>
     Public Function ToBlackAndWhite(Image As Image) As Bitmap
         Dim fb As New FastBitmap(New Bitmap(Image))

@@ -17,7 +17,14 @@ Public Class Airbrush
       End Set
    End Property
 
-   Public WriteOnly Property AirbrushShape As NPSAirbrushShape
+   Public Property AirbrushShape As NPSAirbrushShape
+      Get
+         ' The checked button is the shape.
+         If tbAirbrushShapeRoundNoise.Checked Then Return NPSAirbrushShape.RoundNoise
+         If tbAirbrushShapeSquareSmooth.Checked Then Return NPSAirbrushShape.SquareSmooth
+         If tbAirbrushShapeRoundSmooth.Checked Then Return NPSAirbrushShape.RoundSmooth
+         Return NPSAirbrushShape.SquareNoise
+      End Get
       Set(NewAirbrushShape As NPSAirbrushShape)
          SetAirbrushShape(NewAirbrushShape)
       End Set

@@ -118,7 +118,16 @@ Public Class BrushShape
     ''' <summary>
     ''' Setting this checks the matching button and raises BrushShapeChanged, the same as a click.
     ''' </summary>
-    Public WriteOnly Property pn As mdlPaintForm.NPSBrushShape
+    Public Property pn As mdlPaintForm.NPSBrushShape
+        Get
+            ' The checked button is the shape, in the order SetBrushShape checks them.
+            Dim buttons() As ToolStripButton = {tbBrushShape1, tbBrushShape2, tbBrushShape3, tbBrushShape4, tbBrushShape5, tbBrushShape6, tbBrushShape7, tbBrushShape8, tbBrushShape9, tbBrushShape10}
+            Dim shapes() As mdlPaintForm.NPSBrushShape = {NPSBrushShape.FilledSquare, NPSBrushShape.FilledCircle, NPSBrushShape.HollowSquare, NPSBrushShape.HollowCircle, NPSBrushShape.StraightCross, NPSBrushShape.DiagonalCross, NPSBrushShape.CaligraphyNE, NPSBrushShape.CaligraphyNW, NPSBrushShape.HorizontalLine, NPSBrushShape.VerticalLine}
+            For i = 0 To buttons.Length - 1
+                If buttons(i).Checked Then Return shapes(i)
+            Next
+            Return NPSBrushShape.FilledSquare
+        End Get
         Set(value As mdlPaintForm.NPSBrushShape)
             SetBrushShape(value)
         End Set
