@@ -11,28 +11,6 @@ Partial Public Class frmColor
     Inherits System.Windows.Forms.Form
     Implements ISkinnable, IColorPickerHost, IWarningDisplay
 
-    Friend WithEvents mnuDebugColorSweepB As ToolStripMenuItem
-    Friend WithEvents mnuDebugColorSweepAll As ToolStripMenuItem
-    Friend WithEvents mnuDebugUnlockColorModes As ToolStripMenuItem
-    Friend WithEvents mnuDebugLutGen As ToolStripMenuItem
-    Friend WithEvents mnuCToolbarsCommands As ToolStripMenuItem
-    Friend WithEvents mnuViewToolbarsCommands As ToolStripMenuItem
-    Friend WithEvents mnuCToolbarsStatusBar As ToolStripMenuItem
-    Friend WithEvents mnuEditAutoCopy As ToolStripMenuItem
-    Friend WithEvents RerenderCurrentSelectorUIToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents DumpPaletteToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem4 As ToolStripSeparator
-    Friend WithEvents mnuColorAllowTransparency As ToolStripMenuItem
-    Friend WithEvents mnuDebugClearNamedColor As ToolStripMenuItem
-    Friend WithEvents mnuDebugResetTimeQuantizer As ToolStripMenuItem
-    Friend WithEvents mnuDebugImportLUT As ToolStripMenuItem
-    Friend WithEvents mnuDebugExportLUT As ToolStripMenuItem
-    Friend WithEvents mnuColorLoadPalette As ToolStripMenuItem
-    Friend WithEvents IdempotentRescaleControlsToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents mnuHelpSendFeedback As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem5 As ToolStripSeparator
-    Friend WithEvents mnuSystemWarning As ToolStripMenuItem
-
     Public Property IndexedQuantizer As PaletteQuantizer
         Set(value As PaletteQuantizer)
             _IndexedQuantizer = value

@@ -44,6 +44,8 @@ Public Module mdlColor
         Bitmap 'two-colored
         NamedColors
         Indexed
+        ' No mode given by the caller (frmColor.InitialColorMode): the dialog offers every mode.
+        Undefined = TrueColor
     End Enum
 
     Public Enum NPSColorSpace

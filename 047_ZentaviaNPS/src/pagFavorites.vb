@@ -6,8 +6,8 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 Public Class pagFavorites
-    Inherits ColorPages.DialogPage
-    Implements ColorPages.IColorPicker
+    Inherits DialogPage
+    Implements IColorPicker
 
     Dim _Host As IColorPickerHost
     Dim FormScaleFactor As New SizeF(1, 1)
