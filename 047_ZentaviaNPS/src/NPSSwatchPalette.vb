@@ -277,7 +277,7 @@ Public Class NPSSwatchPalette
         pnlSwatchBack.Refresh()
     End Sub
 
-    Public Sub AddSwatch(ByVal col As String, ByVal Name As String)
+    Public Sub AddSwatch(ByVal col As String, Optional ByVal Name As String = "")
         Dim c As Color
         Dim NewSwatch As Label
 

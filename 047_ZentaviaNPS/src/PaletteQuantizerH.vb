@@ -490,7 +490,7 @@ Public Class PaletteQuantizerH
             Using bw As New BinaryWriter(fs)
                 ' Black to White as ARGB runs from &HFF000000 to -1, i.e. all 16,777,216 opaque
                 ' colors, at 4 bytes each (64 MiB). Colors with other alpha are not written.
-                For RGB = Color.Black.ToArgb To Color.White.ToArgb
+                For RGB As Integer = Color.Black.ToArgb To Color.White.ToArgb
                     If _NearestColorCache.ContainsKey(RGB) Then
                         bw.Write(_NearestColorCache(RGB).ToArgb)
                     Else
@@ -508,7 +508,7 @@ Public Class PaletteQuantizerH
                 ' Reads in the same order as SerializeFullCache, so the file must hold exactly one
                 ' Int32 per opaque color. A shorter file throws and leaves the cache partly
                 ' filled.
-                For RGB = Color.Black.ToArgb To Color.White.ToArgb
+                For RGB As Integer = Color.Black.ToArgb To Color.White.ToArgb
                     Dim col = bw.ReadInt32
                     If col <> Integer.MinValue Then _NearestColorCache.Add(RGB, Color.FromArgb(col))
                 Next

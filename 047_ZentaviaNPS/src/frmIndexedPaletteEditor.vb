@@ -316,7 +316,7 @@ Public Class frmIndexedPaletteEditor
         ' Compares by ARGB because Color equality also compares names, and a named colour would
         ' differ from the same value built with FromArgb. DistinctBy keeps the first occurrence of
         ' each colour.
-        Dim newP As List(Of Color) = InternalPalette.DistinctBy(Function(col) col.ToArgb).ToList
+        Dim newP As List(Of Color) = InternalPalette.GroupBy(Function(col) col.ToArgb).Select(Function(g) g.First()).ToList
         If newP.Count = Palette.Count Then
             MsgBoxEx("", "There are no duplicate colors in the palette.", "This operation requires 2 or more identical colors in the palette", Text, Enums.NPSDialogButtonFlags.Button1, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Exclamation, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
         Else

@@ -3,7 +3,7 @@ Imports Zentavia.NPS.mdlColor ' This circumvents enum needing to be within the m
 Imports Zentavia.NPS.mdlMath
 
 
-Public Module mdlColor
+Partial Public Module mdlColor
 
     ''' <summary>
     ''' Members take implicit values 0, 1, 2 and so on, so inserting one renumbers the members after

@@ -9,7 +9,15 @@ Public Module mdlPaletteLoader
     ''' The colour texts of an NPS palette file, in file order, at most MaxColors of them.
     ''' </summary>
     Public Function LoadColorsFromFile(Filename As String, Optional MaxColors As Integer = Integer.MaxValue) As List(Of String)
-        Dim res As New List(Of String)
+        Return LoadNamedColorsFromFile(Filename, MaxColors).Select(Function(p) p.Key).ToList
+    End Function
+
+    ''' <summary>
+    ''' The swatches of an NPS palette file as (colour text, name) pairs; a swatch without a name
+    ''' is named by its colour text. Version 2 lines are "color=name", older ones "color name".
+    ''' </summary>
+    Friend Function LoadNamedColorsFromFile(Filename As String, Optional MaxColors As Integer = Integer.MaxValue) As List(Of KeyValuePair(Of String, String))
+        Dim res As New List(Of KeyValuePair(Of String, String))
         Dim section As String = ""
         Dim version As String = ""
         For Each rawLine In IO.File.ReadAllLines(Filename)
@@ -28,13 +36,16 @@ Public Module mdlPaletteLoader
                 Continue For
             End If
             If section = "colors" OrElse (section = "" AndAlso version = "") Then
-                Dim col As String
+                Dim col, name As String
                 If version = "2" Then
                     col = mdlStrings.UpUntil(line, "=", 0).Trim
+                    name = If(line.Contains("="), line.Substring(line.IndexOf("="c) + 1).Trim, "")
                 Else
                     col = mdlStrings.UpUntil(line, " ", 0).Trim
+                    name = If(line.Contains(" "), line.Substring(line.IndexOf(" "c) + 1).Trim, "")
                 End If
-                If col <> "" Then res.Add(col)
+                If name = "" Then name = col
+                If col <> "" Then res.Add(New KeyValuePair(Of String, String)(col, name))
             End If
         Next
         Return res
