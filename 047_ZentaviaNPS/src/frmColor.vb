@@ -38,12 +38,12 @@ Partial Public Class frmColor
     Friend WithEvents ToolStripMenuItem5 As ToolStripSeparator
     Friend WithEvents mnuSystemWarning As ToolStripMenuItem
 
-    Private FormScaleFactor As SizeF
+    Private FormScaleFactor As New SizeF(1, 1)
     ''' <summary>
     ''' The same dictionary rules as Selectors apply here: keys are compared case-sensitively, and
     ''' adding the same key twice throws.
     ''' </summary>
-    Private InitialControlSizes As Dictionary(Of String, Drawing.Rectangle)
+    Private InitialControlSizes As New Dictionary(Of String, Drawing.Rectangle)
 
     Private Const StatusReady As String = "NPS Color Picker"
     Private MyClientSize As System.Drawing.Size
