@@ -7,7 +7,7 @@ Imports System.Runtime.CompilerServices
 Imports System.Xml.Linq
 #End Region
 
-Module mdlCustomBrushes
+Public Module mdlCustomBrushes
     Private Spacer32 As Bitmap
     Public CustomBrushesMenu As New ToolStripMenuItem
     Public NPSCustomBrushes As New ArrayList
