@@ -13,7 +13,7 @@ Partial Public Class frmPaint
     ''' exception shows its message, and the status bar is set to "Ready" afterwards except on the
     ''' Exit Sub paths.
     ''' </summary>
-    Public Sub script_MethodInvoked(sender As Object, e As mdlScripting.NPSScriptMethodInvokedArgs) Handles script.MethodInvoked
+    Public Sub script_MethodInvoked(sender As Object, e As NPSScriptMethodInvokedArgs) Handles script.MethodInvoked
         DebMsg("scripting: Invoked " & e.ActionString, NPSDebugMessageType.Event)
         Try
             ' Method names are lowered before matching, so script commands are case-insensitive.
