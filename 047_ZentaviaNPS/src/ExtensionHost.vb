@@ -1,6 +1,6 @@
 Imports KGySoft.Drawing
 Imports Zentavia.NPS.ExtensionModel
-Imports NPSShared.Enums
+Imports Zentavia.NPS.Enums
 
 ''' <summary>
 ''' Host services for add-ons. Colours, actions and dialogs are forwarded to the paint form and the

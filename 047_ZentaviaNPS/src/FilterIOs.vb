@@ -321,6 +321,10 @@ Public Module PyriteExtensionModel
 		''' Pixels with the transparent color in the alpha channel will be converted to the palette color.
 		''' </summary>
 		AlphaChannel
+		''' <summary>
+		''' NPS's own handling: new palette entries keep the alpha of the filtered pixels.
+		''' </summary>
+		NPSDefault
 	End Enum
 
 End Module

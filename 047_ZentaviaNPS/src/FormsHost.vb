@@ -1,5 +1,5 @@
 Imports KGySoft.Drawing
-Imports NPSShared.Enums
+Imports Zentavia.NPS.Enums
 
 ''' <summary>
 ''' Gives an add-on's own form access to the filter window's filter, source image, parameters and

@@ -1,7 +1,7 @@
 Imports KGySoft.Drawing
 Imports System.Windows.Forms
 
-Imports Zentavia.Pyrite.PyriteExtensionRunner
+Imports Zentavia.NPS.PyriteExtensionRunner
 
 Public Module mdlInternalFilters
     Public InternalFiltersMenu As New ToolStripMenuItem

@@ -1,4 +1,4 @@
-Imports Zentavia.NPS.ExtensionModel.Enums
+Imports Zentavia.NPS.ExtensionModel.ExtensionEnums
 
 Namespace ExtensionModel
 
