@@ -12,10 +12,14 @@ Public Class frmPyriteFilter
     ''' <summary>
     ''' Copies pixel rows between locked bitmaps in UpdatePreviewThumbnail.
     ''' </summary>
-    Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (
+    Private Shared Sub CopyMemory(
         ByVal dest As System.IntPtr,
         ByVal src As System.IntPtr,
         ByVal len As Long)
+        Dim buffer(CInt(len) - 1) As Byte
+        System.Runtime.InteropServices.Marshal.Copy(src, buffer, 0, CInt(len))
+        System.Runtime.InteropServices.Marshal.Copy(buffer, 0, dest, CInt(len))
+    End Sub
 
     ''' <summary>
     ''' These public fields are set by the caller before DoLoad or LoadSilent runs.
@@ -1078,7 +1082,7 @@ MsgBoxErr:
     Private Sub LoadFilterSettings()
         Dim filter_section As String = "Extension:" & Filter.InternalName
         Filter.SetDefaultParams()
-        For Each param In Filter.Parameters
+        For Each param In Filter.Parameters.ToList()
             SetValue(param.Key, cfgf.GetString(filter_section, param.Key, param.Value))
         Next
         chkChannelRed.Checked = cfgf.GetBoolean(filter_section, "Channels.Red", "True")
@@ -1113,7 +1117,7 @@ MsgBoxErr:
         chkChannelBlue.Checked = True
         chkChannelAlpha.Checked = False
         Filter.SetDefaultParams()
-        For Each param In Filter.Parameters
+        For Each param In Filter.Parameters.ToList()
             SetValue(param.Key, param.Value)
         Next
         IsLoading = IsInit
