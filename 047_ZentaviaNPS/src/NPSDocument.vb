@@ -1560,6 +1560,52 @@ Public Class NPSDocument : Implements IDisposable
     End Function
 
     ''' <summary>
+    ''' The fixed palette of a colour mode that can be indexed; Palette and Indexed use their own.
+    ''' </summary>
+    Private Shared Function GetColorModePalette(ColorMode As NPSLayerColorMode, Palette As List(Of Color)) As List(Of Color)
+        Select Case ColorMode
+            Case NPSLayerColorMode.Grayscale
+                Return PaletteUtils.GenerateFixedPaletteGrayscale()
+            Case NPSLayerColorMode.Bitmap
+                Return PaletteUtils.GenerateFixedPaletteMonochrome()
+            Case NPSLayerColorMode.WebSafe
+                Return PaletteUtils.GenerateFixedPaletteWebSafe()
+            Case Else
+                If Palette IsNot Nothing Then Return Palette
+                Return PaletteUtils.GenerateFixedPaletteWebSafe()
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Internal indexed image of a colour image in the given colour mode. Palette is set to the
+    ''' palette the indices refer to.
+    ''' </summary>
+    Private Shared Function ConvertToIndexed(Source As FastBitmap, ColorMode As NPSLayerColorMode, ByRef Palette As List(Of Color),
+                                             Quantizer As PaletteQuantizer, PaletteIndex As Dictionary(Of Integer, Integer)) As FastBitmap
+        Dim pal As List(Of Color) = GetColorModePalette(ColorMode, Palette)
+        If Quantizer Is Nothing OrElse pal IsNot Palette Then
+            Quantizer = New PaletteQuantizer(pal)
+            PaletteIndex = Nothing
+        End If
+        Palette = pal
+        Return ToIndexedInternal(Source, Quantizer, PaletteIndex, True, False)
+    End Function
+
+    ''' <summary>
+    ''' An 8 bpp indexed bitmap of the image in the fixed palette of the colour mode.
+    ''' </summary>
+    Private Shared Function ConvertToIndexedNative(Source As Bitmap, ColorMode As NPSLayerColorMode, Force256 As Boolean) As Bitmap
+        Return QuantizeImage(Source, GetColorModePalette(ColorMode, Nothing), Force256)
+    End Function
+
+    ''' <summary>
+    ''' An 8 bpp indexed bitmap of the image with every colour replaced by its nearest palette colour.
+    ''' </summary>
+    Private Shared Function QuantizeImage(Source As Bitmap, Palette As List(Of Color), Force256 As Boolean) As Bitmap
+        Return ToNativeIndexed(ToIndexedInternal(New FastBitmap(Source), New PaletteQuantizer(Palette), Nothing, True, False), Palette, Force256)
+    End Function
+
+    ''' <summary>
     ''' Checks if the document is "eligible" for resave as indexed color
     ''' </summary>
     ''' <returns>True if a document can save as indexed PNG</returns>

@@ -139,13 +139,13 @@ Public Module mdlLayerHelpers
     End Function
 
     ''' <summary>
-    ''' Grayscale and Bitmap cannot be indexed.
+    ''' TrueColor and HighColor cannot be indexed.
     ''' </summary>
     Public Function ColorModeCanBeIndexed(ColorMode As NPSLayerColorMode) As Boolean
         Select Case ColorMode
-            Case NPSLayerColorMode.HighColor,
+            Case NPSLayerColorMode.Grayscale,
                  NPSLayerColorMode.WebSafe,
-                 NPSLayerColorMode.TrueColor,
+                 NPSLayerColorMode.Bitmap,
                  NPSLayerColorMode.Palette,
                  NPSLayerColorMode.Indexed
                 Return True
