@@ -217,7 +217,7 @@ Public Class NPSDocument : Implements IDisposable
         Try
             Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipNone
             If ImageData.PropertyIdList.Contains(&H112) Then
-                Dim orientation As Integer = BitConverter.ToUInt16(ImageData.GetPropertyItem(&H112).Value)
+                Dim orientation As Integer = BitConverter.ToUInt16(ImageData.GetPropertyItem(&H112).Value, 0)
                 Select Case orientation
                     Case 2 'flip horizontal
                         Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipX

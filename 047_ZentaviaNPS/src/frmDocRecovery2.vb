@@ -257,8 +257,8 @@ Public Class frmDocRecovery2
                 ' "?", like "nps:recoverall", throw after the action is set and leave the ID
                 ' empty. Splitting on "=" into two parts keeps any later "=" inside the ID.
                 NPSAction = e.Url.ToString.Split(":")(1).Split("?")(0)
-                Dim PropName = e.Url.ToString.Split(":", 2)(1).Split("?")(1).Split("=")(0)
-                InstanceID = HttpUtility.UrlDecode(e.Url.ToString.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                Dim PropName = e.Url.ToString.Split({":"c}, 2)(1).Split("?")(1).Split("=")(0)
+                InstanceID = HttpUtility.UrlDecode(e.Url.ToString.Split({":"c}, 2)(1).Split("?")(1).Split({"="c}, 2)(1))
             Catch ex As Exception
 
             End Try

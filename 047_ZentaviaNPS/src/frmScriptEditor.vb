@@ -594,7 +594,7 @@ Public Class frmScriptEditor
         End If
 
         'Run
-        Dim Lines() As String = Line.Split(vbCrLf)
+        Dim Lines() As String = Line.Split(New String() {vbCrLf}, StringSplitOptions.None)
         ' A single line runs as one action. A selection spanning several lines runs as a script.
         If Lines.Count = 1 Then
             PaintForm.ExecAction(Line, "")

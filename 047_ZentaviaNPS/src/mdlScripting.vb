@@ -53,7 +53,7 @@ Private Function TextToScriptableType(Text As String, TypeName As String) As Obj
             ' StringSplitOptions.None keeps empty parts, so "5," yields "5" and "", and
             ' converting the empty part fails. Text with no comma has only one part and fails
             ' when index 1 is read.
-            Dim TextSplit() As String = Text.Split(",", StringSplitOptions.None)
+            Dim TextSplit() As String = Text.Split({","c}, StringSplitOptions.None)
             Return New Point(CInt(TextSplit(0)), CInt(TextSplit(1)))
         Catch ex As Exception
             ' Every failure above is rethrown as InvalidScriptableTypeException: a missing
