@@ -1595,13 +1595,7 @@ Public Class NPSDocument : Implements IDisposable
     ''' An 8 bpp indexed bitmap of the image in the fixed palette of the colour mode.
     ''' </summary>
     Private Shared Function ConvertToIndexedNative(Source As Bitmap, ColorMode As NPSLayerColorMode, Force256 As Boolean) As Bitmap
-        Return QuantizeImage(Source, GetColorModePalette(ColorMode, Nothing), Force256)
-    End Function
-
-    ''' <summary>
-    ''' An 8 bpp indexed bitmap of the image with every colour replaced by its nearest palette colour.
-    ''' </summary>
-    Private Shared Function QuantizeImage(Source As Bitmap, Palette As List(Of Color), Force256 As Boolean) As Bitmap
+        Dim Palette As List(Of Color) = GetColorModePalette(ColorMode, Nothing)
         Return ToNativeIndexed(ToIndexedInternal(New FastBitmap(Source), New PaletteQuantizer(Palette), Nothing, True, False), Palette, Force256)
     End Function
 
