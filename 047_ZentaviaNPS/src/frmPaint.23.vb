@@ -553,7 +553,7 @@ ErrHandler:
         If TypeOf sender Is ToolStripMenuItem Then
             ' The menu item's Tag holds the NPSInternalFilter value as an integer. Other senders
             ' are ignored.
-            pnlToolsFilter.CurFilter = CType(CInt(CType(sender, ToolStripMenuItem).Tag), NPSInternalFilter)
+            pnlToolsFilter.po = CType(CInt(CType(sender, ToolStripMenuItem).Tag), NPSInternalFilter)
         End If
     End Sub
 

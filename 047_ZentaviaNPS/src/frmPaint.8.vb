@@ -102,13 +102,13 @@ Partial Public Class frmPaint
                     e.Value = CStr(If(Canvas.CurrentDocument?.ActiveLayerIndex, ""))
                     Exit Select
                 Case "airbrushshape"
-                    e.Value = ScriptableTypeToText(Of NPSAirbrushShape)(pnlToolsAirbrush.AirbrushShape)
+                    e.Value = ScriptableTypeToText(Of NPSAirbrushShape)(Canvas.AirbrushShape)
                     Exit Select
                 Case "animationrepeat"
                     e.Value = Canvas.AnimationRepeat.ToString
                     Exit Select
                 Case "brushshape"
-                    e.Value = ScriptableTypeToText(Of NPSBrushShape)(pnlToolsBrushShape.pn)
+                    e.Value = ScriptableTypeToText(Of NPSBrushShape)(Canvas.BrushShape)
                     Exit Select
                 Case "bucketfilltransparencyaware"
                     e.Value = Canvas.BucketFillTransparencyAware.ToString
