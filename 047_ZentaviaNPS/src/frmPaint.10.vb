@@ -190,7 +190,7 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
     Public PageSettings As New PageSettings
 
     Public SkipKeypress As Integer = 0
-    Friend WithEvents UpdateNotifier As INotifyPropertyChanged = mdlUpdater.UpdateNotifier
+    Friend WithEvents UpdateNotifier As NPSUpdateNotifier = mdlUpdater.UpdateNotifier
 
     Friend WithEvents script As New NPSScriptInterpreter(Me)
 
