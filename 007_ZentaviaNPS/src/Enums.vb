@@ -14,6 +14,20 @@ Public Module Enums
         Northeast = &H4
         Southwest = &H100
         Southeast = &H400
+        'The centre cell of the grid: no direction; the warp tool's "Auto".
+        Center = &H20
+        Auto = Center
+        'No bit set; read and written as Northwest.
+        NewPicks = 0
+        'Short names used by scripts:
+        N = North
+        NE = Northeast
+        E = East
+        SE = Southeast
+        S = South
+        SW = Southwest
+        W = West
+        NW = Northwest
     End Enum
 
     Public Enum NPSDialogIcon As Integer

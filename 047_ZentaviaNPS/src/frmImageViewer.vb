@@ -10,6 +10,9 @@ Public Class frmImageViewer
 
     Private curImg As Integer = 0
 
+    ''' <summary>A file to show when the viewer is opened with Show rather than with a set of images.</summary>
+    Public Property FileToLoad As String
+
     Public Overloads Sub ShowDialog(images As Dictionary(Of String, Bitmap), Optional owner As IWin32Window = Nothing)
         ' Values and Keys of one Dictionary enumerate in matching order, so names(i) is the key of
         ' images(i).
@@ -33,6 +36,15 @@ Public Class frmImageViewer
 
         Me.PictureBox.BackgroundImage = My.Resources.transparency_back
         Me.PictureBox.Size = New Size(1, 1)
+        If images Is Nothing Then
+            images = New List(Of Bitmap)
+            names = New List(Of String)
+            If Not String.IsNullOrEmpty(FileToLoad) AndAlso IO.File.Exists(FileToLoad) Then
+                images.Add(New Bitmap(FileToLoad))
+                names.Add(IO.Path.GetFileName(FileToLoad))
+                Me.Text = IO.Path.GetFileName(FileToLoad)
+            End If
+        End If
         curImg = 0
         Me.DisplayCurImage()
     End Sub

@@ -149,7 +149,7 @@ Partial Public Class frmPaint
 
     'Auto update
     Private Sub mnuHelpUpdateSettings_Click(sender As Object, e As EventArgs) Handles mnuHelpUpdateSettings.Click
-        Dim nfm As uic.frmGeneralConfig = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
+        Dim nfm As NPSConfigurationDialog = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
         nfm.ShowDialog()
     End Sub
 

@@ -296,7 +296,7 @@ Partial Public Class frmPaint
 
     Private Sub mnuToolsViewer_Click(sender As Object, e As EventArgs) Handles mnuToolsViewer.Click
         ' The viewer opens modeless, on the current file name.
-        Dim View As New frmViewer With {.FileToLoad = strFileName}
+        Dim View As New frmImageViewer With {.FileToLoad = strFileName}
         View.Show()
     End Sub
 

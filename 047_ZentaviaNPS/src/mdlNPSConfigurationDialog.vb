@@ -18,8 +18,8 @@ Module mdlNPSConfigurationDialog
                     data.InternalName = DialogName
                     data.Title = DialogTitle
                     ConfigurationDialogs.Add(data)
-                    For Each Mapping In ini.GetSection("SinglePageMap")
-                        ConfigurationDialogMapping.TryAdd(Mapping.Key, DialogName & "!" & Mapping.Value)
+                    For Each Mapping As KeyValuePair(Of String, String) In ini.GetSection("SinglePageMap")
+                        If Not ConfigurationDialogMapping.ContainsKey(Mapping.Key) Then ConfigurationDialogMapping.Add(Mapping.Key, DialogName & "!" & Mapping.Value)
                     Next
                 End If
                 ini = Nothing
@@ -28,7 +28,7 @@ Module mdlNPSConfigurationDialog
             ConfigurationDialogs = Nothing
         End Try
     End Sub
-    Public Function GetSimpleConfigurationDialog(PageName As String, DialogTitle As String, Optional ForceLegacy As Boolean = False) As NPSConfigurationDialog
+    Public Function GetSimpleConfigurationDialog(PageName As String, Optional DialogTitle As String = "Settings", Optional ForceLegacy As Boolean = False) As NPSConfigurationDialog
         Try
             If Not ForceLegacy AndAlso ConfigurationDialogMapping.ContainsKey(PageName) Then
                 Dim Refs = ConfigurationDialogMapping(PageName).Split("!"c)
