@@ -124,7 +124,7 @@ Public Class NPSConfigurationDialog
         Me.SettingsQueue.RequiresRestart = False
 
         If Me.SettingsQueue.RequiresNewInstance Then
-            MsgBoxEx("ConfigurationPanelRequiresNewInstance", "Some changes you have made will only apply to new instances of " & GetAppTitle() & ".", "This is designed to protect current instances of NPS from unwanted problems such as an incomplete or empty undo/redo stack. New instances opened after this point will have the new changes applied.", Me.Text, vbOKOnly, 0, MsgBoxIcon.Information)
+            MsgBoxEx("ConfigurationPanelRequiresNewInstance", "Some changes you have made will only apply to new instances of " & GetAppTitle() & ".", "This is designed to protect current instances of NPS from unwanted problems such as an incomplete or empty undo/redo stack. New instances opened after this point will have the new changes applied.", Me.Text, NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Information)
         End If
         Me.SettingsQueue.RequiresNewInstance = False
 

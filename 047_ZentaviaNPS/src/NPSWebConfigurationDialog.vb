@@ -279,8 +279,8 @@ Public Class NPSWebConfigurationDialog
                 ' "nps:configdialog?dialog=Fonts". If there is no "?", parsing throws and the
                 ' target and attribute stay empty.
                 CommandName = URL.Split(":")(1).Split("?")(0)
-                CommandTarget = URL.Split(":", 2)(1).Split("?")(1).Split("=")(0)
-                CommandAttribute = UrlDecode(URL.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                CommandTarget = URL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
+                CommandAttribute = UrlDecode(URL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
             Catch ex As Exception
 
             End Try

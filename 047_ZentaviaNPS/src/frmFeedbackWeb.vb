@@ -241,8 +241,8 @@ Public Class frmFeedbackWeb
             e.Cancel = True
             Try
                 command = url.Split(":")(1).Split("?")(0)
-                Dim propertyname = url.Split(":", 2)(1).Split("?")(1).Split("=")(0)
-                Dim propertyvalue = HttpUtility.UrlDecode(url.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                Dim propertyname = url.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
+                Dim propertyvalue = HttpUtility.UrlDecode(url.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
             Catch ex As Exception
 
             End Try

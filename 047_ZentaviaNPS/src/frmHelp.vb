@@ -282,8 +282,8 @@ Public Class frmHelp
                 ' The format is nps:command?key=value; for example, nps:refresh?x=1 gives
                 ' "refresh", "x", "1". Parse failures leave the later parts empty.
                 FormName = ThisURL.Split(":")(1).Split("?")(0)
-                FormParamKey = ThisURL.Split(":", 2)(1).Split("?")(1).Split("=")(0)
-                FormParamValue = UrlDecode(ThisURL.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                FormParamKey = ThisURL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
+                FormParamValue = UrlDecode(ThisURL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
             Catch ex As Exception
             End Try
             Select Case FormName.ToLower

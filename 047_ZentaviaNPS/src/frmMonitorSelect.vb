@@ -123,7 +123,7 @@ Public Class frmMonitorSelect
         Dim thisbutton As Button = CType(sender, Button)
         Dim size As SizeF = e.Graphics.MeasureString(thisbutton.Text, thisbutton.Font)
 
-        Dim ct As ColorTable = SkinColorTable
+        Dim ct As NPSProfessionalColorTableEx = SkinColorTable
 
         Dim dx As Integer = 2
         Dim ClientRect As Rectangle = New Rectangle(dx, dx, thisbutton.Width - dx * 2, thisbutton.Height - dx * 2)

@@ -37,7 +37,7 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
 
         ' One line runs as a single action; several lines run as a script, so an abort and the
         ' script UI apply only to the multi-line case.
-        Dim lines() As String = PrevAction.Split(vbNewLine, StringSplitOptions.None)
+        Dim lines() As String = PrevAction.Split(New String() {vbNewLine}, StringSplitOptions.None)
         If lines.Count = 1 Then
             ExecAction(PrevAction, "")
         Else

@@ -141,12 +141,12 @@ Partial Class frmPaint
         Try
             ' Each line is one parameter, split on CR+LF; "Param1=Value1" gives key Param1 and
             ' value Value1.
-            Dim Parameters As String() = InputBoxEx("Enter parameters for the extension. Key=Value format, one parameter per line.", DebugExtension.Name, "Param1=Value1", True, True, True, "Run", "Cancel", Me).Split(vbCrLf, StringSplitOptions.None)
+            Dim Parameters As String() = InputBoxEx("Enter parameters for the extension. Key=Value format, one parameter per line.", DebugExtension.Name, "Param1=Value1", True, True, True, "Run", "Cancel", Me).Split(New String() {vbCrLf}, StringSplitOptions.None)
             For Each Parameter As String In Parameters
                 Try
                     ' A line without "=" fails on Pair(1) and is skipped. "a=b=c" keeps only "b"
                     ' as the value. A repeated key fails on Add, so the first one wins.
-                    Dim Pair As String() = Parameter.Split("=", StringSplitOptions.None)
+                    Dim Pair As String() = Parameter.Split(New String() {"="}, StringSplitOptions.None)
                     arguments.Add(Pair(0).Trim(), Pair(1).Trim())
                 Catch
                     'Do nothing

@@ -333,7 +333,7 @@ Partial Public Class frmPaint
             UpdateStatus("Saving auto-recovery data...", NPSStatusPanel.Main)
             ' The folder is keyed by InstanceID, so several open windows write separate recovery
             ' data. The format is raw when the setting is "raw" and PNG otherwise.
-            Canvas.CurrentDocument.SaveNPSDFolder(NPSDir("Temp", False, False) & InstanceID & ".rec\", If(NPSSettings.ReadSettingString("General.UndoStorageFormat", "raw", "") = "raw", NPSImageFormat.Raw, NPSImageFormat.PNG), True)
+            Canvas.CurrentDocument.SaveNPSDFolder(NPSDir("Temp", False, False) & InstanceID & ".rec\", If(NPSSettings.ReadSettingString("General.UndoStorageFormat", "raw", "") = "raw", NPSImageFormat.BitmapRaw, NPSImageFormat.PNG), True)
             ' The flag is set only after a successful save. A failed save leaves it False, so the
             ' next tick tries again.
             Canvas.IsAutoRecoverySaved = True

@@ -133,7 +133,7 @@ Partial Public Class frmPaint
                 SwatchPalette.AddSwatch(si.Color, si.Name)
             End If
         Catch ex As Exception
-            ShowError("tbPaletteAddNewSwatch_Click", , ex.Message, "frmPaint")
+            ShowError("tbPaletteAddNewSwatch_Click", -1, ex.Message, "frmPaint")
         End Try
     End Sub
 
@@ -185,7 +185,7 @@ Partial Public Class frmPaint
             ' EndUpdate must stay paired around it.
             SwatchPalette.BeginUpdate()
             For Each col As Color In palette
-                SwatchPalette.AddSwatch(ConvertColor(col, NPSColorFormat.Smart))
+                SwatchPalette.AddSwatch(ConvertColor(col, NPSColorFormat.Smart), "")
             Next
             SwatchPalette.EndUpdate()
         End If
@@ -355,7 +355,7 @@ Partial Public Class frmPaint
                 ' without regard to case.
                 Canvas.ColorCycler = New PaletteColorCycler(SwatchPalette, TextToScriptableType(Of NPSPaletteColorCyclingMode)(strCyclingMode))
             Case Else
-                ShowError("SetColorCyclingMode", , "Invalid color cycling mode: " & strCyclingMode, "frmPaint")
+                ShowError("SetColorCyclingMode", -1, "Invalid color cycling mode: " & strCyclingMode, "frmPaint")
                 SetColorCyclingMode("Pick")
         End Select
 

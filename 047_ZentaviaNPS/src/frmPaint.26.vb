@@ -38,7 +38,7 @@ Partial Public Class frmPaint
         PreventClose = False
         ' The extension writes its results into the parameter file, so the file is loaded again
         ' before Return/Image is read.
-        ParamFile.Load()
+        ParamFile.Load(True)
         Dim ExitImagePath As String = ParamFile.GetString("Return", "Image", "")
         If ExitImagePath <> "" Then
             Return BitmapFromFile(ExitImagePath)

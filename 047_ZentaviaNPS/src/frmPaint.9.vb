@@ -271,7 +271,7 @@ Partial Public Class frmPaint
                             If NPSClipboard.ContainsImage Then
                                 newTemplate = New DocumentTemplate("clipboard", NPSClipboard.GetImage.Size, "white", True)
                             Else
-                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Asterisk, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                                 newTemplate = GetDefaultDocumentTemplate()
                             End If
                         ElseIf e.Params(0).ToLower.EndsWith(".npst") Then

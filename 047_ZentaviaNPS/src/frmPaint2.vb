@@ -163,7 +163,7 @@ Partial Public Class frmPaint
                     If i > 0 Then
                         Canvas.SetLayerLocation(Canvas.CurrentDocument.ResolveLayer(i), New Point(0, 0))
                     End If
-                    Canvas.ReplaceLayer(imageList(i), i)
+                    Canvas.ReplaceLayer(imageList(i), i, "Generate Full Frames")
                 Next
                 Canvas.AnimationReset()
                 Canvas.SetFrameMode(True)
@@ -295,7 +295,7 @@ Partial Public Class frmPaint
             ' the resize below can restore the same dimensions, anchored top-left.
             Dim background_size As Size = Canvas.CurrentDocument.Layers(0).Size
             'Copy background data to the first layer
-            Canvas.ReplaceLayer(Canvas.CurrentDocument.Layers(1).ImageData, 0)
+            Canvas.ReplaceLayer(Canvas.CurrentDocument.Layers(1).ImageData, 0, "Reverse Layer Order")
             'copy mask over
             If Canvas.CurrentDocument.Layers(1).Mask IsNot Nothing Then
                 Canvas.SetLayerMask(Canvas.BackgroundLayer, Canvas.CurrentDocument.Layers(1).Mask)

@@ -265,9 +265,9 @@ Public Class frmUpdateWeb
                     ' For "nps:close", the next line throws on the missing "?", and the catch
                     ' keeps the command with empty prop and value.
                     windowCMD = U.Split(":")(1).Split("?")(0)
-                    windowCMDProp = U.Split(":", 2)(1).Split("?")(1).Split("=")(0)
+                    windowCMDProp = U.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
                     ' The limit of 2 keeps any later "=" inside the value.
-                    windowCMDVal = HttpUtility.UrlDecode(U.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                    windowCMDVal = HttpUtility.UrlDecode(U.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
                 Catch ex As Exception
 
                 End Try

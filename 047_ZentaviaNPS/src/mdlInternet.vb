@@ -97,7 +97,7 @@ Module mdlInternet
             hcl.Timeout = New TimeSpan(0, 0, 20)
             ' Any non-2xx status throws here, so a server that answers with an error also gives
             ' False.
-            hcl.Send(req).EnsureSuccessStatusCode()
+            hcl.SendAsync(req).GetAwaiter().GetResult().EnsureSuccessStatusCode()
             Return True
         Catch ex As Exception
             Return False

@@ -109,4 +109,18 @@ Public Class pagDrawing
     Private Sub chkDrawingRememberToolSettings_CheckedChanged(sender As Object, e As EventArgs) Handles chkDrawingRememberPaintSettings.CheckedChanged
         SettingsQueue.Add("General", "RememberPaintSettings", chkDrawingRememberPaintSettings.Checked, "NPS")
     End Sub
+
+    ''' <summary>
+    ''' Sets each flag to whether Value equals the value paired with it (the radio buttons of one
+    ''' enum setting). Pairs passed as Nothing/False are unused.
+    ''' </summary>
+    Private Sub ValToBools(Value As Object, Val0 As Object, ByRef Bool0 As Boolean, Val1 As Object, ByRef Bool1 As Boolean,
+                           Val2 As Object, ByRef Bool2 As Boolean, Val3 As Object, ByRef Bool3 As Boolean,
+                           Val4 As Object, ByRef Bool4 As Boolean, Val5 As Object, ByRef Bool5 As Boolean,
+                           Val6 As Object, ByRef Bool6 As Boolean, Val7 As Object, ByRef Bool7 As Boolean,
+                           Val8 As Object, ByRef Bool8 As Boolean, Val9 As Object, ByRef Bool9 As Boolean)
+        Dim Match = Function(v As Object) v IsNot Nothing AndAlso CInt(v) = CInt(Value)
+        Bool0 = Match(Val0) : Bool1 = Match(Val1) : Bool2 = Match(Val2) : Bool3 = Match(Val3) : Bool4 = Match(Val4)
+        Bool5 = Match(Val5) : Bool6 = Match(Val6) : Bool7 = Match(Val7) : Bool8 = Match(Val8) : Bool9 = Match(Val9)
+    End Sub
 End Class

@@ -243,4 +243,19 @@ Public Class pagUndoRedo
 
 #End Region
 
+    ''' <summary>An opaque image of random pixels (hard to compress), for the storage speed test.</summary>
+    Private Function GenerateRandomNoiseImage(Width As Integer, Height As Integer) As Bitmap
+        Dim bmp As New Bitmap(Width, Height, Imaging.PixelFormat.Format32bppArgb)
+        Dim data = bmp.LockBits(New Rectangle(0, 0, Width, Height), Imaging.ImageLockMode.WriteOnly, Imaging.PixelFormat.Format32bppArgb)
+        Dim bytes(data.Stride * Height - 1) As Byte
+        Dim rnd As New Random()
+        rnd.NextBytes(bytes)
+        For i As Integer = 3 To bytes.Length - 1 Step 4
+            bytes(i) = 255
+        Next
+        Runtime.InteropServices.Marshal.Copy(bytes, 0, data.Scan0, bytes.Length)
+        bmp.UnlockBits(data)
+        Return bmp
+    End Function
+
 End Class
