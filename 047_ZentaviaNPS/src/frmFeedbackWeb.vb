@@ -133,6 +133,13 @@ Public Class frmFeedbackWeb
         ' OpenNew needs an existing document, so load about:blank first if nothing has been loaded
         ' yet.
         If wb.Url Is Nothing Then wb.Navigate("about:blank")
+        If wb.Document Is Nothing Then
+            ' No page can be shown here (Mono's WebBrowser): ask for the legacy form, as the page's
+            ' nps:legacyform link does.
+            DialogResult = DialogResult.Abort
+            Me.Close()
+            Exit Sub
+        End If
         wb.Document.OpenNew(True)
         wb.Document.Write(ReplaceCSSVars(My.Resources.FeedbackError))
         ' The completed handler is called directly so the error page gets the same visibility and

@@ -19,6 +19,16 @@ Module mdlUpdateUIHelper
     End Sub
 
     Private Sub ShowUpdateForm(ReleaseNotes As Boolean)
+        ' The update window is a web page; where the WebBrowser control shows no pages (Mono), the
+        ' same state and the same actions are offered in a message box.
+        If IsMono() Then
+            If ReleaseNotes Then
+                LaunchURL(NPSURL("UpdateFormUI") & "?version=" & System.Web.HttpUtility.UrlEncode(GetAppVersion(VerType.N_Number)) & "&state=releasenotes")
+            Else
+                ShowUpdateMessage()
+            End If
+            Return
+        End If
         If UpdateForm IsNot Nothing AndAlso Not UpdateForm.IsDisposed AndAlso UpdateForm.ReleaseNoteMode = ReleaseNotes Then
             UpdateForm.Show()
             UpdateForm.BringToFront()
@@ -27,6 +37,68 @@ Module mdlUpdateUIHelper
         UpdateForm = New frmUpdateWeb With {.ReleaseNoteMode = ReleaseNotes}
         UpdateForm.Show()
     End Sub
+
+    ''' <summary>
+    ''' The update window's states (frmUpdateWeb.LoadUIPage) and commands (its nps: links) as a
+    ''' message box: download or skip an available update, install a downloaded one, check again.
+    ''' Returns the command that was run ("" for none).
+    ''' </summary>
+    Public Function ShowUpdateMessage() As String
+        Dim upd As NPSUpdateData = UpdateNotifier.UpdateData
+        Dim Title As String = "Update"
+        Dim Info As String = ""
+        If upd IsNot Nothing AndAlso upd.Version <> "" Then
+            Info = upd.Description & vbCrLf & "Version " & upd.Version & " build " & upd.Build
+        End If
+        Try
+            Select Case UpdateNotifier.GetUpdateStatus()
+                Case NPSUpdateStatus.AvailableToDownload
+                    Select Case MsgBoxEx("", If(upd.DescText <> "", upd.DescText, "An update is available"), Info, Title,
+                                         NPSDialogButtonFlags.Yes Or NPSDialogButtonFlags.No Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Yes,
+                                         NPSDialogIcon.Information, Nothing, False, False, "", "", "Download", "Skip this Version", "Close")
+                        Case DialogResult.Yes
+                            DownloadUpdate()
+                            Return "updatedownload"
+                        Case DialogResult.No
+                            SkipCurrentUpdateVersion()
+                            Return "updateskip"
+                    End Select
+                Case NPSUpdateStatus.ReadyToInstall
+                    If MsgBoxEx("", "An update is ready to install", Info, Title,
+                                NPSDialogButtonFlags.Yes Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Yes,
+                                NPSDialogIcon.Information, Nothing, False, False, "", "", "Install Now", "", "Later") = DialogResult.Yes Then
+                        InstallUpdate(True)
+                        Return "updateinstallnow"
+                    End If
+                Case NPSUpdateStatus.DownloadInProgress
+                    If MsgBoxEx("", "The update is being downloaded", Info, Title,
+                                NPSDialogButtonFlags.OK Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.OK,
+                                NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "Cancel Download", "Close") = DialogResult.Cancel Then
+                        CancelCurrentDownload()
+                        Return "canceldownload"
+                    End If
+                Case NPSUpdateStatus.CheckInProgress
+                    MsgBoxEx("", "Checking for updates...", "The answer will show in the Update button of the menu bar.", Title)
+                Case NPSUpdateStatus.CheckFailed, NPSUpdateStatus.DownloadFailed, NPSUpdateStatus.InstallFailed
+                    If MsgBoxEx("", "The update could not be completed", LastUpdateFailReason, Title,
+                                NPSDialogButtonFlags.Retry Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Retry,
+                                NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "Close", "", "", "Check Again") = DialogResult.Retry Then
+                        CheckForUpdates(True)
+                        Return "updatecheck"
+                    End If
+                Case Else
+                    If MsgBoxEx("", "NPS is up to date", "Version " & GetAppVersion(VerType.N_Number), Title,
+                                NPSDialogButtonFlags.Retry Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Cancel,
+                                NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "Close", "", "", "Check Again") = DialogResult.Retry Then
+                        CheckForUpdates(True)
+                        Return "updatecheck"
+                    End If
+            End Select
+        Catch uex As UpdateException
+            MsgBoxEx("", "The update operation could not be completed.", uex.Message, Title, NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Error)
+        End Try
+        Return ""
+    End Function
 
     ''' <summary>
     ''' Shows the menu bar's update button while the updater has something to tell (an update to
