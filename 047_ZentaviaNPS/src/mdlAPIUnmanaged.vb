@@ -8,14 +8,4 @@ Module mdlAPIUnmanaged
         If ctl IsNot Nothing Then ctl.Enabled = enabled
     End Sub
 
-    ''' <summary>Holds the layout of a control of this program until ResumeLayoutProperly.</summary>
-    Public Sub SuspendLayoutProperly(ByVal Handle As IntPtr)
-        Dim ctl As Control = Control.FromHandle(Handle)
-        If ctl IsNot Nothing Then ctl.SuspendLayout()
-    End Sub
-
-    Public Sub ResumeLayoutProperly(ByVal Handle As IntPtr)
-        Dim ctl As Control = Control.FromHandle(Handle)
-        If ctl IsNot Nothing Then ctl.ResumeLayout(True)
-    End Sub
 End Module

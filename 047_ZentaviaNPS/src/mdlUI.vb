@@ -165,22 +165,6 @@ Public Module mdlUI
     End Sub
 #End Region
 
-
-    ''' <summary>
-    ''' A stand-in picture for an image or icon that can't be had: a light box crossed from corner
-    ''' to corner.
-    ''' </summary>
-    Public Function GenerateXPlaceholderImage(Width As Integer, Height As Integer) As Bitmap
-        Dim bmp As New Bitmap(Math.Max(1, Width), Math.Max(1, Height))
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.Clear(Color.WhiteSmoke)
-            g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-            g.DrawRectangle(Pens.Gray, 0, 0, bmp.Width - 1, bmp.Height - 1)
-            g.DrawLine(Pens.Red, 0, 0, bmp.Width - 1, bmp.Height - 1)
-            g.DrawLine(Pens.Red, bmp.Width - 1, 0, 0, bmp.Height - 1)
-        End Using
-        Return bmp
-    End Function
 End Module
 
 ''' <summary>
