@@ -455,7 +455,7 @@ Partial Public Class frmPaint
                         ' and RGB.
                         Dim CurLayerAlphaTypes As NPSLayerTransparencyMode = Canvas.CurrentDocument.Layers(0).TransparencyMode
                         Select Case CurLayerAlphaTypes
-                            Case NPSLayerTransparencyMode.Alpha, NPSLayerTransparencyMode.BinaryAlpha
+                            Case NPSLayerTransparencyMode.AlphaChannel, NPSLayerTransparencyMode.AlphaBit
                                 CurLayerTypes = "ARGB"
                             Case Else
                                 CurLayerTypes = "RGB"
