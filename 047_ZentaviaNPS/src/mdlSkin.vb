@@ -1372,8 +1372,8 @@ Public Module mdlSkin
     Public Sub LoadSkinSettings()
         Try
             Debug.Print("Loading skin settings...")
-            ' The scheme name is lowercased when read. The fallback below writes mixed-case names.
-            Dim ColorScheme As String = LCase(mdlSettings.NPSSettings.ReadSettingString("Interface", "ColorScheme", ""))
+            ' The scheme name is the Skins subfolder, kept as written (folder names are case-sensitive here).
+            Dim ColorScheme As String = mdlSettings.NPSSettings.ReadSettingString("Interface", "ColorScheme", "")
             Dim [Variant] As String = mdlSettings.NPSSettings.ReadSettingString("Interface", "SchemeVariant", "")
             Dim ThemeMode As NPSDarkMode = mdlSettings.NPSSettings.ReadSetting("Interface.SchemeMode", NPSDarkMode.Auto)
             Dim ForcedSkinFile As String = SkinUtils.GetSkinFilePath(ColorScheme, [Variant], ThemeMode)

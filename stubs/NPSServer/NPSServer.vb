@@ -150,7 +150,7 @@ Namespace NPSServer
             Return String.Join(vbCrLf, {
                 If(Value(ini, "DescText") <> "", Value(ini, "DescText"), "An update is available"),
                 "version=" & offered,
-                "build=" & Value(ini, "Build"),
+                "build=" & If(Value(ini, "Build") <> "", Value(ini, "Build"), "0"),
                 "description=" & Value(ini, "Description"),
                 "url=" & If(Value(ini, "URL") <> "", Value(ini, "URL"), Prefix & "downloads/" & fileName),
                 "md5=" & md5,

@@ -11,7 +11,7 @@ Friend Module NPSTestSettings
 
     ''' <summary>
     ''' Writes paths.ini ([Paths] into the new folder, the shipped ConfigurationDialogs and Skins of
-    ''' out/, and the given [URLs]) and nps.ini (the given text), and loads them as NPS does.
+    ''' out/ with its tips and help, and the given [URLs]) and nps.ini (the given text), and loads them as NPS does.
     ''' </summary>
     Friend Function UseTempSettings(Optional NpsIni As String = "", Optional Urls As IDictionary(Of String, String) = Nothing) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "nps-test-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
@@ -24,6 +24,8 @@ Friend Module NPSTestSettings
             "Update=" & dir & "Update",
             "ConfigurationDialogs=" & Path.Combine(OutDir, "ConfigurationDialogs"),
             "Skins=" & Path.Combine(OutDir, "Skins"),
+            "Tips=" & Path.Combine(OutDir, "Tips"),
+            "Help=" & Path.Combine(OutDir, "Help"),
             "[URLs]"}
         If Urls IsNot Nothing Then paths.AddRange(Urls.Select(Function(kv) kv.Key & "=" & kv.Value))
         File.WriteAllLines(dir & "paths.ini", paths)

@@ -20,7 +20,7 @@ Public Class SettingsPageTests
         End Using
         Assert.Equal(0, NPSSettings.ReadSettingInt("Updater", "Mode", 1))
         Assert.Equal(7, NPSSettings.ReadSettingInt("Updater", "Frequency", 0))
-        Assert.Contains("Frequency=7", File.ReadAllText(dir & "nps.ini"))
+        Assert.Equal("7", New INIFile(dir & "nps.ini", False).GetString("Updater", "Frequency", ""))
 
         Using dlg As New NPSSimpleConfigurationDialog("pagUpdate", "Update Options") With {.ShowInTaskbar = False}
             dlg.Show()

@@ -65,7 +65,7 @@ Public Class UpdaterTests
             Assert.Equal(NewerVersion(), ui.GetString("Update", "Version", ""))
 
             ' A hash that does not match the file: the download fails.
-            File.WriteAllLines(Path.Combine(data, "update.ini"), {"[Update]", "Version=" & NewerVersion(), "File=NPSUpdate.bin", "MD5=00000000000000000000000000000000"})
+            File.WriteAllLines(Path.Combine(data, "update.ini"), {"[Update]", "Version=" & NewerVersion(), "Build=78", "File=NPSUpdate.bin", "MD5=00000000000000000000000000000000"})
             CheckForUpdatesOnServer(False)
             DownloadUpdate()
             WaitWhileDownloading()
