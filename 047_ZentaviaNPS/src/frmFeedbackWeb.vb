@@ -133,6 +133,13 @@ Public Class frmFeedbackWeb
         ' OpenNew needs an existing document, so load about:blank first if nothing has been loaded
         ' yet.
         If wb.Url Is Nothing Then wb.Navigate("about:blank")
+        If wb.Document Is Nothing Then
+            ' No page can be shown here (Mono's WebBrowser): ask for the legacy form, as the page's
+            ' nps:legacyform link does.
+            DialogResult = DialogResult.Abort
+            Me.Close()
+            Exit Sub
+        End If
         wb.Document.OpenNew(True)
         wb.Document.Write(ReplaceCSSVars(My.Resources.FeedbackError))
         ' The completed handler is called directly so the error page gets the same visibility and
@@ -241,8 +248,8 @@ Public Class frmFeedbackWeb
             e.Cancel = True
             Try
                 command = url.Split(":")(1).Split("?")(0)
-                Dim propertyname = url.Split(":", 2)(1).Split("?")(1).Split("=")(0)
-                Dim propertyvalue = HttpUtility.UrlDecode(url.Split(":", 2)(1).Split("?")(1).Split("=", 2)(1))
+                Dim propertyname = url.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
+                Dim propertyvalue = HttpUtility.UrlDecode(url.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
             Catch ex As Exception
 
             End Try

@@ -185,7 +185,7 @@ Partial Public Class frmPaint
             ' EndUpdate must stay paired around it.
             SwatchPalette.BeginUpdate()
             For Each col As Color In palette
-                SwatchPalette.AddSwatch(ConvertColor(col, NPSColorFormat.Smart))
+                SwatchPalette.AddSwatch(ConvertColor(col, NPSColorFormat.Smart), "")
             Next
             SwatchPalette.EndUpdate()
         End If
