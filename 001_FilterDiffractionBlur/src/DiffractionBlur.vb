@@ -29,7 +29,7 @@ Public Class DiffractionBlur
     ''' Values are stored as strings and converted back implicitly in ApplyFilter, so these keys
     ''' must match the ones read there.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("BlurRadius") = 2
         Parameters("EdgeFillMode") = 0 'Ignore
         Parameters("Channels.Red") = True

@@ -7,23 +7,23 @@ Imports System.Drawing
 Public Class ArtsyColorize
     Implements INPSFilter
 
-    Property Parameters As Dictionary(Of String, String)
+    Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
     ''' <summary>
     ''' Option Strict off turns these integers into the string "0". With these values the shifts are
     ''' neutral and there is no jitter.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Hue") = 0
         Parameters("Vibrance") = 0
         Parameters("Brightness") = 0
         Parameters("Distortion") = 0
     End Sub
 
-    Public Property DisplayName As String
-    Public Property InternalName As String
-    Public Property ProgressNotifier As IProgressNotifier
-    Public Property CancelFilter As Boolean = False
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
     Const BYTES_PER_PIXEL As Integer = 4
 

@@ -121,7 +121,7 @@ Public Class PyriteFilterSample
                 g.DrawImage(tmpWatermark, New Point(((srcSize.Width - (bmpSize)) / 2), ((srcSize.Height - (bmpSize)) / 2)))
 
             End Using
-            Dim WaterData(,,) As Byte = FormsHost.GetPixels(B2)
+            Dim WaterData(,,) As Byte = FormsHost.GetPixels(B2, New BitmapData)
             For x = 0 To srcSize.Width - 1
                 For y = 0 To srcSize.Height - 1
                     dest(x, y, 2) = source(x, y, 2)
@@ -229,10 +229,10 @@ Public Class PyriteFilterSample
     End Function
 
     Public Property Parameters As Dictionary(Of String, String) Implements Zentavia.NPS.ExtensionModel.INPSFilter.Parameters
-    Public Property DisplayName As String Implements Zentavia.NPS.ExtensionModel.INPSFilter.DisplayName, Zentavia.NPS.ExtensionModel.INPSHostedExtension.DisplayName
-    Public Property InternalName As String Implements Zentavia.NPS.ExtensionModel.INPSFilter.InternalName, Zentavia.NPS.ExtensionModel.INPSHostedExtension.InternalName
-    Public Property ProgressNotifier As Zentavia.NPS.ExtensionModel.IProgressNotifier Implements Zentavia.NPS.ExtensionModel.INPSFilter.ProgressNotifier, Zentavia.NPS.ExtensionModel.INPSHostedExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean Implements Zentavia.NPS.ExtensionModel.INPSFilter.CancelFilter, Zentavia.NPS.ExtensionModel.INPSHostedExtension.CancelFilter
+    Public Property DisplayName As String Implements Zentavia.NPS.ExtensionModel.INPSFilter.DisplayName
+    Public Property InternalName As String Implements Zentavia.NPS.ExtensionModel.INPSFilter.InternalName
+    Public Property ProgressNotifier As Zentavia.NPS.ExtensionModel.IProgressNotifier Implements Zentavia.NPS.ExtensionModel.INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean Implements Zentavia.NPS.ExtensionModel.INPSFilter.CancelFilter
     Public Property ExtensionHost As Zentavia.NPS.ExtensionModel.INPSExtensionHost Implements Zentavia.NPS.ExtensionModel.INPSHostedExtension.ExtensionHost
     Public Property FormsHost As Zentavia.NPS.ExtensionModel.INPSFormsHost Implements Zentavia.NPS.ExtensionModel.INPSFormsHostedExtension.FormsHost
     Public Sub New()

@@ -4,7 +4,7 @@ Imports Zentavia.NPS.ExtensionModel
 ''' ParameterChanged applies changes made by the host.
 ''' </summary>
 Public Class UI
-    Implements INPSFormsUI
+    Implements INPSFormsUI, INPSHostedExtension
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
     Public Property FormsHost As INPSFormsHost Implements INPSFormsUI.FormsHost

@@ -5,7 +5,7 @@ Public Class Sharpen
     Implements INPSFilter
     Implements INPSHostedExtension
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Me.Parameters("Amount") = 50 - 2
         Me.Parameters("Channels.Red") = True
         Me.Parameters("Channels.Green") = True

@@ -12,9 +12,9 @@ Public Class ColorExtraction
 
     Public Property Parameters As Dictionary(Of String, String) = New Dictionary(Of String, String) Implements INPSFilter.Parameters
     Public Property DisplayName As String Implements INPSFilter.DisplayName
-    Public Property InternalName As String Implements INPSExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
 

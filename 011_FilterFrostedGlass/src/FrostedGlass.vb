@@ -33,7 +33,7 @@ Public Class FrostedGlass
     ''' Values are stored as strings (for example "2", "0", "True") and converted back when the
     ''' filter runs.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Amount") = 2
         Parameters("EdgeMode") = NPSBlurEdgeMode.Edge
         Parameters("Smooth") = False

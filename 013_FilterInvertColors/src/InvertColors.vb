@@ -6,17 +6,17 @@ Imports System.Collections.Generic
 Public Class InvertColors
     Implements INPSFilter, INPSHostedExtension
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
-    Public Property InternalName As String Implements INPSExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
     ''' <summary>
     ''' Sets the filter parameters to their default values.
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         ' The Booleans are stored as their strings "True" and "False". ApplyFilter reads them back
         ' with CBool.
         Parameters("Red") = True

@@ -9,27 +9,27 @@ Public Class Sepia
     ''' <summary>
     ''' Expose the local parameter dictionary to outer part
     ''' </summary>
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
     ''' <summary>
     ''' The name displayed on the UI
     ''' </summary>
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
     ''' <summary>
     ''' The name used for internal communication, should be unique.
     ''' </summary>
-    Public Property InternalName As String Implements INPSExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
     ''' <summary>
     ''' Expose the ProgressNotifier to host
     ''' </summary>
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
     ''' <summary>
     ''' Should filter stop?
     ''' </summary>
-    Public Property CancelFilter As Boolean Implements INPSExtension.CancelFilter
+    Public Property CancelFilter As Boolean Implements INPSFilter.CancelFilter
 
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
@@ -37,7 +37,7 @@ Public Class Sepia
     ''' <summary>
     ''' Set default params
     ''' </summary>
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters.Item("Intensity") = 64
         Parameters.Item("Temperature") = 0
         Parameters.Item("Grain") = 0

@@ -10,9 +10,9 @@ Public Class Swirl
     End Enum
 
     Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
-    Public Property DisplayName As String Implements INPSHostedExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
-    Public Property InternalName As String Implements INPSHostedExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
     Public Property Parameters As New Dictionary(Of String, String) Implements INPSFilter.Parameters
     Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
@@ -20,7 +20,7 @@ Public Class Swirl
         SetDefaultParams()
     End Sub
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         'set up default params
         Parameters("Amount") = 360
         Parameters("Size") = 100

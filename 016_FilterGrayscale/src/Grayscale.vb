@@ -16,7 +16,7 @@ Public Class Grayscale
     Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("GrayscaleType") = GrayscaleFormula.StandardAverage
     End Sub
 

@@ -14,13 +14,13 @@ Public Class EdgeWork : Implements INPSFilter
     Private Const CH_A = 3
 
     Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
-    Public Overloads Property DisplayName As String Implements IExtensionBase.DisplayName
-    Public Overloads Property InternalName As String Implements IExtensionBase.InternalName
-    Public Overloads Property ProgressNotifier As IProgressNotifier Implements IExtensionBase.ProgressNotifier
-    Public Overloads Property CancelFilter As Boolean = False Implements IExtensionBase.CancelFilter
+    Public Overloads Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Overloads Property InternalName As String Implements INPSFilter.InternalName
+    Public Overloads Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Overloads Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters.Item("Lightness") = 128
         Parameters.Item("Direction") = CInt(Compass.Southeast)
         Parameters.Item("Channels.Red") = True

@@ -15,7 +15,7 @@ Public Class ColorTemp
     Const CH_R = 2
     Const CH_A = 3
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Temperature") = 65
         Parameters("Legacy") = False
     End Sub

@@ -6,7 +6,7 @@ Public Class RenderNoise
 
     Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         ' The enum is stored in the string dictionary as its number, for example "0", so the
         ' cast in ApplyFilter expects a numeric string.
         Parameters("NoiseType") = NPSFilterNoiseType.RandomRGB
@@ -19,13 +19,13 @@ Public Class RenderNoise
         AlphaOnly
     End Enum
 
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
-    Public Property InternalName As String Implements INPSExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 

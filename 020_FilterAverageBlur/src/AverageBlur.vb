@@ -247,7 +247,7 @@ Public Class AverageBlur
 
     Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
     Const BYTES_PER_PIXEL As Integer = 4
     Const CH_B As Integer = 0
@@ -282,7 +282,7 @@ Public Class AverageBlur
         SetDefaultParams()
     End Sub
 
-    Public Property DisplayName As String Implements INameProvider.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
-    Public Property InternalName As String Implements INameProvider.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 End Class

@@ -4,9 +4,9 @@ Public Class RandomBitFlip
     Implements INPSFilter
     Implements INPSHostedExtension
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
 
-    Public Sub SetDefaultParams()
+    Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("FlipProbability") = 50
         Parameters("MaxBits") = 4
         Parameters("Channels.Red") = True
@@ -14,13 +14,13 @@ Public Class RandomBitFlip
         Parameters("Channels.Blue") = True
         Parameters("Channels.Alpha") = False
     End Sub
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
 
-    Public Property InternalName As String Implements INPSExtension.InternalName
+    Public Property InternalName As String Implements INPSFilter.InternalName
 
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
 
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 

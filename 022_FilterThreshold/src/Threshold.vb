@@ -17,11 +17,11 @@ Public Class Threshold
     Private Const CH_R As Integer = 2
     Private Const CH_A As Integer = 3
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtension.Parameters
-    Public Property DisplayName As String Implements INPSExtension.DisplayName
-    Public Property InternalName As String Implements INPSExtension.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtension.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtension.CancelFilter
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
 
     Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         ' The dictionary holds strings, so these store "128" and "True", which ApplyFilter

@@ -13,8 +13,8 @@ Public Class RenderGridlines
         [XOR]
     End Enum
 
-    Public Property Parameters As Dictionary(Of String, String) Implements INPSExtensionBase.Parameters
-    Sub SetDefaultParams()
+    Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
+    Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Horizontal") = True
         Parameters("Vertical") = True
         Parameters("NESW") = False
@@ -127,10 +127,10 @@ Public Class RenderGridlines
         Return True
     End Function
 
-    Public Property DisplayName As String Implements INPSExtensionBase.DisplayName
-    Public Property InternalName As String Implements INPSExtensionBase.InternalName
-    Public Property ProgressNotifier As IProgressNotifier Implements INPSExtensionBase.ProgressNotifier
-    Public Property CancelFilter As Boolean = False Implements INPSExtensionBase.CancelFilter
+    Public Property DisplayName As String Implements INPSFilter.DisplayName
+    Public Property InternalName As String Implements INPSFilter.InternalName
+    Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
+    Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
 
     Sub New()

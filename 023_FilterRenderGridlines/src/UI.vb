@@ -1,7 +1,7 @@
 Imports Zentavia.NPS.ExtensionModel
 
 Public Class UI
-    Implements INPSFormsUI
+    Implements INPSFormsUI, INPSHostedExtension
     Public Property ExtensionHost As INPSExtensionHost Implements INPSHostedExtension.ExtensionHost
     Public Property FormsHost As INPSFormsHost Implements INPSFormsUI.FormsHost
 
@@ -61,6 +61,7 @@ Public Class UI
     Private Sub sldXSpacing_ValueChanged(sender As Object, e As EventArgs) Handles sldXSpacing.ValueChanged
         lblXSpacing.Text = sldXSpacing.Value & " px"
         lblXSpacing.Refresh
+        If FormsHost Is Nothing Then Exit Sub
         FormsHost.SetParameter("XSpacing", sldXSpacing.Value)
         ' Setting the other slider raises its ValueChanged, which writes back this same value;
         ' TrackBar raises no event when the value is unchanged, so the pair stops after one round.
@@ -72,6 +73,7 @@ Public Class UI
     Private Sub sldYSpacing_ValueChanged(sender As Object, e As EventArgs) Handles sldYSpacing.ValueChanged
         lblYSpacing.Text = sldYSpacing.Value & " px"
         lblYSpacing.Refresh
+        If FormsHost Is Nothing Then Exit Sub
         FormsHost.SetParameter("YSpacing", sldYSpacing.Value)
         If chkLockSliders.Checked Then
             sldXSpacing.Value = sldYSpacing.Value
