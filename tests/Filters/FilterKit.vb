@@ -125,10 +125,12 @@ Friend Class TestFormsHost
     Public Function GetTransparencyBackground() As Bitmap Implements INPSFormsHost.GetTransparencyBackground
         Return New Bitmap(8, 8)
     End Function
+    Public Params As New Dictionary(Of String, String)
     Public Sub SetParameter(ParamName As String, Value As String) Implements INPSFormsHost.SetParameter
+        Params(ParamName) = Value
     End Sub
     Public Function GetParameter(ParamName As String) As String Implements INPSFormsHost.GetParameter
-        Return ""
+        Return Params(ParamName)
     End Function
     Public Sub Reset() Implements INPSFormsHost.Reset
     End Sub

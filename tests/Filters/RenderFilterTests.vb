@@ -25,6 +25,19 @@ Public Class RenderFilterTests
     End Sub
 
     <Fact>
+    Public Sub WinFormsViewsPassParameterChangesToTheHost()
+        Dim grid As New Global.Filter.RenderGridlines.UI, h As New TestFormsHost
+        grid.ExtensionHost = New TestHost : grid.FormsHost = h
+        grid.ParameterChanged("LockSliders", "True")
+        grid.ParameterChanged("XSpacing", "5")
+        Assert.Equal({"True", "5", "5"}, {h.Params("LockSliders"), h.Params("XSpacing"), h.Params("YSpacing")})
+        Dim mark As New Global.Filter.RenderWatermark.UI
+        mark.FormsHost = h
+        mark.ParameterChanged("Opacity", "50")
+        Assert.Equal("50", h.Params("Opacity"))
+    End Sub
+
+    <Fact>
     Public Sub RenderNoiseFillsByNoiseType()
         Dim src = Fill(8, 8, 1, 2, 3, 4)
         Assert.All(Pixels(Run(New Global.Filter.RenderNoise.RenderNoise, src)), Sub(p) Assert.Equal(255, p(3)))
