@@ -1,6 +1,7 @@
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
+Namespace FiltersB
 ''' <summary>
 ''' Each plug-in's Extensions/&lt;name&gt;/ folder holds what NPS's loader reads (mdlObsidianExtensionModel.LoadExtension,
 ''' frmPaint.ExecExtension): its DLL, extension.ini naming the filter class, and its parameter view.
@@ -48,3 +49,4 @@ Public Class FiltersBExtensionFolderTests
         End Select
     End Sub
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports Xunit
 Imports System.Drawing.Imaging
 Imports Zentavia.NPS.ExtensionModel
 
+Namespace FiltersB
 ''' <summary>
 ''' Pixel arrays as the host hands them to a filter (047 FilterIOs.vb): (x, y, channel), channels B, G, R, A.
 ''' </summary>
@@ -155,3 +156,4 @@ Public Module FilterKit
         Public Property IsBusy As Boolean Implements INPSFormsHost.IsBusy
     End Class
 End Module
+End Namespace

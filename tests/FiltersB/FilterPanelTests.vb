@@ -1,5 +1,6 @@
 Imports Xunit
 
+Namespace FiltersB
 ''' <summary>The WinForms panels of 031 (gradient) and 041 (variations), as frmPyriteFilter hosts them.</summary>
 Public Class FiltersBPanelTests
     <Fact>
@@ -24,3 +25,4 @@ Public Class FiltersBPanelTests
         End Using
     End Sub
 End Class
+End Namespace

@@ -1,6 +1,7 @@
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
+Namespace FiltersB
 ''' <summary>
 ''' Filter plug-ins 024–046, each through its own ApplyFilter on a small image; expected pixels worked out by hand
 ''' from the filter's formula (pixels written &amp;HAARRGGBB).
@@ -251,3 +252,4 @@ Public Class FiltersBTests
         Assert.Equal({0, 50}, CType(f.ProgressNotifier, Progress).Reports)
     End Sub
 End Class
+End Namespace

@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>One test per job of the canvas (zoom, undo, selection, image, layers, colours, animation).</summary>
 Public Class CanvasJobTests
 
@@ -129,3 +130,4 @@ Public Class CanvasJobTests
     End Sub
 
 End Class
+End Namespace

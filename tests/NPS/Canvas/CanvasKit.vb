@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>A canvas with a new document, and the mouse on its paint area, as the main window has them.</summary>
 Friend Module CanvasKit
 
@@ -57,3 +58,4 @@ Friend Module CanvasKit
     End Sub
 
 End Module
+End Namespace

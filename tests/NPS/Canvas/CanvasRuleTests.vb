@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>Rules the canvas jobs rest on: locked layers, masks, blending, disposal, selection bounds.</summary>
 Public Class CanvasRuleTests
 
@@ -76,3 +77,4 @@ Public Class CanvasRuleTests
     End Sub
 
 End Class
+End Namespace

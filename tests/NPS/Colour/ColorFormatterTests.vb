@@ -3,6 +3,7 @@ Imports Xunit
 Imports Zentavia.NPS
 Imports Zentavia.NPS.mdlColor
 
+Namespace ColourTests
 ''' <summary>Copy and paste of a colour as text: every format of ColorFormatters, through ConvertColor and ResolveColor.</summary>
 Public Class ColorFormatterTests
     Private Shared ReadOnly Opaque As Color = Color.FromArgb(255, 200, 100, 50)
@@ -71,3 +72,4 @@ Public Class ColorFormatterTests
         Assert.Equal(Color.FromArgb(128, 255, 0, 0).ToArgb, ResolveColor("rgba(255,0,0,0.5)").ToArgb)
     End Sub
 End Class
+End Namespace

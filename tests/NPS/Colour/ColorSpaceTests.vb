@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ColourTests
 ''' <summary>Colour spaces of the colour dialog's mixers: RGB -> space -> RGB gives the colour back.</summary>
 Public Class ColorSpaceTests
     Private Shared ReadOnly Samples As Color() = {
@@ -43,3 +44,4 @@ Public Class ColorSpaceTests
         Assert.Equal({240, 0, 0}, {h, s, v})
     End Sub
 End Class
+End Namespace

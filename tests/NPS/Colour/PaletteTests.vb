@@ -3,6 +3,7 @@ Imports System.IO
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ColourTests
 ''' <summary>Palette files (NPS *.npl and Windows *.pal) written and read back by mdlPaletteLoader.</summary>
 Public Class PaletteTests
     Implements IDisposable
@@ -67,3 +68,4 @@ Public Class PaletteTests
         Assert.ThrowsAny(Of ArgumentException)(Function() mdlQuantizers.QuantizeImage(New Bitmap(2, 2), New List(Of Color), False))
     End Sub
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ColourTests
 ''' <summary>Reducing the colours of an image: palette generation and mapping to a palette.</summary>
 Public Class QuantizerTests
     ''' <summary>8 x 8: four quadrants of red, green, blue and near-white, plus one transparent pixel.</summary>
@@ -62,3 +63,4 @@ Public Class QuantizerTests
         Assert.Equal(Color.Red.ToArgb, mdlColor.Quantize(Color.FromArgb(200, 30, 20), mdlColor.NPSColorMode.Indexed, True, pq).ToArgb)
     End Sub
 End Class
+End Namespace

@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
+Namespace ResourcesTests
 Public Class FormResourceTests
     ''' <summary>
     ''' Every form and user control of NPS.exe that the program creates with New() opens and closes
@@ -38,3 +39,4 @@ Public Class FormResourceTests
         Assert.True(failures.Count = 0, String.Join(Environment.NewLine, failures))
     End Sub
 End Class
+End Namespace

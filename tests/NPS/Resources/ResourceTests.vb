@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports Xunit
 
+Namespace ResourcesTests
 Public Class MyResourcesTests
     <Fact>
     Public Sub EveryMyResourcesEntryLoadsAsItsType()
@@ -20,3 +21,4 @@ Public Class MyResourcesTests
         Date.Parse(Zentavia.NPS.My.Resources.Resources.BuildDate, New Globalization.CultureInfo("en-US"))
     End Sub
 End Class
+End Namespace

@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ShellTests
 ''' <summary>The Tools menu's options dialog, built from out/ConfigurationDialogs/Options.ini.</summary>
 Public Class ConfigurationDialogTests
     <Fact>
@@ -44,3 +45,4 @@ Public Class ConfigurationDialogTests
         End Using
     End Sub
 End Class
+End Namespace

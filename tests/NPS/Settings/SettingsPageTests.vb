@@ -2,6 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ShellTests
 ''' <summary>A settings page in its dialog: LoadSettings shows the stored values, OK stores changes, Cancel drops them.</summary>
 Public Class SettingsPageTests
     <Fact>
@@ -40,3 +41,4 @@ Public Class SettingsPageTests
         End Using
     End Sub
 End Class
+End Namespace

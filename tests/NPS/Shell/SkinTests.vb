@@ -3,6 +3,7 @@ Imports Xunit
 Imports Zentavia.NPS
 Imports Zentavia.NPS.mdlSkin
 
+Namespace ShellTests
 ''' <summary>The colour schemes shipped in out/Skins, loaded as NPS loads its skin at start.</summary>
 Public Class SkinTests
     <Fact>
@@ -29,3 +30,4 @@ Public Class SkinTests
         Assert.NotEqual(Drawing.Color.Empty, SkinColorTable.WindowBase)
     End Sub
 End Class
+End Namespace

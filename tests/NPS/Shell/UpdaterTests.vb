@@ -5,6 +5,7 @@ Imports Xunit
 Imports Zentavia.NPS
 Imports Zentavia.NPS.mdlUpdater
 
+Namespace ShellTests
 ''' <summary>The update check, the update button and the download against the stand-in server (stubs/NPSServer).</summary>
 Public Class UpdaterTests
     Private Shared Function ServerData(Version As String, Optional MD5 As String = "") As String
@@ -92,3 +93,4 @@ Public Class UpdaterTests
         End Using
     End Sub
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace ShellTests
 Public Class WelcomeScreenTests
     ''' <summary>No browser engine runs here: the welcome screen shows its own panel, whose buttons do the page's jobs.</summary>
     <Fact>
@@ -22,3 +23,4 @@ Public Class WelcomeScreenTests
         End Using
     End Sub
 End Class
+End Namespace

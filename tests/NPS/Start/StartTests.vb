@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace StartTests
 ''' <summary>
 ''' NPS's start (mdlStartup.SecondMain) and its instances, each run in a data folder of its own:
 ''' paths.ini beside NPS.exe points [Paths] App and Bin there.
@@ -212,3 +213,4 @@ Public Class StartTests
         Assert.Equal({"C:\a b\c.png", "/edittemplate"}, mdlStartup.SplitCommandLine("""C:\a b\c.png"" /edittemplate").ToArray())
     End Sub
 End Class
+End Namespace

@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>Each tool drawn with the mouse on a canvas: the pixels it changes and its one undo step.</summary>
 Public Class ToolJobTests
 
@@ -133,3 +134,4 @@ Public Class ToolJobTests
     End Sub
 
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>Rules of the tools: fill tolerance and bounds, line widths, undo after the canvas tools.</summary>
 Public Class ToolRuleTests
 
@@ -68,3 +69,4 @@ Public Class ToolRuleTests
     End Sub
 
 End Class
+End Namespace
