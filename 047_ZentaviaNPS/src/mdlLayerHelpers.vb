@@ -139,13 +139,13 @@ Public Module mdlLayerHelpers
     End Function
 
     ''' <summary>
-    ''' Grayscale and Bitmap cannot be indexed.
+    ''' TrueColor and HighColor cannot be indexed.
     ''' </summary>
     Public Function ColorModeCanBeIndexed(ColorMode As NPSLayerColorMode) As Boolean
         Select Case ColorMode
-            Case NPSLayerColorMode.HighColor,
+            Case NPSLayerColorMode.Grayscale,
                  NPSLayerColorMode.WebSafe,
-                 NPSLayerColorMode.TrueColor,
+                 NPSLayerColorMode.Bitmap,
                  NPSLayerColorMode.Palette,
                  NPSLayerColorMode.Indexed
                 Return True
@@ -1080,7 +1080,7 @@ Public Module mdlLayerHelpers
 
     Public Function LayerBlendingEnabled() As Boolean
         ' Blending is on unless the renderer setting is GDI; the default is NPS.
-        Return NPSSettings.ReadSetting("Layers.Renderer", NPSLayerRenderer.NPS) <> NPSLayerRenderer.GDI
+        Return NPSSettings.ReadSetting("Layers.Renderer", NPSLayerRenderer.NPS) <> NPSLayerRenderer.DotNet
     End Function
 
 End Module
