@@ -1,5 +1,7 @@
 Imports Xunit
 
+Namespace Filters
+
 ''' <summary>Filters that read neighbouring pixels (001, 008, 011, 012, 015, 017, 020); pixels are {B, G, R, A}.</summary>
 Public Class AreaFilterTests
     Private Shared Function Dot() As Byte(,,)
@@ -75,3 +77,4 @@ Public Class AreaFilterTests
         AssertImg(Img(2, 2, {255, 255, 200, 9}, {0, 0, 10, 9}, {0, 0, 100, 9}, {0, 0, 10, 9}), Run(New Global.Filter.EdgeWork.EdgeWork, src, "Channels.Red", "False"))
     End Sub
 End Class
+End Namespace

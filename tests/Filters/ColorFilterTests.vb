@@ -1,5 +1,7 @@
 Imports Xunit
 
+Namespace Filters
+
 ''' <summary>Per-pixel colour filters (003, 004, 005, 009, 010, 013, 014, 016, 018, 022); pixels are {B, G, R, A}.</summary>
 Public Class ColorFilterTests
     <Fact>
@@ -82,3 +84,4 @@ Public Class ColorFilterTests
         AssertImg(Img(3, 1, {0, 0, 200, 77}, {255, 255, 200, 10}, {0, 0, 128, 1}), Run(New Global.Filter.Threshold.Threshold, src, "Channels.Red", "False"))
     End Sub
 End Class
+End Namespace

@@ -3,6 +3,8 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
+Namespace Filters
+
 Public Class ExtensionFolderTests
     ''' <summary>
     ''' Every Extensions/&lt;name&gt;/ folder holds &lt;name&gt;.dll (no ZentaviaNPS.dll) and an extension.ini whose class loads
@@ -55,3 +57,4 @@ Public Class ExtensionFolderTests
         Return d
     End Function
 End Class
+End Namespace

@@ -5,6 +5,8 @@ Imports Zentavia.NPS.ExtensionModel
 Imports Flags = Zentavia.NPS.Enums.NPSDialogButtonFlags
 Imports Icons = Zentavia.NPS.Enums.NPSDialogIcon
 
+Namespace Filters
+
 ''' <summary>
 ''' Runs a filter the way the host does (FilterIOs.vb ApplyFilter): source and dest are (x, y, channel) BGRA
 ''' arrays of the image size, dest starts zeroed, fullSize is the image size and the clip region is empty.
@@ -155,3 +157,4 @@ Friend Class TestFormsHost
     End Function
     Public Property IsBusy As Boolean Implements INPSFormsHost.IsBusy
 End Class
+End Namespace

@@ -1,6 +1,8 @@
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
+Namespace Filters
+
 ''' <summary>Render and noise filters (006, 019, 021, 023), then cancelling and progress; pixels are {B, G, R, A}.</summary>
 Public Class RenderFilterTests
     Private Shared Function Fill(w As Integer, h As Integer, ParamArray p As Integer()) As Byte(,,)
@@ -92,3 +94,4 @@ Public Class RenderFilterTests
         Assert.Equal({0, 25, 50, 75}, n.Reports)
     End Sub
 End Class
+End Namespace
