@@ -18,16 +18,14 @@ Partial Class frmSplash
     Private Sub InitializeComponent()
         Me.lblLoadingItem = New System.Windows.Forms.Label()
         Me.lblLoadingSubItem = New System.Windows.Forms.Label()
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'lblLoadingItem
         '
         Me.lblLoadingItem.AutoEllipsis = True
-        Me.lblLoadingItem.Location = New System.Drawing.Point(65, 14)
+        Me.lblLoadingItem.Location = New System.Drawing.Point(14, 14)
         Me.lblLoadingItem.Name = "lblLoadingItem"
-        Me.lblLoadingItem.Size = New System.Drawing.Size(320, 18)
+        Me.lblLoadingItem.Size = New System.Drawing.Size(372, 18)
         Me.lblLoadingItem.TabIndex = 0
         Me.lblLoadingItem.Text = "Please wait..."
         '
@@ -35,27 +33,16 @@ Partial Class frmSplash
         '
         Me.lblLoadingSubItem.AutoEllipsis = True
         Me.lblLoadingSubItem.ForeColor = System.Drawing.SystemColors.GrayText
-        Me.lblLoadingSubItem.Location = New System.Drawing.Point(65, 34)
+        Me.lblLoadingSubItem.Location = New System.Drawing.Point(14, 34)
         Me.lblLoadingSubItem.Name = "lblLoadingSubItem"
-        Me.lblLoadingSubItem.Size = New System.Drawing.Size(320, 18)
+        Me.lblLoadingSubItem.Size = New System.Drawing.Size(372, 18)
         Me.lblLoadingSubItem.TabIndex = 1
-        '
-        'PictureBox1
-        '
-        Me.PictureBox1.Image = Global.NPSConfig.My.Resources.Resources.pyrite_splash_spinner
-        Me.PictureBox1.Location = New System.Drawing.Point(14, 14)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(32, 32)
-        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
-        Me.PictureBox1.TabIndex = 2
-        Me.PictureBox1.TabStop = False
         '
         'frmSplash
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(400, 66)
-        Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.lblLoadingSubItem)
         Me.Controls.Add(Me.lblLoadingItem)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
@@ -65,11 +52,9 @@ Partial Class frmSplash
         Me.ShowIcon = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "NPS Installer"
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
     Friend WithEvents lblLoadingItem As System.Windows.Forms.Label
     Friend WithEvents lblLoadingSubItem As System.Windows.Forms.Label
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 End Class

@@ -28,7 +28,10 @@ Module mdlUpdate
         For Each arg As String In My.Application.CommandLineArgs
             If LCase(arg).StartsWith("/pid:") Then
                 Try
-                    Process.GetProcessById(CInt(arg.Substring(5))).WaitForExit()
+                    Dim nps As Process = Process.GetProcessById(CInt(arg.Substring(5)))
+                    Do Until nps.HasExited
+                        Wait(100)
+                    Loop
                 Catch ex As ArgumentException 'already closed
                 End Try
             End If
