@@ -13,7 +13,7 @@ Partial Public Class frmPaint
     ''' exception shows its message, and the status bar is set to "Ready" afterwards except on the
     ''' Exit Sub paths.
     ''' </summary>
-    Public Sub script_MethodInvoked(sender As Object, e As mdlScripting.NPSScriptMethodInvokedArgs) Handles script.MethodInvoked
+    Public Sub script_MethodInvoked(sender As Object, e As NPSScriptMethodInvokedArgs) Handles script.MethodInvoked
         DebMsg("scripting: Invoked " & e.ActionString, NPSDebugMessageType.Event)
         Try
             ' Method names are lowered before matching, so script commands are case-insensitive.
@@ -271,7 +271,7 @@ Partial Public Class frmPaint
                             If NPSClipboard.ContainsImage Then
                                 newTemplate = New DocumentTemplate("clipboard", NPSClipboard.GetImage.Size, "white", True)
                             Else
-                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Asterisk, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                                 newTemplate = GetDefaultDocumentTemplate()
                             End If
                         ElseIf e.Params(0).ToLower.EndsWith(".npst") Then
