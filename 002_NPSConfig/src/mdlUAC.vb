@@ -12,16 +12,19 @@ Module mdlUAC
     Private Function SendMessage(ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     End Function
 
+    ''' <summary>
+    ''' Elevation ("runas") exists on Windows only; elsewhere the tasks run as they are.
+    ''' </summary>
     Public Function IsRunAsAdmin() As Boolean
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return True
         Return New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(WindowsBuiltInRole.Administrator)
     End Function
 
     ''' <summary>
-    ''' Puts the elevation shield on the button when running without elevation. The shield is a
-    ''' Windows button message; other systems have none.
+    ''' Puts the elevation shield on the button when running without elevation.
     ''' </summary>
     Public Sub SetUACShieldIcon(ByVal Button As Button)
-        If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse IsRunAsAdmin() Then Return
+        If IsRunAsAdmin() Then Return
         Button.FlatStyle = FlatStyle.System
         SendMessage(Button.Handle, BCM_SETSHIELD, IntPtr.Zero, New IntPtr(1))
     End Sub
