@@ -76,7 +76,7 @@ Public Class frmMessageBox
         If Owner Is Nothing = False Then CurrentScreen = Screen.FromHandle(Owner.Handle)
         ' The width is capped at 768 logical pixels scaled to the DPI (1152 at 144 DPI). It is
         ' also capped at the screen's working width less the window frame.
-        DialogWidth = Math.Min(DialogWidth, Math.Min(768 * (DeviceDpi / 96), CurrentScreen.WorkingArea.Width - (Me.Width - Me.ClientSize.Width)))
+        DialogWidth = Math.Min(DialogWidth, Math.Min(768 * (Graphics.FromHwnd(Handle).DpiX / 96), CurrentScreen.WorkingArea.Width - (Me.Width - Me.ClientSize.Width)))
 
         txtMessageTitle.Width = DialogWidth - txtMessageBody.Left - ElementSpacing
         txtMessageBody.Width = txtMessageTitle.Width

@@ -404,6 +404,7 @@ Module mdlStartup
     End Sub
 
     Public Sub RunNewNPSInstance(Args As ReadOnlyCollection(Of String))
+        DebMsg("hybrid-instancing: New instance, arguments: " & String.Join(" ", Args), NPSDebugMessageType.Instance)
         Dim FeatureSwitch As String = ""
         Dim FeatureValue As String = ""
         Dim Saved As NPSStartupArgs = StartupArgs
@@ -467,15 +468,11 @@ Module mdlStartup
 
     ''' <summary>
     ''' Called from every form's Load. StandAlone forms can come up with no editor window (during
-    ''' the start, or for a feature switch), so they get their own taskbar button and the centre
-    ''' of the screen.
+    ''' the start, or for a feature switch), so they take the centre of the screen.
     ''' </summary>
     Public Sub HybridInstancingInitializeForm(frm As Form, Optional StandAlone As Boolean = False)
         DebMsg("hybrid-instancing: Initializing " & frm.Name, NPSDebugMessageType.Instance)
-        If StandAlone Then
-            frm.ShowInTaskbar = True
-            If frm.Owner Is Nothing Then CenterForm(frm, Nothing)
-        End If
+        If StandAlone AndAlso frm.Owner Is Nothing Then CenterForm(frm, Nothing)
     End Sub
 
     ''' <summary>

@@ -14,13 +14,16 @@ Public Class StartTests
     Private ReadOnly BinDir As String = Path.GetDirectoryName(GetType(frmPaint).Assembly.Location)
     Private ReadOnly DataDir As String = Path.Combine(Path.GetTempPath(), "nps-start-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Timers As New List(Of Timer)
+    Private ReadOnly PathsIni As String = Path.Combine(BinDir, "paths.ini")
+    Private ReadOnly OriginalPaths As String
 
     Public Sub New()
         Directory.CreateDirectory(DataDir)
         'The parts the integrity check looks for
         File.WriteAllText(Path.Combine(DataDir, "ZentaviaNPS.dll"), "")
         File.WriteAllText(Path.Combine(DataDir, "NPSConfig.exe"), "")
-        File.WriteAllText(Path.Combine(BinDir, "paths.ini"), "[Paths]" & vbCrLf & "App=" & DataDir & vbCrLf & "Bin=" & DataDir & vbCrLf)
+        If File.Exists(PathsIni) Then OriginalPaths = File.ReadAllText(PathsIni)
+        File.WriteAllText(PathsIni, OriginalPaths & vbCrLf & "[Paths]" & vbCrLf & "App=" & DataDir & vbCrLf & "Bin=" & DataDir & vbCrLf)
         mdlStartup.StartupArgs = New mdlStartup.NPSStartupArgs
         NPSExtensions.Clear()
     End Sub
@@ -34,7 +37,7 @@ Public Class StartTests
         Next
         mdlStartup.NPSInstances.Clear()
         mdlStartup.StartupArgs = New mdlStartup.NPSStartupArgs
-        File.Delete(Path.Combine(BinDir, "paths.ini"))
+        If OriginalPaths Is Nothing Then File.Delete(PathsIni) Else File.WriteAllText(PathsIni, OriginalPaths)
         Try
             Directory.Delete(DataDir, True)
         Catch
