@@ -26,7 +26,7 @@ Public Class FastBitmap
 
                 Dim bmRect As New Rectangle(0, 0, value.Width, value.Height)
                 Dim bmData As System.Drawing.Imaging.BitmapData
-                bmData = value.LockBits(bmRect, Drawing.Imaging.ImageLockMode.ReadWrite, value.PixelFormat)
+                bmData = value.LockBits(bmRect, Drawing.Imaging.ImageLockMode.ReadWrite, _ImageData.PixelFormat)
                 Dim tPixCount As Integer = Math.Abs(bmData.Stride * bmData.Height)
 
                 ' A negative stride means the rows are stored bottom-up. Each row is read from
@@ -127,6 +127,10 @@ Public Class FastBitmap
         ' Pinning keeps the address handed to the Bitmap valid while the GC compacts memory.
         Handle = System.Runtime.InteropServices.GCHandle.Alloc(Me.Pixels, Runtime.InteropServices.GCHandleType.Pinned)
         Pointer = Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(Of Byte)(Me.Pixels, 0)
+        ' libgdiplus (Mono) copies the pixels of a straight-alpha 32-bit bitmap made over a buffer, so
+        ' drawing on ImageData would never reach Pixels; over its premultiplied format it uses the
+        ' buffer itself, as GDI+ does.
+        If IsMono() AndAlso PixelFormat = Imaging.PixelFormat.Format32bppArgb Then PixelFormat = Imaging.PixelFormat.Format32bppPArgb
         _ImageData = New Bitmap(Width, Height, Stride, PixelFormat, Pointer)
     End Sub
 

@@ -363,7 +363,7 @@ Partial Public Class NPSCanvas
         Dim quant = If(IsGlobalColorMode(), BackgroundLayer.PaletteQuantizer, Layer.PaletteQuantizer)
         If quant Is Nothing OrElse Not quant.HasTransparentColor Then Return
         Dim ti As Integer = quant.TransparentIndex
-        Dim fb As New FastBitmap(New Bitmap(Layer.ImageData))
+        Dim fb As New ArgbPixels(Layer.ImageData)
         For i = 0 To fb.Pixels.Length - 4 Step 4
             If ToAlpha Then
                 If fb.Pixels(i + ImgFmt.BLUE) = ti Then fb.Pixels(i + ImgFmt.ALPHA) = 0
@@ -372,7 +372,7 @@ Partial Public Class NPSCanvas
                 fb.Pixels(i + ImgFmt.ALPHA) = 255
             End If
         Next
-        ReplaceLayer(New Bitmap(fb.ImageData), CurrentDocument.ResolvePosition(Layer), If(ToAlpha, "Transparent Color to Alpha", "Alpha to Transparent Color"))
+        ReplaceLayer(fb.ToBitmap(), CurrentDocument.ResolvePosition(Layer), If(ToAlpha, "Transparent Color to Alpha", "Alpha to Transparent Color"))
     End Sub
 
     Public Sub UiEditLayerPalette(Layer As NPSLayer)
@@ -426,7 +426,7 @@ Partial Public Class NPSCanvas
 
     ''' <summary>Pixels with alpha below 128 become the transparent index; the rest turn opaque.</summary>
     Public Function AlphaBitToTransColor(Image As Bitmap, TransparentIndex As Integer) As Bitmap
-        Dim fb As New FastBitmap(New Bitmap(Image))
+        Dim fb As New ArgbPixels(Image)
         For i = 0 To fb.Pixels.Length - 4 Step 4
             If fb.Pixels(i + ImgFmt.ALPHA) < 128 Then
                 fb.Pixels(i + ImgFmt.BLUE) = CByte(TransparentIndex)
@@ -435,7 +435,7 @@ Partial Public Class NPSCanvas
             End If
             fb.Pixels(i + ImgFmt.ALPHA) = 255
         Next
-        Return New Bitmap(fb.ImageData)
+        Return fb.ToBitmap()
     End Function
 
 #End Region
@@ -495,14 +495,14 @@ Partial Public Class NPSCanvas
         If remap.Count = 0 Then Return
         If Not MultiPart Then BeginMultiUndoStep("Fix Multiple Transparent Colors")
         Try
-            Dim fb As New FastBitmap(New Bitmap(Layer.ImageData))
+            Dim fb As New ArgbPixels(Layer.ImageData)
             For i = 0 To fb.Pixels.Length - 4 Step 4
                 Dim target As Integer
                 If remap.TryGetValue(fb.Pixels(i + ImgFmt.BLUE), target) Then
                     fb.Pixels(i + ImgFmt.BLUE) = CByte(target) : fb.Pixels(i + ImgFmt.GREEN) = CByte(target) : fb.Pixels(i + ImgFmt.RED) = CByte(target)
                 End If
             Next
-            ReplaceLayer(New Bitmap(fb.ImageData), CurrentDocument.ResolvePosition(Layer), "Fix Multiple Transparent Colors.Replace", True)
+            ReplaceLayer(fb.ToBitmap(), CurrentDocument.ResolvePosition(Layer), "Fix Multiple Transparent Colors.Replace", True)
             SetLayerPalette(Layer, pal, False, "Fix Multiple Transparent Colors.Palette")
             If Not MultiPart Then EndMultiUndoStep()
         Catch
@@ -634,8 +634,8 @@ Partial Public Class NPSCanvas
 
     ''' <summary>In place: the image's alpha becomes the mask's gray level and the mask's gray level the alpha.</summary>
     Private Sub SwapAlphaMask(Image As Image, Mask As Image)
-        Dim img As New FastBitmap(New Bitmap(Image))
-        Dim msk As New FastBitmap(New Bitmap(Mask))
+        Dim img As New ArgbPixels(Image)
+        Dim msk As New ArgbPixels(Mask)
         For i = 0 To Math.Min(img.Pixels.Length, msk.Pixels.Length) - 4 Step 4
             Dim a As Byte = img.Pixels(i + ImgFmt.ALPHA)
             Dim lum As Integer = (CInt(msk.Pixels(i + ImgFmt.RED)) + msk.Pixels(i + ImgFmt.GREEN) + msk.Pixels(i + ImgFmt.BLUE)) \ 3
@@ -645,11 +645,11 @@ Partial Public Class NPSCanvas
         Next
         Using g As Graphics = Graphics.FromImage(Image)
             g.CompositingMode = CompositingMode.SourceCopy
-            g.DrawImageUnscaled(img.ImageData, 0, 0)
+            g.DrawImageUnscaled(img.ToBitmap(), 0, 0)
         End Using
         Using g As Graphics = Graphics.FromImage(Mask)
             g.CompositingMode = CompositingMode.SourceCopy
-            g.DrawImageUnscaled(msk.ImageData, 0, 0)
+            g.DrawImageUnscaled(msk.ToBitmap(), 0, 0)
         End Using
     End Sub
 

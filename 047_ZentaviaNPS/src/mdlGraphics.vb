@@ -141,6 +141,39 @@ Public Module mdlGraphics
         Public DialogResult As DialogResult = DialogResult.Cancel
     End Class
 
+    ''' <summary>
+    ''' The pixels of an image as straight (not premultiplied) B, G, R, A bytes, read and written
+    ''' with LockBits, for per-pixel work whatever the bitmap keeps inside.
+    ''' </summary>
+    Public Class ArgbPixels
+        Public ReadOnly Width As Integer
+        Public ReadOnly Height As Integer
+        Public ReadOnly Stride As Integer
+        Public ReadOnly Pixels() As Byte
+
+        Public Sub New(Image As Image)
+            Using bm As New Bitmap(Image)
+                Width = bm.Width : Height = bm.Height : Stride = Width * 4
+                ReDim Pixels(Stride * Height - 1)
+                Dim data As BitmapData = bm.LockBits(New Rectangle(0, 0, Width, Height), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
+                For y = 0 To Height - 1
+                    Runtime.InteropServices.Marshal.Copy(IntPtr.Add(data.Scan0, y * data.Stride), Pixels, y * Stride, Stride)
+                Next
+                bm.UnlockBits(data)
+            End Using
+        End Sub
+
+        Public Function ToBitmap() As Bitmap
+            Dim bm As New Bitmap(Width, Height, PixelFormat.Format32bppArgb)
+            Dim data As BitmapData = bm.LockBits(New Rectangle(0, 0, Width, Height), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb)
+            For y = 0 To Height - 1
+                Runtime.InteropServices.Marshal.Copy(Pixels, y * Stride, IntPtr.Add(data.Scan0, y * data.Stride), Stride)
+            Next
+            bm.UnlockBits(data)
+            Return bm
+        End Function
+    End Class
+
     ''' <summary>Offsets of the channels in a 32 bpp ARGB pixel as it lies in memory (B, G, R, A).</summary>
     Public Class ImgFmt
         Public Const BLUE As Integer = 0
@@ -196,18 +229,18 @@ Public Module mdlGraphics
 
     Public Function InvertColors(Image As Image) As Bitmap
         If Image Is Nothing Then Return Nothing
-        Dim fb As New FastBitmap(New Bitmap(Image))
+        Dim fb As New ArgbPixels(Image)
         For i = 0 To fb.Pixels.Length - 4 Step 4
             fb.Pixels(i + ImgFmt.BLUE) = 255 - fb.Pixels(i + ImgFmt.BLUE)
             fb.Pixels(i + ImgFmt.GREEN) = 255 - fb.Pixels(i + ImgFmt.GREEN)
             fb.Pixels(i + ImgFmt.RED) = 255 - fb.Pixels(i + ImgFmt.RED)
         Next
-        Return New Bitmap(fb.ImageData)
+        Return fb.ToBitmap()
     End Function
 
     Public Function ApplyColorMatrix(Image As Image, Matrix As ColorMatrix) As Bitmap
         If Image Is Nothing Then Return Nothing
-        Dim src As New FastBitmap(New Bitmap(Image))
+        Dim src As New ArgbPixels(Image)
         Dim m(4, 4) As Single
         For r = 0 To 4
             For c = 0 To 4
@@ -230,7 +263,7 @@ Public Module mdlGraphics
             p(i + ImgFmt.BLUE) = ClampByte(o(2))
             p(i + ImgFmt.ALPHA) = ClampByte(o(3))
         Next
-        Return New Bitmap(src.ImageData)
+        Return src.ToBitmap()
     End Function
 
     Private Function ClampByte(v As Single) As Byte
@@ -244,24 +277,24 @@ Public Module mdlGraphics
     Public Function ComposeMask(Image As Image, Mask As Image) As Bitmap
         If Image Is Nothing Then Return Nothing
         If Mask Is Nothing Then Return New Bitmap(Image)
-        Dim img As New FastBitmap(New Bitmap(Image))
-        Dim msk As FastBitmap
+        Dim img As New ArgbPixels(Image)
+        Dim msk As ArgbPixels
         If Mask.Width <> Image.Width OrElse Mask.Height <> Image.Height Then
-            msk = New FastBitmap(ResizeImage(Mask, Image.Width, Image.Height, InterpolationMode.NearestNeighbor))
+            msk = New ArgbPixels(ResizeImage(Mask, Image.Width, Image.Height, InterpolationMode.NearestNeighbor))
         Else
-            msk = New FastBitmap(New Bitmap(Mask))
+            msk = New ArgbPixels(Mask)
         End If
         For i = 0 To img.Pixels.Length - 4 Step 4
             Dim lum As Integer = (CInt(msk.Pixels(i + ImgFmt.RED)) + msk.Pixels(i + ImgFmt.GREEN) + msk.Pixels(i + ImgFmt.BLUE)) \ 3
             lum = lum * msk.Pixels(i + ImgFmt.ALPHA) \ 255
             img.Pixels(i + ImgFmt.ALPHA) = CByte(img.Pixels(i + ImgFmt.ALPHA) * lum \ 255)
         Next
-        Return New Bitmap(img.ImageData)
+        Return img.ToBitmap()
     End Function
 
     ''' <summary>Average of the pixels, each weighted by its alpha; transparent when all are transparent.</summary>
     Public Function GetAverageColor(Image As Image) As Color
-        Dim fb As New FastBitmap(New Bitmap(Image))
+        Dim fb As New ArgbPixels(Image)
         Dim r, g, b, a As Long
         For i = 0 To fb.Pixels.Length - 4 Step 4
             Dim al As Integer = fb.Pixels(i + ImgFmt.ALPHA)
@@ -280,7 +313,7 @@ Public Module mdlGraphics
     ''' is not empty, not the key colour. Empty when there is none.
     ''' </summary>
     Public Function GetContentBounds(Image As Image, KeyColor As Color) As Rectangle
-        Dim fb As New FastBitmap(New Bitmap(Image))
+        Dim fb As New ArgbPixels(Image)
         Dim key As Integer = KeyColor.ToArgb()
         Dim useKey As Boolean = KeyColor.A <> 0
         Dim minX = fb.Width, minY = fb.Height, maxX = -1, maxY = -1
@@ -570,13 +603,13 @@ Public Module mdlGraphics
 
     ''' <summary>Average above 127 becomes white, the rest black; alpha kept.</summary>
     Public Function ToBlackAndWhite(Image As Image) As Bitmap
-        Dim fb As New FastBitmap(New Bitmap(Image))
+        Dim fb As New ArgbPixels(Image)
         For i = 0 To fb.Pixels.Length - 4 Step 4
             Dim c As Integer = (CInt(fb.Pixels(i + ImgFmt.RED)) + fb.Pixels(i + ImgFmt.GREEN) + fb.Pixels(i + ImgFmt.BLUE)) \ 3
             Dim b As Byte = If(c > 127, CByte(255), CByte(0))
             fb.Pixels(i + ImgFmt.RED) = b : fb.Pixels(i + ImgFmt.GREEN) = b : fb.Pixels(i + ImgFmt.BLUE) = b
         Next
-        Return New Bitmap(fb.ImageData)
+        Return fb.ToBitmap()
     End Function
 
     ''' <summary>A copy of the part of Image inside Rect; parts outside the image stay transparent.</summary>

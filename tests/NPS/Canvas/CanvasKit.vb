@@ -6,8 +6,21 @@ Imports Zentavia.NPS
 ''' <summary>A canvas with a new document, and the mouse on its paint area, as the main window has them.</summary>
 Friend Module CanvasKit
 
+    Private SettingsDir As String
+
+    ''' <summary>NPS's settings and undo files in a folder of their own (once per run).</summary>
+    Private Sub UseOwnSettings()
+        If SettingsDir IsNot Nothing Then Return
+        SettingsDir = IO.Path.Combine(IO.Path.GetTempPath(), "nps-canvas-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(SettingsDir & "Temp")
+        IO.File.WriteAllLines(SettingsDir & "paths.ini", {"[Paths]", "INIFile=" & SettingsDir & "nps.ini", "Temp=" & SettingsDir & "Temp" & IO.Path.DirectorySeparatorChar})
+        IO.File.WriteAllText(SettingsDir & "nps.ini", "")
+        mdlSettings.NPSSettingsPaths = New INIFile(SettingsDir & "paths.ini", True)
+        mdlSettings.NPSSettings.LoadConfigurationFiles()
+    End Sub
+
     Function NewCanvas(Width As Integer, Height As Integer, Optional BackColor As String = "white") As NPSCanvas
-        IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "NPS"))
+        UseOwnSettings()
         Dim c As New NPSCanvas()
         c.UndoManager = New NPSUndoManager2("test" & Guid.NewGuid().ToString("N"))
         c.NewDocument(New DocumentTemplate("test", New Size(Width, Height), BackColor))
