@@ -371,12 +371,16 @@ Partial Public Class NPSCanvas
         Dim r As Rectangle = DrawingTool.RequestedSourceImageBounds()
         If r.X = 0 AndAlso r.Y = 0 AndAlso r.Width = 0 AndAlso r.Height = 0 Then
             DrawingTool.SourceImage = Nothing
+            If ToolGraphics IsNot Nothing Then ToolGraphics.ResetClip()
             Return
         End If
         Dim src As Rectangle = Rectangle.FromLTRB(lp.X + r.X, lp.Y + r.Y, lp.X + r.Width, lp.Y + r.Height)
         If src.Width < DrawingTool.LineWidth Then src.Width = DrawingTool.LineWidth
         If src.Height < DrawingTool.LineWidth Then src.Height = DrawingTool.LineWidth
         DrawingTool.SourceImage = ClipImage(ActiveLayer.ImageData, src)
+        ' A tool that works on a tile draws only within it. The clip also keeps libgdiplus from
+        ' clearing the rest of the layer when the tile is drawn back in SourceCopy mode.
+        If ToolGraphics IsNot Nothing Then ToolGraphics.SetClip(src)
     End Sub
 
     Private Sub EndToolGraphics()

@@ -332,11 +332,33 @@ Public Module mdlGraphics
         Return Rectangle.FromLTRB(minX, minY, maxX + 1, maxY + 1)
     End Function
 
+    ''' <summary>
+    ''' Rotates by 90° steps clockwise, then flips horizontally for the FlipX kinds (as
+    ''' RotateFlipType counts them), pixel by pixel: libgdiplus's RotateFlip leaves some bitmaps
+    ''' unflipped.
+    ''' </summary>
     Public Function RotateFlipImage(Image As Image, RotateFlip As RotateFlipType) As Bitmap
         If Image Is Nothing Then Return Nothing
-        Dim result As New Bitmap(Image)
-        result.RotateFlip(RotateFlip)
-        Return result
+        Dim src As New ArgbPixels(Image)
+        Dim turns As Integer = CInt(RotateFlip) Mod 4
+        Dim flipX As Boolean = CInt(RotateFlip) >= 4
+        Dim w As Integer = src.Width, h As Integer = src.Height
+        Dim nw As Integer = If(turns Mod 2 = 1, h, w), nh As Integer = If(turns Mod 2 = 1, w, h)
+        Dim dst As New ArgbPixels(New Bitmap(nw, nh))
+        For y = 0 To h - 1
+            For x = 0 To w - 1
+                Dim dx, dy As Integer
+                Select Case turns
+                    Case 1 : dx = h - 1 - y : dy = x
+                    Case 2 : dx = w - 1 - x : dy = h - 1 - y
+                    Case 3 : dx = y : dy = w - 1 - x
+                    Case Else : dx = x : dy = y
+                End Select
+                If flipX Then dx = nw - 1 - dx
+                Buffer.BlockCopy(src.Pixels, y * src.Stride + x * 4, dst.Pixels, dy * dst.Stride + dx * 4, 4)
+            Next
+        Next
+        Return dst.ToBitmap()
     End Function
 
     Public Function RotateFlipImage(Image As Image, Direction As NPSImageRotateDirection) As Bitmap
@@ -424,7 +446,6 @@ Public Module mdlGraphics
         Dim oy As Integer = ((Args.OffsetY Mod h) + h) Mod h
         Dim result As Bitmap = NewLike(w, h)
         Using g As Graphics = Graphics.FromImage(result)
-            g.CompositingMode = CompositingMode.SourceCopy
             For Each px In {ox - w, ox}
                 For Each py In {oy - h, oy}
                     g.DrawImageUnscaled(Image, px, py)
@@ -440,7 +461,6 @@ Public Module mdlGraphics
         Dim tile As Bitmap = ResizeImage(Image, Math.Max(1, Args.Width), Math.Max(1, Args.Height), InterpolationMode.HighQualityBicubic)
         Dim result As Bitmap = NewLike(Image.Width, Image.Height)
         Using g As Graphics = Graphics.FromImage(result)
-            g.CompositingMode = CompositingMode.SourceCopy
             For y = 0 To Image.Height - 1 Step tile.Height
                 For x = 0 To Image.Width - 1 Step tile.Width
                     g.DrawImageUnscaled(tile, x, y)
