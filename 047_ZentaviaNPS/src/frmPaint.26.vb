@@ -38,7 +38,7 @@ Partial Public Class frmPaint
         PreventClose = False
         ' The extension writes its results into the parameter file, so the file is loaded again
         ' before Return/Image is read.
-        ParamFile.Load()
+        ParamFile.Load(True)
         Dim ExitImagePath As String = ParamFile.GetString("Return", "Image", "")
         If ExitImagePath <> "" Then
             Return BitmapFromFile(ExitImagePath)
@@ -149,7 +149,7 @@ Partial Public Class frmPaint
 
     'Auto update
     Private Sub mnuHelpUpdateSettings_Click(sender As Object, e As EventArgs) Handles mnuHelpUpdateSettings.Click
-        Dim nfm As uic.frmGeneralConfig = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
+        Dim nfm As NPSConfigurationDialog = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
         nfm.ShowDialog()
     End Sub
 
@@ -455,7 +455,7 @@ Partial Public Class frmPaint
                         ' and RGB.
                         Dim CurLayerAlphaTypes As NPSLayerTransparencyMode = Canvas.CurrentDocument.Layers(0).TransparencyMode
                         Select Case CurLayerAlphaTypes
-                            Case NPSLayerTransparencyMode.Alpha, NPSLayerTransparencyMode.BinaryAlpha
+                            Case NPSLayerTransparencyMode.AlphaChannel, NPSLayerTransparencyMode.AlphaBit
                                 CurLayerTypes = "ARGB"
                             Case Else
                                 CurLayerTypes = "RGB"

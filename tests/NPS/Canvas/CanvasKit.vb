@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Zentavia.NPS
 
+Namespace CanvasTests
 ''' <summary>A canvas with a new document, and the mouse on its paint area, as the main window has them.</summary>
 Friend Module CanvasKit
 
@@ -70,3 +71,4 @@ Friend Module CanvasKit
     End Sub
 
 End Module
+End Namespace
