@@ -30,6 +30,8 @@ Partial Public Class frmColor
     Sub New(Optional StandaloneMode As Boolean = False)
 
         InitializeComponent()
+        ' Mono's Windows Forms has no DpiChanged event: the handler is joined only where it exists.
+        If Not IsMono() Then HookDpiChanged()
 
         ' Standalone mode has no cancel path, so below the Cancel controls are hidden and OK is
         ' relabelled Close.
@@ -110,7 +112,7 @@ Partial Public Class frmColor
 
     End Sub
 
-    Private Sub frmColor_DpiChanged(sender As Object, e As DpiChangedEventArgs) Handles Me.DpiChanged
+    Private Sub frmColor_DpiChanged(sender As Object, e As DpiChangedEventArgs)
         DebMsg("Base: DPI changed " & e.DeviceDpiNew & " from " & e.DeviceDpiOld, NPSDebugMessageType.Information)
     End Sub
 

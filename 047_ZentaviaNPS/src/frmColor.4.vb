@@ -593,6 +593,7 @@ Partial Public Class frmColor
     End Sub
 
     Private Sub ColorChangeHandler(sender As Object, e As ColorChangeEventArgs)
+        If IsShowingSelector Then Return
         CurColor = e.Color
         UpdateColorDisplay()
     End Sub

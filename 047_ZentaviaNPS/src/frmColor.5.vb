@@ -30,6 +30,9 @@ Partial Public Class frmColor
         ' Every later path runs through to the end of the method, where the wait cursor is
         ' cleared.
         UseWaitCursor = True
+        ' A page that is shown for the first time reports its own (unset) colour from its Load;
+        ' that report is ignored until the page has been given the dialog's colour below.
+        IsShowingSelector = True
 
         DebMsg("Loading color selector " & SelectorName, NPSDebugMessageType.Information)
 
@@ -133,6 +136,7 @@ Partial Public Class frmColor
 
         pnlBottom.Refresh()
 
+        IsShowingSelector = False
         ' Any exception here, including the case where no page is current, switches the pane to
         ' the error panel with the exception message.
         Try

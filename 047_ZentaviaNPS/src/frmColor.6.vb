@@ -249,15 +249,19 @@ Partial Public Class frmColor
     ''' </summary>
     Private Sub tbColorMode_DropDownOpening(sender As Object, e As EventArgs) Handles tbColorMode.DropDownOpening
         tbColorMode.DropDownItems.Clear()
-        Do While mnuColor.DropDownItems.Count > 0
-            tbColorMode.DropDownItems.Add(mnuColor.DropDownItems(0))
-        Loop
+        ' Each item is removed first: on Mono, adding it to another strip does not take it out of
+        ' the first one.
+        For Each item In mnuColor.DropDownItems.Cast(Of ToolStripItem).ToList
+            mnuColor.DropDownItems.Remove(item)
+            tbColorMode.DropDownItems.Add(item)
+        Next
     End Sub
 
     Private Sub tbColorMode_DropDownClosed(sender As Object, e As EventArgs) Handles tbColorMode.DropDownClosed
-        Do While tbColorMode.DropDownItems.Count > 0
-            mnuColor.DropDownItems.Add(tbColorMode.DropDownItems(0))
-        Loop
+        For Each item In tbColorMode.DropDownItems.Cast(Of ToolStripItem).ToList
+            tbColorMode.DropDownItems.Remove(item)
+            mnuColor.DropDownItems.Add(item)
+        Next
         tbColorMode.DropDownItems.Add(EmptyToolStripMenuItem)
     End Sub
 #End Region
@@ -376,4 +380,17 @@ Partial Public Class frmColor
     End Sub
 #End Region
 
+End Class
+
+Partial Public Class frmColor
+    ''' <summary>
+    ''' Joins frmColor_DpiChanged. Kept apart from the constructor so that the event's types are
+    ''' only loaded where Windows Forms has them (not on Mono).
+    ''' </summary>
+    ''' <summary>Set while LoadSelectorByName shows a page, before the page has the dialog's colour.</summary>
+    Private IsShowingSelector As Boolean
+
+    Private Sub HookDpiChanged()
+        AddHandler Me.DpiChanged, AddressOf frmColor_DpiChanged
+    End Sub
 End Class

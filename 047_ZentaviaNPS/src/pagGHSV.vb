@@ -42,7 +42,7 @@ Public Class pagGHSV
         GHSV_V = GHSV.Value
 
         GHSVPosZ = CInt(GHSV.Hue / 360 * picGHSVPrimary.Height)
-        GHSVPosX = CInt(GHSV.Saturation / 360 * picGHSVGradient.Width)
+        GHSVPosX = CInt(GHSV.Saturation / 255 * picGHSVGradient.Width)
         GHSVPosY = CInt((1 - GHSV.Value / 255) * picGHSVGradient.Height)
 
 
