@@ -37,7 +37,7 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
 
         ' One line runs as a single action; several lines run as a script, so an abort and the
         ' script UI apply only to the multi-line case.
-        Dim lines() As String = PrevAction.Split(vbNewLine, StringSplitOptions.None)
+        Dim lines() As String = PrevAction.Split(New String() {vbNewLine}, StringSplitOptions.None)
         If lines.Count = 1 Then
             ExecAction(PrevAction, "")
         Else
@@ -190,7 +190,7 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
     Public PageSettings As New PageSettings
 
     Public SkipKeypress As Integer = 0
-    Friend WithEvents UpdateNotifier As INotifyPropertyChanged = mdlUpdater.UpdateNotifier
+    Friend WithEvents UpdateNotifier As NPSUpdateNotifier = mdlUpdater.UpdateNotifier
 
     Friend WithEvents script As New NPSScriptInterpreter(Me)
 
