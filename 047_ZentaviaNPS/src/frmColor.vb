@@ -47,7 +47,7 @@ Partial Public Class frmColor
 
     Private Const StatusReady As String = "NPS Color Picker"
     Private MyClientSize As System.Drawing.Size
-    Private DialogView As String 'Current View (Simple or Advanced)
+    Private DialogView As String = "Advanced" 'Current View (Simple or Advanced)
     ''' <summary>
     ''' The default String comparer is ordinal and case-sensitive, so a selector name must match its
     ''' key exactly. Reading a missing key through the indexer throws KeyNotFoundException, and Add
