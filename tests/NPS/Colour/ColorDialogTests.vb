@@ -1,0 +1,128 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Zentavia.NPS
+
+Namespace ColourTests
+''' <summary>The colour dialogs as every colour box opens them (mdlColorPicker.ShowColorDialog).</summary>
+Public Class ColorDialogTests
+    Implements IDisposable
+
+    Private ReadOnly Timers As New List(Of Timer)
+    Private Shared ReadOnly Start As Color = Color.FromArgb(255, 200, 100, 50)
+
+    Public Sub New()
+        ShellTests.NPSTestSettings.UseTempSettings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each t In Timers
+            t.Dispose()
+        Next
+    End Sub
+
+    ''' <summary>Runs act on the first shown form that matches, once ready says it has loaded.</summary>
+    Private Sub OnForm(Of T As Form)(ready As Func(Of T, Boolean), act As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If TypeOf f Is T AndAlso f.Visible AndAlso ready(CType(f, T)) Then
+                                         tmr.Stop()
+                                         act(CType(f, T))
+                                         Return
+                                     End If
+                                 Next
+                             End Sub
+        Timers.Add(tmr)
+        tmr.Start()
+    End Sub
+
+    Private Shared Function Call_(f As frmColor, name As String, ParamArray args() As Object) As Object
+        Return GetType(frmColor).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
+    End Function
+
+    Private Shared Function Loaded(f As frmColor) As Boolean
+        Return Not f.pnlLoading.Visible AndAlso f.tsSColorTabs.Items.Count > 0
+    End Function
+
+    Private Shared Function Near(expected As Color, actual As Color) As Boolean
+        Dim d = Math.Max(Math.Abs(CInt(expected.R) - actual.R), Math.Max(Math.Abs(CInt(expected.G) - actual.G), Math.Abs(CInt(expected.B) - actual.B)))
+        Return d <= 8 AndAlso expected.A = actual.A
+    End Function
+
+    <Fact>
+    Public Sub NpsDialog_EveryPageKeepsTheColour_OkAndCancel()
+        Dim pages As New List(Of String)
+        OnForm(Of frmColor)(AddressOf Loaded,
+            Sub(f)
+                ' Each selector page shows the dialog's colour and gives it back (gradients to the pixel).
+                For Each id In mdlColorPicker.GetAllColorSelectors(True).Keys
+                    Call_(f, "LoadSelectorByName", id)
+                    If Near(Start, f.CurColor) Then pages.Add(id)
+                    f.CurColor = Start
+                Next
+                f.CurColor = Color.FromArgb(255, 10, 200, 30)
+                Call_(f, "UpdateColorDisplay")
+                f.cmdOK2.PerformClick()
+            End Sub)
+        Assert.Equal(Color.FromArgb(255, 10, 200, 30), mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS))
+        Assert.Equal(mdlColorPicker.GetAllColorSelectors(True).Keys, pages)
+
+        ' Cancel gives the colour back unchanged, or DialogCanceledException when asked for.
+        OnForm(Of frmColor)(AddressOf Loaded, Sub(f)
+                                                  f.CurColor = Color.Blue
+                                                  f.cmdCancel2.PerformClick()
+                                              End Sub)
+        Assert.Equal(Start, mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS))
+        OnForm(Of frmColor)(AddressOf Loaded, Sub(f) f.cmdCancel2.PerformClick())
+        Assert.Throws(Of DialogCanceledException)(Function() mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS, True, mdlColor.NPSColorMode.TrueColor, Nothing, True))
+
+        ' The text form (template and script colours) gives the colour as the copy text.
+        OnForm(Of frmColor)(AddressOf Loaded, Sub(f)
+                                                  f.CurColor = Color.FromArgb(255, 0, 128, 0)
+                                                  Call_(f, "UpdateColorDisplay")
+                                                  f.cmdOK2.PerformClick()
+                                              End Sub)
+        Dim text As String = mdlColorPicker.ShowColorDialog("#C86432", Nothing, mdlColorPicker.NPSColorDialogType.NPS, False, True, mdlColor.NPSColorMode.TrueColor, Nothing, False)
+        Assert.Equal(Color.FromArgb(255, 0, 128, 0).ToArgb, mdlColor.ResolveColor(text).ToArgb)
+    End Sub
+
+    <Fact>
+    Public Sub ColourModeAndTransparency()
+        Dim results As New List(Of String)
+        OnForm(Of frmColor)(AddressOf Loaded,
+            Sub(f)
+                f.mnuColorWebSafe.PerformClick()
+                results.Add(f.CurColorA)
+                f.mnuColorGrayscale.PerformClick()
+                results.Add(f.CurColorA)
+                f.mnuColorFull.PerformClick()
+                ' Without transparency, the colour that is picked is opaque.
+                f.CurColor = Color.FromArgb(128, 1, 2, 3)
+                f.mnuColorAllowTransparency.PerformClick()
+                results.Add(f.CurColor.A.ToString)
+                f.cmdOK2.PerformClick()
+            End Sub)
+        mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS, True)
+        Assert.Equal({"#C63", "#747474", "255"}, results)
+    End Sub
+
+    <Fact>
+    Public Sub SystemDialogAndQuickEvaluator()
+        ' The system dialog keeps the colour's alpha (it has none of its own).
+        OnForm(Of Form)(Function(f) Not TypeOf f Is frmColor, Sub(f) f.DialogResult = DialogResult.OK)
+        Dim sys As Color = mdlColorPicker.ShowColorDialog(Color.FromArgb(128, 200, 100, 50), Nothing, mdlColorPicker.NPSColorDialogType.System)
+        Assert.Equal(Color.FromArgb(128, 200, 100, 50).ToArgb, sys.ToArgb)
+
+        Dim shown As String = Nothing
+        OnForm(Of frmInputBox)(Function(f) True, Sub(f)
+                                                    shown = f.txtInput.Text
+                                                    f.txtInput.Text = "hsl(120,100%,25%)"
+                                                    f.DialogResult = DialogResult.OK
+                                                End Sub)
+        Assert.Equal(Color.FromArgb(255, 0, 128, 0).ToArgb, mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.QuickEval).ToArgb)
+        Assert.Equal("#C86432", shown)
+    End Sub
+End Class
+End Namespace
