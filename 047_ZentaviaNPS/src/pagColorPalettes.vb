@@ -171,7 +171,7 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
     End Sub
 
     Private Sub cmdPaletteDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPaletteDelete.Click
-        If MsgBoxEx("", "Are you sure you want to delete the selected palette(s)?", "This operation cannot be undone.", "", Enums.NPSDialogButtonFlags.Yes Or Enums.NPSDialogButtonFlags.No, Enums.NPSDialogButtonFlags.Yes, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Delete", "", "", "", "", Nothing) = DialogResult.OK Then
+        If MsgBoxEx("", "Are you sure you want to delete the selected palette(s)?", "This operation cannot be undone.", "", Enums.NPSDialogButtonFlags.OK Or Enums.NPSDialogButtonFlags.Cancel, Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Delete", "", "", "", "", Nothing) = DialogResult.OK Then
             ' The first selected item is removed on each pass, so the loop ends once nothing is
             ' left selected.
             While lvwPalettes.SelectedItems.Count > 0
