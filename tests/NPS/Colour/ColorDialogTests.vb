@@ -98,6 +98,10 @@ Public Class ColorDialogTests
                 f.mnuColorGrayscale.PerformClick()
                 results.Add(f.CurColorA)
                 f.mnuColorFull.PerformClick()
+                ' Paste takes a colour as text in any format.
+                Clipboard.SetText("hsl(240,100%,50%)")
+                f.tbPaste.PerformClick()
+                results.Add(If(Near(Color.Blue, f.CurColor), "blue", f.CurColorA))
                 ' Without transparency, the colour that is picked is opaque.
                 f.CurColor = Color.FromArgb(128, 1, 2, 3)
                 f.mnuColorAllowTransparency.PerformClick()
@@ -105,7 +109,7 @@ Public Class ColorDialogTests
                 f.cmdOK2.PerformClick()
             End Sub)
         mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS, True)
-        Assert.Equal({"#C63", "#747474", "255"}, results)
+        Assert.Equal({"#C63", "#747474", "blue", "255"}, results)
     End Sub
 
     <Fact>
