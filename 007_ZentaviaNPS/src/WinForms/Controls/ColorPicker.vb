@@ -39,6 +39,16 @@ Public Class ColorPicker
         End Set
     End Property
 
+    ''' <summary>The box's background is its colour: setting either sets both.</summary>
+    Public Overrides Property BackColor As Color
+        Get
+            Return _Color
+        End Get
+        Set(value As Color)
+            Me.Color = value
+        End Set
+    End Property
+
     ''' <summary>Whether the colour dialog this box asks for may give a semi-transparent colour.</summary>
     Public Property AllowAlpha As Boolean
         Get
