@@ -312,7 +312,7 @@ Public Class BMPFile
         System.Runtime.InteropServices.Marshal.Copy(bmData.Scan0, rgbValues, 0, length)
         bm.UnlockBits(bmData)
 
-        For i As Integer = 0 To length - 4 - 1 Step 4
+        For i As Integer = 0 To length - 4 Step 4
             Dim XPX As Integer = ((i Mod bmData.Stride) \ 4)
             Dim YPX As Integer = i \ bmData.Stride
             Dim BUFPX As Integer = (XPX * 4) + ((bm.Height - YPX - 1) * bmData.Stride)
@@ -548,7 +548,7 @@ Public Class BMPFile
 
         Dim rgbValues(length - 1) As Byte
 
-        For i As Integer = 0 To length - 4 - 1 Step 4
+        For i As Integer = 0 To length - 4 Step 4
             Dim XPX As Integer = ((i Mod bmData.Stride) \ 4)
             Dim YPX As Integer = i \ bmData.Stride
             Dim BUFPX As Integer = (XPX * 4) + ((img.Height - YPX - 1) * bmData.Stride)
