@@ -291,7 +291,7 @@ Public Module mdlCustomBrushes
         Return o
     End Function
     Public Structure BrushInfoHeader
-        Public Const MagicWord As Integer = &HDEADC0DE '*4
+        Public Const MagicWord As Integer = &HDEADBEEF '*4
         Public HeaderWidth As Short    '*2
         Public HeaderHeight As Short    '*2
 
