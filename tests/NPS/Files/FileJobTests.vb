@@ -1,0 +1,112 @@
+Imports System.Drawing
+Imports System.IO
+Imports Xunit
+Imports Zentavia.NPS
+
+''' <summary>Open and save through NPSDocument (FromFile, Save, SaveCopy) on images made here: each format gives back the pixels written.</summary>
+Public Class FileJobTests
+
+    ''' <summary>A small image of a few colours, one of them fully transparent.</summary>
+    Friend Shared Function MakeImage(Optional w As Integer = 9, Optional h As Integer = 7, Optional transparent As Boolean = True) As Bitmap
+        Dim b As New Bitmap(w, h, Imaging.PixelFormat.Format32bppArgb)
+        Dim cols As Color() = {Color.Red, Color.Lime, Color.Blue, Color.FromArgb(255, 0, 51, 102), If(transparent, Color.Transparent, Color.White)}
+        For y = 0 To h - 1
+            For x = 0 To w - 1
+                b.SetPixel(x, y, cols((x + 2 * y) Mod cols.Length))
+            Next
+        Next
+        Return b
+    End Function
+
+    ''' <summary>Pixels that differ; fully transparent pixels match whatever their colour.</summary>
+    Friend Shared Function Differences(a As Bitmap, b As Bitmap) As Integer
+        Assert.Equal(a.Size, b.Size)
+        Dim n As Integer = 0
+        For y = 0 To a.Height - 1
+            For x = 0 To a.Width - 1
+                Dim p As Color = a.GetPixel(x, y), q As Color = b.GetPixel(x, y)
+                If p.A = 0 AndAlso q.A = 0 Then Continue For
+                If p.ToArgb() <> q.ToArgb() Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    ''' <summary>A layer's colours (indexed layers hold palette indices).</summary>
+    Friend Shared Function Pixels(l As NPSLayer) As Bitmap
+        If l.ColorMode <> NPSLayerColorMode.Indexed Then Return l.ImageData
+        Dim b As New Bitmap(l.ImageData.Width, l.ImageData.Height)
+        For y = 0 To b.Height - 1
+            For x = 0 To b.Width - 1
+                b.SetPixel(x, y, l.Palette(l.ImageData.GetPixel(x, y).B))
+            Next
+        Next
+        Return b
+    End Function
+
+    Friend Shared Function TempFile(ext As String) As String
+        Return Path.Combine(Path.GetTempPath(), "nps-files-" & Guid.NewGuid().ToString("N") & ext)
+    End Function
+
+    <Theory>
+    <InlineData(".png", NPSImageFormat.PNG, True)>
+    <InlineData(".bmp", NPSImageFormat.BMP, False)>
+    <InlineData(".gif", NPSImageFormat.GIF, False)>
+    <InlineData(".tif", NPSImageFormat.TIF, True)>
+    <InlineData(".ico", NPSImageFormat.ICO, True)>
+    <InlineData(".bitmap", NPSImageFormat.BitmapRaw, True)>
+    Public Sub SaveCopyThenFromFile_GivesBackThePixels(ext As String, format As NPSImageFormat, transparent As Boolean)
+        UseTempSettings()
+        Dim img As Bitmap = MakeImage(transparent:=transparent)
+        Dim doc As New NPSDocument(img, New NPSImageInfo(format))
+        Dim file As String = TempFile(ext)
+        doc.SaveCopy(file, New NPSImageInfo(format))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(0, Differences(img, back.GetFlattenedImage()))
+    End Sub
+
+    <Fact>
+    Public Sub Npsd_KeepsLayersNamesAndPixels()
+        UseTempSettings()
+        Dim a As Bitmap = MakeImage(), b As Bitmap = MakeImage(5, 4)
+        Dim doc As New NPSDocument(a, New NPSImageInfo(NPSImageFormat.PNG))
+        doc.AddLayer(b, New Point(2, 1), Name:="Top")
+        Dim file As String = TempFile(".npsd")
+        doc.Save(file)
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(2, back.Layers.Count)
+        Assert.Equal("Top", back.Layers(1).Name)
+        Assert.Equal(New Point(2, 1), back.Layers(1).Location)
+        Assert.Equal(0, Differences(b, back.Layers(1).ImageData))
+        Assert.Equal(0, Differences(a, back.Layers(0).ImageData))
+    End Sub
+
+    <Fact>
+    Public Sub AnimatedGif_SavesFramesWithDelaysAndOpensAnimated()
+        UseTempSettings()
+        Dim frames As New List(Of Bitmap) From {MakeImage(transparent:=False), MakeImage(transparent:=False)}
+        frames(1).RotateFlip(RotateFlipType.RotateNoneFlipX)
+        Dim doc As New NPSDocument(frames, New NPSImageInfo(NPSImageFormat.GIF))
+        doc.SupportsAnimation = True
+        doc.Layers(1).AnimationFrameDelay = 250
+        Dim file As String = TempFile(".gif")
+        doc.SaveCopy(file, New NPSImageInfo(NPSImageFormat.GIF))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(2, back.Layers.Count)
+        Assert.Equal(250, back.Layers(1).AnimationFrameDelay)
+        Assert.Equal(0, Differences(frames(1), Pixels(back.Layers(1))))
+    End Sub
+
+    <Fact>
+    Public Sub MultiLayerTiff_SavesEveryLayerAsAPage()
+        UseTempSettings()
+        Dim frames As New List(Of Bitmap) From {MakeImage(), MakeImage()}
+        frames(1).RotateFlip(RotateFlipType.RotateNoneFlipY)
+        Dim doc As New NPSDocument(frames, New NPSImageInfo(NPSImageFormat.TIF))
+        Dim file As String = TempFile(".tif")
+        doc.SaveCopy(file, New NPSImageInfo(NPSImageFormat.TIF))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(2, back.Layers.Count)
+        Assert.Equal(0, Differences(frames(1), Pixels(back.Layers(1))))
+    End Sub
+End Class
