@@ -317,6 +317,7 @@ Partial Public Class frmPaint
     Private Sub frmPaint_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         UseWaitCursor = True
         Enabled = False
+        UpdateNotifier = Nothing
         DebMsg("hybrid-instancing: Closing instance " & InstanceID, NPSDebugMessageType.Instance)
         UpdateStatus("Please wait while " & GetAppTitle("", True, "") & " cleans up its temporary files and saves its settings...", NPSStatusPanel.Main)
         SaveSettings()

@@ -77,6 +77,8 @@ Public Class frmUpdateWeb
     End Sub
 
     Private Sub frmUpdateWeb_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' The notifier outlives this window; a closed window no longer follows it.
+        UpdateNotifier = Nothing
         HybridInstancingNotifyClose(Me)
     End Sub
 

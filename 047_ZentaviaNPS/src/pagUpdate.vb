@@ -86,6 +86,11 @@ Public Class pagUpdate : Inherits DialogPage : Implements IConfigurationEditor
         UiClearUpdateData()
     End Sub
 
+    Private Sub pagUpdate_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        ' The notifier outlives the settings dialog; a disposed page no longer follows it.
+        UpdateNotifier = Nothing
+    End Sub
+
     Private Sub UpdateStatusChanged(sender As Object, e As UpdateEventArgs) Handles UpdateNotifier.UpdateStatuseChanged
         ' The notifier can raise this off the UI thread, so the control update is marshalled back.
         If InvokeRequired Then
