@@ -71,8 +71,9 @@ Public Class NPSAcrylicRenderer
 		End If
 	End Sub
 	Protected Overrides Sub OnRenderItemText(e As ToolStripItemTextRenderEventArgs)
+		NPSAcrylicRenderer_RenderItemText(Me, e)
 	End Sub
-	Private Sub NPSAcrylicRenderer_RenderItemText(sender As Object, e As ToolStripItemTextRenderEventArgs) Handles MyBase.RenderItemText
+	Private Sub NPSAcrylicRenderer_RenderItemText(sender As Object, e As ToolStripItemTextRenderEventArgs)
 		' Only items left at the default control colour take the skin's pen colour for their text.
 		' Items with their own back colour keep their text colour.
 		If e.Item.BackColor = SystemColors.Control Then
