@@ -2,6 +2,7 @@ Imports System.IO
 Imports NPSConfig
 Imports Xunit
 
+Namespace NPSConfigTests
 ' NPSConfig.exe (002_NPSConfig): its command-line jobs run as the program (mono out/NPSConfig.exe ...),
 ' the start window and the update installer in this process. Scripts stand in for NPS and its installer.
 Public Class NPSConfigTests
@@ -135,3 +136,4 @@ Public Class NPSConfigTests
         End Try
     End Sub
 End Class
+End Namespace

@@ -3,6 +3,7 @@ Imports System.IO
 Imports Xunit
 Imports Zentavia.NPS
 
+Namespace FilesTests
 ''' <summary>Open and save through NPSDocument (FromFile, Save, SaveCopy) on images made here: each format gives back the pixels written.</summary>
 Public Class FileJobTests
 
@@ -110,3 +111,4 @@ Public Class FileJobTests
         Assert.Equal(0, Differences(frames(1), Pixels(back.Layers(1))))
     End Sub
 End Class
+End Namespace
