@@ -13,7 +13,7 @@ Public Class ColorDialogTests
     Private Shared ReadOnly Start As Color = Color.FromArgb(255, 200, 100, 50)
 
     Public Sub New()
-        ShellTests.NPSTestSettings.UseTempSettings()
+        NPSTestSettings.UseTempSettings()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

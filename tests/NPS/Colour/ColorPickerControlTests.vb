@@ -11,7 +11,7 @@ Public Class ColorPickerControlTests
     Private ReadOnly Timers As New List(Of Timer)
 
     Public Sub New()
-        ShellTests.NPSTestSettings.UseTempSettings()
+        NPSTestSettings.UseTempSettings()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

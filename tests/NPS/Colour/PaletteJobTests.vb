@@ -20,7 +20,7 @@ Public Class PaletteJobTests
 
     <Fact>
     Public Sub SwatchPalette_NewAddSaveLoadPickDelete()
-        ShellTests.NPSTestSettings.UseTempSettings()
+        NPSTestSettings.UseTempSettings()
         Using host As New Form With {.Size = New Size(300, 400)}
             Dim sp As New NPSSwatchPalette With {.Dock = DockStyle.Fill}
             host.Controls.Add(sp)

@@ -34,7 +34,7 @@ Public Class PaletteManagerTests
 
     <Fact>
     Public Sub ImportCopyConvert()
-        Dim dir As String = ShellTests.NPSTestSettings.UseTempSettings()
+        Dim dir As String = NPSTestSettings.UseTempSettings()
         Dim colors As String = mdlAppCore.NPSDir("Colors", False, False)
         Directory.CreateDirectory(colors)
         Dim src As String = Path.Combine(dir, "Warm.npl")
