@@ -223,18 +223,23 @@ Partial Public Class frmColor
     End Sub
 
     ''' <summary>
-    ''' The channel values are several lines with tabs, which a tool strip button doesn't lay out;
-    ''' they are drawn here in two columns (name, value).
+    ''' The channel values (Text) are several lines with tabs; the button shows no text of its own,
+    ''' so they are drawn here in two columns (name, value).
     ''' </summary>
     Private Sub tbChannelDisplay_Paint(sender As Object, e As PaintEventArgs) Handles tbChannelDisplay.Paint
-        If tbChannelDisplay.DisplayStyle <> ToolStripItemDisplayStyle.None Then Return
+        ' The button itself shows no text (its display style is Image).
+        If (tbChannelDisplay.DisplayStyle And ToolStripItemDisplayStyle.Text) = ToolStripItemDisplayStyle.Text Then Return
         Dim lines() As String = tbChannelDisplay.Text.Replace(vbCrLf, vbLf).Split(CChar(vbLf))
         Dim lh As Single = tbChannelDisplay.Font.GetHeight(e.Graphics)
+        Dim valueX As Single = 0
+        For Each line In lines
+            valueX = Math.Max(valueX, e.Graphics.MeasureString(line.Split(CChar(vbTab))(0), tbChannelDisplay.Font).Width)
+        Next
         Using b As New SolidBrush(tbChannelDisplay.ForeColor)
             For i = 0 To lines.Length - 1
                 Dim parts() As String = lines(i).Split(CChar(vbTab))
                 e.Graphics.DrawString(parts(0), tbChannelDisplay.Font, b, 2, 2 + i * lh)
-                If parts.Length > 1 Then e.Graphics.DrawString(parts(1), tbChannelDisplay.Font, b, 2 + tbChannelDisplay.Width \ 2, 2 + i * lh)
+                If parts.Length > 1 Then e.Graphics.DrawString(parts(1), tbChannelDisplay.Font, b, 6 + valueX, 2 + i * lh)
             Next
         End Using
     End Sub
