@@ -79,6 +79,7 @@ Module mdlObsidianSharedObject
         ' NoClear load.
         Do While DestinationMenu.DropDownItems.Count > 0
             SourceMenu.DropDownItems.Add(DestinationMenu.DropDownItems(0))
+            If IsMono() Then DestinationMenu.DropDownItems.RemoveAt(0)
         Loop
     End Sub
 
