@@ -135,14 +135,19 @@ Partial Public Class frmColor
     End Sub
 
     ''' <summary>
-    ''' OK shows the colour that will be picked and Cancel the colour the dialog started with, as
-    ''' a small swatch at the left of the button.
+    ''' OK shows the colour that will be picked and Cancel the colour the dialog started with: in
+    ''' the place of the button's (blank) image, or as a bar along the bottom of a text-only button.
     ''' </summary>
     Private Sub OKCancel_Paint(sender As Object, e As PaintEventArgs) Handles tbOK.Paint, cmdOK2.Paint, tbCancel.Paint, cmdCancel2.Paint
         Dim item As ToolStripItem = CType(sender, ToolStripItem)
         Dim col As Color = If(sender Is tbOK OrElse sender Is cmdOK2, CurColorActual, InitialColor)
-        Dim sz As Integer = Math.Max(6, item.Height - 12)
-        Dim r As New Rectangle(3, (item.Height - sz) \ 2, sz, sz)
+        Dim r As Rectangle
+        If (item.DisplayStyle And ToolStripItemDisplayStyle.Image) = ToolStripItemDisplayStyle.Image AndAlso item.Owner IsNot Nothing Then
+            Dim sz As Size = item.Owner.ImageScalingSize
+            r = New Rectangle(item.Padding.Left + 2, (item.Height - sz.Height) \ 2, sz.Width - 1, sz.Height - 1)
+        Else
+            r = New Rectangle(item.Padding.Left, item.Height - 5, item.Width - item.Padding.Horizontal - 1, 3)
+        End If
         e.Graphics.PixelOffsetMode = PixelOffsetMode.Half
         Using hb As New HatchBrush(HatchStyle.LargeCheckerBoard, Color.LightGray, Color.White)
             e.Graphics.FillRectangle(hb, r)
