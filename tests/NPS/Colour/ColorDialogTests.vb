@@ -62,8 +62,9 @@ Public Class ColorDialogTests
                     If Near(Start, f.CurColor) Then pages.Add(id)
                     f.CurColor = Start
                 Next
-                f.CurColor = Color.FromArgb(255, 10, 200, 30)
-                Call_(f, "UpdateColorDisplay")
+                ' The evaluator page takes a typed expression.
+                Call_(f, "LoadSelectorByName", "pagEval")
+                f.Controls.Find("pagEval", True).OfType(Of pagEval).First.EvalString("rgb(10,200,30)")
                 f.cmdOK2.PerformClick()
             End Sub)
         Assert.Equal(Color.FromArgb(255, 10, 200, 30), mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS))
