@@ -83,7 +83,8 @@ Public Class frmPaletteNewSwatch
       Case mnuCColorPickerQuickEval.Name
         Which = NPSColorDialogType.QuickEval
     End Select
-    lblColor.BackColor = mdlColorPicker.ShowColorDialog(lblColor.BackColor, Me, Which, True, mdlColor.NPSColorMode.TrueColor, Nothing, False)
+    ' The pick goes into the expression, which UpdateColor (via TextChanged) shows on the swatch.
+    txtColorExpression.Text = ConvertColor(mdlColorPicker.ShowColorDialog(lblColor.BackColor, Me, Which, True, mdlColor.NPSColorMode.TrueColor, Nothing, False), NPSColorFormat.Smart)
     UpdateColor()
   End Sub
 

@@ -4,7 +4,7 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace ColourTests
-''' <summary>Palettes for indexed colour: generated from an image (frmGeneratePalette) and edited (frmIndexedPaletteEditor).</summary>
+''' <summary>Palette dialogs: generate from an image (frmGeneratePalette), edit an indexed palette, add a swatch.</summary>
 Public Class IndexedPaletteTests
     Implements IDisposable
 
@@ -78,6 +78,23 @@ Public Class IndexedPaletteTests
                                             End Sub)
         Assert.Equal(DialogResult.OK, ed.ShowDialog())
         Assert.Equal({Color.Black.ToArgb, Color.Red.ToArgb, Color.White.ToArgb}, ed.Palette.Select(Function(c) c.ToArgb))
+    End Sub
+
+    <Fact>
+    Public Sub NewSwatchTakesAColourFromTheQuickEvaluator()
+        OnForm(Of frmInputBox)(Sub(f)
+                                   f.txtInput.Text = "lime"
+                                   f.DialogResult = DialogResult.OK
+                               End Sub)
+        OnForm(Of frmPaletteNewSwatch)(Sub(f)
+                                           f.mnuCColorPickerQuickEval.PerformClick()
+                                           f.txtColorName.Text = "Leaf"
+                                           f.cmdOK.PerformClick()
+                                       End Sub)
+        Dim si = New frmPaletteNewSwatch().ShowDialog("#FF0000", "Red", New NPSPaletteInfo)
+        Assert.Equal(DialogResult.OK, si.DialogResult)
+        Assert.Equal(Color.Lime.ToArgb, mdlColor.ResolveColor(si.Color).ToArgb)
+        Assert.Equal("Leaf", si.Name)
     End Sub
 End Class
 End Namespace
