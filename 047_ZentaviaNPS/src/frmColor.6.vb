@@ -206,8 +206,8 @@ Partial Public Class frmColor
     End Sub
 
     Private Sub mnuEditAutoCopy_Click(sender As Object, e As EventArgs) Handles mnuEditAutoCopy.Click
-        ' CheckOnClick has already toggled it; with Auto Copy on, the colour text is on the
-        ' clipboard when OK is pressed.
+        ' CheckOnClick has already toggled it (the setting is saved with the others); switching it
+        ' on copies the colour text at once.
         If mnuEditAutoCopy.Checked Then CopyToClipboard(lblCopyColor.Text)
     End Sub
 
