@@ -143,12 +143,12 @@ Public Module mdlColorPicker
             New ColorPickerInfo("pagBasic", "Basic Colors", "Choose one of the basic colors."),
             New ColorPickerInfo("pagWeb", "Web Colors", "Choose a named web color."),
             New ColorPickerInfo("pagSystem", "System Colors", "Choose one of the colors of the system's color scheme."),
-            New ColorPickerInfo("pagScreen", "Screen", "Pick a color from anywhere on the screen."),
-            New ColorPickerInfo("pagCustom", "Custom Colors", "Colors you keep for later."),
-            New ColorPickerInfo("pagBitwise", "Bitwise", "Set the bits of each channel."),
+            New ColorPickerInfo("pagScreen", "Screen", "Drag from the monitor icon to pick a color from anywhere on the screen."),
+            New ColorPickerInfo("pagCustom", "Custom Gradient", "Pick a color from a gradient between two colors of your choice."),
+            New ColorPickerInfo("pagBitwise", "Bitwise", "Click each bit of the color value to toggle it."),
             New ColorPickerInfo("pagEval", "Evaluator", "Type a color expression in any supported format."),
             New ColorPickerInfo("pagFavorites", "Favorites", "Your quick palette and recently used colors."),
-            New ColorPickerInfo("pagAdjustments", "Adjustments", "Adjust the brightness, contrast and saturation of the color.")
+            New ColorPickerInfo("pagAdjustments", "Adjustments", "Adjust the opacity, vibrance, brightness, channels, tint and temperature of the color.")
         }
         Dim res As New Dictionary(Of String, ColorPickerInfo)
         For Each info In all
