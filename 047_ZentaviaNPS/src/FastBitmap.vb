@@ -155,7 +155,25 @@ Public Class FastBitmap
     End Function
     Public Function GetPixel(X As Integer, Y As Integer) As Color
         Dim xi As Integer = GetPixelIndex(X, Y, Me)
+        If IsPremultiplied Then Return Unpremultiply(Color.FromArgb(Pixels(xi + ImgFmt.ALPHA), Pixels(xi + ImgFmt.RED), Pixels(xi + ImgFmt.GREEN), Pixels(xi + ImgFmt.BLUE)))
         Return Color.FromArgb(Pixels(xi + ImgFmt.ALPHA), Pixels(xi + ImgFmt.RED), Pixels(xi + ImgFmt.GREEN), Pixels(xi + ImgFmt.BLUE))
+    End Function
+
+    ''' <summary>True where the buffer holds premultiplied colours (on Mono, see AllocateMemory).</summary>
+    Public ReadOnly Property IsPremultiplied As Boolean
+        Get
+            Return _ImageData IsNot Nothing AndAlso _ImageData.PixelFormat = Imaging.PixelFormat.Format32bppPArgb
+        End Get
+    End Property
+
+    ''' <summary>A straight colour as the bytes a premultiplied buffer holds for it.</summary>
+    Public Shared Function Premultiply(c As Color) As Color
+        Return Color.FromArgb(c.A, c.R * c.A \ 255, c.G * c.A \ 255, c.B * c.A \ 255)
+    End Function
+
+    Public Shared Function Unpremultiply(c As Color) As Color
+        If c.A = 0 Then Return Color.FromArgb(0, 0, 0, 0)
+        Return Color.FromArgb(c.A, Math.Min(255, c.R * 255 \ c.A), Math.Min(255, c.G * 255 \ c.A), Math.Min(255, c.B * 255 \ c.A))
     End Function
 
     Public Shared Function GetPixelFromArrayIndex(Pixels() As Byte, index As Integer) As Color
@@ -164,6 +182,7 @@ Public Class FastBitmap
 
     Public Sub SetPixel(X As Integer, Y As Integer, Color As Color)
         Dim xi As Integer = GetPixelIndex(X, Y, Me)
+        If IsPremultiplied Then Color = Premultiply(Color)
         Pixels(xi + ImgFmt.ALPHA) = Color.A
         Pixels(xi + ImgFmt.RED) = Color.R
         Pixels(xi + ImgFmt.GREEN) = Color.G

@@ -189,6 +189,7 @@ Partial Public Class NPSCanvas
     ''' wheel scrolling does not run.
     ''' </summary>
     Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
+        MouseWheelHandlerAction(e, ScrollDirection.Vertical)
     End Sub
     Private Sub MouseWheelHandlerAction(e As MouseEventArgs, Direction As ScrollDirection)
         PerformScroll(e.Delta, Direction, False)

@@ -451,8 +451,10 @@ Partial Public Class NPSCanvas
             Return
         End If
         Dim fb As FastBitmap = ActiveLayer.ImageDataFast
-        Dim oldColor As Color = fb.GetPixel(lp.X, lp.Y)
+        ' The fill compares and writes the buffer's own bytes (premultiplied on Mono).
+        Dim oldColor As Color = FastBitmap.GetPixelFromArrayIndex(fb.Pixels, FastBitmap.GetPixelIndex(lp.X, lp.Y, fb))
         Dim newColor As Color = GetCurrentDrawingColorForPixels(If(Background, PaintBackgroundColor, PaintForegroundColor))
+        If fb.IsPremultiplied Then newColor = FastBitmap.Premultiply(newColor)
         SetUndoStep("Fill")
         BucketFill(fb, Nothing, lp.X, lp.Y, oldColor, newColor, BucketFillMode, CByte(BucketFillDirections), BucketFillTolerance, Color.Empty, BucketFillTransparencyAware)
         RefreshPaintArea()
@@ -486,7 +488,7 @@ Partial Public Class NPSCanvas
     ''' marker colours tell filled pixels from pixels that already had the marker colour.
     ''' </summary>
     Public Function GetFillMask(Source As FastBitmap, Start As Point, Mode As NPSFillMode, Directions As Integer, Tolerance As Integer, AlphaAware As Boolean) As FastBitmap
-        Dim oldColor As Color = Source.GetPixel(Start.X, Start.Y)
+        Dim oldColor As Color = FastBitmap.GetPixelFromArrayIndex(Source.Pixels, FastBitmap.GetPixelIndex(Start.X, Start.Y, Source))
         Dim m1 As Color = Color.FromArgb(1, 2, 3, 4), m2 As Color = Color.FromArgb(5, 6, 7, 8)
         Dim a As New FastBitmap(New Bitmap(Source.ImageData))
         Dim b As New FastBitmap(New Bitmap(Source.ImageData))

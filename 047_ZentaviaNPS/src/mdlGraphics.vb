@@ -511,10 +511,12 @@ Public Module mdlGraphics
             Dim c As Color
             Dim idx As Integer = s(i + ImgFmt.BLUE)
             If Palette IsNot Nothing AndAlso idx < Palette.Count Then c = Palette(idx) Else c = Color.Black
+            c = Color.FromArgb(If(AllowTransparency, c.A * s(i + ImgFmt.ALPHA) \ 255, 255), c)
+            If result.IsPremultiplied Then c = FastBitmap.Premultiply(c)
             d(i + ImgFmt.RED) = c.R
             d(i + ImgFmt.GREEN) = c.G
             d(i + ImgFmt.BLUE) = c.B
-            d(i + ImgFmt.ALPHA) = If(AllowTransparency, CByte(c.A * s(i + ImgFmt.ALPHA) \ 255), CByte(255))
+            d(i + ImgFmt.ALPHA) = c.A
         Next
         Return result
     End Function
@@ -556,10 +558,12 @@ Public Module mdlGraphics
         Dim s() As Byte = Source.Pixels, d() As Byte = result.Pixels
         For i = 0 To s.Length - 4 Step 4
             Dim n As Color = Quantizer.FindNearestColor(Color.FromArgb(255, s(i + ImgFmt.RED), s(i + ImgFmt.GREEN), s(i + ImgFmt.BLUE)))
+            n = Color.FromArgb(If(KeepAlpha, s(i + ImgFmt.ALPHA), n.A), n)
+            If result.IsPremultiplied Then n = FastBitmap.Premultiply(n)
             d(i + ImgFmt.RED) = n.R
             d(i + ImgFmt.GREEN) = n.G
             d(i + ImgFmt.BLUE) = n.B
-            d(i + ImgFmt.ALPHA) = If(KeepAlpha, s(i + ImgFmt.ALPHA), n.A)
+            d(i + ImgFmt.ALPHA) = n.A
         Next
         Return result
     End Function

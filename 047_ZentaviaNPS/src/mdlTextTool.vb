@@ -82,6 +82,8 @@ Public Module mdlTextTool
             TextCutoutBMP_Col.Pixels(i + 1) = TextArgs.Color.G
             TextCutoutBMP_Col.Pixels(i + 2) = TextArgs.Color.R
             TextCutoutBMP_Col.Pixels(i + 3) = CType(Math.Round(SourceVal * (TextArgs.Color.A / 255)), Byte)
+            ' A premultiplied buffer (Mono) holds the colour scaled by its alpha.
+            If TextCutoutBMP_Col.IsPremultiplied Then TextCutoutBMP_Col.SetPixel((i Mod TextCutoutBMP_Col.Stride) \ 4, i \ TextCutoutBMP_Col.Stride, Color.FromArgb(TextCutoutBMP_Col.Pixels(i + 3), TextArgs.Color))
         Next
 
         Dim TextBrush As Brush
