@@ -41,6 +41,12 @@ Partial Public Class NPSCanvas
     ''' uncovered area and the new position get repainted.
     ''' </summary>
     Private Sub picSelection_MouseMove(sender As Object, e As MouseEventArgs) Handles picSelection.MouseMove
+        ' Mono reports a hidden box's mouse position in its parent's coordinates; the cursor gives
+        ' the box's own.
+        If Not picSelection.Visible Then
+            Dim cp As Point = picSelection.PointToClient(Control.MousePosition)
+            e = New MouseEventArgs(e.Button, e.Clicks, cp.X, cp.Y, e.Delta)
+        End If
         If SelectionMoving Then
             picPaintArea.Invalidate(New Rectangle(picSelection.Left - 1, picSelection.Top - 1, picSelection.Width + 1, picSelection.Height + 1))
             ' SelectionRelX/Y hold where inside the box the mouse grabbed it, so the box keeps the
@@ -72,6 +78,12 @@ Partial Public Class NPSCanvas
     ''' the layer data changed.
     ''' </summary>
     Private Sub picSelection_MouseUp(sender As Object, e As MouseEventArgs) Handles picSelection.MouseUp
+        ' Mono reports a hidden box's mouse position in its parent's coordinates; the cursor gives
+        ' the box's own.
+        If Not picSelection.Visible Then
+            Dim cp As Point = picSelection.PointToClient(Control.MousePosition)
+            e = New MouseEventArgs(e.Button, e.Clicks, cp.X, cp.Y, e.Delta)
+        End If
         SelectionMoving = False
         picSelection.Visible = True
         DrawSelectionRectangle(picSelection.Left, picSelection.Top, picSelection.Width, picSelection.Height)
@@ -167,6 +179,12 @@ Partial Public Class NPSCanvas
     End Sub
 
     Private Sub picText_MouseMove(sender As Object, e As MouseEventArgs) Handles picText.MouseMove
+        ' Mono reports a hidden box's mouse position in its parent's coordinates; the cursor gives
+        ' the box's own.
+        If Not picText.Visible Then
+            Dim cp As Point = picText.PointToClient(Control.MousePosition)
+            e = New MouseEventArgs(e.Button, e.Clicks, cp.X, cp.Y, e.Delta)
+        End If
         If TextMoving Then
             picPaintArea.Invalidate(New Rectangle(picText.Left - 1, picText.Top - 1, picText.Width + 1, picText.Height + 1))
             picText.Left = Snap(picText.Left + e.X - SelectionRelX, ZoomLevel)
@@ -188,6 +206,12 @@ Partial Public Class NPSCanvas
     End Sub
 
     Private Sub picText_MouseUp(sender As Object, e As MouseEventArgs) Handles picText.MouseUp
+        ' Mono reports a hidden box's mouse position in its parent's coordinates; the cursor gives
+        ' the box's own.
+        If Not picText.Visible Then
+            Dim cp As Point = picText.PointToClient(Control.MousePosition)
+            e = New MouseEventArgs(e.Button, e.Clicks, cp.X, cp.Y, e.Delta)
+        End If
         TextMoving = False
         picText.Visible = True
         DrawSelectionRectangle(picText.Left, picText.Top, picText.Width, picText.Height)

@@ -57,6 +57,8 @@ Partial Public Class NPSCanvas
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.CannotEditWhileAnimationPlaying, ""))
             Return
         End If
+        ' Keys and the wheel go to the canvas once it is clicked.
+        If Not ContainsFocus Then Focus()
         Dim p As Point = ToDocumentPoint(e.X, e.Y)
         Dim lp As Point = ToLayerPoint(p)
         CursorX = e.X : CursorY = e.Y
