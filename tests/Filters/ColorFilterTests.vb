@@ -1,6 +1,7 @@
 Imports Xunit
 
-Namespace FiltersTests
+Namespace Filters
+
 ''' <summary>Per-pixel colour filters (003, 004, 005, 009, 010, 013, 014, 016, 018, 022); pixels are {B, G, R, A}.</summary>
 Public Class ColorFilterTests
     <Fact>
