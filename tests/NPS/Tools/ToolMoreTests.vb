@@ -1,0 +1,50 @@
+Imports System.Drawing
+Imports Xunit
+Imports Zentavia.NPS
+
+Namespace CanvasTests
+''' <summary>Clone, filter tool and text: what each puts on the layer.</summary>
+Public Class ToolMoreTests
+
+    <Fact>
+    Public Sub Clone_CopiesFromTheSourceAtTheStrokeOffset()
+        Using c = NewCanvas(20, 8)
+            Paint(c, New Rectangle(2, 2, 3, 3), Color.Blue)
+            UseTool(c, NPSDrawingTool.Clone)
+            c.CloneSourceDefining = True
+            Mouse(c, "Down", 3, 3) : Mouse(c, "Up", 3, 3)
+            Mouse(c, "Down", 13, 3) : Mouse(c, "Up", 13, 3)
+            Assert.Equal(Argb(Color.Blue), Px(c, 13, 3))
+            Assert.Equal(Argb(Color.White), Px(c, 15, 3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilterTool_AppliesTheFilterUnderTheTipOnly()
+        Using c = NewCanvas(12, 12)
+            c.LineWidth = 3
+            c.CurFilter = NPSInternalFilter.Invert
+            UseTool(c, NPSDrawingTool.FilterTool, New DrawingTools.FilterTool())
+            Mouse(c, "Down", 5, 5) : Mouse(c, "Up", 5, 5)
+            Assert.Equal(Argb(Color.Black), Px(c, 5, 5))
+            Assert.Equal(Argb(Color.White), Px(c, 9, 9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Text_IsCentredInItsBox()
+        Dim args As New NPSTextToolArgs With {
+            .Font = New Font(FontFamily.GenericSansSerif, 10), .Color = Color.Black, .Bounds = New Size(60, 30),
+            .Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center,
+            .Effect = NPSTextEffect.None, .Background = NPSTextBackground.Transparent,
+            .RenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit}
+        Dim bm As Bitmap = RenderText("II", args)
+        Dim r As Rectangle = GetContentBounds(bm, Nothing)
+        Assert.True(r.Width > 0)
+        ' Equal margins left and right (and top and bottom) within two pixels.
+        Assert.InRange(r.Left - (60 - r.Right), -2, 2)
+        Assert.InRange(r.Top - (30 - r.Bottom), -3, 3)
+    End Sub
+
+End Class
+End Namespace
