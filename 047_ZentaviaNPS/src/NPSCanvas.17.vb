@@ -835,9 +835,6 @@ Partial Public Class NPSCanvas
         End Get
     End Property
 
-    ''' <summary>Playback speed in percent (100 = the frames' own delays).</summary>
-    Public AnimationSpeed As Integer = 100
-
     Private _AnimationCurrentFrame As Integer
 
     Public ReadOnly Property AnimationCurrentFrame As Integer
@@ -954,7 +951,7 @@ Partial Public Class NPSCanvas
     Private Function FrameInterval(Frame As Integer) As Integer
         Dim delay As Integer = CurrentDocument.Layers(Frame).AnimationFrameDelay
         If delay <= 0 Then delay = 100
-        Return Math.Max(10, CInt(delay * 100.0 / Math.Max(1, AnimationSpeed)))
+        Return Math.Max(10, delay)
     End Function
 
     Public Sub AnimationPlay()

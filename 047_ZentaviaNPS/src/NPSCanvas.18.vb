@@ -413,7 +413,7 @@ Partial Public Class NPSCanvas
     ''' Eyedropper: the colour under the cursor from the scope (active layer, all layers or the
     ''' screen). Preview only reports it; otherwise it becomes the foreground (or background) colour.
     ''' </summary>
-    Public Sub PickColor(p As Point, Background As Boolean, Preview As Boolean)
+    Private Sub PickColor(p As Point, Background As Boolean, Preview As Boolean)
         Dim c As Color = Color.Empty
         Select Case EyedropperScope
             Case NPSEyedropperScope.Screen
@@ -445,7 +445,7 @@ Partial Public Class NPSCanvas
     End Sub
 
     ''' <summary>Bucket fill at a document point with the fill options of the canvas; one undo step.</summary>
-    Public Sub FillAt(p As Point, Background As Boolean)
+    Private Sub FillAt(p As Point, Background As Boolean)
         If Not PromptCanEditLayer(ActiveLayer) Then Return
         Dim lp As Point = ToLayerPoint(p)
         If lp.X < 0 OrElse lp.Y < 0 OrElse lp.X >= ActiveLayer.Size.Width OrElse lp.Y >= ActiveLayer.Size.Height Then
@@ -468,7 +468,7 @@ Partial Public Class NPSCanvas
     ''' Magic wand: the pixels the fill would reach (same mode, directions and tolerance options)
     ''' become a selection with that shape.
     ''' </summary>
-    Public Sub MagicWandSelect(p As Point)
+    Private Sub MagicWandSelect(p As Point)
         Dim lp As Point = ToLayerPoint(p)
         If lp.X < 0 OrElse lp.Y < 0 OrElse lp.X >= ActiveLayer.Size.Width OrElse lp.Y >= ActiveLayer.Size.Height Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.OutsideLayerBounds, ""))
@@ -489,7 +489,7 @@ Partial Public Class NPSCanvas
     ''' White where a fill from Start would reach, black elsewhere. Two fills with different
     ''' marker colours tell filled pixels from pixels that already had the marker colour.
     ''' </summary>
-    Public Function GetFillMask(Source As FastBitmap, Start As Point, Mode As NPSFillMode, Directions As Integer, Tolerance As Integer, AlphaAware As Boolean) As FastBitmap
+    Private Function GetFillMask(Source As FastBitmap, Start As Point, Mode As NPSFillMode, Directions As Integer, Tolerance As Integer, AlphaAware As Boolean) As FastBitmap
         Dim oldColor As Color = FastBitmap.GetPixelFromArrayIndex(Source.Pixels, FastBitmap.GetPixelIndex(Start.X, Start.Y, Source))
         Dim m1 As Color = Color.FromArgb(1, 2, 3, 4), m2 As Color = Color.FromArgb(5, 6, 7, 8)
         Dim a As New FastBitmap(New Bitmap(Source.ImageData))
@@ -508,7 +508,7 @@ Partial Public Class NPSCanvas
     End Function
 
     ''' <summary>A selection shaped by the polygon through Points (document pixels).</summary>
-    Public Sub MakeFreeformSelection(Points As List(Of Point))
+    Private Sub MakeFreeformSelection(Points As List(Of Point))
         If Points.Count < 3 Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.NotEnoughPixelsSelected, ""))
             RefreshPaintArea()

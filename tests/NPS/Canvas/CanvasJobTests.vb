@@ -82,6 +82,17 @@ Public Class CanvasJobTests
     End Sub
 
     <Fact>
+    Public Sub Image_ResizeLayerByPercent()
+        Using c = NewCanvas(4, 4)
+            Paint(c, New Rectangle(0, 0, 2, 4), Color.Red)
+            c.ResizeActiveLayer(New NPSImageResizeArgs With {.Width = 50, .Height = 50, .Units = NPSImageUnits.Percent, .InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor})
+            Assert.Equal(New Size(2, 2), c.CurrentDocument.Size)
+            Assert.Equal(Argb(Color.Red), Px(c, 0, 1))
+            Assert.Equal(Argb(Color.White), Px(c, 1, 1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Layers_AddMergeDownAndDelete()
         Using c = NewCanvas(4, 4)
             Dim l = c.AddLayer()
