@@ -244,6 +244,9 @@ Partial Public Class NPSCanvas
                 Case Else
                     If ToolGraphics IsNot Nothing AndAlso DrawingTool IsNot Nothing Then
                         SetToolSourceImage(lp)
+                        ' Moves can be merged away, so the stroke is first carried to where the
+                        ' button came up.
+                        If lp <> ToolPrev Then DrawingTool.Draw(ToolGraphics, lp.X, lp.Y, ToolPrev.X, ToolPrev.Y)
                         DrawingTool.EndDraw(ToolGraphics, lp.X, lp.Y)
                         EndToolGraphics()
                         If ToolIndexed Then RestoreIndexedAlpha()
