@@ -9,13 +9,12 @@ Friend Module CanvasKit
 
     Private SettingsDir As String
 
-    ''' <summary>NPS's settings and undo files in a folder of their own (once per run).</summary>
+    ''' <summary>NPS's settings and undo files in a folder of their own (other tests point them elsewhere).</summary>
     Private Sub UseOwnSettings()
-        If SettingsDir IsNot Nothing Then Return
-        SettingsDir = IO.Path.Combine(IO.Path.GetTempPath(), "nps-canvas-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
+        If SettingsDir Is Nothing Then SettingsDir = IO.Path.Combine(IO.Path.GetTempPath(), "nps-canvas-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
         IO.Directory.CreateDirectory(SettingsDir & "Temp")
         IO.File.WriteAllLines(SettingsDir & "paths.ini", {"[Paths]", "INIFile=" & SettingsDir & "nps.ini", "Temp=" & SettingsDir & "Temp" & IO.Path.DirectorySeparatorChar})
-        IO.File.WriteAllText(SettingsDir & "nps.ini", "")
+        If Not IO.File.Exists(SettingsDir & "nps.ini") Then IO.File.WriteAllText(SettingsDir & "nps.ini", "")
         mdlSettings.NPSSettingsPaths = New INIFile(SettingsDir & "paths.ini", True)
         mdlSettings.NPSSettings.LoadConfigurationFiles()
     End Sub
