@@ -33,6 +33,8 @@ Public Class CanvasRuleTests
             c.Undo()
             c.Undo()
             Assert.Null(l.Mask)
+            c.Redo()
+            Assert.NotNull(l.Mask)
         End Using
     End Sub
 
@@ -50,6 +52,25 @@ Public Class CanvasRuleTests
             c.SetLayerBlendingMode(l, NPSLayerBlendingMode.Normal)
             c.SetLayerOpacity(l, 0)
             Assert.Equal(Argb(Color.FromArgb(255, 200, 100, 50)), c.CurrentDocument.GetFlattenedImage().GetPixel(1, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UndoRedo_LayerCreateOpacityAndLocation()
+        Using c = NewCanvas(4, 4)
+            Dim l = c.AddLayer()
+            c.SetLayerOpacity(l, 128)
+            c.SetLayerLocation(l, New Point(2, 1))
+            c.Undo() : c.Undo()
+            Assert.Equal(255, l.Opacity)
+            Assert.Equal(Point.Empty, l.Location)
+            c.Undo()
+            Assert.Equal(1, c.CurrentDocument.Layers.Count)
+            c.Redo() : c.Redo() : c.Redo()
+            Assert.Equal(2, c.CurrentDocument.Layers.Count)
+            Dim back = c.CurrentDocument.Layers(1)
+            Assert.Equal(128, back.Opacity)
+            Assert.Equal(New Point(2, 1), back.Location)
         End Using
     End Sub
 
