@@ -137,6 +137,23 @@ Public Class CanvasJobTests
             Assert.Equal(0, c.AnimationCurrentFrame)
             c.AnimationPrevFrame()
             Assert.Equal(2, c.AnimationCurrentFrame)
+            ' Playing: the timer steps on after each frame's delay, and pausing stops it.
+            For Each l In c.CurrentDocument.Layers
+                l.AnimationFrameDelay = 20
+            Next
+            c.AnimationRepeat = True
+            Dim frames As Integer = 0
+            AddHandler c.DocumentAnimationFrameChanged, Sub(s, e) frames += 1
+            c.AnimationPlay()
+            Assert.True(c.AnimationPlaying)
+            Dim until = DateTime.Now.AddMilliseconds(400)
+            While DateTime.Now < until
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            End While
+            c.AnimationPause()
+            Assert.False(c.AnimationPlaying)
+            Assert.True(frames > 3, "frames shown: " & frames)
         End Using
     End Sub
 
