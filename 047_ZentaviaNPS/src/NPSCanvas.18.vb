@@ -269,7 +269,6 @@ Partial Public Class NPSCanvas
     Private Sub picPaintArea_MouseLeave(sender As Object, e As EventArgs) Handles picPaintArea.MouseLeave
         DoCursor = False
         If ShowCursorOutline Then picPaintArea.Invalidate()
-        RaiseEvent PaintColorPreview(Me, New ColorChangeEventArgs(Color.Empty, False, True))
     End Sub
 
     Private Function GetToolUndoName() As String
