@@ -251,14 +251,6 @@ Module mdlStartup
 
         UpdateSplashProgressLarge("Launching", False)
         HideSplash()
-        If StartupArgs.ValidationMode Then
-            'Validation runs in its own window; the editor window is never shown
-            NPSInstances.Remove(frm)
-            frm.Dispose()
-            ValidateIndependently()
-            NPSExitRequested = True
-            Return
-        End If
         frm.Show()
     End Sub
 #End Region
