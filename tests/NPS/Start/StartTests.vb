@@ -17,6 +17,8 @@ Public Class StartTests
     Private ReadOnly Timers As New List(Of Timer)
     Private ReadOnly PathsIni As String = Path.Combine(BinDir, "paths.ini")
     Private ReadOnly OriginalPaths As String
+    'The settings other tests may have loaded, given back afterwards
+    Private ReadOnly Saved As Object() = {mdlAppCore.AppPath, mdlAppCore.BinPath, mdlSettings.NPSSettingsPaths, mdlSettings.NPSSettingsMain, mdlSettings.NPSExtensionsConfig}
 
     Public Sub New()
         Directory.CreateDirectory(DataDir)
@@ -39,6 +41,11 @@ Public Class StartTests
         mdlStartup.NPSInstances.Clear()
         mdlStartup.StartupArgs = New mdlStartup.NPSStartupArgs
         If OriginalPaths Is Nothing Then File.Delete(PathsIni) Else File.WriteAllText(PathsIni, OriginalPaths)
+        mdlAppCore.AppPath = CStr(Saved(0))
+        mdlAppCore.BinPath = CStr(Saved(1))
+        mdlSettings.NPSSettingsPaths = CType(Saved(2), INIFile)
+        mdlSettings.NPSSettingsMain = CType(Saved(3), INIFile)
+        mdlSettings.NPSExtensionsConfig = CType(Saved(4), INIFile)
         Try
             Directory.Delete(DataDir, True)
         Catch
