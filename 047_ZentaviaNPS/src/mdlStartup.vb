@@ -322,11 +322,8 @@ Module mdlStartup
             Case "/eula"
                 Dim dlg As New frmEULA With {.ShowOnly = True}
                 dlg.ShowDialog()
-            Case "/snip"
+            Case "/snip", "/snipnow"
                 NewSnip()
-            Case "/snipnow"
-                Dim img As Bitmap = GetSnip(True)
-                If img IsNot Nothing Then NewInstanceWithImage(img)
             Case "/updatereset"
                 CleanUpUpdateFiles()
             Case "/validate"
