@@ -405,6 +405,12 @@ Module mdlStartup
             Return
         End If
 
+        'With no window open yet (a snip at the start) the window is the first one
+        If NPSInstances.Count = 0 Then
+            OpenFirstInstance(WindowArgs)
+            Return
+        End If
+
         Dim Notice As New frmNewInstance
         Notice.Show()
         Notice.Refresh()
