@@ -60,7 +60,11 @@ Module mdlStartup
     ''' </summary>
     ''' <param name="Args">The command line; My.Application.CommandLineArgs when not given.</param>
     Public Sub SecondMain(Optional Args As ReadOnlyCollection(Of String) = Nothing)
-        If Args Is Nothing Then Args = My.Application.CommandLineArgs
+        If Args Is Nothing Then
+            'frmStartupHandler starts NPS only in NPS.exe's own process, not where another program shows the form
+            If Reflection.Assembly.GetEntryAssembly() IsNot GetType(mdlStartup).Assembly Then Return
+            Args = My.Application.CommandLineArgs
+        End If
         StartupRunning = True
         NPSExitRequested = False
         Try
