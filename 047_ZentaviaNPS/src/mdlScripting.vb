@@ -190,6 +190,8 @@ Private Function TextToScriptableType(Text As String, TypeName As String) As Obj
                 Return Enums.Compass.W
             Case "northwest", "nw", 1, 0
                 Return Enums.Compass.NW
+            Case "center", "auto", 32
+                Return Enums.Compass.Center
             Case Else
                 Throw New InvalidScriptableTypeException(NameOf(Enums.Compass), Text)
         End Select
@@ -1097,6 +1099,8 @@ Private Function ScriptableTypeToText(Obj As Object, TypeName As String) As Stri
             ' two apart cannot rely on a round trip through text.
             Case Enums.Compass.NW, Enums.Compass.NewPicks
                 Return "Northwest"
+            Case Enums.Compass.Center
+                Return "Center"
             Case Else
                 Throw New InvalidScriptableTypeException(NameOf(Enums.Compass))
         End Select
