@@ -60,7 +60,7 @@ Partial Class frmPaint
             Next
 
             'If the file exists, then we'll open it
-            If anyArg <> "" And Strings.Left(anyArg, 1) <> "/" Then
+            If anyArg <> "" And (Strings.Left(anyArg, 1) <> "/" OrElse IO.File.Exists(anyArg)) Then
                 Try
                     ' The empty-file check comes before the script check, so an empty .npss file
                     ' opens as a new image and is not run. A path that does not exist goes on to
