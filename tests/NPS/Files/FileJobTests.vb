@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports System.IO
 Imports Xunit
 Imports Zentavia.NPS
+Imports NPS.Tests.ShellTests
 
 Namespace FilesTests
 ''' <summary>Open and save through NPSDocument (FromFile, Save, SaveCopy) on images made here: each format gives back the pixels written.</summary>
