@@ -14,12 +14,35 @@ Public Class ExtensionJobTests
             Assert.NotEmpty(folders)
             Assert.Equal(folders.Length, NPSExtensions.Count)
             Dim failed As New List(Of String)
+            Dim before As Drawing.Color = nps.Pixel(3, 2)
             For Each ext As NPSExtension In NPSExtensions
                 Assert.Equal(NPSExtensionType.Filter, ext.Type)
                 Assert.Contains(nps.Form.mnuFilter.DropDownItems.OfType(Of Windows.Forms.ToolStripMenuItem), Function(m) m.Text.Replace("&", "") = ext.FilterCategory)
                 If Not nps.Form.ExecExtension(ext.InternalName, True, Nothing, ext.FullPath) Then failed.Add(ext.InternalName)
             Next
             Assert.Empty(failed)
+            Assert.NotEqual(before, nps.Pixel(3, 2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InternalFilter_InvertsAnImage()
+        Dim bmp As New Drawing.Bitmap(3, 2)
+        bmp.SetPixel(1, 1, Drawing.Color.FromArgb(255, 10, 200, 30))
+        ApplyInternalFilter(bmp, NPSInternalFilter.Invert, New NPSInternalFilterArgs())
+        Assert.Equal(Drawing.Color.FromArgb(255, 245, 55, 225), bmp.GetPixel(1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub Script_LoopsAddLayersAndAppliesAnInternalFilter()
+        Using nps As New RunningNPS()
+            Dim before As Drawing.Color = nps.Pixel(1, 1)
+            Assert.True(nps.Form.ExecScript({"scope document", "repeat 2", "addlayer", "endrepeat", "applyfilter invert"}))
+            Assert.Equal(3, nps.Form.Canvas.CurrentDocument.Layers.Count)
+            nps.Form.Canvas.SetActiveLayer(0, False)
+            Assert.Equal(before, nps.Pixel(1, 1))
+            nps.Form.ExecScript({"scope document", "applyfilter invert", "abort", "applyfilter invert"})
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
         End Using
     End Sub
 End Class
