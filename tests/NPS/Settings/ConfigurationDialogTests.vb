@@ -6,6 +6,12 @@ Imports Zentavia.NPS
 Namespace ShellTests
 ''' <summary>The Tools menu's options dialog, built from out/ConfigurationDialogs/Options.ini.</summary>
 Public Class ConfigurationDialogTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     <Fact>
     Public Sub OptionsDialogIsBuiltFromItsIniAndLoadsEveryPage()
         UseTempSettings()

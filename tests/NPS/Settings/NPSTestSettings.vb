@@ -10,6 +10,8 @@ Friend Module NPSTestSettings
         End Get
     End Property
 
+    Private Saved As Tuple(Of INIFile, String, INIFile, INIFile)
+
     ''' <summary>
     ''' Writes paths.ini ([Paths] into the new folder, the shipped ConfigurationDialogs and Skins of
     ''' out/ with its tips and help, and the given [URLs]) and nps.ini (the given text), and loads them as NPS does.
@@ -30,11 +32,24 @@ Friend Module NPSTestSettings
             "[URLs]"}
         If Urls IsNot Nothing Then paths.AddRange(Urls.Select(Function(kv) kv.Key & "=" & kv.Value))
         File.WriteAllLines(dir & "paths.ini", paths)
+        If Saved Is Nothing Then Saved = Tuple.Create(mdlSettings.NPSSettingsPaths, mdlAppCore.AppPath, mdlSettings.NPSSettingsMain, mdlSettings.NPSExtensionsConfig)
         File.WriteAllText(dir & "nps.ini", NpsIni)
+        Directory.CreateDirectory(dir & "Temp")
         mdlSettings.NPSSettingsPaths = New INIFile(dir & "paths.ini", True)
         mdlAppCore.AppPath = dir
         mdlSettings.NPSSettings.LoadConfigurationFiles()
         Return dir
     End Function
+
+    ''' <summary>Puts back the settings the other tests run with.</summary>
+    Friend Sub RestoreSettings()
+        ' With no settings before (a test run's start), the last folder's stay for the tests that follow.
+        If Saved Is Nothing OrElse Saved.Item1 Is Nothing Then Return
+        mdlSettings.NPSSettingsPaths = Saved.Item1
+        mdlAppCore.AppPath = Saved.Item2
+        mdlSettings.NPSSettingsMain = Saved.Item3
+        mdlSettings.NPSExtensionsConfig = Saved.Item4
+        Saved = Nothing
+    End Sub
 End Module
 End Namespace

@@ -5,6 +5,12 @@ Imports Zentavia.NPS
 Namespace ShellTests
 ''' <summary>A settings page in its dialog: LoadSettings shows the stored values, OK stores changes, Cancel drops them.</summary>
 Public Class SettingsPageTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     <Fact>
     Public Sub UpdatePageLoadsItsSettingsAndOkStoresThem()
         Dim dir = UseTempSettings("[Updater]" & vbCrLf & "Mode=2" & vbCrLf & "Frequency=30")

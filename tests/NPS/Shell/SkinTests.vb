@@ -6,6 +6,12 @@ Imports Zentavia.NPS.mdlSkin
 Namespace ShellTests
 ''' <summary>The colour schemes shipped in out/Skins, loaded as NPS loads its skin at start.</summary>
 Public Class SkinTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     <Fact>
     Public Sub LightAndDarkSchemesGiveLightAndDarkTables()
         UseTempSettings("[Interface]" & vbCrLf & "ColorScheme=Acrylic" & vbCrLf & "SchemeVariant=Fire" & vbCrLf & "SchemeMode=Light")

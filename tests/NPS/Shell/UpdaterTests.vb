@@ -8,6 +8,12 @@ Imports Zentavia.NPS.mdlUpdater
 Namespace ShellTests
 ''' <summary>The update check, the update button and the download against the stand-in server (stubs/NPSServer).</summary>
 Public Class UpdaterTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     Private Shared Function ServerData(Version As String, Optional MD5 As String = "") As String
         Dim dir = Path.Combine(Path.GetTempPath(), "nps-server-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)

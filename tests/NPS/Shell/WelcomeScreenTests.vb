@@ -4,6 +4,12 @@ Imports Zentavia.NPS
 
 Namespace ShellTests
 Public Class WelcomeScreenTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     ''' <summary>No browser engine runs here: the welcome screen shows its own panel, whose buttons do the page's jobs.</summary>
     <Fact>
     Public Sub WelcomeScreenShowsItsFallbackPanel()
