@@ -154,7 +154,10 @@ Module mdlUpdateUIHelper
             path.AddArc(rect.Right - r, rect.Bottom - r, r, r, 0, 90)
             path.AddArc(rect.Left, rect.Bottom - r, r, r, 90, 90)
             path.CloseFigure()
-            g.Clear(mnu.Owner.BackColor)
+            ' The item's own area only: the strip's items share this Graphics.
+            Using ob As New SolidBrush(mnu.Owner.BackColor)
+                g.FillRectangle(ob, 0, 0, mnu.Width, mnu.Height)
+            End Using
             Using b As New SolidBrush(BackColor)
                 g.FillPath(b, path)
             End Using
