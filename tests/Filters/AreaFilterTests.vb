@@ -1,6 +1,7 @@
 Imports Xunit
 
-Namespace FiltersTests
+Namespace Filters
+
 ''' <summary>Filters that read neighbouring pixels (001, 008, 011, 012, 015, 017, 020); pixels are {B, G, R, A}.</summary>
 Public Class AreaFilterTests
     Private Shared Function Dot() As Byte(,,)
