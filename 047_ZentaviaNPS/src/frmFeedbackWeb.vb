@@ -136,8 +136,8 @@ Public Class frmFeedbackWeb
         If wb.Document Is Nothing Then
             ' No page can be shown here (Mono's WebBrowser): ask for the legacy form, as the page's
             ' nps:legacyform link does.
-            DialogResult = DialogResult.Abort
-            Me.Close()
+            tmrLoad.Enabled = False
+            BeginInvoke(Sub() DialogResult = DialogResult.Abort)
             Exit Sub
         End If
         wb.Document.OpenNew(True)
