@@ -133,8 +133,8 @@ Public Class frmFeedbackWeb
         ' OpenNew needs an existing document, so load about:blank first if nothing has been loaded
         ' yet.
         If wb.Url Is Nothing Then wb.Navigate("about:blank")
-        If wb.Document Is Nothing Then
-            ' No page can be shown here (Mono's WebBrowser): ask for the legacy form, as the page's
+        If IsMono() OrElse wb.Document Is Nothing Then
+            ' Mono's WebBrowser shows no pages: ask for the legacy form, as the page's
             ' nps:legacyform link does.
             tmrLoad.Enabled = False
             BeginInvoke(Sub() DialogResult = DialogResult.Abort)
