@@ -78,6 +78,13 @@ Public Class frmFeedbackWeb
         SetSkinColors()
         wb.Visible = False
         picSpinner.Visible = True
+        If IsMono() Then
+            ' Mono's WebBrowser shows no pages: ask for the legacy form, as the page's
+            ' nps:legacyform link does.
+            tmrLoad.Enabled = False
+            BeginInvoke(Sub() DialogResult = DialogResult.Abort)
+            Exit Sub
+        End If
         tmrLoad.Enabled = True
     End Sub
     Sub SetSkinColors()
@@ -133,13 +140,6 @@ Public Class frmFeedbackWeb
         ' OpenNew needs an existing document, so load about:blank first if nothing has been loaded
         ' yet.
         If wb.Url Is Nothing Then wb.Navigate("about:blank")
-        If IsMono() OrElse wb.Document Is Nothing Then
-            ' Mono's WebBrowser shows no pages: ask for the legacy form, as the page's
-            ' nps:legacyform link does.
-            tmrLoad.Enabled = False
-            BeginInvoke(Sub() DialogResult = DialogResult.Abort)
-            Exit Sub
-        End If
         wb.Document.OpenNew(True)
         wb.Document.Write(ReplaceCSSVars(My.Resources.FeedbackError))
         ' The completed handler is called directly so the error page gets the same visibility and
