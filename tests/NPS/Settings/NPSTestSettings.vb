@@ -30,6 +30,10 @@ Friend Module NPSTestSettings
             "Tips=" & Path.Combine(OutDir, "Tips"),
             "Help=" & Path.Combine(OutDir, "Help"),
             "[URLs]"}
+        ' Every address NPSURL gives stays on this machine (a closed port unless a test names its server).
+        For Each key In {"Update", "UpdateFormUI", "Portal", "FeedbackForm", "FeedbackForm2", "FeedbackFormUI", "OnlineHelp", "uiredir"}
+            If Urls Is Nothing OrElse Not Urls.ContainsKey(key) Then paths.Add(key & "=http://127.0.0.1:1/")
+        Next
         If Urls IsNot Nothing Then paths.AddRange(Urls.Select(Function(kv) kv.Key & "=" & kv.Value))
         File.WriteAllLines(dir & "paths.ini", paths)
         If Saved Is Nothing Then Saved = Tuple.Create(mdlSettings.NPSSettingsPaths, mdlAppCore.AppPath, mdlSettings.NPSSettingsMain, mdlSettings.NPSExtensionsConfig)
