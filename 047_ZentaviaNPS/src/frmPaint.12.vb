@@ -310,6 +310,11 @@ Partial Public Class frmPaint
             MsgBoxEx("", "An error occurred while saving settings", $"Please make sure {GetAppTitle("", True, "")} has write access to the configuration path." & vbCrLf & vbCrLf & $"If the problem persists, please reset {GetAppTitle("", True, "")} configuration by going to Tools -> Options, navigating to Advanced -> Configuration Data, and then clicking Reset.", Me.Text, NPSDialogButtonFlags.btnSingleClose, NPSDialogButtonFlags.btnNone, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
         End Try
     End Sub
+    Private Sub frmPaint_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        ' The update notifier outlives this window; a closed window no longer follows it.
+        UpdateNotifier = Nothing
+    End Sub
+
     ''' <summary>
     ''' The form is disabled and shows a wait cursor first, because the cleanup below can be slow.
     ''' Settings are saved before the instance is torn down, and other instances are notified last.
@@ -317,7 +322,6 @@ Partial Public Class frmPaint
     Private Sub frmPaint_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         UseWaitCursor = True
         Enabled = False
-        UpdateNotifier = Nothing
         DebMsg("hybrid-instancing: Closing instance " & InstanceID, NPSDebugMessageType.Instance)
         UpdateStatus("Please wait while " & GetAppTitle("", True, "") & " cleans up its temporary files and saves its settings...", NPSStatusPanel.Main)
         SaveSettings()
