@@ -180,6 +180,14 @@ Partial Public Class frmPaint
         mnuHelpUpdateSettings_Click(sender, e)
     End Sub
 
+    Private Sub mnuUpdateDownload_Click(sender As Object, e As EventArgs) Handles mnuUpdateDownload.Click
+        ShowUpdateUI()
+    End Sub
+
+    Private Sub mnuUpdateSkip_Click(sender As Object, e As EventArgs) Handles mnuUpdateSkip.Click
+        SkipCurrentUpdateVersion()
+    End Sub
+
     'ZOOM IN/OUT TOOLSTRIP
     Private Sub tsZoomIn_Click(sender As Object, e As EventArgs) Handles tsZoomIn.Click
         mnuZoomIn_Click(sender, e)
