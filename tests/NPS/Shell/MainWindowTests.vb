@@ -32,5 +32,21 @@ Public Class MainWindowTests
             frm.Dispose()
         End Try
     End Sub
+
+    ''' <summary>Edit > Properties writes the document's title and author; a field left alone stays.</summary>
+    <Fact>
+    Public Sub DocumentPropertiesAreStoredInTheDocument()
+        Dim c = CanvasTests.NewCanvas(8, 8)
+        c.CurrentDocument.Metadata("Author") = "Ann"
+        Using f As New frmProperties(c) With {.ShowInTaskbar = False}
+            f.Show()
+            Assert.Equal("Ann", f.Controls("txtAuthor").Text)
+            f.Controls("txtTitle").Text = "Sunset"
+            f.cmdOK.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal("Sunset", c.GetDocumentTitle())
+        Assert.Equal("Ann", c.CurrentDocument.Metadata("Author"))
+    End Sub
 End Class
 End Namespace
