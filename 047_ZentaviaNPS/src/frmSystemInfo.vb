@@ -35,7 +35,7 @@ Public Class frmSystemInfo
         SetSkinnedButton(cmdCopy)
         SetSkinnedButton(cmdClose)
         txtInfo.Text = GetSystemInfoText()
-        txtInfo.SelectionLength = 0
+        ActiveControl = cmdClose
     End Sub
 
     ''' <summary>The report shown in the window, one "Name: value" line each, in sections.</summary>
