@@ -95,4 +95,8 @@ Public Class pagBackupRestore
 
     End Sub
 
+
+    Private Sub cmdLaunchComponentManager_Click(sender As Object, e As EventArgs) Handles cmdLaunchComponentManager.Click
+        GetConfigurationDialog("Components").ShowDialog(Me)
+    End Sub
 End Class

@@ -75,4 +75,14 @@ Public Class pagWindowSettings
         SettingsQueue.Add("General", "SaveWindowSettings", chkSaveWindowSettings.Checked, "NPS")
     End Sub
 
+
+    Private Sub cmdDialogReset_Click(sender As Object, e As EventArgs) Handles cmdDialogReset.Click
+        ' Every dialog and warning the user chose not to see again is shown again after OK.
+        For Each key In NPSSettingsMain.GetSection("SuppressDialogs").Keys
+            SettingsQueue.Add("SuppressDialogs", key, "", "NPS")
+        Next
+        For Each key In NPSSettingsMain.GetSection("SuppressWarnings").Keys
+            SettingsQueue.Add("SuppressWarnings", key, "", "NPS")
+        Next
+    End Sub
 End Class

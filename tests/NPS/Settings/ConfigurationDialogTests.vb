@@ -17,6 +17,7 @@ Public Class ConfigurationDialogTests
         UseTempSettings()
         LoadConfigurationDialogs()
         Assert.Equal("Options...", ConfigurationDialogs.Single(Function(d) d.InternalName = "Options").Title)
+        Assert.Equal("Component Manager...", ConfigurationDialogs.Single(Function(d) d.InternalName = "Components").Title)
 
         Dim nav = Assert.IsType(Of NPSNavigatorConfigurationDialog)(GetConfigurationDialog("Options"))
         Using nav
