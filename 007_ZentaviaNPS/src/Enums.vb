@@ -14,11 +14,10 @@ Public Module Enums
         Northeast = &H4
         Southwest = &H100
         Southeast = &H400
-        'The centre cell of the grid: no direction; the warp tool's "Auto".
-        Center = &H20
-        Auto = Center
-        'No bit set; read and written as Northwest.
+        'No bit set: no direction (the warp tool's "Auto"); scripts and settings read and write it as Northwest.
         NewPicks = 0
+        Center = NewPicks
+        Auto = NewPicks
         'Short names used by scripts:
         N = North
         NE = Northeast
