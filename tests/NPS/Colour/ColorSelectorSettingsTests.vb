@@ -6,7 +6,7 @@ Namespace ColourTests
 Public Class ColorSelectorSettingsTests
     <Fact>
     Public Sub HiddenSelectorsLeaveTheDialog()
-        ShellTests.NPSTestSettings.UseTempSettings()
+        NPSTestSettings.UseTempSettings()
         Dim all = mdlColorPicker.GetAllColorSelectors(True)
         ' Some mixers are hidden until switched on.
         Assert.False(mdlColorPicker.GetAllColorSelectors(False).ContainsKey("pagMixerXYZ"))

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports Zentavia.NPS
 
-Namespace ShellTests
 ''' <summary>Points NPS's settings (paths.ini, nps.ini) at a fresh folder for one test.</summary>
 Friend Module NPSTestSettings
     Friend ReadOnly Property OutDir As String
@@ -57,4 +56,3 @@ Friend Module NPSTestSettings
         Saved = Nothing
     End Sub
 End Module
-End Namespace
