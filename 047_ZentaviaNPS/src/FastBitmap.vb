@@ -168,12 +168,12 @@ Public Class FastBitmap
 
     ''' <summary>A straight colour as the bytes a premultiplied buffer holds for it.</summary>
     Public Shared Function Premultiply(c As Color) As Color
-        Return Color.FromArgb(c.A, c.R * c.A \ 255, c.G * c.A \ 255, c.B * c.A \ 255)
+        Return Color.FromArgb(c.A, CInt(c.R) * c.A \ 255, CInt(c.G) * c.A \ 255, CInt(c.B) * c.A \ 255)
     End Function
 
     Public Shared Function Unpremultiply(c As Color) As Color
         If c.A = 0 Then Return Color.FromArgb(0, 0, 0, 0)
-        Return Color.FromArgb(c.A, Math.Min(255, c.R * 255 \ c.A), Math.Min(255, c.G * 255 \ c.A), Math.Min(255, c.B * 255 \ c.A))
+        Return Color.FromArgb(c.A, Math.Min(255, CInt(c.R) * 255 \ c.A), Math.Min(255, CInt(c.G) * 255 \ c.A), Math.Min(255, CInt(c.B) * 255 \ c.A))
     End Function
 
     Public Shared Function GetPixelFromArrayIndex(Pixels() As Byte, index As Integer) As Color
