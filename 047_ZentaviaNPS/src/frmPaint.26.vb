@@ -206,12 +206,14 @@ Partial Public Class frmPaint
     ''' into whichever dropdown opens and back into mnuViewZoom when it closes.
     ''' </summary>
     Private Sub sbZoom_DropDownClosed(sender As Object, e As EventArgs) Handles sbZoom.DropDownClosed
-        ' Adding the first item to mnuViewZoom takes it out of this dropdown, which is why the
+        ' Each item is taken out of this dropdown before it goes to mnuViewZoom, which is why the
         ' loop always reads index 0 and still ends.
         Do While sbZoom.DropDownItems.Count > 0
             With sbZoom.DropDownItems(0)
                 .ForeColor = SkinColorTable.MenuText
-                mnuViewZoom.DropDownItems.Add(sbZoom.DropDownItems(0))
+                Dim itm As ToolStripItem = sbZoom.DropDownItems(0)
+                sbZoom.DropDownItems.Remove(itm) ' Mono leaves an added item in its old menu too
+                mnuViewZoom.DropDownItems.Add(itm)
             End With
         Loop
         ' The placeholder keeps the closed dropdown from being empty. The opening handler clears
@@ -224,14 +226,18 @@ Partial Public Class frmPaint
         Do While mnuViewZoom.DropDownItems.Count > 0
             With mnuViewZoom.DropDownItems(0)
                 .ForeColor = SystemColors.MenuText
-                sbZoom.DropDownItems.Add(mnuViewZoom.DropDownItems(0))
+                Dim itm As ToolStripItem = mnuViewZoom.DropDownItems(0)
+                mnuViewZoom.DropDownItems.Remove(itm) ' Mono leaves an added item in its old menu too
+                sbZoom.DropDownItems.Add(itm)
             End With
         Loop
     End Sub
 
     Private Sub tsZoomCustom_DropDownClosed(sender As Object, e As EventArgs) Handles tsZoomCustom.DropDownClosed
         Do While tsZoomCustom.DropDownItems.Count > 0
-            mnuViewZoom.DropDownItems.Add(tsZoomCustom.DropDownItems(0))
+            Dim itm As ToolStripItem = tsZoomCustom.DropDownItems(0)
+            tsZoomCustom.DropDownItems.Remove(itm) ' Mono leaves an added item in its old menu too
+            mnuViewZoom.DropDownItems.Add(itm)
         Loop
         tsZoomCustom.DropDownItems.Add(New ToolStripMenuItem("(Empty)"))
     End Sub
@@ -241,7 +247,9 @@ Partial Public Class frmPaint
         Do While mnuViewZoom.DropDownItems.Count > 0
             With mnuViewZoom.DropDownItems(0)
                 .ForeColor = SkinColorTable.MenuText
-                tsZoomCustom.DropDownItems.Add(mnuViewZoom.DropDownItems(0))
+                Dim itm As ToolStripItem = mnuViewZoom.DropDownItems(0)
+                mnuViewZoom.DropDownItems.Remove(itm) ' Mono leaves an added item in its old menu too
+                tsZoomCustom.DropDownItems.Add(itm)
             End With
         Loop
     End Sub
