@@ -206,6 +206,8 @@ Partial Public Class frmPaint
     ''' into whichever dropdown opens and back into mnuViewZoom when it closes.
     ''' </summary>
     Private Sub sbZoom_DropDownClosed(sender As Object, e As EventArgs) Handles sbZoom.DropDownClosed
+        ' Mono still needs the clicked item in this dropdown after the click, so the items move back once it is done.
+        If sender IsNot Me Then BeginInvoke(New EventHandler(AddressOf sbZoom_DropDownClosed), Me, e) : Return
         ' Each item is taken out of this dropdown before it goes to mnuViewZoom, which is why the
         ' loop always reads index 0 and still ends.
         Do While sbZoom.DropDownItems.Count > 0
@@ -234,6 +236,8 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub tsZoomCustom_DropDownClosed(sender As Object, e As EventArgs) Handles tsZoomCustom.DropDownClosed
+        ' Mono still needs the clicked item in this dropdown after the click, so the items move back once it is done.
+        If sender IsNot Me Then BeginInvoke(New EventHandler(AddressOf tsZoomCustom_DropDownClosed), Me, e) : Return
         Do While tsZoomCustom.DropDownItems.Count > 0
             Dim itm As ToolStripItem = tsZoomCustom.DropDownItems(0)
             tsZoomCustom.DropDownItems.Remove(itm) ' Mono leaves an added item in its old menu too
