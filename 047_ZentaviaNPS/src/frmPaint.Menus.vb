@@ -325,7 +325,7 @@ Partial Public Class frmPaint
             ' never read sender, so passing Nothing is fine.
             mnuViewPanelLeft.Checked = NPSSettings.ReadSettingBool("Toolbars", "LeftPanel", True)
             mnuViewPanelRight.Checked = NPSSettings.ReadSettingBool("Toolbars", "RightPanel", True)
-            mnuViewPanelBottom.Checked = NPSSettings.ReadSettingBool("Toolbars", "BottomPanel", True)
+            mnuViewPanelBottom.Checked = NPSSettings.ReadSettingBool("Toolbars", "BottomPanel", False)
             mnuViewPanelLeft_Click(Nothing, Nothing)
             mnuViewPanelRight_Click(Nothing, Nothing)
             mnuViewPanelBottom_Click(Nothing, Nothing)

@@ -32,7 +32,7 @@ Public Class pagWindowSettings
         chkWindowToolbarsStandard.Checked = NPSSettings.ReadSettingBool("Toolbars", "Standard", True)
         chkWindowToolbarsZoom.Checked = NPSSettings.ReadSettingBool("Toolbars", "Zoom", False)
         chkWindowPanelLeft.Checked = NPSSettings.ReadSettingBool("Toolbars", "LeftPanel", True)
-        chkWindowPanelBottom.Checked = NPSSettings.ReadSettingBool("Toolbars", "BottomPanel", True)
+        chkWindowPanelBottom.Checked = NPSSettings.ReadSettingBool("Toolbars", "BottomPanel", False)
         chkWindowPanelRight.Checked = NPSSettings.ReadSettingBool("Toolbars", "RightPanel", True)
 
     End Sub
