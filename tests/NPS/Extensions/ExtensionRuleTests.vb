@@ -1,0 +1,35 @@
+Imports System.IO
+Imports Xunit
+Imports Zentavia.NPS
+Imports NPS.Tests.ShellTests
+
+Namespace ExtensionsTests
+''' <summary>What LoadExtensions makes of an Extensions folder: a folder without extension.ini, version limits, a disabled extension.</summary>
+Public Class ExtensionRuleTests
+
+    <Fact>
+    Public Sub LoadExtensions_SkipsFoldersWithoutIniAndMarksVersionLimitsAndDisabled()
+        Dim dir As String = UseTempSettings()
+        Dim ext As String = Path.Combine(dir, "Ext")
+        For Each pair In {({"NoIni", ""}), ({"Future", "MinNPSVersion=99.0.0"}), ({"Past", "MaxNPSVersion=0.0.1"}), ({"Off", ""}), ({"Fine", ""})}
+            Directory.CreateDirectory(Path.Combine(ext, pair(0)))
+            If pair(0) <> "NoIni" Then
+                File.WriteAllText(Path.Combine(ext, pair(0), "extension.ini"), "[General]" & vbCrLf & "Type=Filter" & vbCrLf & "Name=" & pair(0) & vbCrLf & pair(1) & vbCrLf & "[Filter]" & vbCrLf & "Category=Test" & vbCrLf)
+            End If
+        Next
+        File.WriteAllText(Path.Combine(dir, "extensions.ini"), "[DisabledExtensions]" & vbCrLf & "Off=True" & vbCrLf)
+        mdlSettings.NPSSettingsPaths.WriteString("Paths", "Extensions", ext)
+        mdlSettings.NPSSettings.LoadConfigurationFiles()
+        NPSExtensions.Clear()
+        LoadExtensions()
+        Assert.Equal({"Fine", "Future", "Off", "Past"}, NPSExtensions.Select(Function(e) e.InternalName).OrderBy(Function(n) n).ToArray())
+        Dim byName = NPSExtensions.ToDictionary(Function(e) e.InternalName)
+        Assert.True(byName("Future").VersionIncompatible)
+        Assert.True(byName("Past").VersionIncompatible)
+        Assert.True(byName("Off").Disabled)
+        Assert.False(byName("Fine").Disabled OrElse byName("Fine").VersionIncompatible)
+        Assert.Equal("Filter\Test", byName("Fine").Menu.Parent)
+        NPSExtensions.Clear()
+    End Sub
+End Class
+End Namespace
