@@ -16,7 +16,7 @@ Friend Module NPSTestSettings
     ''' </summary>
     Friend Function UseTempSettings(Optional NpsIni As String = "", Optional Urls As IDictionary(Of String, String) = Nothing) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "nps-test-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(dir)
+        Directory.CreateDirectory(dir & "Temp")
         Dim paths As New List(Of String) From {
             "[Paths]",
             "INIFile=" & dir & "nps.ini",
