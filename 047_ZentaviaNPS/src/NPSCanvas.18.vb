@@ -57,6 +57,8 @@ Partial Public Class NPSCanvas
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.CannotEditWhileAnimationPlaying, ""))
             Return
         End If
+        ' Keys and the wheel go to the canvas once it is clicked.
+        If Not ContainsFocus Then Focus()
         Dim p As Point = ToDocumentPoint(e.X, e.Y)
         Dim lp As Point = ToLayerPoint(p)
         CursorX = e.X : CursorY = e.Y
@@ -242,6 +244,9 @@ Partial Public Class NPSCanvas
                 Case Else
                     If ToolGraphics IsNot Nothing AndAlso DrawingTool IsNot Nothing Then
                         SetToolSourceImage(lp)
+                        ' Moves can be merged away, so the stroke is first carried to where the
+                        ' button came up.
+                        If lp <> ToolPrev Then DrawingTool.Draw(ToolGraphics, lp.X, lp.Y, ToolPrev.X, ToolPrev.Y)
                         DrawingTool.EndDraw(ToolGraphics, lp.X, lp.Y)
                         EndToolGraphics()
                         If ToolIndexed Then RestoreIndexedAlpha()
@@ -264,7 +269,6 @@ Partial Public Class NPSCanvas
     Private Sub picPaintArea_MouseLeave(sender As Object, e As EventArgs) Handles picPaintArea.MouseLeave
         DoCursor = False
         If ShowCursorOutline Then picPaintArea.Invalidate()
-        RaiseEvent PaintColorPreview(Me, New ColorChangeEventArgs(Color.Empty, False, True))
     End Sub
 
     Private Function GetToolUndoName() As String
@@ -411,7 +415,7 @@ Partial Public Class NPSCanvas
     ''' Eyedropper: the colour under the cursor from the scope (active layer, all layers or the
     ''' screen). Preview only reports it; otherwise it becomes the foreground (or background) colour.
     ''' </summary>
-    Public Sub PickColor(p As Point, Background As Boolean, Preview As Boolean)
+    Private Sub PickColor(p As Point, Background As Boolean, Preview As Boolean)
         Dim c As Color = Color.Empty
         Select Case EyedropperScope
             Case NPSEyedropperScope.Screen
@@ -443,7 +447,7 @@ Partial Public Class NPSCanvas
     End Sub
 
     ''' <summary>Bucket fill at a document point with the fill options of the canvas; one undo step.</summary>
-    Public Sub FillAt(p As Point, Background As Boolean)
+    Private Sub FillAt(p As Point, Background As Boolean)
         If Not PromptCanEditLayer(ActiveLayer) Then Return
         Dim lp As Point = ToLayerPoint(p)
         If lp.X < 0 OrElse lp.Y < 0 OrElse lp.X >= ActiveLayer.Size.Width OrElse lp.Y >= ActiveLayer.Size.Height Then
@@ -451,8 +455,10 @@ Partial Public Class NPSCanvas
             Return
         End If
         Dim fb As FastBitmap = ActiveLayer.ImageDataFast
-        Dim oldColor As Color = fb.GetPixel(lp.X, lp.Y)
+        ' The fill compares and writes the buffer's own bytes (premultiplied on Mono).
+        Dim oldColor As Color = FastBitmap.GetPixelFromArrayIndex(fb.Pixels, FastBitmap.GetPixelIndex(lp.X, lp.Y, fb))
         Dim newColor As Color = GetCurrentDrawingColorForPixels(If(Background, PaintBackgroundColor, PaintForegroundColor))
+        If fb.IsPremultiplied Then newColor = FastBitmap.Premultiply(newColor)
         SetUndoStep("Fill")
         BucketFill(fb, Nothing, lp.X, lp.Y, oldColor, newColor, BucketFillMode, CByte(BucketFillDirections), BucketFillTolerance, Color.Empty, BucketFillTransparencyAware)
         RefreshPaintArea()
@@ -464,7 +470,7 @@ Partial Public Class NPSCanvas
     ''' Magic wand: the pixels the fill would reach (same mode, directions and tolerance options)
     ''' become a selection with that shape.
     ''' </summary>
-    Public Sub MagicWandSelect(p As Point)
+    Private Sub MagicWandSelect(p As Point)
         Dim lp As Point = ToLayerPoint(p)
         If lp.X < 0 OrElse lp.Y < 0 OrElse lp.X >= ActiveLayer.Size.Width OrElse lp.Y >= ActiveLayer.Size.Height Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.OutsideLayerBounds, ""))
@@ -485,8 +491,8 @@ Partial Public Class NPSCanvas
     ''' White where a fill from Start would reach, black elsewhere. Two fills with different
     ''' marker colours tell filled pixels from pixels that already had the marker colour.
     ''' </summary>
-    Public Function GetFillMask(Source As FastBitmap, Start As Point, Mode As NPSFillMode, Directions As Integer, Tolerance As Integer, AlphaAware As Boolean) As FastBitmap
-        Dim oldColor As Color = Source.GetPixel(Start.X, Start.Y)
+    Private Function GetFillMask(Source As FastBitmap, Start As Point, Mode As NPSFillMode, Directions As Integer, Tolerance As Integer, AlphaAware As Boolean) As FastBitmap
+        Dim oldColor As Color = FastBitmap.GetPixelFromArrayIndex(Source.Pixels, FastBitmap.GetPixelIndex(Start.X, Start.Y, Source))
         Dim m1 As Color = Color.FromArgb(1, 2, 3, 4), m2 As Color = Color.FromArgb(5, 6, 7, 8)
         Dim a As New FastBitmap(New Bitmap(Source.ImageData))
         Dim b As New FastBitmap(New Bitmap(Source.ImageData))
@@ -504,7 +510,7 @@ Partial Public Class NPSCanvas
     End Function
 
     ''' <summary>A selection shaped by the polygon through Points (document pixels).</summary>
-    Public Sub MakeFreeformSelection(Points As List(Of Point))
+    Private Sub MakeFreeformSelection(Points As List(Of Point))
         If Points.Count < 3 Then
             RaiseEvent PaintError(Me, New PaintErrorEventArgs(NPSPaintError.NotEnoughPixelsSelected, ""))
             RefreshPaintArea()

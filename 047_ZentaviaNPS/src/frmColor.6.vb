@@ -135,14 +135,19 @@ Partial Public Class frmColor
     End Sub
 
     ''' <summary>
-    ''' OK shows the colour that will be picked and Cancel the colour the dialog started with, as
-    ''' a small swatch at the left of the button.
+    ''' OK shows the colour that will be picked and Cancel the colour the dialog started with: in
+    ''' the place of the button's (blank) image, or as a bar along the bottom of a text-only button.
     ''' </summary>
     Private Sub OKCancel_Paint(sender As Object, e As PaintEventArgs) Handles tbOK.Paint, cmdOK2.Paint, tbCancel.Paint, cmdCancel2.Paint
         Dim item As ToolStripItem = CType(sender, ToolStripItem)
         Dim col As Color = If(sender Is tbOK OrElse sender Is cmdOK2, CurColorActual, InitialColor)
-        Dim sz As Integer = Math.Max(6, item.Height - 12)
-        Dim r As New Rectangle(3, (item.Height - sz) \ 2, sz, sz)
+        Dim r As Rectangle
+        If (item.DisplayStyle And ToolStripItemDisplayStyle.Image) = ToolStripItemDisplayStyle.Image AndAlso item.Owner IsNot Nothing Then
+            Dim sz As Size = item.Owner.ImageScalingSize
+            r = New Rectangle(item.Padding.Left + 2, (item.Height - sz.Height) \ 2, sz.Width - 1, sz.Height - 1)
+        Else
+            r = New Rectangle(item.Padding.Left, item.Height - 5, item.Width - item.Padding.Horizontal - 1, 3)
+        End If
         e.Graphics.PixelOffsetMode = PixelOffsetMode.Half
         Using hb As New HatchBrush(HatchStyle.LargeCheckerBoard, Color.LightGray, Color.White)
             e.Graphics.FillRectangle(hb, r)
@@ -201,8 +206,8 @@ Partial Public Class frmColor
     End Sub
 
     Private Sub mnuEditAutoCopy_Click(sender As Object, e As EventArgs) Handles mnuEditAutoCopy.Click
-        ' CheckOnClick has already toggled it; with Auto Copy on, the colour text is on the
-        ' clipboard when OK is pressed.
+        ' CheckOnClick has already toggled it (the setting is saved with the others); switching it
+        ' on copies the colour text at once.
         If mnuEditAutoCopy.Checked Then CopyToClipboard(lblCopyColor.Text)
     End Sub
 
@@ -223,18 +228,23 @@ Partial Public Class frmColor
     End Sub
 
     ''' <summary>
-    ''' The channel values are several lines with tabs, which a tool strip button doesn't lay out;
-    ''' they are drawn here in two columns (name, value).
+    ''' The channel values (Text) are several lines with tabs; the button shows no text of its own,
+    ''' so they are drawn here in two columns (name, value).
     ''' </summary>
     Private Sub tbChannelDisplay_Paint(sender As Object, e As PaintEventArgs) Handles tbChannelDisplay.Paint
-        If tbChannelDisplay.DisplayStyle <> ToolStripItemDisplayStyle.None Then Return
+        ' The button itself shows no text (its display style is Image).
+        If (tbChannelDisplay.DisplayStyle And ToolStripItemDisplayStyle.Text) = ToolStripItemDisplayStyle.Text Then Return
         Dim lines() As String = tbChannelDisplay.Text.Replace(vbCrLf, vbLf).Split(CChar(vbLf))
         Dim lh As Single = tbChannelDisplay.Font.GetHeight(e.Graphics)
+        Dim valueX As Single = 0
+        For Each line In lines
+            valueX = Math.Max(valueX, e.Graphics.MeasureString(line.Split(CChar(vbTab))(0), tbChannelDisplay.Font).Width)
+        Next
         Using b As New SolidBrush(tbChannelDisplay.ForeColor)
             For i = 0 To lines.Length - 1
                 Dim parts() As String = lines(i).Split(CChar(vbTab))
                 e.Graphics.DrawString(parts(0), tbChannelDisplay.Font, b, 2, 2 + i * lh)
-                If parts.Length > 1 Then e.Graphics.DrawString(parts(1), tbChannelDisplay.Font, b, 2 + tbChannelDisplay.Width \ 2, 2 + i * lh)
+                If parts.Length > 1 Then e.Graphics.DrawString(parts(1), tbChannelDisplay.Font, b, 6 + valueX, 2 + i * lh)
             Next
         End Using
     End Sub

@@ -60,7 +60,11 @@ Module mdlStartup
     ''' </summary>
     ''' <param name="Args">The command line; My.Application.CommandLineArgs when not given.</param>
     Public Sub SecondMain(Optional Args As ReadOnlyCollection(Of String) = Nothing)
-        If Args Is Nothing Then Args = My.Application.CommandLineArgs
+        If Args Is Nothing Then
+            'frmStartupHandler starts NPS only in NPS.exe's own process, not where another program shows the form
+            If Reflection.Assembly.GetEntryAssembly() IsNot GetType(mdlStartup).Assembly Then Return
+            Args = My.Application.CommandLineArgs
+        End If
         StartupRunning = True
         NPSExitRequested = False
         Try
@@ -251,14 +255,6 @@ Module mdlStartup
 
         UpdateSplashProgressLarge("Launching", False)
         HideSplash()
-        If StartupArgs.ValidationMode Then
-            'Validation runs in its own window; the editor window is never shown
-            NPSInstances.Remove(frm)
-            frm.Dispose()
-            ValidateIndependently()
-            NPSExitRequested = True
-            Return
-        End If
         frm.Show()
     End Sub
 #End Region
@@ -330,11 +326,8 @@ Module mdlStartup
             Case "/eula"
                 Dim dlg As New frmEULA With {.ShowOnly = True}
                 dlg.ShowDialog()
-            Case "/snip"
+            Case "/snip", "/snipnow"
                 NewSnip()
-            Case "/snipnow"
-                Dim img As Bitmap = GetSnip(True)
-                If img IsNot Nothing Then NewInstanceWithImage(img)
             Case "/updatereset"
                 CleanUpUpdateFiles()
             Case "/validate"
@@ -413,6 +406,12 @@ Module mdlStartup
         StartupArgs = Saved
         If FeatureSwitch <> "" AndAlso FeatureSwitch <> "/updatefailed" AndAlso FeatureSwitch <> "/validate" Then
             RunFeatureSwitch(FeatureSwitch, FeatureValue, WindowArgs)
+            Return
+        End If
+
+        'With no window open yet (a snip at the start) the window is the first one
+        If NPSInstances.Count = 0 Then
+            OpenFirstInstance(WindowArgs)
             Return
         End If
 

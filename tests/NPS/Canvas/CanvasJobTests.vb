@@ -82,6 +82,17 @@ Public Class CanvasJobTests
     End Sub
 
     <Fact>
+    Public Sub Image_ResizeLayerByPercent()
+        Using c = NewCanvas(4, 4)
+            Paint(c, New Rectangle(0, 0, 2, 4), Color.Red)
+            c.ResizeActiveLayer(New NPSImageResizeArgs With {.Width = 50, .Height = 50, .Units = NPSImageUnits.Percent, .InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor})
+            Assert.Equal(New Size(2, 2), c.CurrentDocument.Size)
+            Assert.Equal(Argb(Color.Red), Px(c, 0, 1))
+            Assert.Equal(Argb(Color.White), Px(c, 1, 1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Layers_AddMergeDownAndDelete()
         Using c = NewCanvas(4, 4)
             Dim l = c.AddLayer()
@@ -126,6 +137,23 @@ Public Class CanvasJobTests
             Assert.Equal(0, c.AnimationCurrentFrame)
             c.AnimationPrevFrame()
             Assert.Equal(2, c.AnimationCurrentFrame)
+            ' Playing: the timer steps on after each frame's delay, and pausing stops it.
+            For Each l In c.CurrentDocument.Layers
+                l.AnimationFrameDelay = 20
+            Next
+            c.AnimationRepeat = True
+            Dim frames As Integer = 0
+            AddHandler c.DocumentAnimationFrameChanged, Sub(s, e) frames += 1
+            c.AnimationPlay()
+            Assert.True(c.AnimationPlaying)
+            Dim until = DateTime.Now.AddMilliseconds(400)
+            While DateTime.Now < until
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            End While
+            c.AnimationPause()
+            Assert.False(c.AnimationPlaying)
+            Assert.True(frames > 3, "frames shown: " & frames)
         End Using
     End Sub
 

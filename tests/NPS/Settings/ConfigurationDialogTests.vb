@@ -6,11 +6,18 @@ Imports Zentavia.NPS
 Namespace ShellTests
 ''' <summary>The Tools menu's options dialog, built from out/ConfigurationDialogs/Options.ini.</summary>
 Public Class ConfigurationDialogTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RestoreSettings()
+    End Sub
+
     <Fact>
     Public Sub OptionsDialogIsBuiltFromItsIniAndLoadsEveryPage()
         UseTempSettings()
         LoadConfigurationDialogs()
         Assert.Equal("Options...", ConfigurationDialogs.Single(Function(d) d.InternalName = "Options").Title)
+        Assert.Equal("Component Manager...", ConfigurationDialogs.Single(Function(d) d.InternalName = "Components").Title)
 
         Dim nav = Assert.IsType(Of NPSNavigatorConfigurationDialog)(GetConfigurationDialog("Options"))
         Using nav
