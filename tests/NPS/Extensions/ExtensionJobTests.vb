@@ -45,5 +45,31 @@ Public Class ExtensionJobTests
             Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
         End Using
     End Sub
+    <Fact>
+    Public Sub FilterDialog_ShowsItsParametersAndOKAppliesAsOneUndoStep()
+        Using nps As New RunningNPS()
+            Dim ext As NPSExtension = GetLoadedExtensionByInternalName("FilterSepia")
+            Dim controls As Integer = -1
+            Dim tmr As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
+                                         If TypeOf f Is frmPyriteFilter AndAlso f.Visible Then
+                                             tmr.Stop()
+                                             controls = CType(f, frmPyriteFilter).pnlCustomControls.Controls.Count
+                                             CType(f, frmPyriteFilter).cmdOK.PerformClick()
+                                             Return
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Dim before As Drawing.Color = nps.Pixel(3, 2)
+            Assert.True(nps.Form.ExecExtension(ext.InternalName, False, Nothing, ext.FullPath))
+            tmr.Dispose()
+            Assert.True(controls > 0)
+            Assert.NotEqual(before, nps.Pixel(3, 2))
+            nps.Form.Canvas.Undo()
+            Assert.Equal(before, nps.Pixel(3, 2))
+        End Using
+    End Sub
 End Class
 End Namespace
