@@ -511,7 +511,7 @@ Public Module mdlGraphics
             Dim c As Color
             Dim idx As Integer = s(i + ImgFmt.BLUE)
             If Palette IsNot Nothing AndAlso idx < Palette.Count Then c = Palette(idx) Else c = Color.Black
-            c = Color.FromArgb(If(AllowTransparency, c.A * s(i + ImgFmt.ALPHA) \ 255, 255), c)
+            c = Color.FromArgb(If(AllowTransparency, CInt(c.A) * s(i + ImgFmt.ALPHA) \ 255, 255), c)
             If result.IsPremultiplied Then c = FastBitmap.Premultiply(c)
             d(i + ImgFmt.RED) = c.R
             d(i + ImgFmt.GREEN) = c.G
