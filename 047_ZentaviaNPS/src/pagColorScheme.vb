@@ -83,7 +83,9 @@ Public Class pagColorScheme
                     ' The variant name is the file name without its extension, so "Dark.ini" gives
                     ' "Dark".
                     Dim VariantStr As String = Strings.Left(fil.Name, Len(fil.Name) - Len(fil.Extension))
-                    cboSchemeVariant.Items.Add(VariantStr)
+                    ' "Fire.light.ini" and "Fire.dark.ini" are the light and dark modes of one variant "Fire" (SkinUtils).
+                    VariantStr = System.Text.RegularExpressions.Regex.Replace(VariantStr, "\.(light|dark)$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    If Not cboSchemeVariant.Items.Contains(VariantStr) Then cboSchemeVariant.Items.Add(VariantStr)
                 End If
             Next
         Catch
