@@ -1,4 +1,4 @@
-Imports System.Drawing.Drawing2D
+﻿Imports System.Drawing.Drawing2D
 
 ''' <summary>
 ''' The mouse on the paint area drives the current tool: the DrawingTools objects through
@@ -383,8 +383,9 @@ Partial Public Class NPSCanvas
         If src.Height < DrawingTool.LineWidth Then src.Height = DrawingTool.LineWidth
         DrawingTool.SourceImage = ClipImage(ActiveLayer.ImageData, src)
         ' A tool that works on a tile draws only within it. The clip also keeps libgdiplus from
-        ' clearing the rest of the layer when the tile is drawn back in SourceCopy mode.
-        If ToolGraphics IsNot Nothing Then ToolGraphics.SetClip(src)
+        ' clearing the rest of the layer when the tile is drawn back in SourceCopy mode. A custom
+        ' brush stamps its whole image (of any size) over the layer, so it is not clipped.
+        If ToolGraphics IsNot Nothing AndAlso Not TypeOf DrawingTool Is DrawingTools.CustomBrush Then ToolGraphics.SetClip(src)
     End Sub
 
     Private Sub EndToolGraphics()
