@@ -46,5 +46,18 @@ Public Class ToolMoreTests
         Assert.InRange(r.Top - (30 - r.Bottom), -3, 3)
     End Sub
 
+    <Fact>
+    Public Sub Text_ShadowFallsRightAndBelowGlowSpreadsAround()
+        Dim Bounds = Function(effect As NPSTextEffect) GetContentBounds(RenderText("I", New NPSTextToolArgs With {
+            .Font = New Font(FontFamily.GenericSansSerif, 40), .Color = Color.Red, .SecondaryColor = Color.Yellow, .Bounds = New Size(120, 100),
+            .Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center,
+            .Effect = effect, .Background = NPSTextBackground.Transparent,
+            .RenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit}), Nothing)
+        Dim plain = Bounds(NPSTextEffect.None), shadow = Bounds(NPSTextEffect.Shadow), glow = Bounds(NPSTextEffect.Glow)
+        ' A 40-pt shadow is shifted 4 pixels right and down and blurred by 5.
+        Assert.True(shadow.Right > plain.Right AndAlso shadow.Bottom > plain.Bottom, plain.ToString() & " " & shadow.ToString())
+        Assert.True(glow.Left < plain.Left AndAlso glow.Right > plain.Right AndAlso glow.Top < plain.Top, plain.ToString() & " " & glow.ToString())
+    End Sub
+
 End Class
 End Namespace
