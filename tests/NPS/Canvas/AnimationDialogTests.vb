@@ -7,7 +7,7 @@ Namespace CanvasTests
 Public Class AnimationDialogTests
 
     ''' <summary>Runs a menu action; a timer sets the dialog of type T up and clicks its OK.</summary>
-    Private Shared Sub RunWithDialog(Of T As Form)(nps As ExtensionsTests.RunningNPS, Action As String, SetUp As Action(Of T))
+    Private Shared Sub RunWithDialog(Of T As Form)(nps As ExtensionsTests.RunningNPS, Action As String, SetUp As Action(Of T), Optional Menu As ToolStripMenuItem = Nothing)
         Dim answered As Boolean = False
         Using tmr As New Timer With {.Interval = 50}
             AddHandler tmr.Tick, Sub()
@@ -20,7 +20,7 @@ Public Class AnimationDialogTests
                                      Next
                                  End Sub
             tmr.Start()
-            nps.Form.ExecAction(Action)
+            If Menu Is Nothing Then nps.Form.ExecAction(Action) Else Menu.PerformClick()
         End Using
         Assert.True(answered, Action & " showed no dialog")
     End Sub
@@ -46,6 +46,25 @@ Public Class AnimationDialogTests
             Assert.True(layers.Count >= 5, "layers: " & layers.Count)
             Dim last = layers(layers.Count - 1)
             Assert.Equal(100, last.AnimationFrameDelay)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Sprite_MenuCommandsSplitAndJoinTheSheet()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=4, Height:=4)
+            Dim c = nps.Form.Canvas
+            Dim before = nps.Pixel(3, 1).ToArgb()
+            RunWithDialog(Of frmSpriteToLayer)(nps, "", Sub(f)
+                                                          f.optItemSize.Checked = True
+                                                          f.txtSpriteWidth.Value = 2
+                                                          f.txtSpriteHeight.Value = 2
+                                                      End Sub, nps.Form.mnuImageSpritesheetToLayers)
+            Assert.Equal(4, c.CurrentDocument.Layers.Count)
+            ' Tile 2 (top right) holds the sheet's pixel (3, 1) at (1, 1).
+            Assert.Equal(before, c.CurrentDocument.Layers(1).ImageDataFast.GetPixel(1, 1).ToArgb())
+            RunWithDialog(Of frmSpriteFromLayers)(nps, "", Sub(f) f.txtItemsPerRow.Value = 2, nps.Form.mnuImageLayersToSpritesheet)
+            Assert.Equal(1, c.CurrentDocument.Layers.Count)
+            Assert.Equal(before, nps.Pixel(3, 1).ToArgb())
         End Using
     End Sub
 
