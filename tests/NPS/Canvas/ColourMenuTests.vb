@@ -1,0 +1,67 @@
+Imports System.Windows.Forms
+Imports Xunit
+Imports Zentavia.NPS
+
+Namespace CanvasTests
+''' <summary>The Color menu's image commands in NPS started as a user starts it, their dialogs answered.</summary>
+Public Class ColourMenuTests
+
+    ''' <summary>Clicks a menu item; a timer sets the dialog of type T up and closes it with OK.</summary>
+    Private Shared Sub ClickWithDialog(Of T As Form)(Menu As ToolStripMenuItem, SetUp As Action(Of T))
+        Dim answered As Boolean = False
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f In Application.OpenForms.OfType(Of T)().ToArray()
+                                         If f.Visible AndAlso Not answered Then
+                                             answered = True
+                                             SetUp(f)
+                                             If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Menu.PerformClick()
+        End Using
+        Assert.True(answered, Menu.Text & " showed no dialog")
+    End Sub
+
+    Private Shared Function AllText(c As Control) As String
+        Return c.Text & " " & String.Join(" ", c.Controls.Cast(Of Control)().Select(Function(x) AllText(x)))
+    End Function
+
+    <Fact>
+    Public Sub Colours_CountPickChannelsReduceDepthAndAverage()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=4, Height:=4)
+            Dim c = nps.Form.Canvas
+            ' The start image has 4 x 4 different colours.
+            Dim shown As String = ""
+            ClickWithDialog(Of frmMessageBox)(nps.Form.mnuColorCount, Sub(f) shown = AllText(f))
+            Assert.Contains("Unique colors: 16", shown)
+            ' Pixel (3, 1) is (120, 30, 128); keeping red only leaves (120, 0, 0).
+            ClickWithDialog(Of frmColorPickChannels)(nps.Form.mnuColorPickChannels, Sub(f)
+                                                                                        f.chkGreen.Checked = False
+                                                                                        f.chkBlue.Checked = False
+                                                                                    End Sub)
+            Assert.Equal(Drawing.Color.FromArgb(255, 120, 0, 0).ToArgb(), nps.Pixel(3, 1).ToArgb())
+            ' Reduced to a generated palette of 2 colours.
+            ClickWithDialog(Of frmGeneratePalette)(nps.Form.mnuColorReduceColorDepth, Sub(f)
+                                                                                          f.optGenerate.Checked = True
+                                                                                          f.cboGenerateMethod.SelectedIndex = 0
+                                                                                          f.txtNumColors.Value = 2
+                                                                                          f.chkEditAfterCreating.Checked = False
+                                                                                      End Sub)
+            Dim colours As New HashSet(Of Integer)
+            For y = 0 To 3
+                For x = 0 To 3
+                    colours.Add(nps.Pixel(x, y).ToArgb())
+                Next
+            Next
+            Assert.Equal(2, colours.Count)
+            ' Average colour becomes the foreground colour.
+            nps.Form.mnuColorAverage.PerformClick()
+            Assert.Equal(GetAverageColor(c.GetRenderedDocument()).ToArgb(), c.PaintForegroundColor.ToArgb())
+        End Using
+    End Sub
+
+End Class
+End Namespace
