@@ -31,6 +31,14 @@ Public Class CanvasMoreJobTests
             ' The background colour (red) shows where the layer was clear.
             Assert.Equal(Argb(c.PaintBackgroundColor), Px(c, 0, 0))
             Assert.Equal(Argb(Color.White), Px(c, 1, 0))
+            ' Swap: the mask's black (hidden) becomes clear alpha; the opaque alpha becomes a white mask.
+            Dim m As New Bitmap(2, 1)
+            m.SetPixel(0, 0, Color.Black) : m.SetPixel(1, 0, Color.White)
+            c.SetLayerMask(c.ActiveLayer, m)
+            c.SwapAlphaAndMask()
+            Assert.Equal(0, c.ActiveLayer.ImageDataFast.GetPixel(0, 0).A)
+            Assert.Equal(255, c.ActiveLayer.ImageDataFast.GetPixel(1, 0).A)
+            Assert.Equal(Argb(Color.White), New Bitmap(c.ActiveLayer.Mask.ImageData).GetPixel(0, 0).ToArgb())
         End Using
     End Sub
 
