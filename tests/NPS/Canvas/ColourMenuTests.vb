@@ -3,7 +3,7 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace CanvasTests
-''' <summary>The Color menu's image commands in NPS started as a user starts it, their dialogs answered.</summary>
+''' <summary>The Color menu image commands and the filter tool in NPS started as a user starts it, dialogs answered.</summary>
 Public Class ColourMenuTests
 
     ''' <summary>Clicks a menu item; a timer sets the dialog of type T up and closes it with OK.</summary>
@@ -60,6 +60,24 @@ Public Class ColourMenuTests
             ' Average colour becomes the foreground colour.
             nps.Form.mnuColorAverage.PerformClick()
             Assert.Equal(GetAverageColor(c.GetRenderedDocument()).ToArgb(), c.PaintForegroundColor.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilterTool_ChosenFromItsPanelInvertsWhereDrawn()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=6, Height:=6)
+            Dim c = nps.Form.Canvas
+            nps.Form.tbFilterTool.PerformClick()
+            Dim chooser = nps.Form.pnlToolsFilter.tsSFilterChooser
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Invert Colors").PerformClick()
+            chooser.HideDropDown()
+            Assert.Equal(NPSInternalFilter.Invert, c.CurFilter)
+            c.LineWidth = 1
+            Dim inside = nps.Pixel(3, 3), outside = nps.Pixel(0, 0)
+            Mouse(c, "Down", 3, 3) : Mouse(c, "Up", 3, 3)
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - inside.R, 255 - inside.G, 255 - inside.B).ToArgb(), nps.Pixel(3, 3).ToArgb())
+            Assert.Equal(outside.ToArgb(), nps.Pixel(0, 0).ToArgb())
         End Using
     End Sub
 
