@@ -131,6 +131,9 @@ Public Module mdlCustomBrushes
                 itm.Spacing = 0
                 itm.AllowScaling = False
             End If
+            ' The image the brush stamps: an Obsidian brush without its header rows, a legacy one whole.
+            itm.ImageRaw = If(itm.IsLegacy, brushfile, GetObsidianBrushImage(brushfile, -1))
+            itm.TileHeight = bi.TileHeight
             NPSCustomBrushes.Add(itm)
 
             ''''''''''Generate the thumbnail image

@@ -81,5 +81,39 @@ Public Class ColourMenuTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CustomBrush_FromTheBrushesFolderStampsWhereClicked()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=8, Height:=8)
+            Dim c = nps.Form.Canvas
+            Dim dir = NPSDir("Brushes", False, False)
+            IO.Directory.CreateDirectory(dir)
+            Using b As New Drawing.Bitmap(3, 3)
+                Using g = Drawing.Graphics.FromImage(b)
+                    g.Clear(Drawing.Color.White)
+                End Using
+                b.SetPixel(1, 1, Drawing.Color.Black)
+                b.Save(IO.Path.Combine(dir, "dot.png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            LoadCustomBrushes()
+            nps.Form.tbCustomBrush.PerformClick()
+            Dim chooser = nps.Form.pnlToolsCustomBrush.tsSCustomBrushBrushes
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "dot").PerformClick()
+            chooser.HideDropDown()
+            c.SetPaintColor(Drawing.Color.Blue)
+            Dim before = nps.Pixel(0, 0)
+            Mouse(c, "Down", 4, 4) : Mouse(c, "Up", 4, 4)
+            ' A monochrome (legacy) brush: its black centre takes the foreground colour.
+            Dim blue As Integer = 0
+            For y = 0 To 7
+                For x = 0 To 7
+                    If nps.Pixel(x, y).ToArgb() = Drawing.Color.Blue.ToArgb() Then blue += 1
+                Next
+            Next
+            Assert.Equal(1, blue)
+            Assert.Equal(before.ToArgb(), nps.Pixel(0, 0).ToArgb())
+        End Using
+    End Sub
+
 End Class
 End Namespace
