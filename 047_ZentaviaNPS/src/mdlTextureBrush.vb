@@ -94,6 +94,7 @@ Module mdlTextureBrush
                     Dim bmpThumb As Bitmap
 
                     bmpRaw = mdlFileLoading.LoadFromFile(_Fi.FullName)
+                    NewTex.ImageRaw = bmpRaw
                     NPSTextures.Add(NewTex)
                     bmpThumb = New Bitmap(CInt(32 * mdlPaintForm.PaintFormScaleFactor.Width), CInt(32 * mdlPaintForm.PaintFormScaleFactor.Height))
                     Using g As Graphics = Graphics.FromImage(bmpThumb)

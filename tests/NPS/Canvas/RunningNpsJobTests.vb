@@ -3,8 +3,8 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace CanvasTests
-''' <summary>The Color menu image commands and the filter tool in NPS started as a user starts it, dialogs answered.</summary>
-Public Class ColourMenuTests
+''' <summary>Color menu image commands, the filter tool and the brushes in NPS started as a user starts it, dialogs answered.</summary>
+Public Class RunningNpsJobTests
 
     ''' <summary>Clicks a menu item; a timer sets the dialog of type T up and closes it with OK.</summary>
     Private Shared Sub ClickWithDialog(Of T As Form)(Menu As ToolStripMenuItem, SetUp As Action(Of T))
@@ -111,6 +111,30 @@ Public Class ColourMenuTests
                 Next
             Next
             Assert.Equal(1, blue)
+            Assert.Equal(before.ToArgb(), nps.Pixel(0, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextureBrush_FromTheTexturesFolderPaintsItsPattern()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=8, Height:=8)
+            Dim c = nps.Form.Canvas
+            Dim dir = NPSDir("Textures", False, False)
+            IO.Directory.CreateDirectory(dir)
+            Using b As New Drawing.Bitmap(1, 1)
+                b.SetPixel(0, 0, Drawing.Color.Lime)
+                b.Save(IO.Path.Combine(dir, "grass.png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            LoadTextures()
+            nps.Form.tbTextureBrush.PerformClick()
+            Dim chooser = nps.Form.pnlToolsTextureBrush.tsSTextureBrushTextures
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "grass").PerformClick()
+            chooser.HideDropDown()
+            c.LineWidth = 1
+            Dim before = nps.Pixel(0, 0)
+            Mouse(c, "Down", 4, 4) : Mouse(c, "Up", 4, 4)
+            Assert.Equal(Drawing.Color.Lime.ToArgb(), nps.Pixel(4, 4).ToArgb())
             Assert.Equal(before.ToArgb(), nps.Pixel(0, 0).ToArgb())
         End Using
     End Sub
