@@ -1,0 +1,143 @@
+Imports System.Windows.Forms
+Imports Xunit
+Imports Zentavia.NPS
+
+Namespace CanvasTests
+''' <summary>Color menu image commands, the filter tool and the brushes in NPS started as a user starts it, dialogs answered.</summary>
+Public Class RunningNpsJobTests
+
+    ''' <summary>Clicks a menu item; a timer sets the dialog of type T up and closes it with OK.</summary>
+    Private Shared Sub ClickWithDialog(Of T As Form)(Menu As ToolStripMenuItem, SetUp As Action(Of T))
+        Dim answered As Boolean = False
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f In Application.OpenForms.OfType(Of T)().ToArray()
+                                         If f.Visible AndAlso Not answered Then
+                                             answered = True
+                                             SetUp(f)
+                                             If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Menu.PerformClick()
+        End Using
+        Assert.True(answered, Menu.Text & " showed no dialog")
+    End Sub
+
+    Private Shared Function AllText(c As Control) As String
+        Return c.Text & " " & String.Join(" ", c.Controls.Cast(Of Control)().Select(Function(x) AllText(x)))
+    End Function
+
+    <Fact>
+    Public Sub Colours_CountPickChannelsReduceDepthAndAverage()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=4, Height:=4)
+            Dim c = nps.Form.Canvas
+            ' The start image has 4 x 4 different colours.
+            Dim shown As String = ""
+            ClickWithDialog(Of frmMessageBox)(nps.Form.mnuColorCount, Sub(f) shown = AllText(f))
+            Assert.Contains("Unique colors: 16", shown)
+            ' Pixel (3, 1) is (120, 30, 128); keeping red only leaves (120, 0, 0).
+            ClickWithDialog(Of frmColorPickChannels)(nps.Form.mnuColorPickChannels, Sub(f)
+                                                                                        f.chkGreen.Checked = False
+                                                                                        f.chkBlue.Checked = False
+                                                                                    End Sub)
+            Assert.Equal(Drawing.Color.FromArgb(255, 120, 0, 0).ToArgb(), nps.Pixel(3, 1).ToArgb())
+            ' Reduced to a generated palette of 2 colours.
+            ClickWithDialog(Of frmGeneratePalette)(nps.Form.mnuColorReduceColorDepth, Sub(f)
+                                                                                          f.optGenerate.Checked = True
+                                                                                          f.cboGenerateMethod.SelectedIndex = 0
+                                                                                          f.txtNumColors.Value = 2
+                                                                                          f.chkEditAfterCreating.Checked = False
+                                                                                      End Sub)
+            Dim colours As New HashSet(Of Integer)
+            For y = 0 To 3
+                For x = 0 To 3
+                    colours.Add(nps.Pixel(x, y).ToArgb())
+                Next
+            Next
+            Assert.Equal(2, colours.Count)
+            ' Average colour becomes the foreground colour.
+            nps.Form.mnuColorAverage.PerformClick()
+            Assert.Equal(GetAverageColor(c.GetRenderedDocument()).ToArgb(), c.PaintForegroundColor.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilterTool_ChosenFromItsPanelInvertsWhereDrawn()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=6, Height:=6)
+            Dim c = nps.Form.Canvas
+            nps.Form.tbFilterTool.PerformClick()
+            Dim chooser = nps.Form.pnlToolsFilter.tsSFilterChooser
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Invert Colors").PerformClick()
+            chooser.HideDropDown()
+            Assert.Equal(NPSInternalFilter.Invert, c.CurFilter)
+            c.LineWidth = 1
+            Dim inside = nps.Pixel(3, 3), outside = nps.Pixel(0, 0)
+            Mouse(c, "Down", 3, 3) : Mouse(c, "Up", 3, 3)
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - inside.R, 255 - inside.G, 255 - inside.B).ToArgb(), nps.Pixel(3, 3).ToArgb())
+            Assert.Equal(outside.ToArgb(), nps.Pixel(0, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomBrush_FromTheBrushesFolderStampsWhereClicked()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=8, Height:=8)
+            Dim c = nps.Form.Canvas
+            Dim dir = NPSDir("Brushes", False, False)
+            IO.Directory.CreateDirectory(dir)
+            Using b As New Drawing.Bitmap(3, 3)
+                Using g = Drawing.Graphics.FromImage(b)
+                    g.Clear(Drawing.Color.White)
+                End Using
+                b.SetPixel(1, 1, Drawing.Color.Black)
+                b.Save(IO.Path.Combine(dir, "dot.png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            LoadCustomBrushes()
+            nps.Form.tbCustomBrush.PerformClick()
+            Dim chooser = nps.Form.pnlToolsCustomBrush.tsSCustomBrushBrushes
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "dot").PerformClick()
+            chooser.HideDropDown()
+            c.SetPaintColor(Drawing.Color.Blue)
+            Dim before = nps.Pixel(0, 0)
+            Mouse(c, "Down", 4, 4) : Mouse(c, "Up", 4, 4)
+            ' A monochrome (legacy) brush: its black centre takes the foreground colour.
+            Dim blue As Integer = 0
+            For y = 0 To 7
+                For x = 0 To 7
+                    If nps.Pixel(x, y).ToArgb() = Drawing.Color.Blue.ToArgb() Then blue += 1
+                Next
+            Next
+            Assert.Equal(1, blue)
+            Assert.Equal(before.ToArgb(), nps.Pixel(0, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextureBrush_FromTheTexturesFolderPaintsItsPattern()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=8, Height:=8)
+            Dim c = nps.Form.Canvas
+            Dim dir = NPSDir("Textures", False, False)
+            IO.Directory.CreateDirectory(dir)
+            Using b As New Drawing.Bitmap(1, 1)
+                b.SetPixel(0, 0, Drawing.Color.Lime)
+                b.Save(IO.Path.Combine(dir, "grass.png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            LoadTextures()
+            nps.Form.tbTextureBrush.PerformClick()
+            Dim chooser = nps.Form.pnlToolsTextureBrush.tsSTextureBrushTextures
+            chooser.ShowDropDown()
+            chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "grass").PerformClick()
+            chooser.HideDropDown()
+            c.LineWidth = 1
+            Dim before = nps.Pixel(0, 0)
+            Mouse(c, "Down", 4, 4) : Mouse(c, "Up", 4, 4)
+            Assert.Equal(Drawing.Color.Lime.ToArgb(), nps.Pixel(4, 4).ToArgb())
+            Assert.Equal(before.ToArgb(), nps.Pixel(0, 0).ToArgb())
+        End Using
+    End Sub
+
+End Class
+End Namespace
