@@ -139,5 +139,51 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Text_RightAlignedWithShadowFromTheFormatMenu()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=120, Height:=60)
+            Dim c = nps.Form.Canvas
+            c.ClearImage()
+            Dim back = nps.Pixel(0, 0).ToArgb()
+            c.SetPaintColor(Drawing.Color.Red)
+            nps.Form.tbText.PerformClick()
+            nps.Form.mnuTextAlignRight.PerformClick()
+            nps.Form.mnuFormatTextEffect.ShowDropDown()
+            nps.Form.mnuFormatTextEffect.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Shadow").PerformClick()
+            nps.Form.mnuFormatTextEffect.HideDropDown()
+            Assert.Equal(NPSTextEffect.Shadow, c.TextEffect)
+            ' Drawing the box opens the text editor; it is answered with "I".
+            Dim answered As Boolean = False
+            Using tmr As New Timer With {.Interval = 50}
+                AddHandler tmr.Tick, Sub()
+                                         For Each f In Application.OpenForms.OfType(Of frmTextTool)().ToArray()
+                                             If f.Visible AndAlso Not answered Then
+                                                 answered = True
+                                                 f.txtText.Text = "I"
+                                                 f.cmdOK.PerformClick()
+                                             End If
+                                         Next
+                                     End Sub
+                tmr.Start()
+                Drag(c, 0, 0, 119, 59)
+            End Using
+            Assert.True(answered)
+            c.PlaceText()
+            Dim minX As Integer = 120, red As Integer = 0, shadow As Integer = 0
+            For y = 0 To 59
+                For x = 0 To 119
+                    Dim p = nps.Pixel(x, y)
+                    If p.ToArgb() = back Then Continue For
+                    minX = Math.Min(minX, x)
+                    If p.R > 200 AndAlso p.G < 50 Then red += 1
+                    If p.R < 50 AndAlso p.G < 50 AndAlso p.B < 50 Then shadow += 1
+                Next
+            Next
+            ' Right-aligned: nothing in the left half (the layer was cleared). The text is red; its shadow is black.
+            Assert.True(minX > 60, "leftmost text pixel: " & minX)
+            Assert.True(red > 0 AndAlso shadow > 0, "red: " & red & ", shadow: " & shadow)
+        End Using
+    End Sub
+
 End Class
 End Namespace
