@@ -3,25 +3,8 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace CanvasTests
-''' <summary>Sprite sheets, image colour commands and brush options, through the canvas's own code.</summary>
+''' <summary>Image colour commands through the canvas's own code.</summary>
 Public Class CanvasMoreJobTests
-
-    <Fact>
-    Public Sub Sprite_SheetToLayersAndBack()
-        Using c = NewCanvas(4, 2)
-            Paint(c, New Rectangle(0, 0, 2, 2), Color.Red)
-            Paint(c, New Rectangle(2, 0, 2, 2), Color.Blue)
-            c.SpritesheetToLayers(New Size(2, 2))
-            Assert.Equal(2, c.CurrentDocument.Layers.Count)
-            Assert.Equal(Argb(Color.Red), c.CurrentDocument.Layers(0).ImageDataFast.GetPixel(1, 1).ToArgb())
-            Assert.Equal(Argb(Color.Blue), c.CurrentDocument.Layers(1).ImageDataFast.GetPixel(1, 1).ToArgb())
-            c.LayersToSpritesheet(2)
-            Assert.Equal(1, c.CurrentDocument.Layers.Count)
-            Assert.Equal(New Size(4, 2), c.CurrentDocument.Size)
-            Assert.Equal(Argb(Color.Red), Px(c, 0, 1))
-            Assert.Equal(Argb(Color.Blue), Px(c, 3, 1))
-        End Using
-    End Sub
 
     <Fact>
     Public Sub Colours_MakeOpaqueAndSwapAlphaWithMask()

@@ -185,5 +185,29 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Rectangle_CustomHatchAndTwoColoursFromTheFormatMenu()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=24, Height:=24)
+            Dim c = nps.Form.Canvas
+            c.SetPaintColor(Drawing.Color.Black)
+            c.SetPaintColor(Drawing.Color.Red, True)
+            If Not nps.Form.mnuFormat2ColorBorderFill.Checked Then nps.Form.mnuFormat2ColorBorderFill.PerformClick()
+            If nps.Form.mnuFormatSmoothLines.Checked Then nps.Form.mnuFormatSmoothLines.PerformClick()
+            Dim custom = nps.Form.mnuFormatFillStyle.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Custom...")
+            ' Item 0 is Solid, so Vertical (1) is item 2.
+            ClickWithDialog(Of frmHatchStyle)(custom, Sub(f) f.cboHatchingStyle.SelectedIndex = Drawing.Drawing2D.HatchStyle.Vertical + 1)
+            Assert.Equal(Drawing.Drawing2D.HatchStyle.Vertical, c.PaintHatchStyle)
+            c.FillStyle = NPSFillStyle.FillOnly
+            nps.Form.tbBasicRectangle.PerformClick()
+            Drag(c, 2, 2, 22, 22)
+            ' Vertical lines in the fill colour (red) on the line colour (black).
+            Dim seen As New HashSet(Of Integer)
+            For x = 4 To 20
+                seen.Add(nps.Pixel(x, 12).ToArgb())
+            Next
+            Assert.Equal({Drawing.Color.Black.ToArgb(), Drawing.Color.Red.ToArgb()}.OrderBy(Function(v) v), seen.OrderBy(Function(v) v))
+        End Using
+    End Sub
+
 End Class
 End Namespace
