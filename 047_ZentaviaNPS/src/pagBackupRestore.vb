@@ -82,7 +82,7 @@ Public Class pagBackupRestore
     Public Sub UiReset()
 
 
-        If MsgBoxEx("", "WARNING! You are about to reset NPS setting to defaults. You will be required to restart NPS IMMEDIATELY after doing so.", "This will clear out any user settings but will preserve saved data and any components you have added." & vbCrLf & vbCrLf & "If you have any documents open, please cancel this operation, save the documents, and try again.", "NPS Reset", NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Index2, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Reset and Restart", "", "", "", "", Nothing) = Windows.Forms.DialogResult.OK Then
+        If MsgBoxEx("", "WARNING! You are about to reset NPS setting to defaults. You will be required to restart NPS IMMEDIATELY after doing so.", "This will clear out any user settings but will preserve saved data and any components you have added." & vbCrLf & vbCrLf & "If you have any documents open, please cancel this operation, save the documents, and try again.", "NPS Reset", NPSDialogButtonFlags.OKCancel, NPSDialogButtonFlags.Index2, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Reset and Restart", "", "", "", "", Nothing) = Windows.Forms.DialogResult.OK Then
             ' The restart runs only if ResetNPS succeeds; on an exception the error is shown and
             ' the program keeps running.
             Try
