@@ -26,7 +26,7 @@ Module mdlMain
                 Case "", "/pid" 'Ignore empty parameters; "/pid:" is read by InstallUpdates
                 Case "/restart" 'Restarts NPS after a provided delay (Utility 2)
                     Dim frm As New frmRestart
-                    Dim npsPath As String = My.Application.Info.DirectoryPath & "\NPS.exe"
+                    Dim npsPath As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "NPS.exe")
                     ' A leading "p" means the rest is a process id; otherwise the whole value is a
                     ' delay. A bare "/restart" (NPS's updater) keeps the default delay and restarts the NPS path that follows it.
                     If param_value = "" Then
