@@ -11,16 +11,17 @@ Public Module mdlGraphics
     Public Enum NPSCompositingMode
         Blend = 0
         Overwrite = 1
-        Copy = 2
+        Copy = 1 ' pagDrawing pairs Copy with the Overwrite button: one mode under two names
     End Enum
 
     Public Enum NPSTransparencyEditingMode
         Alpha = 0
         Keyed = 1
         Opaque = 2
-        DisplayWhite = 3
-        Transparent = 4
-        Visible = 5
+        ' Further names the canvas code uses for the opaque mode (new and cleared areas show white).
+        DisplayWhite = 2
+        Transparent = 2
+        Visible = 2
     End Enum
 
     Public Enum NPSTransparencyBackgroundMode
