@@ -1,6 +1,0 @@
-''' <summary>
-''' Has no members, so it carries no state or behaviour of its own.
-''' </summary>
-Public Class ColorResolver
-
-End Class
