@@ -22,22 +22,6 @@ Public Class ColorDialogTests
         Next
     End Sub
 
-    ''' <summary>Runs act on the first shown form that matches, once ready says it has loaded.</summary>
-    Private Sub OnForm(Of T As Form)(ready As Func(Of T, Boolean), act As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible AndAlso ready(CType(f, T)) Then
-                                         tmr.Stop()
-                                         act(CType(f, T))
-                                         Return
-                                     End If
-                                 Next
-                             End Sub
-        Timers.Add(tmr)
-        tmr.Start()
-    End Sub
-
     Private Shared Function Call_(f As frmColor, name As String, ParamArray args() As Object) As Object
         Return GetType(frmColor).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
     End Function
@@ -54,7 +38,7 @@ Public Class ColorDialogTests
     <Fact>
     Public Sub NpsDialog_EveryPageKeepsTheColour_OkAndCancel()
         Dim pages As New List(Of String)
-        OnForm(Of frmColor)(AddressOf Loaded,
+        OnForm(Of frmColor)(Timers, AddressOf Loaded,
             Sub(f)
                 ' Each selector page shows the dialog's colour and gives it back (gradients to the pixel).
                 For Each id In mdlColorPicker.GetAllColorSelectors(True).Keys
@@ -71,16 +55,16 @@ Public Class ColorDialogTests
         Assert.Equal(mdlColorPicker.GetAllColorSelectors(True).Keys, pages)
 
         ' Cancel gives the colour back unchanged, or DialogCanceledException when asked for.
-        OnForm(Of frmColor)(AddressOf Loaded, Sub(f)
+        OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
                                                   f.CurColor = Color.Blue
                                                   f.cmdCancel2.PerformClick()
                                               End Sub)
         Assert.Equal(Start, mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS))
-        OnForm(Of frmColor)(AddressOf Loaded, Sub(f) f.cmdCancel2.PerformClick())
+        OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f) f.cmdCancel2.PerformClick())
         Assert.Throws(Of DialogCanceledException)(Function() mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS, True, mdlColor.NPSColorMode.TrueColor, Nothing, True))
 
         ' The text form (template and script colours) gives the colour as the copy text.
-        OnForm(Of frmColor)(AddressOf Loaded, Sub(f)
+        OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
                                                   f.CurColor = Color.FromArgb(255, 0, 128, 0)
                                                   Call_(f, "UpdateColorDisplay")
                                                   f.cmdOK2.PerformClick()
@@ -92,7 +76,7 @@ Public Class ColorDialogTests
     <Fact>
     Public Sub ColourModeAndTransparency()
         Dim results As New List(Of String)
-        OnForm(Of frmColor)(AddressOf Loaded,
+        OnForm(Of frmColor)(Timers, AddressOf Loaded,
             Sub(f)
                 f.mnuColorWebSafe.PerformClick()
                 results.Add(f.CurColorA)
@@ -116,12 +100,12 @@ Public Class ColorDialogTests
     <Fact>
     Public Sub SystemDialogAndQuickEvaluator()
         ' The system dialog keeps the colour's alpha (it has none of its own).
-        OnForm(Of Form)(Function(f) Not TypeOf f Is frmColor, Sub(f) f.DialogResult = DialogResult.OK)
+        OnForm(Of Form)(Timers, Function(f) Not TypeOf f Is frmColor, Sub(f) f.DialogResult = DialogResult.OK)
         Dim sys As Color = mdlColorPicker.ShowColorDialog(Color.FromArgb(128, 200, 100, 50), Nothing, mdlColorPicker.NPSColorDialogType.System)
         Assert.Equal(Color.FromArgb(128, 200, 100, 50).ToArgb, sys.ToArgb)
 
         Dim shown As String = Nothing
-        OnForm(Of frmInputBox)(Function(f) True, Sub(f)
+        OnForm(Of frmInputBox)(Timers, Function(f) True, Sub(f)
                                                     shown = f.txtInput.Text
                                                     f.txtInput.Text = "hsl(120,100%,25%)"
                                                     f.DialogResult = DialogResult.OK

@@ -20,21 +20,6 @@ Public Class IndexedPaletteTests
         Next
     End Sub
 
-    Private Sub OnForm(Of T As Form)(act As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible Then
-                                         tmr.Stop()
-                                         act(CType(f, T))
-                                         Return
-                                     End If
-                                 Next
-                             End Sub
-        Timers.Add(tmr)
-        tmr.Start()
-    End Sub
-
     Private Shared Function FourColourImage() As FastBitmap
         Dim bmp As New Bitmap(4, 4, Imaging.PixelFormat.Format32bppArgb)
         For i = 0 To 15
@@ -45,7 +30,7 @@ Public Class IndexedPaletteTests
 
     <Fact>
     Public Sub GeneratePaletteFromImageOrFixed()
-        OnForm(Of frmGeneratePalette)(Sub(f)
+        OnForm(Of frmGeneratePalette)(Timers, Sub(f)
                                           f.optGenerate.Checked = True
                                           f.cboGenerateMethod.SelectedIndex = 0 ' median cut
                                           f.txtNumColors.Value = 8
@@ -57,7 +42,7 @@ Public Class IndexedPaletteTests
         Assert.Equal({Color.Red, Color.Lime, Color.Blue, Color.White, Color.Transparent}.Select(Function(c) c.ToArgb).OrderBy(Function(v) v),
                      pal.Select(Function(c) c.ToArgb).OrderBy(Function(v) v))
 
-        OnForm(Of frmGeneratePalette)(Sub(f)
+        OnForm(Of frmGeneratePalette)(Timers, Sub(f)
                                           f.optFixed.Checked = True
                                           f.cboFixedPalette.SelectedIndex = 1 ' VGA
                                           f.chkEditAfterCreating.Checked = False
@@ -70,7 +55,7 @@ Public Class IndexedPaletteTests
     <Fact>
     Public Sub EditorSortsRemovesDuplicatesAndKeepsOnOK()
         Dim ed As New frmIndexedPaletteEditor With {.Palette = New List(Of Color) From {Color.White, Color.Red, Color.Black, Color.Red}}
-        OnForm(Of frmIndexedPaletteEditor)(Sub(f)
+        OnForm(Of frmIndexedPaletteEditor)(Timers, Sub(f)
                                                 f.mnuSortBrightness.PerformClick()
                                                 f.chkReIndex.Checked = True
                                                 f.mnuDeduplicate.PerformClick()
@@ -82,11 +67,11 @@ Public Class IndexedPaletteTests
 
     <Fact>
     Public Sub NewSwatchTakesAColourFromTheQuickEvaluator()
-        OnForm(Of frmInputBox)(Sub(f)
+        OnForm(Of frmInputBox)(Timers, Sub(f)
                                    f.txtInput.Text = "lime"
                                    f.DialogResult = DialogResult.OK
                                End Sub)
-        OnForm(Of frmPaletteNewSwatch)(Sub(f)
+        OnForm(Of frmPaletteNewSwatch)(Timers, Sub(f)
                                            f.mnuCColorPickerQuickEval.PerformClick()
                                            f.txtColorName.Text = "Leaf"
                                            f.cmdOK.PerformClick()

@@ -17,21 +17,6 @@ Public Class PaletteManagerTests
         Next
     End Sub
 
-    Private Sub OnForm(Of T As Form)(act As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible Then
-                                         tmr.Stop()
-                                         act(CType(f, T))
-                                         Return
-                                     End If
-                                 Next
-                             End Sub
-        Timers.Add(tmr)
-        tmr.Start()
-    End Sub
-
     <Fact>
     Public Sub ImportCopyConvert()
         Dim dir As String = NPSTestSettings.UseTempSettings()
@@ -49,14 +34,14 @@ Public Class PaletteManagerTests
             item.Selected = True
             Assert.Equal("2 colors in palette", pag.lblPaletteDetails.Text)
 
-            OnForm(Of frmInputBox)(Sub(f)
+            OnForm(Of frmInputBox)(Timers, Sub(f)
                                        f.txtInput.Text = "Warm copy"
                                        f.DialogResult = DialogResult.OK
                                    End Sub)
             pag.cmdPaletteCopy.PerformClick()
             Assert.True(File.Exists(colors & "Warm copy.npl"))
 
-            OnForm(Of frmPaletteAdvanced)(Sub(f) f.AcceptButton.PerformClick())
+            OnForm(Of frmPaletteAdvanced)(Timers, Sub(f) f.AcceptButton.PerformClick())
             pag.cmdPaletteAdvanced.PerformClick()
             Assert.Equal("[NPS Palette]", File.ReadAllLines(colors & "Warm.npl")(0))
             Assert.Equal({Color.FromArgb(0, 255, 0).ToArgb, Color.FromArgb(255, 128, 0).ToArgb}, mdlPaletteLoader.LoadResolvedColorsFromFile(colors & "Warm.npl").Select(Function(c) c.ToArgb))

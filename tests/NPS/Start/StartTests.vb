@@ -52,26 +52,8 @@ Public Class StartTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Acts on a form of type T as soon as it is shown (the start's dialogs are modal).
-    ''' </summary>
-    Private Sub OnForm(Of T As Form)(act As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible Then
-                                         tmr.Stop()
-                                         act(CType(f, T))
-                                         Return
-                                     End If
-                                 Next
-                             End Sub
-        Timers.Add(tmr)
-        tmr.Start()
-    End Sub
-
     Private Sub AcceptEULA()
-        OnForm(Of frmEULA)(Sub(f)
+        OnForm(Of frmEULA)(Timers, Sub(f)
                                f.chkAccept.Checked = True
                                f.cmdContinue.PerformClick()
                            End Sub)
@@ -138,7 +120,7 @@ Public Class StartTests
     Public Sub AFeatureSwitchOpensItsWindowAndTheProgramEndsWhenItCloses()
         AcceptEULA()
         Dim shown As Boolean = False
-        OnForm(Of frmAbout2)(Sub(f)
+        OnForm(Of frmAbout2)(Timers, Sub(f)
                                  shown = True
                                  f.Close()
                              End Sub)
@@ -153,9 +135,9 @@ Public Class StartTests
     Public Sub TheCrashDialogReturnsTheChosenAction()
         mdlStartup.LoadPaths()
         mdlAppCore.ExceptionArgs = New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("test crash"))
-        OnForm(Of frmCrash2)(Sub(f) f.cmdClose.PerformClick())
+        OnForm(Of frmCrash2)(Timers, Sub(f) f.cmdClose.PerformClick())
         Assert.Equal(mdlAppCore.CrashDialogInput.cdClose, mdlAppCore.ShowCrashDialog())
-        OnForm(Of frmCrash2)(Sub(f) f.cmdDontSend.PerformClick())
+        OnForm(Of frmCrash2)(Timers, Sub(f) f.cmdDontSend.PerformClick())
         Assert.Equal(mdlAppCore.CrashDialogInput.cdIgnore, mdlAppCore.ShowCrashDialog())
     End Sub
 
@@ -176,7 +158,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub RefusingTheEULAEndsTheProgram()
-        OnForm(Of frmEULA)(Sub(f) f.cmdClose.PerformClick())
+        OnForm(Of frmEULA)(Timers, Sub(f) f.cmdClose.PerformClick())
         mdlStartup.SecondMain(Args())
 
         Assert.Empty(mdlStartup.NPSInstances)
@@ -189,7 +171,7 @@ Public Class StartTests
     Public Sub ABadInstallOffersToCloseOrToRunAnyway()
         File.Delete(Path.Combine(DataDir, "NPSConfig.exe"))
         Dim message As String = ""
-        OnForm(Of frmBadInstall)(Sub(f)
+        OnForm(Of frmBadInstall)(Timers, Sub(f)
                                      message = f.ErrorMessage
                                      f.optClose.Checked = True
                                      f.cmdContinue.PerformClick()
@@ -199,7 +181,7 @@ Public Class StartTests
         Assert.Empty(mdlStartup.NPSInstances)
         Assert.True(mdlStartup.NPSExitRequested)
 
-        OnForm(Of frmBadInstall)(Sub(f)
+        OnForm(Of frmBadInstall)(Timers, Sub(f)
                                      f.optContinue.Checked = True
                                      f.cmdContinue.PerformClick()
                                  End Sub)
