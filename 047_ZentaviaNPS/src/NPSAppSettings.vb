@@ -83,6 +83,8 @@ Public Class NPSAppSettings
     End Sub
 
     Public Sub WriteSetting(Setting As AppSettingsObject)
+        ' The configuration editor queues "!REMOVE!" for a setting it deletes.
+        If Setting.Value = "!REMOVE!" Then ClearSetting(Setting.FullKey) : Return
         WriteSetting(Setting.Section, Setting.Key, Setting.Value)
     End Sub
 #End Region

@@ -36,7 +36,7 @@ Public Class frmConfigurationEditorNewSetting
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
-
+        Me.setting.Value = Me.txtValue.Text
     End Sub
 
     Private Sub pnlDialogBody_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles pnlDialogBody.Paint

@@ -25,7 +25,7 @@ Public Class pagBrowser : Inherits DialogPage : Implements IConfigurationEditor
     ''' queued and only a user click queues it.
     ''' </summary>
     Private Sub chkSaveBrowserWindowSettings_CheckedChanged(sender As Object, e As EventArgs) Handles chkSaveBrowserWindowSettings.Click
-        SettingsQueue.Add("Browser", "SaveBrowserWindowSettings", CStr(chkSaveBrowserWindowSettings.Checked), "NPS")
+        SettingsQueue.Add("General", "SaveBrowserWindowSettings", CStr(chkSaveBrowserWindowSettings.Checked), "NPS")
     End Sub
 
     Private Sub txtBrowserHomePage_TextChanged(sender As Object, e As EventArgs) Handles txtBrowserHomePage.TextChanged

@@ -75,6 +75,14 @@ Public Class pagConfigurationEditor
         CurrentItem.Remove()
     End Sub
 
+    Private Sub cmdConfigurationEditorReset_Click(sender As Object, e As EventArgs) Handles cmdConfigurationEditorReset.Click
+        ' The stored value is removed, so the program reads its own default again.
+        Dim CurrentItem As ListViewItem = lvwConfigurationEditor.SelectedItems.Item(0)
+        AddToQueue(CurrentItem.Text, "!REMOVE!")
+        CurrentItem.SubItems(1).Text = ""
+        CurrentItem.Font = New Font(CurrentItem.Font, FontStyle.Bold)
+    End Sub
+
     Private Sub cmdConfigurationEditorNew_Click(sender As Object, e As EventArgs) Handles cmdConfigurationEditorNew.Click
         Dim frmNewSetting As New frmConfigurationEditorNewSetting
         Dim result As DialogResult = frmNewSetting.ShowDialog()
