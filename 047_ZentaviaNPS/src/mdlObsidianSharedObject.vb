@@ -53,9 +53,11 @@ Module mdlObsidianSharedObject
                 SetDropdownSkin(CType(SourceMenu.DropDownItems(0), ToolStripMenuItem))
             End If
 
-            DestinationMenu.DropDownItems.Add(SourceMenu.DropDownItems(0))
-
+            ' Under Mono an item taken out of its old menu after the move loses its new owner and
+            ' shows blank, so it is taken out first.
+            Dim Moved As ToolStripItem = SourceMenu.DropDownItems(0)
             If IsMono() Then SourceMenu.DropDownItems.RemoveAt(0)
+            DestinationMenu.DropDownItems.Add(Moved)
 
             ' The last destination item is the one just moved.
             If PreserveFonts Then DestinationMenu.DropDownItems(DestinationMenu.DropDownItems.Count - 1).Font = SourceMenu.Font
@@ -78,8 +80,9 @@ Module mdlObsidianSharedObject
         ' Every remaining item goes to SourceMenu, including any left in the destination by a
         ' NoClear load.
         Do While DestinationMenu.DropDownItems.Count > 0
-            SourceMenu.DropDownItems.Add(DestinationMenu.DropDownItems(0))
+            Dim Moved As ToolStripItem = DestinationMenu.DropDownItems(0)
             If IsMono() Then DestinationMenu.DropDownItems.RemoveAt(0)
+            SourceMenu.DropDownItems.Add(Moved)
         Loop
     End Sub
 

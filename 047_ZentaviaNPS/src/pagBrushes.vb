@@ -36,6 +36,7 @@ Public Class pagBrushes
     End Sub
     Private Sub LoadBrushes()
         lvwBrushes.Items.Clear()
+        cboBrushFolder.Items.Clear()
         LoadBrushes("")
     End Sub
 
@@ -185,7 +186,7 @@ Public Class pagBrushes
         Dim brushPath As String = GetPathFromItem(lvwBrushes.SelectedItems(0))
         sfd.FileName = Path.GetFileName(brushPath)
         If sfd.ShowDialog() = DialogResult.OK Then
-            My.Computer.FileSystem.CopyFile(GetUserFilePath(Path.Combine("Brushes", Path.GetDirectoryName(brushPath)), Path.GetFileName(brushPath), True, False, False), sfd.FileName)
+            My.Computer.FileSystem.CopyFile(GetUserFilePath("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True, False, False), sfd.FileName)
         End If
     End Sub
 
@@ -263,7 +264,7 @@ Public Class pagBrushes
         If BrushLoading Or lvwBrushes.SelectedItems.Count <= 0 Then Return
         Try
             Dim brushPath As String = GetPathFromItem(lvwBrushes.SelectedItems(0))
-            Dim diskPath As String = GetUserFilePath(Path.Combine("Brushes", Path.GetDirectoryName(brushPath)), Path.GetFileName(brushPath), True, False, False)
+            Dim diskPath As String = GetUserFilePath("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True, False, False)
             Dim destPath As String = GetUserFilePath(Path.Combine("Brushes", cboBrushFolder.Text), Path.GetFileName(brushPath), False, False, False)
 
             If File.Exists(destPath) Then
@@ -280,7 +281,7 @@ Public Class pagBrushes
             ' The copy is made before the delete, so the source is only removed once the copy has
             ' succeeded. An exception skips to ShowError and leaves the source in place.
             My.Computer.FileSystem.CopyFile(diskPath, destPath)
-            DeleteUserFile(Path.Combine("Brushes", Path.GetDirectoryName(brushPath)), Path.GetFileName(brushPath), True)
+            DeleteUserFile("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True)
             MarkBrushesModified()
 
             lvwBrushes.SelectedItems(0).SubItems(1).Text = cboBrushFolder.Text
