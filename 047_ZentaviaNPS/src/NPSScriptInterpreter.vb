@@ -143,7 +143,9 @@ Public Class NPSScriptInterpreter
                             For Each cmd In LoopCommands
                                 DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
                                 ' A 0 from any body line ends the whole script, not just the loop.
-                                If ExecAction(cmd) = 0 Then
+                                ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                If ExecAction(cmd) = 0 OrElse AbortScript Then
+                                    LoopState = ""
                                     Return 0
                                 End If
                             Next
@@ -166,7 +168,9 @@ Public Class NPSScriptInterpreter
                             PaintForm.Canvas.SetActiveLayer(LayerIndex, False)
                             For Each cmd In LoopCommands
                                 DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
-                                If ExecAction(cmd) = 0 Then
+                                ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                If ExecAction(cmd) = 0 OrElse AbortScript Then
+                                    LoopState = ""
                                     Return 0
                                 End If
                             Next

@@ -266,6 +266,7 @@ Err_Proc:
                 End If
             End If
         Else
+            If Create Then Directory.CreateDirectory(PrimaryPath & Subdir)
             GetUserFilePath = PrimaryPath & Subdir & FileName
         End If
     End Function
