@@ -53,9 +53,11 @@ Module mdlObsidianSharedObject
                 SetDropdownSkin(CType(SourceMenu.DropDownItems(0), ToolStripMenuItem))
             End If
 
-            DestinationMenu.DropDownItems.Add(SourceMenu.DropDownItems(0))
-
+            ' On Mono an item leaves its old menu only through RemoveAt, which also clears its owner,
+            ' so it is taken out before it is added (else it shows blank in the destination).
+            Dim MovedItem As ToolStripItem = SourceMenu.DropDownItems(0)
             If IsMono() Then SourceMenu.DropDownItems.RemoveAt(0)
+            DestinationMenu.DropDownItems.Add(MovedItem)
 
             ' The last destination item is the one just moved.
             If PreserveFonts Then DestinationMenu.DropDownItems(DestinationMenu.DropDownItems.Count - 1).Font = SourceMenu.Font
