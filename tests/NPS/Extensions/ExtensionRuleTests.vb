@@ -31,5 +31,24 @@ Public Class ExtensionRuleTests
         Assert.Equal("Filter\Test", byName("Fine").Menu.Parent)
         NPSExtensions.Clear()
     End Sub
+
+    <Fact>
+    Public Sub Script_StopEndsARepeatLoopAndTheNextLoopRuns()
+        Dim script As New NPSScriptInterpreter(Nothing)
+        Dim runs As Integer = 0
+        AddHandler script.MethodInvoked, Sub(s, e)
+                                             runs += 1
+                                             If runs = 1 Then script.AbortScript = True
+                                         End Sub
+        For Each line In {"repeat 5", "tick", "endrepeat"}
+            script.ExecAction(line)
+        Next
+        Assert.Equal(1, runs)
+        script.AbortScript = False
+        For Each line In {"repeat 2", "tick", "endrepeat"}
+            script.ExecAction(line)
+        Next
+        Assert.Equal(3, runs)
+    End Sub
 End Class
 End Namespace
