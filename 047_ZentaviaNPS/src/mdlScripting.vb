@@ -869,7 +869,7 @@ Private Function TextToScriptableType(Text As String, TypeName As String) As Obj
         End Select
     ElseIf TypeName = GetType(NPSDrawingTool).ToString Then
         ' Each tool accepts its bare name and the same name with a "tb" prefix. "bucketfill",
-        ' "tbbucketfill" and "rectangle" are extra aliases. The writer emits only the bare
+        ' "tbbucketfill", "rectangle" and "tbrectangle" (the options page's Rectangle) are extra aliases. The writer emits only the bare
         ' name. There is no empty-text default, so "" throws.
         Select Case Text.ToLower
             Case "pointer", "tbpointer"
@@ -904,7 +904,7 @@ Private Function TextToScriptableType(Text As String, TypeName As String) As Obj
                 Return NPSDrawingTool.Line
             Case "warp", "tbwarp"
                 Return NPSDrawingTool.Warp
-            Case "basicrectangle", "tbbasicrectangle", "rectangle"
+            Case "basicrectangle", "tbbasicrectangle", "rectangle", "tbrectangle"
                 Return NPSDrawingTool.BasicRectangle
             Case "roundedrectangle", "tbroundedrectangle"
                 Return NPSDrawingTool.RoundedRectangle

@@ -270,8 +270,10 @@ Module mdlStartup
             Case "/about"
                 ShowAboutBox(Nothing, True)
             Case "/options", "/config"
+                If Not StartupArgs.SafeMode AndAlso NPSExtensions.Count = 0 Then LoadExtensions()
                 ShowConfigurationDialog("Options", "pagOptions", "Options")
             Case "/components"
+                If Not StartupArgs.SafeMode AndAlso NPSExtensions.Count = 0 Then LoadExtensions()
                 ShowConfigurationDialog("Components", "pagGeneralExtensions", "Component Manager")
             Case "/color"
                 Try

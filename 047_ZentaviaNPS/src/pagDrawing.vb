@@ -24,10 +24,10 @@ Public Class pagDrawing
         If True Then
             Dim transparencyEditingMode As NPSTransparencyEditingMode = NPSTransparencyEditingMode.Alpha
 
-            ' The buttons are passed in the same order as the 0, 1 and 2 values their handlers
-            ' save.
-            IntToBools(NPSSettings.ReadSetting(Of NPSTransparencyEditingMode)("Drawing.TransparencyEditingMode", transparencyEditingMode), optDrawingTransparencyEditingModeOpaque.Checked, optDrawingTransparencyEditingModeKeyed.Checked,
-                       optDrawingTransparencyEditingModeAlpha.Checked, False, False, False, False, False, False, False)
+            ' Each button is paired with its mode (the enum's values are not the 0, 1 and 2 the
+            ' handlers save).
+            ValToBools(NPSSettings.ReadSetting(Of NPSTransparencyEditingMode)("Drawing.TransparencyEditingMode", transparencyEditingMode), NPSTransparencyEditingMode.Opaque, optDrawingTransparencyEditingModeOpaque.Checked, NPSTransparencyEditingMode.Keyed, optDrawingTransparencyEditingModeKeyed.Checked,
+                       NPSTransparencyEditingMode.Alpha, optDrawingTransparencyEditingModeAlpha.Checked, Nothing, False, Nothing, False, Nothing, False, Nothing, False, Nothing, False, Nothing, False, Nothing, False)
         End If
 
         Dim selectionCompositingMode As NPSCompositingMode = NPSCompositingMode.Blend
@@ -65,20 +65,20 @@ Public Class pagDrawing
     End Sub
 
     Private Sub optDrawingTransparencyEditingModeOpaque_CheckedChanged(sender As Object, e As EventArgs) Handles optDrawingTransparencyEditingModeOpaque.CheckedChanged
-        SettingsQueue.Add("Drawing", "TransparencyMode", 0, "NPS")
+        SettingsQueue.Add("Drawing", "TransparencyEditingMode", 0, "NPS")
     End Sub
     Private Sub optDrawingTransparencyEditingModeKeyed_CheckedChanged(sender As Object, e As EventArgs) Handles optDrawingTransparencyEditingModeKeyed.CheckedChanged
-        SettingsQueue.Add("Drawing", "TransparencyMode", 1, "NPS")
+        SettingsQueue.Add("Drawing", "TransparencyEditingMode", 1, "NPS")
     End Sub
     Private Sub optDrawingTransparencyEditingModeAlpha_CheckedChanged(sender As Object, e As EventArgs) Handles optDrawingTransparencyEditingModeAlpha.CheckedChanged
-        SettingsQueue.Add("Drawing", "TransparencyMode", 2, "NPS")
+        SettingsQueue.Add("Drawing", "TransparencyEditingMode", 2, "NPS")
     End Sub
 
     Private Sub optDrawingTransparencySelectionReplace_CheckedChanged(sender As Object, e As EventArgs) Handles optDrawingTransparencySelectionReplace.CheckedChanged
-        SettingsQueue.Add("Drawing", "TransparencySelectionMode", 0, "NPS")
+        SettingsQueue.Add("Drawing", "SelectionCompositingMode", "Overwrite", "NPS")
     End Sub
     Private Sub optDrawingTransparencySelectionOverlay_CheckedChanged(sender As Object, e As EventArgs) Handles optDrawingTransparencySelectionOverlay.CheckedChanged
-        SettingsQueue.Add("Drawing", "TransparencySelectionMode", 1, "NPS")
+        SettingsQueue.Add("Drawing", "SelectionCompositingMode", "Blend", "NPS")
     End Sub
 
     Private Sub chkDrawingPasteWarning_CheckedChanged(sender As Object, e As EventArgs) Handles chkDrawingPasteWarning.CheckedChanged
