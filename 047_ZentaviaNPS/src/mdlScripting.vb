@@ -869,8 +869,9 @@ Private Function TextToScriptableType(Text As String, TypeName As String) As Obj
         End Select
     ElseIf TypeName = GetType(NPSDrawingTool).ToString Then
         ' Each tool accepts its bare name and the same name with a "tb" prefix. "bucketfill",
-        ' "tbbucketfill", "rectangle" and "tbrectangle" (the options page's Rectangle) are extra aliases. The writer emits only the bare
-        ' name. There is no empty-text default, so "" throws.
+        ' "tbbucketfill", "rectangle" and "tbrectangle" (the Drawing options page's Rectangle) are
+        ' extra aliases. The writer emits only the bare name. There is no empty-text default, so
+        ' "" throws.
         Select Case Text.ToLower
             Case "pointer", "tbpointer"
                 Return NPSDrawingTool.Pointer
