@@ -191,7 +191,7 @@ Public Class NPSLayer
             Palette = New List(Of Color)(ImageData.Palette.Entries)
             Dim b = sw.ElapsedTicks
             sw.Restart()
-            Dim bmData As System.Drawing.Imaging.BitmapData = ImageData.LockBits(New Rectangle(0, 0, ImageData.Width, ImageData.Height), System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format8bppIndexed)
+            Dim bmData As System.Drawing.Imaging.BitmapData = ImageData.LockBits(New Rectangle(0, 0, ImageData.Width, ImageData.Height), System.Drawing.Imaging.ImageLockMode.ReadWrite, ImageData.PixelFormat)
             Dim c = sw.ElapsedTicks
             sw.Restart()
             ' Stride is negative for bottom-up bitmaps, so the absolute value sizes the buffer.
@@ -216,13 +216,17 @@ Public Class NPSLayer
                 For x = 0 To bmData.Width - 1
                     ' Source rows are |Stride| apart, but the 32-bit target has no row padding.
                     ' With width 10, stride 12, x=3 and y=2, i is 27 and p is (20+3)*4 = 92.
-                    Dim i As Integer = y * Math.Abs(bmData.Stride) + x
+                    ' A 1- or 4-bit image (Mono locks it only in its own format) packs several
+                    ' indices into a byte, the leftmost pixel in the high bits.
+                    Dim bpp As Integer = System.Drawing.Image.GetPixelFormatSize(ImageData.PixelFormat)
+                    Dim i As Integer = y * Math.Abs(bmData.Stride) + x * bpp \ 8
+                    Dim idx As Integer = (data(i) >> (8 - bpp - x * bpp Mod 8)) And ((1 << bpp) - 1)
                     Dim p As Integer = (y * bmData.Width + x) * 4
                     ' The palette index is stored in all three colour bytes with alpha 255. The
                     ' palette itself lives in Palette, not in the bitmap.
-                    Me.ImageDataPixels(p + 0) = data(i)
-                    Me.ImageDataPixels(p + 1) = data(i)
-                    Me.ImageDataPixels(p + 2) = data(i)
+                    Me.ImageDataPixels(p + 0) = idx
+                    Me.ImageDataPixels(p + 1) = idx
+                    Me.ImageDataPixels(p + 2) = idx
                     Me.ImageDataPixels(p + 3) = 255
                 Next
             Next

@@ -566,6 +566,13 @@ Public Module mdlCustomBrushes
         ' is drawn below the header rows.
         Dim dst As New Bitmap(SrcImg.Width, SrcImg.Height + iHeight, PixelFormat.Format32bppArgb)
 
+        Using g As Graphics = Graphics.FromImage(dst)
+            g.DrawImage(SrcImg, 0, iHeight)
+        End Using
+        ' Under Mono a bitmap a Graphics has drawn on keeps its pixels premultiplied, which changes
+        ' half-transparent header bytes; the header goes into a plain copy drawn on by nothing.
+        dst = dst.Clone(New Rectangle(0, 0, dst.Width, dst.Height), PixelFormat.Format32bppArgb)
+
         Dim newrow As Integer
         Dim newcol As Integer
         For i = 0 To bArr.Length - 1 Step 4
@@ -581,10 +588,6 @@ Public Module mdlCustomBrushes
             dst.SetPixel(newrow, newcol, newclr)
 
         Next i
-
-        Using g As Graphics = Graphics.FromImage(dst)
-            g.DrawImage(SrcImg, 0, iHeight)
-        End Using
 
         Return dst
     End Function

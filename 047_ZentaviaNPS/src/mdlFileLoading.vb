@@ -513,9 +513,13 @@ Public Module mdlFileLoading
                 ' converted, either with the true-color writer or by quantizing to the fixed
                 ' web-safe palette.
                 If (img.PixelFormat And Imaging.PixelFormat.Indexed) <> 0 Then
-                    ' Native palette handling, use .NET framework to save GIF file with
-                    ' higher palette compatibility.
-                    SaveDotNetImage(img, filename, ImageInfo.Format)
+                    ' Native palette handling: one frame with the image's own palette through the
+                    ' GIF encoder the animated save uses (Mono's own GIF writer drops the
+                    ' transparent palette entry).
+                    Using fs As New FileStream(filename, FileMode.Create, FileAccess.Write)
+                        Dim g As New KGySoft.Drawing.Imaging.GifEncoder(fs, img.Size)
+                        g.AddImage(ExternalFileWrappers.GetReadableBitmapData(img))
+                    End Using
                     Return
                 End If
 

@@ -68,6 +68,20 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub Brush_SavedWithItsHeaderOpensAsABrush()
+        UseTempSettings()
+        Dim img As Bitmap = MakeImage()
+        Dim info As New NPSImageInfo(NPSImageFormat.ObsidianBrush)
+        info.BrushInfoHeader = New BrushInfoHeader With {.BrushName = "Star", .ColorMode = NPSBrushColorMode.FullColor}
+        Dim file As String = TempFile(".bru")
+        Call New NPSDocument(img, New NPSImageInfo(NPSImageFormat.PNG)).SaveCopy(file, info)
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(NPSImageFormat.ObsidianBrush, back.ImageInfo.Format)
+        Assert.Equal("Star", back.ImageInfo.BrushInfoHeader.BrushName)
+        Assert.Equal(0, Differences(img, back.GetFlattenedImage()))
+    End Sub
+
+    <Fact>
     Public Sub Npsd_KeepsLayersNamesAndPixels()
         UseTempSettings()
         Dim a As Bitmap = MakeImage(), b As Bitmap = MakeImage(5, 4)

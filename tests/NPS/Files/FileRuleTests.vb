@@ -80,6 +80,50 @@ Public Class FileRuleTests
         Assert.Equal(Color.Red.ToArgb(), FileJobTests.Pixels(doc.Layers(0)).GetPixel(1, 0).ToArgb())
     End Sub
 
+    ''' <summary>An indexed bitmap of 5x3 pixels: index (x + y) Mod 3 of transparent/red/blue.</summary>
+    Private Shared Function MakeIndexed(format As Imaging.PixelFormat) As Bitmap
+        Dim b As New Bitmap(5, 3, format)
+        Dim pal As Imaging.ColorPalette = b.Palette
+        pal.Entries(0) = Color.FromArgb(0, 0, 0, 0) : pal.Entries(1) = Color.Red
+        If pal.Entries.Length > 2 Then pal.Entries(2) = Color.Blue
+        b.Palette = pal
+        Dim bpp As Integer = Image.GetPixelFormatSize(format)
+        Dim d As Imaging.BitmapData = b.LockBits(New Rectangle(0, 0, 5, 3), Imaging.ImageLockMode.WriteOnly, format)
+        Dim rows(d.Stride * 3 - 1) As Byte
+        For y = 0 To 2
+            For x = 0 To 4
+                Dim idx As Integer = (x + y) Mod Math.Min(3, pal.Entries.Length)
+                rows(y * d.Stride + x * bpp \ 8) = rows(y * d.Stride + x * bpp \ 8) Or CByte(idx << (8 - bpp - x * bpp Mod 8))
+            Next
+        Next
+        Runtime.InteropServices.Marshal.Copy(rows, 0, d.Scan0, rows.Length)
+        b.UnlockBits(d)
+        Return b
+    End Function
+
+    <Theory>
+    <InlineData(Imaging.PixelFormat.Format1bppIndexed)>
+    <InlineData(Imaging.PixelFormat.Format4bppIndexed)>
+    Public Sub OneAndFourBitPng_OpensIndexedWithItsColours(format As Imaging.PixelFormat)
+        UseTempSettings()
+        Dim png As String = FileJobTests.TempFile(".png")
+        MakeIndexed(format).Save(png, Imaging.ImageFormat.Png)
+        Dim doc As NPSDocument = NPSDocument.FromFile(png)
+        Assert.Equal(NPSLayerColorMode.Indexed, doc.Layers(0).ColorMode)
+        Assert.Equal(0, FileJobTests.Differences(New Bitmap(MakeIndexed(format)), FileJobTests.Pixels(doc.Layers(0))))
+    End Sub
+
+    <Fact>
+    Public Sub IndexedGif_SavedKeepsItsTransparentEntry()
+        UseTempSettings()
+        Dim gif As String = FileJobTests.TempFile(".gif")
+        Dim img As Bitmap = MakeIndexed(Imaging.PixelFormat.Format8bppIndexed)
+        Call New NPSDocument(img, New NPSImageInfo(NPSImageFormat.GIF)).SaveCopy(gif, New NPSImageInfo(NPSImageFormat.GIF))
+        Dim back As NPSDocument = NPSDocument.FromFile(gif)
+        Assert.Equal(0, FileJobTests.Pixels(back.Layers(0)).GetPixel(0, 0).A)
+        Assert.Equal(0, FileJobTests.Differences(FileJobTests.Pixels(New NPSLayer(img)), FileJobTests.Pixels(back.Layers(0))))
+    End Sub
+
     <Fact>
     Public Sub Autosave_IsRecoverableAndRestoresThePixels()
         Dim dir As String = UseTempSettings()
