@@ -567,7 +567,11 @@ Partial Public Class frmPaint
     Private Sub frmPaint_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         DebMsg("event: DragEnter on frmPaint", NPSDebugMessageType.Event)
         ' Drop mode is shown over an open document only while WelcomeScreenDragged is False.
-        If Canvas.IsDocumentOpen And Not WelcomeScreenDragged Then
+        ' Without a browser in the welcome screen (its fallback panel) the form's own drop
+        ' targets take the drop.
+        If WelcomeScreen.WebView.CoreWebView2 Is Nothing Then
+            InitDragonDrop(e)
+        ElseIf Canvas.IsDocumentOpen And Not WelcomeScreenDragged Then
             WelcomeScreen.Visible = True
             WelcomeScreen.EnterDropMode(True)
         End If
@@ -577,6 +581,7 @@ Partial Public Class frmPaint
         DebMsg("event: DragLeave on frmPaint", NPSDebugMessageType.Event)
         ' Clearing the flag lets the next drag into the form show drop mode again.
         WelcomeScreenDragged = False
+        pnlDragon.Visible = False
     End Sub
 
 #End Region
