@@ -82,6 +82,25 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub FileDroppedOnTheWindow_AddsALayerOnItsTarget()
+        Using nps As New ExtensionsTests.RunningNPS()
+            Dim file As String = TempFile(".png")
+            MakeImage().Save(file, Imaging.ImageFormat.Png)
+            Dim data As New Windows.Forms.DataObject(Windows.Forms.DataFormats.FileDrop, New String() {file})
+            Dim raise = Sub(name As String, p As Point) GetType(Windows.Forms.Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(nps.Form, {New Windows.Forms.DragEventArgs(data, 0, p.X, p.Y, Windows.Forms.DragDropEffects.Copy, Windows.Forms.DragDropEffects.None)})
+            raise("OnDragEnter", Point.Empty)
+            Windows.Forms.Application.DoEvents()
+            Dim target As Rectangle = nps.Form.cmdFileDropNewLayer.RectangleToScreen(nps.Form.cmdFileDropNewLayer.ClientRectangle)
+            Dim centre As New Point(target.X + target.Width \ 2, target.Y + target.Height \ 2)
+            raise("OnDragOver", centre)
+            raise("OnDragDrop", centre)
+            Assert.Equal(2, nps.Form.Canvas.CurrentDocument.Layers.Count)
+            Assert.False(nps.Form.pnlDragon.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Npsd_KeepsLayersNamesAndPixels()
         UseTempSettings()
         Dim a As Bitmap = MakeImage(), b As Bitmap = MakeImage(5, 4)
