@@ -281,9 +281,9 @@ Partial Public Class frmPaint
 
         tsDialogClose.Visible = Not NoClose
 
-        ' Places the strip 8 pixels below the menu strip and standard toolbar. For example, menu
-        ' height 24 and toolbar height 25, both at top 0, give 57.
-        tsDialog.Top = MainMenuStrip.Top + MainMenuStrip.Height + tsStandard.Top + tsStandard.Height + 8
+        ' Places the strip 8 pixels below the standard toolbar, which sits below the menu strip
+        ' (its Top already counts the menu). For example, toolbar top 24 and height 25 give 57.
+        tsDialog.Top = tsStandard.Top + tsStandard.Height + 8
         tsDialog.Visible = True
     End Sub
 
