@@ -70,6 +70,8 @@ Module mdlStartup
         Try
             'Paths first: every NPSDir call reads them
             LoadPaths()
+            'The undo and recovery files of every window go into Temp
+            Directory.CreateDirectory(NPSDir("Temp"))
 
             'Switches into StartupArgs, the rest for the first window
             Dim FeatureSwitch As String = ""
