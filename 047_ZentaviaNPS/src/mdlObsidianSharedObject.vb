@@ -53,11 +53,11 @@ Module mdlObsidianSharedObject
                 SetDropdownSkin(CType(SourceMenu.DropDownItems(0), ToolStripMenuItem))
             End If
 
-            ' Under Mono an item taken out of its old menu after the move loses its new owner and
-            ' shows blank, so it is taken out first.
-            Dim Moved As ToolStripItem = SourceMenu.DropDownItems(0)
+            ' On Mono an item leaves its old menu only through RemoveAt, which also clears its owner,
+            ' so it is taken out before it is added (else it shows blank in the destination).
+            Dim MovedItem As ToolStripItem = SourceMenu.DropDownItems(0)
             If IsMono() Then SourceMenu.DropDownItems.RemoveAt(0)
-            DestinationMenu.DropDownItems.Add(Moved)
+            DestinationMenu.DropDownItems.Add(MovedItem)
 
             ' The last destination item is the one just moved.
             If PreserveFonts Then DestinationMenu.DropDownItems(DestinationMenu.DropDownItems.Count - 1).Font = SourceMenu.Font
@@ -80,9 +80,8 @@ Module mdlObsidianSharedObject
         ' Every remaining item goes to SourceMenu, including any left in the destination by a
         ' NoClear load.
         Do While DestinationMenu.DropDownItems.Count > 0
-            Dim Moved As ToolStripItem = DestinationMenu.DropDownItems(0)
+            SourceMenu.DropDownItems.Add(DestinationMenu.DropDownItems(0))
             If IsMono() Then DestinationMenu.DropDownItems.RemoveAt(0)
-            SourceMenu.DropDownItems.Add(Moved)
         Loop
     End Sub
 

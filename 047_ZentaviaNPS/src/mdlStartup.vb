@@ -70,6 +70,8 @@ Module mdlStartup
         Try
             'Paths first: every NPSDir call reads them
             LoadPaths()
+            'The undo and recovery files of every window go into Temp
+            Directory.CreateDirectory(NPSDir("Temp"))
 
             'Switches into StartupArgs, the rest for the first window
             Dim FeatureSwitch As String = ""
@@ -270,8 +272,10 @@ Module mdlStartup
             Case "/about"
                 ShowAboutBox(Nothing, True)
             Case "/options", "/config"
+                If Not StartupArgs.SafeMode AndAlso NPSExtensions.Count = 0 Then LoadExtensions()
                 ShowConfigurationDialog("Options", "pagOptions", "Options")
             Case "/components"
+                If Not StartupArgs.SafeMode AndAlso NPSExtensions.Count = 0 Then LoadExtensions()
                 ShowConfigurationDialog("Components", "pagGeneralExtensions", "Component Manager")
             Case "/color"
                 Try
