@@ -85,7 +85,7 @@ Public Class ResourcePageTests
     End Sub
 
     <Fact>
-    Public Sub BrushCreatedOnTheBrushesPageIsDrawnInTheCustomBrushTool()
+    Public Sub BrushCreatedOnTheBrushesPageIsDrawnInTheCustomBrushToolByItsName()
         Using nps As New ExtensionsTests.RunningNPS()
             OnForm(Of frmInputBox)(Timers, Sub(f)
                                                f.txtInput.Text = "Star"
@@ -102,7 +102,7 @@ Public Class ResourcePageTests
             Dim folder = chooser.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(m) m.Text = "My Brushes")
             ' The folder belongs to the tool's menu, so it is drawn there.
             Assert.Same(chooser.DropDown, folder.Owner)
-            Assert.Equal(1, folder.DropDownItems.Count)
+            Assert.Equal("Star", Assert.Single(folder.DropDownItems.Cast(Of ToolStripItem)()).Text)
             chooser.HideDropDown()
         End Using
     End Sub
