@@ -80,9 +80,14 @@ Module mdlObsidianSharedObject
         ' Every remaining item goes to SourceMenu, including any left in the destination by a
         ' NoClear load.
         Do While DestinationMenu.DropDownItems.Count > 0
-            SourceMenu.DropDownItems.Add(DestinationMenu.DropDownItems(0))
+            ' Taken out before it is added, as in LoadSharedMenuItems (else it shows blank in the source).
+            Dim MovedItem As ToolStripItem = DestinationMenu.DropDownItems(0)
             If IsMono() Then DestinationMenu.DropDownItems.RemoveAt(0)
+            SourceMenu.DropDownItems.Add(MovedItem)
         Loop
+        ' On Mono a clicked item is moved back here while its click is still being handled; laying out
+        ' the source menu gives the items their parent again, which that handling reads.
+        If IsMono() Then SourceMenu.DropDown.PerformLayout()
     End Sub
 
     Public Function GetEmptyPlaceholderItem() As ToolStripMenuItem
