@@ -73,6 +73,11 @@ Public Class RunningNpsJobTests
             chooser.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Invert Colors").PerformClick()
             chooser.HideDropDown()
             Assert.Equal(NPSInternalFilter.Invert, c.CurFilter)
+            ' Closing puts the entry back in its shared menu, owned (else blank there) and parented (else the
+            ' mouse-up of the click that closed the chooser throws).
+            Dim back = InternalFiltersMenu.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Invert Colors")
+            Assert.Same(InternalFiltersMenu.DropDown, back.Owner)
+            Assert.NotNull(back.GetCurrentParent())
             c.LineWidth = 1
             Dim inside = nps.Pixel(3, 3), outside = nps.Pixel(0, 0)
             Mouse(c, "Down", 3, 3) : Mouse(c, "Up", 3, 3)
