@@ -212,13 +212,13 @@ Public Class NPSLayer
             End If
             Dim e = sw.ElapsedTicks
             sw.Restart()
+            ' A 1- or 4-bit image (Mono locks it only in its own format) packs several indices into
+            ' a byte, the leftmost pixel in the high bits.
+            Dim bpp As Integer = System.Drawing.Image.GetPixelFormatSize(ImageData.PixelFormat)
             For y = 0 To bmData.Height - 1
                 For x = 0 To bmData.Width - 1
                     ' Source rows are |Stride| apart, but the 32-bit target has no row padding.
                     ' With width 10, stride 12, x=3 and y=2, i is 27 and p is (20+3)*4 = 92.
-                    ' A 1- or 4-bit image (Mono locks it only in its own format) packs several
-                    ' indices into a byte, the leftmost pixel in the high bits.
-                    Dim bpp As Integer = System.Drawing.Image.GetPixelFormatSize(ImageData.PixelFormat)
                     Dim i As Integer = y * Math.Abs(bmData.Stride) + x * bpp \ 8
                     Dim idx As Integer = (data(i) >> (8 - bpp - x * bpp Mod 8)) And ((1 << bpp) - 1)
                     Dim p As Integer = (y * bmData.Width + x) * 4

@@ -442,7 +442,6 @@ Module mdlStartup
     ''' </summary>
     Public Sub NewInstanceWithImage(Image As Bitmap)
         Dim TempFile As String = NPSDir("Temp", False, False) & "snip-" & GenerateInstanceID() & ".png"
-        Directory.CreateDirectory(Path.GetDirectoryName(TempFile))
         Image.Save(TempFile, Imaging.ImageFormat.Png)
         RunNewNPSInstance(New ReadOnlyCollection(Of String)({TempFile, "/asnewdocument"}))
     End Sub
