@@ -10,7 +10,7 @@ Public Class FiltersBPanelTests
             ui.ParameterChanged("GradientType", "3")
             ui.ParameterChanged("ColorMode", "2")
             ui.ParameterChanged("FillEdges", "False")
-            Assert.Equal({"3", "2", "False"}, {fh.Sent("GradientType"), fh.Sent("ColorMode"), fh.Sent("FillEdges")})
+            Assert.Equal({"3", "2", "False"}, {fh.Params("GradientType"), fh.Params("ColorMode"), fh.Params("FillEdges")})
         End Using
     End Sub
 

@@ -242,14 +242,14 @@ Public Class FiltersBTests
         Dim dest(3, 31, 3) As Byte
         f.CancelFilter = True
         Assert.False(f.ApplyFilter(src, dest, New Size(4, 32), New Size(4, 32), Nothing))
-        Assert.Equal(0, CType(f.ProgressNotifier, Progress).Progress)
+        Assert.Equal(0, CType(f.ProgressNotifier, Notifier).Progress)
     End Sub
 
     <Fact>
     Public Sub Progress_IsReportedInPercentOfRows()
         Dim f = Make(Of Filter.Gamma.Gamma)()
         Run(f, Img(1, 32, &HFF808080))
-        Assert.Equal({0, 50}, CType(f.ProgressNotifier, Progress).Reports)
+        Assert.Equal({0, 50}, CType(f.ProgressNotifier, Notifier).Reports)
     End Sub
 End Class
 End Namespace
