@@ -130,12 +130,12 @@ Public Module mdlGraphics
         Public DialogResult As DialogResult = DialogResult.Cancel
     End Class
 
-    ''' <summary>Width and Height are the size of one tile.</summary>
-    Public Class NPSImageTileArgs
+    ''' <summary>Width and Height are the size of the whole tiled image.</summary>
+    Public Structure NPSImageTileArgs
         Public Width As Integer
         Public Height As Integer
-        Public DialogResult As DialogResult = DialogResult.Cancel
-    End Class
+        Public DialogResult As DialogResult
+    End Structure
 
     Public Class NPSColorMatrixArgs
         Public ColorMatrix As New ColorMatrix()
@@ -456,14 +456,14 @@ Public Module mdlGraphics
         Return result
     End Function
 
-    ''' <summary>Shrinks the image to one tile of Width x Height and repeats it over the image.</summary>
+    ''' <summary>Repeats the image, at its own size, over a new image of Width x Height.</summary>
     Public Function TileImage(Image As Image, Args As NPSImageTileArgs) As Bitmap
         If Image Is Nothing Then Return Nothing
-        Dim tile As Bitmap = ResizeImage(Image, Math.Max(1, Args.Width), Math.Max(1, Args.Height), InterpolationMode.HighQualityBicubic)
-        Dim result As Bitmap = NewLike(Image.Width, Image.Height)
+        Dim tile As New Bitmap(Image)
+        Dim result As Bitmap = NewLike(Args.Width, Args.Height)
         Using g As Graphics = Graphics.FromImage(result)
-            For y = 0 To Image.Height - 1 Step tile.Height
-                For x = 0 To Image.Width - 1 Step tile.Width
+            For y = 0 To result.Height - 1 Step tile.Height
+                For x = 0 To result.Width - 1 Step tile.Width
                     g.DrawImageUnscaled(tile, x, y)
                 Next
             Next

@@ -214,5 +214,20 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Tile_TwoByTwoFromTheImageMenu()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=50, Height:=40)
+            ClickWithDialog(Of frmTile)(nps.Form.mnuImageTile, Sub(f)
+                                                                   f.txtTileCountHorizontal.Value = 2
+                                                                   f.txtTileCountVertical.Value = 2
+                                                               End Sub)
+            Assert.Equal(New Drawing.Size(100, 80), nps.Form.Canvas.CurrentDocument.Size)
+            ' The start image's pixel (7, 3) in each of the four copies.
+            For Each p In {New Drawing.Point(7, 3), New Drawing.Point(57, 3), New Drawing.Point(7, 43), New Drawing.Point(57, 43)}
+                Assert.Equal(Drawing.Color.FromArgb(255, 24, 90, 128).ToArgb(), nps.Pixel(p.X, p.Y).ToArgb())
+            Next
+        End Using
+    End Sub
+
 End Class
 End Namespace
