@@ -375,11 +375,10 @@ Partial Public Class NPSCanvas
 
         SelectionPoints.Clear()
         SelectionPoints.Add(New Point(0, 0))
-        ' These corners use the on-screen size of the selection, while the mask uses the image's
-        ' own size.
-        SelectionPoints.Add(New Point(picSelection.Width, 0))
-        SelectionPoints.Add(New Point(picSelection.Width, picSelection.Height))
-        SelectionPoints.Add(New Point(0, picSelection.Height))
+        ' These corners, like the mask, use the image's own size (the outline is drawn zoomed).
+        SelectionPoints.Add(New Point(picSelection.Image.Width, 0))
+        SelectionPoints.Add(New Point(picSelection.Image.Width, picSelection.Image.Height))
+        SelectionPoints.Add(New Point(0, picSelection.Image.Height))
 
     End Sub
 
@@ -393,7 +392,7 @@ Partial Public Class NPSCanvas
         ' the points.
         Dim SelectionMaskCopy As New Bitmap(SelectionMask)
         Dim SelectionImageCopy As New Bitmap(picSelection.Image)
-        Dim CopyLocation As Point = picSelection.Location
+        Dim CopyLocation As Point = GetSelectionBounds().Location
         Dim DocumentPoints = New List(Of Point)(SelectionPoints)
 
         ' NoUndo is passed so placing does not add its own undo step or reset the compositing

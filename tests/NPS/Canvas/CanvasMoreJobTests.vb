@@ -25,5 +25,19 @@ Public Class CanvasMoreJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Selection_InvertAtZoom200KeepsTheSameArea()
+        Using c = NewCanvas(40, 30)
+            Paint(c, New Rectangle(10, 5, 12, 8), Color.Lime)
+            c.SetZoomLevel(2)
+            c.MakeSelection(10, 5, 12, 8)
+            c.InvertSelection()
+            ' The old selection goes back where it was and is all that is left out of the new one.
+            Assert.Equal(Argb(Color.Lime), Px(c, 10, 5))
+            Assert.Equal(Argb(Color.Black), c.SelectionMaskImage.GetPixel(10, 5).ToArgb())
+            Assert.Equal(Argb(Color.White), c.SelectionMaskImage.GetPixel(22, 13).ToArgb())
+        End Using
+    End Sub
+
 End Class
 End Namespace
