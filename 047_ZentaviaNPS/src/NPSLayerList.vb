@@ -854,14 +854,17 @@ Public Class NPSLayerList
         If mnus Is Nothing Then Exit Sub
         If mnus.Count = 0 Then Exit Sub
 
-        ' The items are copied first, because adding each one to mnuContext removes it from mnus
-        ' while mnus is being enumerated.
+        ' The items are copied first, because each one is taken out of mnus before it is added
+        ' (Mono leaves an added item in its old menu too), which enumerating mnus would not allow.
         Dim ilst As New List(Of ToolStripItem)
         For Each m As ToolStripItem In mnus
             ilst.Add(m)
         Next
 
-        Me.mnuContext.Items.AddRange(ilst.ToArray)
+        For Each m As ToolStripItem In ilst
+            mnus.Remove(m)
+            Me.mnuContext.Items.Add(m)
+        Next
     End Sub
 
     Private CurrentHoverMenu As ToolStripItem = Nothing

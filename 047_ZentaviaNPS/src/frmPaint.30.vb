@@ -442,6 +442,8 @@ Partial Public Class frmPaint
     Private Sub mnuImageActiveLayer_Click(sender As Object, e As EventArgs) Handles mnuImageActiveLayer.Click
     End Sub
     Private Sub mnuImageActiveLayer_DropDownClosed(sender As Object, e As EventArgs) Handles mnuImageActiveLayer.DropDownClosed
+        ' Mono still needs the clicked item in this dropdown after the click, so the items move back once it is done.
+        If sender IsNot Me Then BeginInvoke(New EventHandler(AddressOf mnuImageActiveLayer_DropDownClosed), Me, e) : Return
         LayerList.RestoreContextMenu(mnuImageActiveLayer.DropDownItems)
         ' A placeholder keeps the item a submenu that can open again. The next opening clears it,
         ' unless the layer list returns no items, in which case the placeholder stays.
@@ -452,9 +454,12 @@ Partial Public Class frmPaint
         Dim Items As ToolStripItem() = LayerList.GetContextMenu
         If Items IsNot Nothing AndAlso Items.Length > 0 Then
             mnuImageActiveLayer.DropDownItems.Clear()
-            ' A ToolStripItem belongs to one ToolStrip at a time, so adding the items moves them
-            ' out of the layer list's menu. DropDownClosed hands them back.
-            mnuImageActiveLayer.DropDownItems.AddRange(Items)
+            ' The items move out of the layer list's menu, each taken out before it is added (Mono
+            ' leaves an added item in its old menu too). DropDownClosed hands them back.
+            For Each m As ToolStripItem In Items
+                m.Owner.Items.Remove(m)
+                mnuImageActiveLayer.DropDownItems.Add(m)
+            Next
             SetDropdownSkin(mnuImageActiveLayer)
         End If
     End Sub

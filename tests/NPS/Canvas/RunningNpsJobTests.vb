@@ -229,5 +229,21 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ActiveLayerMenu_ShowsTheLayerItemsAndTheyActOnTheActiveLayer()
+        Using nps As New ExtensionsTests.RunningNPS()
+            Dim menu = nps.Form.mnuImageActiveLayer, locked = nps.Form.LayerList.mnuContextLocked
+            menu.ShowDropDown()
+            ' Out of the layer list's menu while shown here (else blank under Mono), and back once closed.
+            Assert.DoesNotContain(locked, nps.Form.LayerList.mnuContext.Items.Cast(Of ToolStripItem)())
+            Assert.Same(menu.DropDown, locked.GetCurrentParent())
+            locked.PerformClick()
+            menu.HideDropDown()
+            Application.DoEvents()
+            Assert.True(nps.Form.Canvas.ActiveLayer.Locked)
+            Assert.Same(nps.Form.LayerList.mnuContext, locked.Owner)
+        End Using
+    End Sub
+
 End Class
 End Namespace
