@@ -215,6 +215,17 @@ Public Module mdlGraphics
             Width = CInt(Image.Width * f)
             Height = CInt(Image.Height * f)
         End If
+        If Interpolation = InterpolationMode.NearestNeighbor Then
+            ' Pixel by pixel, each from the source pixel under its centre: libgdiplus draws a source
+            ' rectangle blended, with a half-pixel offset, even in this mode, making new colours.
+            Dim src As New ArgbPixels(Image), dst As New ArgbPixels(NewLike(Width, Height))
+            For y = 0 To dst.Height - 1
+                For x = 0 To dst.Width - 1
+                    Buffer.BlockCopy(src.Pixels, ((2 * y + 1) * src.Height \ (2 * dst.Height)) * src.Stride + ((2 * x + 1) * src.Width \ (2 * dst.Width)) * 4, dst.Pixels, y * dst.Stride + x * 4, 4)
+                Next
+            Next
+            Return dst.ToBitmap()
+        End If
         Dim result As Bitmap = NewLike(Width, Height)
         Using g As Graphics = Graphics.FromImage(result)
             g.InterpolationMode = Interpolation

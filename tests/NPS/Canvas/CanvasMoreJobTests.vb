@@ -39,5 +39,20 @@ Public Class CanvasMoreJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Image_NearestNeighbourResizeKeepsTheColours()
+        Using c = NewCanvas(7, 5)
+            Paint(c, New Rectangle(0, 0, 3, 5), Color.Blue)
+            c.ResizeActiveLayer(New NPSImageResizeArgs With {.Width = 10, .Height = 7, .InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor})
+            Dim seen As New HashSet(Of Integer)
+            For y = 0 To 6
+                For x = 0 To 9
+                    seen.Add(Px(c, x, y))
+                Next
+            Next
+            Assert.Equal({Argb(Color.Blue), Argb(Color.White)}.OrderBy(Function(v) v), seen.OrderBy(Function(v) v))
+        End Using
+    End Sub
+
 End Class
 End Namespace
