@@ -16,8 +16,9 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
 
     Public Sub script_ExtensionInvoked(sender As Object, e As NPSScriptExtensionInvokedArgs) Handles script.ExtensionInvoked
         DebMsg("scripting: Invoked extension " & e.ActionString, NPSDebugMessageType.Event)
-        ' Passing any parameters forces a silent run, as does the Silent flag.
-        ExecExtension(e.ExtensionName, e.Silent Or (e.Params IsNot Nothing AndAlso e.Params.Count > 0), e.Params, "", False)
+        ' Passing any parameters forces a silent run, as does the Silent flag. The loaded extension's
+        ' folder is looked up ignoring case, so filter.InvertColors runs Extensions/Filter.InvertColors.
+        ExecExtension(e.ExtensionName, e.Silent Or (e.Params IsNot Nothing AndAlso e.Params.Count > 0), e.Params, If(GetLoadedExtensionByInternalName(e.ExtensionName)?.FullPath, ""), False)
     End Sub
 
     Private Sub PromptAction(Optional Command As String = "")

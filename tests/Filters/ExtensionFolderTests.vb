@@ -7,8 +7,8 @@ Namespace Filters
 
 Public Class ExtensionFolderTests
     ''' <summary>
-    ''' Every Extensions/&lt;name&gt;/ folder holds &lt;name&gt;.dll (no ZentaviaNPS.dll) and an extension.ini whose class loads
-    ''' as an INPSFilter; a filter whose SetDefaultParams sets parameters has a view: a WinForms class, or a Simple .json
+    ''' Every Extensions/&lt;name&gt;/ folder holds one DLL (no ZentaviaNPS.dll) and an extension.ini whose class loads
+    ''' as an INPSFilter of the namespace &lt;name&gt; (the name scripts call, e.g. filter.InvertColors); a filter whose SetDefaultParams sets parameters has a view: a WinForms class, or a Simple .json
     ''' that lists exactly those parameters (Channels.* may be left to the dialog's channel picker when it is shown).
     ''' </summary>
     <Fact>
@@ -18,14 +18,15 @@ Public Class ExtensionFolderTests
         For Each folder In dirs
             Dim name = Path.GetFileName(folder)
             Dim ini = ReadIni(Path.Combine(folder, "extension.ini"))
-            Assert.True(File.Exists(Path.Combine(folder, name & ".dll")), name)
+            Dim dll = Directory.GetFiles(folder, "*.dll").Single
             Assert.False(File.Exists(Path.Combine(folder, "ZentaviaNPS.dll")), name)
             Assert.Equal("filter", ini("general.type").ToLower)
             Assert.NotEmpty(ini("general.name"))
             Assert.NotEmpty(ini("filter.category"))
-            Dim asm = Reflection.Assembly.LoadFile(Path.Combine(folder, name & ".dll"))
+            Dim asm = Reflection.Assembly.LoadFile(dll)
             Dim cls = ini("general.classname")
             If cls = "$auto$" Then cls = asm.GetExportedTypes.First(Function(t) GetType(INPSFilter).IsAssignableFrom(t)).FullName
+            Assert.StartsWith(name & ".", cls)
             Dim f = CType(Activator.CreateInstance(asm.GetType(cls, True)), INPSFilter)
             If TypeOf f Is INPSHostedExtension Then CType(f, INPSHostedExtension).ExtensionHost = New TestHost
             f.SetDefaultParams()

@@ -3,7 +3,7 @@ Imports Zentavia.NPS.ExtensionModel
 
 Namespace FiltersB
 ''' <summary>
-''' Each plug-in's Extensions/&lt;name&gt;/ folder holds what NPS's loader reads (mdlObsidianExtensionModel.LoadExtension,
+''' Each plug-in's Extensions/&lt;namespace&gt;/ folder holds what NPS's loader reads (mdlObsidianExtensionModel.LoadExtension,
 ''' frmPaint.ExecExtension): its DLL, extension.ini naming the filter class, and its parameter view.
 ''' </summary>
 Public Class FiltersBExtensionFolderTests
@@ -20,7 +20,7 @@ Public Class FiltersBExtensionFolderTests
     <Theory, MemberData(NameOf(Folders))>
     Public Sub FolderHoldsDllIniAndAViewOfExactlyTheDefaultParameters(t As Type)
         Dim name = t.Assembly.GetName().Name
-        Dim dir = IO.Path.Combine(OutputFolderTests.OutDir, "Extensions", name)
+        Dim dir = IO.Path.Combine(OutputFolderTests.OutDir, "Extensions", t.Namespace)
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, name & ".dll")))
         Assert.False(IO.File.Exists(IO.Path.Combine(dir, "ZentaviaNPS.dll")))
         Dim ini As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)

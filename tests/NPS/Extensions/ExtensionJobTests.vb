@@ -46,9 +46,19 @@ Public Class ExtensionJobTests
         End Using
     End Sub
     <Fact>
+    Public Sub Script_FilterLineRunsThePluginOfThatName()
+        Using nps As New RunningNPS()
+            Dim before As Drawing.Color = nps.Pixel(1, 1)
+            Assert.NotNull(GetLoadedExtensionByInternalName("filter.InvertColors"))
+            Assert.True(nps.Form.ExecScript({"filter.InvertColors Silent=1"}))
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FilterDialog_ShowsItsParametersAndOKAppliesAsOneUndoStep()
         Using nps As New RunningNPS()
-            Dim ext As NPSExtension = GetLoadedExtensionByInternalName("FilterSepia")
+            Dim ext As NPSExtension = GetLoadedExtensionByInternalName("Filter.Sepia")
             Dim controls As Integer = -1
             Dim tmr As New Windows.Forms.Timer With {.Interval = 100}
             AddHandler tmr.Tick, Sub()
