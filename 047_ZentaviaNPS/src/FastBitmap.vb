@@ -42,6 +42,15 @@ Public Class FastBitmap
 
                 ' Unlocking releases the source bitmap so it can be used again.
                 value.UnlockBits(bmData)
+                ' libgdiplus hands a straight source's bytes over unconverted, though the buffer's
+                ' premultiplied format was asked for: they are premultiplied here, rounded as it does.
+                If IsPremultiplied AndAlso value.PixelFormat <> _ImageData.PixelFormat Then
+                    For i As Integer = 0 To Pixels.Length - 4 Step 4
+                        For c As Integer = ImgFmt.BLUE To ImgFmt.RED
+                            Pixels(i + c) = CByte((CInt(Pixels(i + c)) * Pixels(i + ImgFmt.ALPHA) + 127) \ 255)
+                        Next
+                    Next
+                End If
             End If
         End Set
     End Property

@@ -457,6 +457,9 @@ Public Module mdlFileLoading
         Optional ByVal ForceContainsTransparency As Boolean = False)
 
         Dim Format = ImageInfo.Format
+        ' A layer's buffer is premultiplied on Mono (FastBitmap) and libgdiplus's encoders write its
+        ' bytes as straight ones: they get a straight copy. The raw format keeps the buffer's bytes.
+        If Format <> NPSImageFormat.BitmapRaw AndAlso img.PixelFormat = Imaging.PixelFormat.Format32bppPArgb Then img = New Bitmap(img)
 
         Select Case Format
             Case NPSImageFormat.NPSDocument

@@ -34,6 +34,21 @@ Public Class ExtensionJobTests
     End Sub
 
     <Fact>
+    Public Sub Script_InternalFilterKeepsTheColourOfAHalfTransparentPixel()
+        Using nps As New RunningNPS()
+            Dim file As String = Path.Combine(nps.DataDir, "half.png")
+            Using bm As New Drawing.Bitmap(1, 1)
+                bm.SetPixel(0, 0, Drawing.Color.FromArgb(128, 0, 0, 100))
+                bm.Save(file, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            Assert.True(nps.Form.ExecScript({"opendocument " & file, "scope document", "applyfilter invert", "save"}))
+            Using saved As New Drawing.Bitmap(file)
+                Assert.Equal(Drawing.Color.FromArgb(128, 255, 255, 155), saved.GetPixel(0, 0))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Script_LoopsAddLayersAndAppliesAnInternalFilter()
         Using nps As New RunningNPS()
             Dim before As Drawing.Color = nps.Pixel(1, 1)
