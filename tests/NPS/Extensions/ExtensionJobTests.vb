@@ -34,6 +34,21 @@ Public Class ExtensionJobTests
     End Sub
 
     <Fact>
+    Public Sub Script_InternalFilterKeepsTheColourOfAHalfTransparentPixel()
+        Using nps As New RunningNPS()
+            Dim file As String = Path.Combine(nps.DataDir, "half.png")
+            Using bm As New Drawing.Bitmap(1, 1)
+                bm.SetPixel(0, 0, Drawing.Color.FromArgb(128, 0, 0, 100))
+                bm.Save(file, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            Assert.True(nps.Form.ExecScript({"opendocument " & file, "scope document", "applyfilter invert", "save"}))
+            Using saved As New Drawing.Bitmap(file)
+                Assert.Equal(Drawing.Color.FromArgb(128, 255, 255, 155), saved.GetPixel(0, 0))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Script_LoopsAddLayersAndAppliesAnInternalFilter()
         Using nps As New RunningNPS()
             Dim before As Drawing.Color = nps.Pixel(1, 1)
@@ -46,9 +61,19 @@ Public Class ExtensionJobTests
         End Using
     End Sub
     <Fact>
+    Public Sub Script_FilterLineRunsThePluginOfThatName()
+        Using nps As New RunningNPS()
+            Dim before As Drawing.Color = nps.Pixel(1, 1)
+            Assert.NotNull(GetLoadedExtensionByInternalName("filter.InvertColors"))
+            Assert.True(nps.Form.ExecScript({"filter.InvertColors Silent=1"}))
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FilterDialog_ShowsItsParametersAndOKAppliesAsOneUndoStep()
         Using nps As New RunningNPS()
-            Dim ext As NPSExtension = GetLoadedExtensionByInternalName("FilterSepia")
+            Dim ext As NPSExtension = GetLoadedExtensionByInternalName("Filter.Sepia")
             Dim controls As Integer = -1
             Dim tmr As New Windows.Forms.Timer With {.Interval = 100}
             AddHandler tmr.Tick, Sub()
