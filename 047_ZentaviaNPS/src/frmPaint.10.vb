@@ -156,8 +156,8 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
             For i As Integer = 0 To Commands.Length - 1
                 Dim Command As String = Commands(i)
                 ' A result of 0 from an action ends the script, and the remaining lines are
-                ' skipped.
-                If ExecAction(Command, FileName) = 0 Then
+                ' skipped. So does a closed window (exit): a DoEvents here would eat NPS's quit message.
+                If ExecAction(Command, FileName) = 0 OrElse IsDisposed Then
                     Exit For
                 End If
                 ' Lets the Stop button and Abort menu be handled between lines, since the script

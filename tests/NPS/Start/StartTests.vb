@@ -117,6 +117,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AScriptOnTheCommandLineThatEndsWithExitEndsTheProgram()
+        File.WriteAllText(Path.Combine(DataDir, "nps.ini"), "[General]" & vbCrLf & "EULAVersion=" & mdlVersionInfo.EULAVersion & vbCrLf)
+        File.WriteAllText(Path.Combine(DataDir, "job.npss"), "exit" & vbCrLf)
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "NPS.exe") & """ """ & Path.Combine(DataDir, "job.npss") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("TMPDIR") = DataDir
+        Using p As Process = Process.Start(psi)
+            Dim ended As Boolean = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(ended, "NPS.exe still runs after the script's exit")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFeatureSwitchOpensItsWindowAndTheProgramEndsWhenItCloses()
         AcceptEULA()
         Dim shown As Boolean = False
