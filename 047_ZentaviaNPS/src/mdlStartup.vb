@@ -292,10 +292,10 @@ Module mdlStartup
             Case "/sysinfo"
                 frmSystemInfo.ShowDialog()
             Case "/splashtest"
-                ShowSplash()
-                UpdateSplashProgressLarge("Splash test progress message", False)
-                UpdateSplashProgressSmall("Sub message")
-                frmSplash.Hide()
+                'A fresh splash: Mono's ShowDialog disables every form in OpenForms, a hidden splash included
+                frmSplash.Close()
+                frmSplash.UpdateProgressLarge("Splash test progress message", False)
+                frmSplash.UpdateProgressSmall("Sub message")
                 frmSplash.ShowDialog()
             Case "/feedback"
                 ShowFeedbackDialog("", "", "")

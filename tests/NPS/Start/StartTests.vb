@@ -145,6 +145,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub TheSplashTestClosesOnAClickAndTheProgramEnds()
+        AcceptEULA()
+        Dim clicks As Integer = 0
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of frmSplash)().Where(Function(s) s.Visible).ToArray()
+                                     clicks += 1
+                                     'A splash that stays after 20 clicks is ended here, so the test fails instead of hanging
+                                     If clicks > 20 Then f.DialogResult = DialogResult.Abort
+                                     GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.lblTitle, {EventArgs.Empty})
+                                 Next
+                             End Sub
+        Timers.Add(tmr)
+        tmr.Start()
+        mdlStartup.SecondMain(Args("/splashtest"))
+
+        Assert.InRange(clicks, 1, 20)
+        Assert.True(mdlStartup.NPSExitRequested)
+    End Sub
+
+    <Fact>
     Public Sub TheCrashDialogReturnsTheChosenAction()
         mdlStartup.LoadPaths()
         mdlAppCore.ExceptionArgs = New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("test crash"))
