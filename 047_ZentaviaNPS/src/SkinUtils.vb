@@ -132,9 +132,9 @@ Module SkinUtils
 				If TypeOf frm Is NPSWebConfigurationDialog Then
 					CType(frm, NPSWebConfigurationDialog).SetDocumentTheme()
 				End If
-				' Reaching the splash screen ends the whole update, and any exception ends it
+				' The (hidden) splash screen is passed over, and any exception ends the update
 				' silently.
-				If TypeOf frm Is frmSplash Then Return
+				If TypeOf frm Is frmSplash Then Continue For
 				Dim ctl As Control = frm
 				SetControlSkinColors(ctl, True)
 				frm = CType(ctl, Form)

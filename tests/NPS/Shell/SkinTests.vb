@@ -27,6 +27,26 @@ Public Class SkinTests
         Assert.Equal(Drawing.Color.FromArgb(&H1E, &H1E, &H1E).ToArgb(), SkinColorTable.ModernBackground.ToArgb())
     End Sub
 
+    ''' <summary>Options' OK re-skins the open window, though the start's hidden splash stands ahead of it in OpenForms.</summary>
+    <Fact>
+    Public Sub ANewSchemeReachesTheOpenWindowPastTheHiddenSplash()
+        UseTempSettings("[Interface]" & vbCrLf & "ColorScheme=Acrylic" & vbCrLf & "SchemeVariant=Fire" & vbCrLf & "SchemeMode=Light")
+        LoadSkinSettings()
+        Dim frm As New frmPaint(False) With {.InstanceID = "test" & Guid.NewGuid().ToString("N"), .ShowInTaskbar = False,
+                                            .CommandLineArgs = New ObjectModel.ReadOnlyCollection(Of String)(New List(Of String))}
+        Using splash As New frmSplash With {.ShowInTaskbar = False}
+            splash.Show()
+            splash.Hide()
+            frm.PreLoad(True)
+            frm.Show()
+            NPSSettings.WriteSetting("Interface.SchemeMode", NPSDarkMode.Dark)
+            SkinUtils.UpdateCurrentSkin()
+            Assert.Equal(SkinColorTable.ApplicationWorkspace.ToArgb(), frm.PaintAreaPanel.BackColor.ToArgb())
+            frm.Hide()
+            frm.Dispose()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AMissingSchemeFallsBackToTheShippedOne()
         UseTempSettings("[Interface]" & vbCrLf & "ColorScheme=NoSuchScheme" & vbCrLf & "SchemeMode=Light")
