@@ -218,11 +218,12 @@ Module mdlStartup
     End Function
 
     ''' <summary>
-    ''' Shows the EULA until it has been accepted at EULAVersion; anything but OK ends NPS.
+    ''' Shows the EULA until it has been accepted at EULAVersion; anything but OK ends NPS, and
+    ''' so does validation mode, which shows no dialog.
     ''' </summary>
     Public Function CheckEULA() As Boolean
         If NPSSettings.ReadSettingInt("General", "EULAVersion", 0) >= EULAVersion Then Return True
-        If StartupArgs.ValidationMode Then Return True
+        If StartupArgs.ValidationMode Then Return False
         HideSplash()
         Dim dlg As New frmEULA
         If dlg.ShowDialog() <> DialogResult.OK Then Return False

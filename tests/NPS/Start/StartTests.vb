@@ -202,6 +202,23 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ValidationWithAnUnacceptedEULAShowsNoDialogAndEndsBeforeTheExtensions()
+        Dim ext As String = Path.Combine(DataDir, "Extensions", "Fake")
+        Directory.CreateDirectory(ext)
+        File.WriteAllText(Path.Combine(ext, "extension.ini"), "[General]" & vbCrLf & "Type=General" & vbCrLf & "Name=Fake" & vbCrLf & "MinNPSVersion=999.0.0" & vbCrLf)
+        Dim shown As Boolean = False
+        OnForm(Of frmEULA)(Timers, Sub(f)
+                                       shown = True
+                                       f.cmdClose.PerformClick()
+                                   End Sub)
+        mdlStartup.SecondMain(Args("/validate"))
+
+        Assert.False(shown)
+        Assert.True(mdlStartup.NPSExitRequested)
+        Assert.Equal(0, NPSExtensions.Count)
+    End Sub
+
+    <Fact>
     Public Sub ABadInstallOffersToCloseOrToRunAnyway()
         File.Delete(Path.Combine(DataDir, "NPSConfig.exe"))
         Dim message As String = ""
