@@ -123,7 +123,9 @@ Public Class StartTests
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "NPS.exe") & """ """ & Path.Combine(DataDir, "job.npss") & """") With {.UseShellExecute = False}
         psi.EnvironmentVariables("TMPDIR") = DataDir
         Using p As Process = Process.Start(psi)
-            Dim ended As Boolean = p.WaitForExit(30000)
+            'Pumped, not blocked: NPS asks this process for the clipboard that earlier tests filled
+            PumpUntil(Function() p.HasExited)
+            Dim ended As Boolean = p.HasExited
             If Not ended Then p.Kill()
             Assert.True(ended, "NPS.exe still runs after the script's exit")
         End Using
