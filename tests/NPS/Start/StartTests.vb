@@ -117,6 +117,21 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AScriptOnTheCommandLineThatEndsWithExitEndsTheProgram()
+        File.WriteAllText(Path.Combine(DataDir, "nps.ini"), "[General]" & vbCrLf & "EULAVersion=" & mdlVersionInfo.EULAVersion & vbCrLf)
+        File.WriteAllText(Path.Combine(DataDir, "job.npss"), "exit" & vbCrLf)
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "NPS.exe") & """ """ & Path.Combine(DataDir, "job.npss") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("TMPDIR") = DataDir
+        Using p As Process = Process.Start(psi)
+            'Pumped, not blocked: NPS asks this process for the clipboard that earlier tests filled
+            PumpUntil(Function() p.HasExited)
+            Dim ended As Boolean = p.HasExited
+            If Not ended Then p.Kill()
+            Assert.True(ended, "NPS.exe still runs after the script's exit")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFeatureSwitchOpensItsWindowAndTheProgramEndsWhenItCloses()
         AcceptEULA()
         Dim shown As Boolean = False
@@ -128,6 +143,27 @@ Public Class StartTests
 
         Assert.True(shown)
         Assert.Empty(mdlStartup.NPSInstances)
+        Assert.True(mdlStartup.NPSExitRequested)
+    End Sub
+
+    <Fact>
+    Public Sub TheSplashTestClosesOnAClickAndTheProgramEnds()
+        AcceptEULA()
+        Dim clicks As Integer = 0
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of frmSplash)().Where(Function(s) s.Visible).ToArray()
+                                     clicks += 1
+                                     'A splash that stays after 20 clicks is ended here, so the test fails instead of hanging
+                                     If clicks > 20 Then f.DialogResult = DialogResult.Abort
+                                     GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.lblTitle, {EventArgs.Empty})
+                                 Next
+                             End Sub
+        Timers.Add(tmr)
+        tmr.Start()
+        mdlStartup.SecondMain(Args("/splashtest"))
+
+        Assert.InRange(clicks, 1, 20)
         Assert.True(mdlStartup.NPSExitRequested)
     End Sub
 
@@ -165,6 +201,23 @@ Public Class StartTests
         Assert.True(mdlStartup.NPSExitRequested)
         'Shown again on the next start
         Assert.Equal(0, NPSSettings.ReadSettingInt("General", "EULAVersion", 0))
+    End Sub
+
+    <Fact>
+    Public Sub ValidationWithAnUnacceptedEULAShowsNoDialogAndEndsBeforeTheExtensions()
+        Dim ext As String = Path.Combine(DataDir, "Extensions", "Fake")
+        Directory.CreateDirectory(ext)
+        File.WriteAllText(Path.Combine(ext, "extension.ini"), "[General]" & vbCrLf & "Type=General" & vbCrLf & "Name=Fake" & vbCrLf & "MinNPSVersion=999.0.0" & vbCrLf)
+        Dim shown As Boolean = False
+        OnForm(Of frmEULA)(Timers, Sub(f)
+                                       shown = True
+                                       f.cmdClose.PerformClick()
+                                   End Sub)
+        mdlStartup.SecondMain(Args("/validate"))
+
+        Assert.False(shown)
+        Assert.True(mdlStartup.NPSExitRequested)
+        Assert.Equal(0, NPSExtensions.Count)
     End Sub
 
     <Fact>
