@@ -271,8 +271,6 @@ Module mdlUpdateInstaller
         Dim configPath As String = Path.Combine(My.Application.Info.DirectoryPath, "NPSConfig.exe")
         Dim upConfigPath As String = Path.Combine(NPSDir("Update", False, False), "NPSConfig.exe")
         CopyOverwrite(configPath, upConfigPath)
-        CopyOverwrite(Path.Combine(My.Application.Info.DirectoryPath, "NPSConfig.dll"), Path.Combine(NPSDir("Update", False, False), "NPSConfig.dll"))
-        CopyOverwrite(Path.Combine(My.Application.Info.DirectoryPath, "NPSConfig.runtimeconfig.json"), Path.Combine(NPSDir("Update", False, False), "NPSConfig.runtimeconfig.json"))
 
         'write installer attempt state
         Dim updateInfoPath = GetUserFilePath("Update", "update.ini", True, True, False)

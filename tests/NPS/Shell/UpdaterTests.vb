@@ -82,6 +82,35 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub InstallHandsOverToNPSConfigWhichRunsTheInstallerAndRestartsNPS()
+        ' NPS.exe run as a program, its data in dir and its Update folder in dir/NPS/Update (TMPDIR):
+        ' the downloaded update installs at start (Mode=3); a script stands in for the new version's installer.
+        Dim dir = Path.Combine(Path.GetTempPath(), "nps-install-" & Guid.NewGuid().ToString("N")), upd = Path.Combine(dir, "NPS", "Update")
+        Dim bin = Path.GetDirectoryName(GetType(frmPaint).Assembly.Location), pathsIni = Path.Combine(bin, "paths.ini"), shipped = File.ReadAllText(pathsIni)
+        Directory.CreateDirectory(upd)
+        File.WriteAllLines(Path.Combine(dir, "nps.ini"), {"[General]", "EULAVersion=" & mdlVersionInfo.EULAVersion, "[Updater]", "Mode=3"})
+        File.WriteAllText(Path.Combine(upd, "setup.sh"), "#!/bin/sh" & vbLf & "echo ""$@"" > " & dir & "/installed; rm update.ini" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(upd, "setup.sh")).WaitForExit()
+        File.WriteAllLines(Path.Combine(upd, "update.ini"), {"[Update]", "Version=" & NewerVersion(), "Build=1", "Filename=setup.sh", "SetupCommandLineArgs=/quiet", "Hash=" & GetMD5(Path.Combine(upd, "setup.sh"))})
+        File.WriteAllLines(pathsIni, {"[Paths]", "App=" & dir, "[General]", "InstallVariant=full", "[URLs]", "Update=http://127.0.0.1:1/"})
+        Dim psi As New ProcessStartInfo("setsid", "mono """ & Path.Combine(bin, "NPS.exe") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("TMPDIR") = dir
+        Dim nps = Process.Start(psi)   ' setsid: NPSConfig and the restarted NPS stay in its process group
+        Try
+            ' The restarted NPS finds no update pending and empties the Update folder.
+            Dim until = Date.Now.AddSeconds(90)
+            Do Until (File.Exists(Path.Combine(dir, "installed")) AndAlso Directory.GetFiles(upd).Length = 0) OrElse Date.Now > until
+                Threading.Thread.Sleep(200)
+            Loop
+            Assert.Equal("/quiet", File.ReadAllText(Path.Combine(dir, "installed")).Trim())
+            Assert.Empty(Directory.GetFiles(upd))
+        Finally
+            Process.Start("kill", "-TERM -- -" & nps.Id).WaitForExit()
+            File.WriteAllText(pathsIni, shipped)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UnreachableServerFailsTheCheckAndABadAnswerIsNoUpdate()
         Dim data = ServerData(NewerVersion())
         Dim closed As New StandInServer(data)   ' a free port that nothing listens on
