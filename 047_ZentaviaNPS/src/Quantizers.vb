@@ -2,7 +2,8 @@
 ''' Builds a palette of at most NumColors from the colours of an image by median cut: the box of
 ''' colours with the widest channel range is split at the median pixel of that channel until there
 ''' are NumColors boxes; each box gives the average of its pixels. Fully transparent pixels are
-''' left out (a transparent entry is added by the caller when wanted).
+''' left out (a transparent entry is added by the caller when wanted), but for an image that has no
+''' other the palette is that one transparent entry.
 ''' </summary>
 Public Class MedianCutQuantizer
 
@@ -48,6 +49,8 @@ Public Class MedianCutQuantizer
         Next
 
         Dim result As New List(Of Color)
+        ' An image whose pixels are all fully transparent gets one entry: transparent.
+        If counts.Count = 0 AndAlso NumColors > 0 Then result.Add(Color.Transparent)
         If counts.Count = 0 OrElse NumColors < 1 Then Return result
 
         Dim boxes As New List(Of ColorBox) From {New ColorBox With {.Colors = counts.ToList}}

@@ -3,6 +3,7 @@ Imports System.IO
 Imports Xunit
 Imports Zentavia.NPS
 Imports NPS.Tests.ShellTests
+Imports NPS.Tests.CanvasTests
 
 Namespace FilesTests
 ''' <summary>Open and save through NPSDocument (FromFile, Save, SaveCopy) on images made here: each format gives back the pixels written.</summary>
@@ -143,6 +144,18 @@ Public Class FileJobTests
         Dim back As NPSDocument = NPSDocument.FromFile(file)
         Assert.Equal(2, back.Layers.Count)
         Assert.Equal(0, Differences(frames(1), Pixels(back.Layers(1))))
+    End Sub
+
+    <Fact>
+    Public Sub AllTransparentImage_SavesAsIconWithVariantsAndOpensAgain()
+        ' Save As .ico > Generate Variants (and /validate's ICO steps): 8 bpp variants take a median-cut palette.
+        Dim c = NewCanvas(48, 48, "transparent")
+        c.GenerateIconVariants({48, 32, 16}, {32, 8, 4, 1})
+        Dim file As String = TempFile(".ico")
+        c.CurrentDocument.SaveCopy(file, New NPSImageInfo(NPSImageFormat.ICO))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(c.CurrentDocument.Layers.Count, back.Layers.Count)
+        Assert.Equal(0, Differences(New Bitmap(48, 48), back.Layers(0).ImageData))
     End Sub
 End Class
 End Namespace
