@@ -86,7 +86,7 @@ Public Class UpdaterTests
         ' NPS.exe run as a program, its data in dir and its Update folder in dir/NPS/Update (TMPDIR):
         ' the downloaded update installs at start (Mode=3); a script stands in for the new version's installer.
         Dim dir = Path.Combine(Path.GetTempPath(), "nps-install-" & Guid.NewGuid().ToString("N")), upd = Path.Combine(dir, "NPS", "Update")
-        Dim bin = Path.GetDirectoryName(GetType(frmPaint).Assembly.Location), pathsIni = Path.Combine(bin, "paths.ini"), shipped = File.ReadAllText(pathsIni)
+        Dim bin = Path.GetDirectoryName(GetType(frmPaint).Assembly.Location), pathsIni = Path.Combine(bin, "paths.ini"), shipped = If(File.Exists(pathsIni), File.ReadAllText(pathsIni), Nothing)
         Directory.CreateDirectory(upd)
         File.WriteAllLines(Path.Combine(dir, "nps.ini"), {"[General]", "EULAVersion=" & mdlVersionInfo.EULAVersion, "[Updater]", "Mode=3"})
         File.WriteAllText(Path.Combine(upd, "setup.sh"), "#!/bin/sh" & vbLf & "echo ""$@"" > " & dir & "/installed; rm update.ini" & vbLf)
@@ -106,7 +106,7 @@ Public Class UpdaterTests
             Assert.Empty(Directory.GetFiles(upd))
         Finally
             Process.Start("kill", "-TERM -- -" & nps.Id).WaitForExit()
-            File.WriteAllText(pathsIni, shipped)
+            If shipped Is Nothing Then File.Delete(pathsIni) Else File.WriteAllText(pathsIni, shipped)
         End Try
     End Sub
 
