@@ -14,10 +14,11 @@ Public Module Enums
         Northeast = &H4
         Southwest = &H100
         Southeast = &H400
-        'No bit set: no direction (the warp tool's "Auto"); scripts and settings read and write it as Northwest.
+        'The centre cell of the grid: the warp tool's "Auto", which pushes along the stroke.
+        Center = &H20
+        Auto = Center
+        'No bit set; read and written as Northwest.
         NewPicks = 0
-        Center = NewPicks
-        Auto = NewPicks
         'Short names used by scripts:
         N = North
         NE = Northeast

@@ -36,25 +36,27 @@ Namespace DrawingTools
             ' Indexed mode ignores WarpOpacity and keeps each source pixel's own alpha.
             If IndexedMode Then tAlpha = 255
             Dim mW, mH As Integer
-            ' Offsets use screen coordinates, where y grows downward: North gives +1 and South
-            ' gives -1. Any other value leaves both at 0.
+            ' Offsets use screen coordinates, where y grows downward: North gives -1 and South
+            ' gives +1. Auto follows the stroke's own step (none on the first point).
             Select Case WarpDirection
                 Case Enums.Compass.South
-                    mW = 0 : mH = -1
+                    mW = 0 : mH = 1
                 Case Enums.Compass.East
                     mW = 1 : mH = 0
                 Case Enums.Compass.North
-                    mW = 0 : mH = 1
+                    mW = 0 : mH = -1
                 Case Enums.Compass.West
                     mW = -1 : mH = 0
                 Case Enums.Compass.SouthEast
-                    mW = 1 : mH = -1
-                Case Enums.Compass.SouthWest
-                    mW = -1 : mH = -1
-                Case Enums.Compass.NorthEast
                     mW = 1 : mH = 1
-                Case Enums.Compass.NorthWest
+                Case Enums.Compass.SouthWest
                     mW = -1 : mH = 1
+                Case Enums.Compass.NorthEast
+                    mW = 1 : mH = -1
+                Case Enums.Compass.NorthWest
+                    mW = -1 : mH = -1
+                Case Enums.Compass.Auto
+                    If prevX <> -1 OrElse prevY <> -1 Then mW = Math.Sign(drawX - prevX) : mH = Math.Sign(drawY - prevY)
             End Select
             For y As Integer = 0 To LineWidth - 1
                 For x As Integer = 0 To LineWidth - 1

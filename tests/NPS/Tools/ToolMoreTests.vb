@@ -20,6 +20,38 @@ Public Class ToolMoreTests
     End Sub
 
     <Fact>
+    Public Sub Warp_NorthPushesThePixelsNorth()
+        Using c = NewCanvas(20, 20)
+            Paint(c, New Rectangle(0, 10, 20, 1), Color.Black)
+            c.WarpOpacity = 255 : c.WarpDirection = Enums.Compass.North : c.LineWidth = 5 : c.DrawShape = NPSDrawingShape.Square
+            UseTool(c, NPSDrawingTool.Warp, New DrawingTools.Warp())
+            Mouse(c, "Down", 10, 10) : Mouse(c, "Up", 10, 10)
+            Assert.Equal(Argb(Color.Black), Px(c, 10, 9))
+            Assert.Equal(Argb(Color.White), Px(c, 10, 11))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Warp_AutomaticPushesAlongTheStrokeAndIsSavedAsCenter()
+        Using c = NewCanvas(20, 20)
+            Paint(c, New Rectangle(10, 0, 1, 8), Color.Black)
+            Paint(c, New Rectangle(0, 15, 6, 1), Color.Black)
+            c.WarpOpacity = 255 : c.WarpDirection = Enums.Compass.Auto : c.LineWidth = 5 : c.DrawShape = NPSDrawingShape.Square
+            UseTool(c, NPSDrawingTool.Warp, New DrawingTools.Warp())
+            ' Dragged east across the column, then north across the row.
+            Mouse(c, "Down", 9, 4) : Mouse(c, "Move", 10, 4) : Mouse(c, "Up", 10, 4)
+            Assert.Equal(Argb(Color.Black), Px(c, 11, 4))
+            Assert.Equal(Argb(Color.White), Px(c, 10, 4))
+            Mouse(c, "Down", 3, 16) : Mouse(c, "Move", 3, 15) : Mouse(c, "Up", 3, 15)
+            Assert.Equal(Argb(Color.Black), Px(c, 3, 14))
+            Assert.Equal(Argb(Color.White), Px(c, 3, 15))
+            NPSSettings.WriteSetting("Drawing.WarpDirection", Enums.Compass.Auto)
+            Assert.Equal("Center", NPSSettingsMain.GetString("Drawing.WarpDirection", ""))
+            Assert.Equal(Enums.Compass.Auto, NPSSettings.ReadSetting(Of Enums.Compass)("Drawing.WarpDirection", Enums.Compass.North))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FilterTool_AppliesTheFilterUnderTheTipOnly()
         Using c = NewCanvas(12, 12)
             c.LineWidth = 3
