@@ -43,10 +43,10 @@ Namespace DrawingTools
                     ' Preview coordinates are relative to PreviewPosition. The shape is inset by
                     ' Floor(LineWidth / 2), so LineWidth 5 gives an inset of 2, and the fill is
                     ' one pixel smaller than the border.
-                    If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(PreviewGraphics, rBrush, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - StartPosition.X) - 1, Math.Abs(DrawRect.Bottom - StartPosition.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
+                    If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(PreviewGraphics, rBrush, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - DrawRect.X) - 1, Math.Abs(DrawRect.Bottom - DrawRect.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
                     If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
                         If TwoColorBorderFill Then PreviewGraphics.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer), tR.Width - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), tR.Height - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer))
-                        DrawRoundedRectangle(PreviewGraphics, PrimaryPen, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - StartPosition.X), Math.Abs(DrawRect.Bottom - StartPosition.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
+                        DrawRoundedRectangle(PreviewGraphics, PrimaryPen, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
                     End If
                 End Using
             End If
@@ -57,10 +57,10 @@ Namespace DrawingTools
         End Sub
 
         Public Overrides Sub EndDraw(g As Graphics, drawX As Integer, drawY As Integer)
-            If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(g, rBrush, New Rectangle(StartPosition.X, StartPosition.Y, Math.Abs(DrawRect.Right - StartPosition.X) - 1, Math.Abs(DrawRect.Bottom - StartPosition.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
+            If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(g, rBrush, New Rectangle(DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X) - 1, Math.Abs(DrawRect.Bottom - DrawRect.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
             If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
                 If TwoColorBorderFill Then g.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), DrawRect.X, DrawRect.Y, CType(Math.Abs(DrawRect.Right - DrawRect.X), Integer), CType(Math.Abs(DrawRect.Bottom - DrawRect.Y), Integer))
-                DrawRoundedRectangle(g, PrimaryPen, New Rectangle(StartPosition.X, StartPosition.Y, Math.Abs(DrawRect.Right - StartPosition.X), Math.Abs(DrawRect.Bottom - StartPosition.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
+                DrawRoundedRectangle(g, PrimaryPen, New Rectangle(DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
             End If
             ' When a preview exists, the final bounds are the drag rectangle grown by LineWidth \
             ' 2 on the top-left and by LineWidth in size.

@@ -58,6 +58,21 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
+    Public Sub RoundedRectangle_SameShapeWhicheverWayDragged()
+        Dim shapes As New List(Of String)
+        For Each d In {({4, 4, 24, 20}), ({24, 20, 4, 4}), ({24, 4, 4, 20})}
+            Using c = NewCanvas(30, 26)
+                UseTool(c, NPSDrawingTool.RoundedRectangle, New DrawingTools.RoundedRectangle())
+                Drag(c, d(0), d(1), d(2), d(3))
+                shapes.Add(String.Join(",", From y In Enumerable.Range(0, 26) From x In Enumerable.Range(0, 30) Select Px(c, x, y)))
+            End Using
+        Next
+        Assert.Contains(CStr(Argb(Color.Black)), shapes(0))
+        Assert.Equal(shapes(0), shapes(1))
+        Assert.Equal(shapes(0), shapes(2))
+    End Sub
+
+    <Fact>
     Public Sub Eraser_MakesPixelsTransparentInAlphaMode()
         Using c = NewCanvas(10, 10)
             c.TransparencyEditingMode = NPSTransparencyEditingMode.Alpha
