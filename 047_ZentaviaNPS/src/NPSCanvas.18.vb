@@ -130,6 +130,8 @@ Partial Public Class NPSCanvas
                 Case Else
                     BeginToolDraw(lp, e.Button)
             End Select
+            ' The stroke is open from mouse down to mouse up for every tool (scripts' draw reads it).
+            IsDrawing = IsMouseDown
             RaiseEvent BeginDraw(Me, New DrawEventArgs(CurrentTool, NPSDrawingState.Begin))
         Catch ex As PaintErrorException
             IsMouseDown = False
@@ -206,6 +208,7 @@ Partial Public Class NPSCanvas
     Public Sub picPaintArea_MouseUp(sender As Object, e As MouseEventArgs) Handles picPaintArea.MouseUp
         If Not IsMouseDown Then Return
         IsMouseDown = False
+        IsDrawing = False
         If CurrentDocument Is Nothing OrElse ActiveLayer Is Nothing Then Return
         Dim p As Point = ToDocumentPoint(e.X, e.Y)
         Dim lp As Point = ToLayerPoint(p)
@@ -232,6 +235,8 @@ Partial Public Class NPSCanvas
                 Case NPSDrawingTool.Text
                     Draw_Text(p.X, p.Y, PrevX, PrevY, False, True, starte)
                 Case NPSDrawingTool.Polygon
+                    ' The shape is first carried to the point where the button came up.
+                    If pGraphics IsNot Nothing AndAlso (p.X <> PrevX OrElse p.Y <> PrevY) Then Draw_Polygon(lp.X, lp.Y, -1, -1, False, False, e)
                     If pGraphics IsNot Nothing Then Draw_Polygon(lp.X, lp.Y, -1, -1, False, True, e)
                     EndLegacyDraw()
                 Case NPSDrawingTool.Bezier

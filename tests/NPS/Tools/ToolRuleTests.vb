@@ -56,6 +56,34 @@ Public Class ToolRuleTests
     End Sub
 
     <Fact>
+    Public Sub Script_BeginDrawDrawEndDrawDrawsAPolygonAndAFreeformSelection()
+        Using tmr As New Windows.Forms.Timer With {.Interval = 50}, nps As New ExtensionsTests.RunningNPS(Width:=20, Height:=20)
+            Dim c = nps.Form.Canvas, errors As Integer = 0
+            ' A failed script command shows a message box: the timer closes and counts it.
+            AddHandler tmr.Tick, Sub()
+                                     For Each f In Windows.Forms.Application.OpenForms.OfType(Of frmMessageBox)().ToArray()
+                                         errors += 1 : f.Close()
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Dim Snap = Function() String.Join(",", From y In Enumerable.Range(0, 20) From x In Enumerable.Range(0, 20) Select nps.Pixel(x, y).ToArgb())
+            For Each line In {"settool polygon", "begindraw 2 2", "draw 16 2", "draw 16 16", "enddraw 2 16"}
+                nps.Form.ExecAction(line)
+            Next
+            Dim byScript As String = Snap()
+            c.Undo()
+            ' The same polygon by mouse, which moves to the point where it is released.
+            Mouse(c, "Down", 2, 2) : Mouse(c, "Move", 16, 2) : Mouse(c, "Move", 16, 16) : Mouse(c, "Move", 2, 16) : Mouse(c, "Up", 2, 16)
+            Assert.Equal(Snap(), byScript)
+            For Each line In {"settool freeformselect", "begindraw 2 2", "draw 12 2", "draw 12 10", "enddraw 2 10"}
+                nps.Form.ExecAction(line)
+            Next
+            Assert.Equal(0, errors)
+            Assert.Equal(Rectangle.FromLTRB(2, 2, 13, 11), c.GetSelectionBounds())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Polygon_FillsTheClosedShape()
         Using c = NewCanvas(20, 20)
             c.FillStyle = NPSFillStyle.FillOnly
