@@ -78,6 +78,13 @@ Public Class LineWidth
         RaiseEvent LineWidthChanged(Me, New SingleValueChangedEventArgs(Of Integer)(pp))
     End Sub
 
+    Private Sub cboDrawWidth_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
+    Handles cboDrawWidth.KeyDown
+        ' Mono's text box can put the caret one past the end on a click just right of the text,
+        ' and the next edit there throws; the caret goes back to the end.
+        If cboDrawWidth.SelectionStart > cboDrawWidth.Text.Length Then cboDrawWidth.SelectionStart = cboDrawWidth.Text.Length
+    End Sub
+
     Private Sub tsSShapeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles tsSShapeSquare.Click, tsSShapeRound.Click
         If sender Is tsSShapeSquare Then
