@@ -83,12 +83,12 @@ Public Class NPSSwatchPalette
         Dim PaletteFileVersion As String = ""
 
 
-        ' Height 0 with GrowAndShrink lets the panel shrink to fit the new set of swatches.
+        ' UpdateSwatchScrollbar sizes the panel to fit the new set of swatches (Mono sizes an
+        ' AutoSize panel to one row).
         pnlPalette.Controls.Clear()
         pnlPalette.Width = pnlPalette.MaximumSize.Width
         pnlPalette.Height = 0
-        pnlPalette.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        pnlPalette.AutoSize = True
+        pnlPalette.AutoSize = False
 
         ' An empty FileName only clears the grid and keeps the previous CurrentPaletteInfo.
         If FileName <> "" Then
@@ -636,6 +636,7 @@ Public Class NPSSwatchPalette
 
 
     Private Sub UpdateSwatchScrollbar()
+        pnlPalette.Height = pnlPalette.GetPreferredSize(New Size(pnlPalette.Width, 0)).Height
         If pnlPalette.Height > Me.pnlSwatchBack.ClientRectangle.Height Then
             ' One scroll unit is one row, so LargeChange is the number of rows that fit in the
             ' viewport.

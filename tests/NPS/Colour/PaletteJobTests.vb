@@ -56,5 +56,24 @@ Public Class PaletteJobTests
             Assert.DoesNotContain(swatches(0), GetSwatches(sp))
         End Using
     End Sub
+    <Fact>
+    Public Sub SwatchPalette_ShowsEverySwatchOfTheShippedBasicPalette()
+        Dim dir As String = NPSTestSettings.UseTempSettings()
+        IO.Directory.CreateDirectory(dir & "Colors")
+        IO.File.Copy(IO.Path.Combine(NPSTestSettings.OutDir, "Colors", "Basic.npl"), dir & "Colors/Basic.npl")
+        Using host As New Form With {.Size = New Size(300, 400)}
+            Dim sp As New NPSSwatchPalette
+            host.Controls.Add(sp)
+            host.Show()
+            sp.LoadSwatches("Basic.npl")
+            Application.DoEvents()
+            Dim swatches = GetSwatches(sp)
+            Assert.Equal(10, swatches.Count)
+            ' Each swatch lies inside the palette panel, which clips what lies outside it.
+            For Each sw In swatches
+                Assert.True(sw.Parent.ClientRectangle.Contains(sw.Bounds), sw.Tag & " at " & sw.Bounds.ToString & " is outside " & sw.Parent.Size.ToString)
+            Next
+        End Using
+    End Sub
 End Class
 End Namespace
