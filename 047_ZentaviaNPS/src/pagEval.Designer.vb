@@ -71,15 +71,15 @@ Partial Class pagEval
         '
         'lblEvalHint
         '
-        Me.lblEvalHint.AutoSize = True
+        Me.lblEvalHint.AutoSize = False
         Me.lblEvalHint.BackColor = System.Drawing.SystemColors.Info
         Me.lblEvalHint.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblEvalHint.Location = New System.Drawing.Point(16, 64)
         Me.lblEvalHint.MaximumSize = New System.Drawing.Size(312, 200)
         Me.lblEvalHint.MinimumSize = New System.Drawing.Size(312, 21)
         Me.lblEvalHint.Name = "lblEvalHint"
-        Me.lblEvalHint.Padding = New System.Windows.Forms.Padding(4)
-        Me.lblEvalHint.Size = New System.Drawing.Size(312, 23)
+        Me.lblEvalHint.Padding = New System.Windows.Forms.Padding(4, 1, 4, 1)
+        Me.lblEvalHint.Size = New System.Drawing.Size(312, 32)
         Me.lblEvalHint.TabIndex = 6
         Me.lblEvalHint.Text = "Syntax is correct."
         Me.lblEvalHint.Visible = False

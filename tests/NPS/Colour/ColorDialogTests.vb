@@ -113,5 +113,25 @@ Public Class ColorDialogTests
         Assert.Equal(Color.FromArgb(255, 0, 128, 0).ToArgb, mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.QuickEval).ToArgb)
         Assert.Equal("#C86432", shown)
     End Sub
+
+    <Fact>
+    Public Sub Evaluator_HintShowsAllItsText()
+        Using host As New Form
+            Dim pg As New pagEval
+            host.Controls.Add(pg)
+            host.Show()
+            Dim hint = pg.lblEvalHint
+            hint.UseCompatibleTextRendering = False ' as in NPS.exe (its application framework's default)
+            pg.EvalString("#12G")
+            Dim inner As New Size(hint.ClientSize.Width - hint.Padding.Horizontal, hint.ClientSize.Height - hint.Padding.Vertical)
+            Assert.InRange(TextRenderer.MeasureText(hint.Text, hint.Font, New Size(inner.Width, 0), TextFormatFlags.WordBreak).Height, 1, inner.Height)
+            Using bmp As New Bitmap(hint.Width, hint.Height)
+                hint.DrawToBitmap(bmp, New Rectangle(Point.Empty, hint.Size))
+                ' Dark text inside the box's 1 px border.
+                Dim w As Integer = bmp.Width - 2
+                Assert.Contains(Enumerable.Range(0, w * (bmp.Height - 2)), Function(i) bmp.GetPixel(1 + i Mod w, 1 + i \ w).GetBrightness < 0.5)
+            End Using
+        End Using
+    End Sub
 End Class
 End Namespace
