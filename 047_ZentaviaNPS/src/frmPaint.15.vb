@@ -285,6 +285,14 @@ Partial Public Class frmPaint
         ' (its Top already counts the menu). For example, toolbar top 24 and height 25 give 57.
         tsDialog.Top = tsStandard.Top + tsStandard.Height + 8
         tsDialog.Visible = True
+
+        ' A message wider than the room the title and buttons leave (Mono's fonts are wider) goes
+        ' onto two lines, split at the space nearest its middle, and the strip grows to hold them.
+        Dim Room As Integer = ClientSize.Width - tsDialog.Padding.Horizontal - tsDialog.Items.Cast(Of ToolStripItem).Where(Function(i) i IsNot tsDialogText AndAlso i.Available).Sum(Function(i) i.Width + i.Margin.Horizontal)
+        If tsDialogText.Width + tsDialogText.Margin.Horizontal > Room Then
+            tsDialogText.Text = Text.Substring(0, Text.LastIndexOf(" ", Text.Length \ 2)) & vbCrLf & Text.Substring(Text.LastIndexOf(" ", Text.Length \ 2) + 1)
+            tsDialog.Height = tsDialogText.Height + tsDialogText.Margin.Vertical + tsDialog.Padding.Vertical
+        End If
     End Sub
 
     Private Sub CloseDialogStrip()

@@ -48,5 +48,19 @@ Public Class MainWindowTests
         Assert.Equal("Sunset", c.GetDocumentTitle())
         Assert.Equal("Ann", c.CurrentDocument.Metadata("Author"))
     End Sub
+
+    ''' <summary>The recovery strip after a crash (AfterLoadForm's message) shows its whole message and its button in the window.</summary>
+    <Fact>
+    Public Sub RecoveryStrip_ShowsItsMessageAndButton()
+        Using nps As New ExtensionsTests.RunningNPS()
+            Dim f = nps.Form
+            GetType(frmPaint).GetMethod("ShowDialogStrip", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {"Document Recovery", "1 image may be recoverable after an improper shutdown. Click View Images to recover or delete.", "View Images", "", Nothing, "", "", Nothing, "", "", Nothing, False, False})
+            f.tsDialog.PerformLayout()
+            For Each item In f.tsDialog.Items.Cast(Of ToolStripItem).Where(Function(i) i.Available)
+                Assert.Equal(ToolStripItemPlacement.Main, item.Placement)
+                Assert.True(New Drawing.Rectangle(Drawing.Point.Empty, f.tsDialog.Size).Contains(item.Bounds) AndAlso item.Height >= item.GetPreferredSize(Drawing.Size.Empty).Height, item.Name & " " & item.Bounds.ToString)
+            Next
+        End Using
+    End Sub
 End Class
 End Namespace
