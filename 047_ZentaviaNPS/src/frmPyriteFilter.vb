@@ -828,12 +828,13 @@ CancelOnErr:
         _LastAddedControl = ctl
     End Sub
     ''' <summary>
-    ''' The channel panel goes directly under the custom controls. The height is the taller of the
-    ''' left column and the preview column, plus the button bar. For example, max(16+144+64+8, 248)
-    ''' + 40 = 288.
+    ''' The channel panel goes directly under the custom controls and the preview beside them. The
+    ''' height is the taller of the left column and the preview column, plus the button bar. For
+    ''' example, max(16+144+64+8, 248) + 40 = 288.
     ''' </summary>
     Private Sub ResizeForm()
         pnlChannels.Top = pnlCustomControls.Top + pnlCustomControls.Height
+        pnlPreview.Left = pnlCustomControls.Left + pnlCustomControls.Width
         pnlDialog.Height = pnlChannels.Top + pnlChannels.Height + 8 * FormScaleFactor.Width
 
         ' A hidden preview still leaves an 8-pixel right margin.
