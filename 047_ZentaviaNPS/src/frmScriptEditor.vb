@@ -585,9 +585,10 @@ Public Class frmScriptEditor
         'If no text is selected, choose the line containing the cursor.
         If Line = "" Then
             Try
-                ' With an empty box there is no line to index, so the lookup throws. Line then
-                ' stays empty and is passed on as a single action.
-                Line = txtScript.Lines(txtScript.GetLineFromCharIndex(txtScript.SelectionStart))
+                ' The caret's line is the number of line breaks before it (GetLineFromCharIndex
+                ' counts from 1 on Mono). With an empty box there is no line to index, so the
+                ' lookup throws. Line then stays empty and is passed on as a single action.
+                Line = txtScript.Lines(CountCharacter(Strings.Left(txtScript.Text, txtScript.SelectionStart), vbLf))
             Catch ex As Exception
                 'Do nothing
             End Try

@@ -45,6 +45,22 @@ Public Class ExtensionJobTests
             Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ScriptEditor_RunCommandUnderCursorRunsTheCaretsLine()
+        Using nps As New RunningNPS()
+            Dim file As String = Path.Combine(nps.DataDir, "two.npss")
+            Dim before As Drawing.Color = nps.Pixel(1, 1)
+            System.IO.File.WriteAllLines(file, {"applyfilter invert", "addlayer"})
+            nps.Form.ShowScriptEditor(file)
+            Dim editor = Windows.Forms.Application.OpenForms.OfType(Of frmScriptEditor).Single()
+            editor.txtScript.SelectionStart = 0
+            editor.tbRunOne.PerformClick()
+            Assert.Equal(1, nps.Form.Canvas.CurrentDocument.Layers.Count)
+            Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FilterDialog_ShowsItsParametersAndOKAppliesAsOneUndoStep()
         Using nps As New RunningNPS()
