@@ -58,6 +58,7 @@ Public Class ExtensionJobTests
             editor.tbRunOne.PerformClick()
             Assert.Equal(1, nps.Form.Canvas.CurrentDocument.Layers.Count)
             Assert.Equal(Drawing.Color.FromArgb(255, 255 - before.R, 255 - before.G, 255 - before.B), nps.Pixel(1, 1))
+            editor.Close() ' else it stays open for the tests that answer the next visible form
         End Using
     End Sub
 
