@@ -99,8 +99,9 @@ Public Class ColorDialogTests
 
     <Fact>
     Public Sub SystemDialogAndQuickEvaluator()
-        ' The system dialog keeps the colour's alpha (it has none of its own).
-        OnForm(Of Form)(Timers, Function(f) Not TypeOf f Is frmColor, Sub(f) f.DialogResult = DialogResult.OK)
+        ' The system dialog keeps the colour's alpha (it has none of its own). Only the modal dialog is answered:
+        ' windows other tests left open are Forms too.
+        OnForm(Of Form)(Timers, Function(f) f.Modal AndAlso Not TypeOf f Is frmColor, Sub(f) f.DialogResult = DialogResult.OK)
         Dim sys As Color = mdlColorPicker.ShowColorDialog(Color.FromArgb(128, 200, 100, 50), Nothing, mdlColorPicker.NPSColorDialogType.System)
         Assert.Equal(Color.FromArgb(128, 200, 100, 50).ToArgb, sys.ToArgb)
 
