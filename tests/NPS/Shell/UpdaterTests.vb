@@ -100,7 +100,7 @@ Public Class UpdaterTests
             ' The restarted NPS finds no update pending and empties the Update folder.
             Dim until = Date.Now.AddSeconds(90)
             Do Until (File.Exists(Path.Combine(dir, "installed")) AndAlso Directory.GetFiles(upd).Length = 0) OrElse Date.Now > until
-                Threading.Thread.Sleep(200)
+                Application.DoEvents() : Threading.Thread.Sleep(50) ' pumped: NPS.exe may ask this process for the clipboard that earlier tests filled
             Loop
             Assert.Equal("/quiet", File.ReadAllText(Path.Combine(dir, "installed")).Trim())
             Assert.Empty(Directory.GetFiles(upd))
