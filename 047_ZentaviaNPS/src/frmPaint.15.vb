@@ -287,10 +287,11 @@ Partial Public Class frmPaint
         tsDialog.Visible = True
 
         ' A message wider than the room the title and buttons leave (Mono's fonts are wider) goes
-        ' onto two lines, split at the space nearest its middle, and the strip grows to hold them.
+        ' onto two lines, split at the last space before its middle, and the strip grows to hold them.
         Dim Room As Integer = ClientSize.Width - tsDialog.Padding.Horizontal - tsDialog.Items.Cast(Of ToolStripItem).Where(Function(i) i IsNot tsDialogText AndAlso i.Available).Sum(Function(i) i.Width + i.Margin.Horizontal)
         If tsDialogText.Width + tsDialogText.Margin.Horizontal > Room Then
-            tsDialogText.Text = Text.Substring(0, Text.LastIndexOf(" ", Text.Length \ 2)) & vbCrLf & Text.Substring(Text.LastIndexOf(" ", Text.Length \ 2) + 1)
+            Dim Cut As Integer = Text.LastIndexOf(" ", Text.Length \ 2)
+            tsDialogText.Text = Text.Substring(0, Cut) & vbCrLf & Text.Substring(Cut + 1)
             tsDialog.Height = tsDialogText.Height + tsDialogText.Margin.Vertical + tsDialog.Padding.Vertical
         End If
     End Sub
