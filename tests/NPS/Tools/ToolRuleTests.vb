@@ -56,6 +56,28 @@ Public Class ToolRuleTests
     End Sub
 
     <Fact>
+    Public Sub LineWidth_AKeyAfterAClickBesideTheTextEditsTheText()
+        Using f As New Form(), lw As New DrawingToolsControls.LineWidth()
+            f.Controls.Add(lw) : f.Show() : lw.pp = 1 : Application.DoEvents()
+            Dim Inner = Function(o As Object, T As Type, Name As String) T.GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(o)
+            Dim cbo = DirectCast(Inner(lw, lw.GetType(), "_cboDrawWidth"), ToolStripComboBox).ComboBox
+            Dim tb = DirectCast(Inner(cbo, GetType(ComboBox), "textbox_ctrl"), TextBox)
+            Dim Send = Sub(c As Control, Msg As Integer, W As Integer, L As Integer) c.GetType().GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {Message.Create(c.Handle, Msg, New IntPtr(W), New IntPtr(L))})
+            ' Mono's text box puts the caret one past the end on a click just right of the last
+            ' character. Every other click lands far off, so that no two make a double click.
+            For x = 0 To 2 * tb.Width - 1
+                Dim cx As Integer = If(x Mod 2 = 0, x \ 2, (x \ 2 + tb.Width \ 2) Mod tb.Width)
+                Send(tb, &H201, 1, (tb.Height \ 2) << 16 Or cx) : Send(tb, &H202, 0, (tb.Height \ 2) << 16 Or cx)
+                If tb.SelectionStart > tb.Text.Length Then Exit For
+            Next
+            ' The combo box hands its keys to the text box. Cleared, the box reads 1; the 5 follows.
+            Send(cbo, &H100, Keys.End, 0) : Send(cbo, &H100, Keys.Back, 0)
+            Send(cbo, &H100, Keys.D5, 0) : Send(cbo, &H102, AscW("5"), 0)
+            Assert.Equal(15, lw.pp)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Script_BeginDrawDrawEndDrawDrawsAPolygonAndAFreeformSelection()
         Using tmr As New Windows.Forms.Timer With {.Interval = 50}, nps As New ExtensionsTests.RunningNPS(Width:=20, Height:=20)
             Dim c = nps.Form.Canvas, errors As Integer = 0
