@@ -10,8 +10,17 @@ Namespace ShellTests
 Public Class UpdaterTests
     Implements IDisposable
 
+    ' A notifier of its own: a window another test left open follows the old one, and its thread
+    ' no longer pumps to take the download's status.
+    Private ReadOnly OldNotifier As NPSUpdateNotifier = UpdateNotifier
+
+    Public Sub New()
+        UpdateNotifier = New NPSUpdateNotifier
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         RestoreSettings()
+        UpdateNotifier = OldNotifier
     End Sub
 
     Private Shared Function ServerData(Version As String, Optional MD5 As String = "") As String
