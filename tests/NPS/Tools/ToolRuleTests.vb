@@ -59,9 +59,8 @@ Public Class ToolRuleTests
     Public Sub LineWidth_AKeyAfterAClickBesideTheTextEditsTheText()
         Using f As New Form(), lw As New DrawingToolsControls.LineWidth()
             f.Controls.Add(lw) : f.Show() : lw.pp = 1 : Application.DoEvents()
-            Dim Inner = Function(o As Object, T As Type, Name As String) T.GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(o)
-            Dim cbo = DirectCast(Inner(lw, lw.GetType(), "_cboDrawWidth"), ToolStripComboBox).ComboBox
-            Dim tb = DirectCast(Inner(cbo, GetType(ComboBox), "textbox_ctrl"), TextBox)
+            Dim cbo = lw.cboDrawWidth.ComboBox
+            Dim tb = DirectCast(GetType(ComboBox).GetField("textbox_ctrl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(cbo), TextBox)
             Dim Send = Sub(c As Control, Msg As Integer, W As Integer, L As Integer) c.GetType().GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {Message.Create(c.Handle, Msg, New IntPtr(W), New IntPtr(L))})
             ' Mono's text box puts the caret one past the end on a click just right of the last
             ' character. Every other click lands far off, so that no two make a double click.
