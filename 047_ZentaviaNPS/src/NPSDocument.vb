@@ -2129,7 +2129,7 @@ Public Class NPSDocument : Implements IDisposable
                        New Rectangle(0, 0, ClipRectangle.Width, ClipRectangle.Height),
                        New Rectangle(l.Location, l.ImageData.Size),
                        PrerenderedTargetLayer.Stride, img.Stride, PrerenderedTargetLayer.Width, BlendingMode, Opacity, ColorMode, ParamColor, PrerenderedTargetLayerMask?.Pixels,
-                       TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor
+                       TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor, img.IsPremultiplied
                        )
                     Continue For
                 End If
@@ -2167,7 +2167,7 @@ Public Class NPSDocument : Implements IDisposable
                                         Nothing,
                                         l.ImageDataStride, img.Stride, Layers(0).ImageData.Width, BlendingMode, Opacity, ColorMode, ParamColor,
                                         If(l.UseMask, l.Mask?.Pixels, Nothing),
-                                        TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor)
+                                        TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor, img.IsPremultiplied)
                         Else
                             If l.ImageDataPointer = Nothing Then Throw New NullReferenceException("ImageDataPointer is null")
                             NPSUnmanaged.Copy(l.ImageDataPointer, img.Pointer, img.Pixels.Length)
@@ -2184,7 +2184,7 @@ Public Class NPSDocument : Implements IDisposable
                                         ClipTarget, ClipSource, Nothing,
                                         l.ImageDataStride, img.Stride, Layers(0).ImageData.Width, BlendingMode, Opacity, ColorMode, ParamColor,
                                         If(l.UseMask, l.Mask?.Pixels, Nothing),
-                                        TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor)
+                                        TransparentMode, Palette, PaletteIndex, PaletteQuantizer, Tmode, transparentbackgrouncolor, img.IsPremultiplied)
                         End If
                     End If
                 End If

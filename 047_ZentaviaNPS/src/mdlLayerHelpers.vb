@@ -465,7 +465,8 @@ Public Module mdlLayerHelpers
             Optional _PaletteIndex As Dictionary(Of Integer, Integer) = Nothing,
             Optional PaletteQuantizer As PaletteQuantizer = Nothing,
             Optional TransparencyMode As NPSLayerTransparencyMode = NPSLayerTransparencyMode.AlphaChannel,
-            Optional TransparentBackgroundColor As Color = Nothing)
+            Optional TransparentBackgroundColor As Color = Nothing,
+            Optional Premultiplied As Boolean = False)
 
         If Source Is Nothing Then Throw New ArgumentNullException("Source")
         If Dest Is Nothing Then Throw New ArgumentNullException("Dest")
@@ -566,6 +567,13 @@ Public Module mdlLayerHelpers
 
                 ''' Get the alpha of the top image.
                 DestAlpha = Source(SrcOffset + 3)
+
+                ' Premultiplied buffers (FastBitmap on Mono) are blended as straight colours, and the
+                ' result is written back premultiplied.
+                If Premultiplied Then
+                    Dim s As Color = FastBitmap.Unpremultiply(Color.FromArgb(DestAlpha, Red, Green, Blue))
+                    Red = s.R : Green = s.G : Blue = s.B
+                End If
 
 
                 'Handle transparency
@@ -725,6 +733,11 @@ Public Module mdlLayerHelpers
 
                 'Sanity check
                 If ResultAlpha > 255 Then Stop
+
+                If Premultiplied Then
+                    Dim d As Color = FastBitmap.Unpremultiply(Color.FromArgb(AlphaDest, Dest(DstOffset + CH_R), Dest(DstOffset + CH_G), Dest(DstOffset + CH_B)))
+                    Dest(DstOffset + CH_R) = d.R : Dest(DstOffset + CH_G) = d.G : Dest(DstOffset + CH_B) = d.B
+                End If
 
                 ''' Apply the blend equation to the pixel.
                 Select Case BlendingMode
@@ -900,9 +913,11 @@ Public Module mdlLayerHelpers
                 ' the old destination color by Alpha, and the sum is divided by the combined
                 ' alpha. Example: destination alpha 255, source alpha 128, blue 200 over 100.
                 ' Alpha = 127 and ResultAlpha = 255, so blue = (200*128 + 100*127) \ 255 = 150.
-                Dest(DstOffset + CH_B) = (Blue * DestAlpha + Dest(DstOffset + CH_B) * Alpha) \ ResultAlpha
-                Dest(DstOffset + CH_G) = (Green * DestAlpha + Dest(DstOffset + CH_G) * Alpha) \ ResultAlpha
-                Dest(DstOffset + CH_R) = (Red * DestAlpha + Dest(DstOffset + CH_R) * Alpha) \ ResultAlpha
+                ' Premultiplied, the sum is divided by 255 instead, which multiplies it by ResultAlpha.
+                Dim Divisor As Integer = If(Premultiplied, 255, ResultAlpha)
+                Dest(DstOffset + CH_B) = (Blue * DestAlpha + Dest(DstOffset + CH_B) * Alpha) \ Divisor
+                Dest(DstOffset + CH_G) = (Green * DestAlpha + Dest(DstOffset + CH_G) * Alpha) \ Divisor
+                Dest(DstOffset + CH_R) = (Red * DestAlpha + Dest(DstOffset + CH_R) * Alpha) \ Divisor
                 Dest(DstOffset + CH_A) = CByte(ResultAlpha)
             Next
         Next

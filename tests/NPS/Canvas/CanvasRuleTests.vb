@@ -56,6 +56,17 @@ Public Class CanvasRuleTests
     End Sub
 
     <Fact>
+    Public Sub Blending_HalfTransparentLayerOverItsDuplicate()
+        Using c = NewCanvas(1, 1, "transparent")
+            Paint(c, New Rectangle(0, 0, 1, 1), Color.FromArgb(127, 255, 0, 0))
+            c.DuplicateLayer(c.ActiveLayer)
+            ' Red at alpha 127 twice is red at alpha 127 + 127 * 128 / 255 = 191.
+            Dim p = c.CurrentDocument.GetFlattenedImage().GetPixel(0, 0)
+            Assert.InRange(CInt(p.A), 189, 193) : Assert.InRange(CInt(p.R), 253, 255) : Assert.InRange(CInt(p.G), 0, 2)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UndoRedo_LayerCreateOpacityAndLocation()
         Using c = NewCanvas(4, 4)
             Dim l = c.AddLayer()
