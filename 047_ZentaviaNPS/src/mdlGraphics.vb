@@ -549,7 +549,7 @@ Public Module mdlGraphics
             If s(i + ImgFmt.ALPHA) < 128 AndAlso transIdx >= 0 Then
                 idx = transIdx
             Else
-                Dim c As Color = Color.FromArgb(255, s(i + ImgFmt.RED), s(i + ImgFmt.GREEN), s(i + ImgFmt.BLUE))
+                Dim c As Color = Color.FromArgb(255, Source.GetPixel((i Mod Source.Stride) \ 4, i \ Source.Stride))
                 If Not Index.TryGetValue(c.ToArgb(), idx) Then
                     Dim n As Color = Quantizer.FindNearestColor(c)
                     If Not Index.TryGetValue(n.ToArgb(), idx) Then idx = Quantizer.Palette.IndexOf(n)

@@ -157,5 +157,18 @@ Public Class FileJobTests
         Assert.Equal(c.CurrentDocument.Layers.Count, back.Layers.Count)
         Assert.Equal(0, Differences(New Bitmap(48, 48), back.Layers(0).ImageData))
     End Sub
+
+    <Fact>
+    Public Sub WebSafeGif_KeepsTheColourOfAHalfTransparentPixel()
+        ' Color > Color Mode > Web Safe, then Save As .gif: blue at alpha 200 is web-safe blue, not (0,0,204).
+        Dim c = NewCanvas(2, 2, "transparent")
+        Paint(c, New Rectangle(0, 0, 2, 2), Color.FromArgb(200, 0, 0, 255))
+        c.SetLayerColorMode(c.ActiveLayer, NPSLayerColorMode.WebSafe)
+        Dim file As String = TempFile(".gif")
+        c.CurrentDocument.SaveCopy(file, New NPSImageInfo(NPSImageFormat.GIF))
+        Using b As New Bitmap(file)
+            Assert.Equal(Color.Blue.ToArgb(), b.GetPixel(0, 0).ToArgb())
+        End Using
+    End Sub
 End Class
 End Namespace
