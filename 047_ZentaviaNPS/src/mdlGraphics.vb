@@ -536,7 +536,8 @@ Public Module mdlGraphics
     ''' <summary>
     ''' Internal indexed image of a colour image: each pixel becomes the index of its nearest
     ''' palette colour. Fully transparent pixels take the palette's transparent entry when
-    ''' AllowTransparency is set and there is one.
+    ''' AllowTransparency is set and there is one, else stay transparent (alpha 0) when AllowAlpha
+    ''' is set.
     ''' </summary>
     Public Function ToIndexedInternal(Source As FastBitmap, Quantizer As PaletteQuantizer, Index As Dictionary(Of Integer, Integer), AllowTransparency As Boolean, AllowAlpha As Boolean) As FastBitmap
         Dim result As New FastBitmap(Source.Width, Source.Height)
@@ -548,6 +549,8 @@ Public Module mdlGraphics
             Dim idx As Integer
             If s(i + ImgFmt.ALPHA) < 128 AndAlso transIdx >= 0 Then
                 idx = transIdx
+            ElseIf s(i + ImgFmt.ALPHA) < 128 AndAlso AllowAlpha Then
+                Continue For ' left transparent: the result's bytes start at 0
             Else
                 Dim c As Color = Color.FromArgb(255, Source.GetPixel((i Mod Source.Stride) \ 4, i \ Source.Stride))
                 If Not Index.TryGetValue(c.ToArgb(), idx) Then
@@ -589,8 +592,9 @@ Public Module mdlGraphics
     End Sub
 
     ''' <summary>
-    ''' An 8 bpp GDI+ indexed bitmap of an internal indexed image. Force256 pads the palette to
-    ''' 256 entries (GIF writers want a full table).
+    ''' An 8 bpp GDI+ indexed bitmap of an internal indexed image; pixels below half alpha take the
+    ''' palette's transparent entry where it has one. Force256 pads the palette to 256 entries (GIF
+    ''' writers want a full table).
     ''' </summary>
     Public Function ToNativeIndexed(Source As FastBitmap, Palette As List(Of Color), Force256 As Boolean) As Bitmap
         Dim result As New Bitmap(Source.Width, Source.Height, PixelFormat.Format8bppIndexed)
@@ -605,9 +609,11 @@ Public Module mdlGraphics
         result.Palette = pal
         Dim data As BitmapData = result.LockBits(New Rectangle(0, 0, result.Width, result.Height), ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
         Dim row(data.Stride - 1) As Byte
+        Dim transIdx As Integer = GetTransparentColorIndex(Palette)
         For y = 0 To Source.Height - 1
             For x = 0 To Source.Width - 1
                 row(x) = Source.Pixels(y * Source.Stride + x * 4 + ImgFmt.BLUE)
+                If Source.Pixels(y * Source.Stride + x * 4 + ImgFmt.ALPHA) < 128 AndAlso transIdx >= 0 Then row(x) = CByte(transIdx)
             Next
             Runtime.InteropServices.Marshal.Copy(row, 0, IntPtr.Add(data.Scan0, y * data.Stride), data.Stride)
         Next

@@ -159,6 +159,22 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub IconVariants_KeepTransparentCornersInEveryIndexedEntry()
+        ' Image > Generate Icon Variants with its recommended choices, then Save As .ico.
+        Dim c = NewCanvas(32, 32, "transparent")
+        Paint(c, New Rectangle(8, 8, 16, 16), Color.Red)
+        c.GenerateIconVariants({48, 32, 16}, {32, 8, 4})
+        Dim file As String = TempFile(".ico")
+        c.CurrentDocument.SaveCopy(file, New NPSImageInfo(NPSImageFormat.ICO))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(6, back.Layers.Count)
+        For Each l In back.Layers
+            Assert.Equal(0, CInt(l.ImageData.GetPixel(0, 0).A))
+            Assert.Equal(Color.Red.ToArgb(), Pixels(l).GetPixel(l.ImageData.Width \ 2, l.ImageData.Height \ 2).ToArgb())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub WebSafeGif_KeepsTheColourOfAHalfTransparentPixel()
         ' Color > Color Mode > Web Safe, then Save As .gif: blue at alpha 200 is web-safe blue, not (0,0,204).
         Dim c = NewCanvas(2, 2, "transparent")
