@@ -181,9 +181,9 @@ Public Class NPSScriptInterpreter
                 LoopState = ""
                 LoopArgument = ""
                 LoopPosition = 0
-            ' Matches names like filter.Blur. The full first word goes to handlers as the
-            ' extension name.
-            Case UpUntil(KeyItems(0), ".", 0).ToLower = "extension" Or UpUntil(KeyItems(0), ".", 0).ToLower = "filter"
+            ' Matches names like filter.Blur and any loaded extension's internal name, such as
+            ' Alpha.ColorToAlpha. The full first word goes to handlers as the extension name.
+            Case UpUntil(KeyItems(0), ".", 0).ToLower = "extension" Or UpUntil(KeyItems(0), ".", 0).ToLower = "filter" Or GetLoadedExtensionByInternalName(KeyItems(0)) IsNot Nothing
                 ' Extension name
                 Dim ExtensionParamDict As New Dictionary(Of String, String)
                 If KeyItems.Length = 2 Then

@@ -88,6 +88,26 @@ Public Class ExtensionJobTests
     End Sub
 
     <Fact>
+    Public Sub ScriptEditor_ExtensionsMenuLineRunsColorToAlpha()
+        Using tmr As New Windows.Forms.Timer With {.Interval = 50}, nps As New RunningNPS()
+            ' A line NPS does not know shows a message box: the timer closes it, so the test fails and does not hang.
+            AddHandler tmr.Tick, Sub()
+                                     For Each f In Windows.Forms.Application.OpenForms.OfType(Of frmMessageBox)().ToArray()
+                                         f.Close()
+                                     Next
+                                 End Sub
+            tmr.Start()
+            nps.Form.Canvas.ActiveLayer.ImageData.SetPixel(1, 1, Drawing.Color.White)
+            nps.Form.ShowScriptEditor()
+            Dim editor = Windows.Forms.Application.OpenForms.OfType(Of frmScriptEditor).Single()
+            editor.tbExtensions.DropDownItems.Cast(Of Windows.Forms.ToolStripItem).Single(Function(m) m.Text = "Color to Alpha").PerformClick()
+            nps.Form.ExecScript({editor.txtScript.Text & "Color=White"})
+            editor.Close()
+            Assert.Equal(0, nps.Pixel(1, 1).A)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FilterDialog_ShowsItsParametersAndOKAppliesAsOneUndoStep()
         Using nps As New RunningNPS()
             Dim ext As NPSExtension = GetLoadedExtensionByInternalName("Filter.Sepia")
