@@ -138,7 +138,7 @@ Public Class NPSDocument : Implements IDisposable
                     If ProgressNotifier.IsCanceled Then Exit For
 
                     ImageData.SelectActiveFrame(objDimension, i)
-                    Dim l As New NPSLayer(ImageData)
+                    Dim l As New NPSLayer(StraightTiffPage(ImageData))
 
                     'Add animation metadata, if present
                     If animdelays IsNot Nothing Then l.AnimationFrameDelay = animdelays(i)
@@ -176,7 +176,7 @@ Public Class NPSDocument : Implements IDisposable
 
         'If this is not a multi-frame image, add a single layer containing image data
         If Layers.Count = 0 Then
-            Layers.Add(New NPSLayer(ImageData))
+            Layers.Add(New NPSLayer(StraightTiffPage(ImageData)))
 
             'Remember to set the background layer to the correct color mode
             If Layers(0).ColorMode = NPSLayerColorMode.TrueColor AndAlso Not Me.ImageInfo.ColorMode = ImageColorMode.TrueColor Then
@@ -1047,6 +1047,19 @@ Public Class NPSDocument : Implements IDisposable
         Using g As Graphics = Graphics.FromImage(tmp)
             g.DrawImage(Source, New Rectangle(0, 0, tmp.Width, tmp.Height))
         End Using
+        Return tmp
+    End Function
+
+    ''' <summary>
+    ''' On Mono, libgdiplus's TIFF decoder gives a page premultiplied bytes, though it names them
+    ''' straight: they are read as premultiplied into a straight copy. Other images are returned as they are.
+    ''' </summary>
+    ''' <param name="Page">The decoded image, with its page selected.</param>
+    Private Function StraightTiffPage(ByVal Page As Bitmap) As Bitmap
+        If ImageInfo.Format <> NPSImageFormat.TIF OrElse Not IsMono() Then Return Page
+        Dim bd As BitmapData = Page.LockBits(New Rectangle(0, 0, Page.Width, Page.Height), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
+        Dim tmp As New Bitmap(New Bitmap(bd.Width, bd.Height, bd.Stride, PixelFormat.Format32bppPArgb, bd.Scan0))
+        Page.UnlockBits(bd)
         Return tmp
     End Function
 

@@ -147,6 +147,17 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub MultiLayerTiff_OpensAHalfTransparentPageWithItsColour()
+        UseTempSettings()
+        Dim page As New Bitmap(1, 1)
+        page.SetPixel(0, 0, Color.FromArgb(127, 0, 0, 255))
+        Dim file As String = TempFile(".tif")
+        Call New NPSDocument(New List(Of Bitmap) From {page, page}, New NPSImageInfo(NPSImageFormat.TIF)).SaveCopy(file, New NPSImageInfo(NPSImageFormat.TIF))
+        Dim back As NPSDocument = NPSDocument.FromFile(file)
+        Assert.Equal(Color.FromArgb(127, 0, 0, 255), back.Layers(1).ImageDataFast.GetPixel(0, 0))
+    End Sub
+
+    <Fact>
     Public Sub AllTransparentImage_SavesAsIconWithVariantsAndOpensAgain()
         ' Save As .ico > Generate Variants (and /validate's ICO steps): 8 bpp variants take a median-cut palette.
         Dim c = NewCanvas(48, 48, "transparent")
