@@ -334,17 +334,25 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub mnuEditMove_DropDownOpening(sender As Object, e As EventArgs) Handles mnuEditMove.DropDownOpening
-        ' Adding a ToolStripItem to another collection removes it from its old owner, so this
-        ' moves the context menu's Move items into Edit > Move rather than copying them. The
+        ' This moves the context menu's Move items into Edit > Move rather than copying them, each
+        ' taken out before it is added (Mono leaves an added item in its old menu too). The
         ' closing handler moves them back.
         mnuEditMove.DropDownItems.Clear()
-        mnuEditMove.DropDownItems.AddRange(mnuCSelectionMove.DropDownItems)
+        For Each item In mnuCSelectionMove.DropDownItems.Cast(Of ToolStripItem).ToList
+            mnuCSelectionMove.DropDownItems.Remove(item)
+            mnuEditMove.DropDownItems.Add(item)
+        Next
     End Sub
 
     Private Sub mnuEditMove_DropDownClosed(sender As Object, e As EventArgs) Handles mnuEditMove.DropDownClosed
+        ' Mono still needs the clicked item in this dropdown after the click, so the items move back once it is done.
+        If sender IsNot Me Then BeginInvoke(New EventHandler(AddressOf mnuEditMove_DropDownClosed), Me, e) : Return
         ' This returns the borrowed items to the context menu. Without it they would stay under
         ' Edit > Move and the context menu's Move submenu would be left empty.
-        mnuCSelectionMove.DropDownItems.AddRange(mnuEditMove.DropDownItems)
+        For Each item In mnuEditMove.DropDownItems.Cast(Of ToolStripItem).ToList
+            mnuEditMove.DropDownItems.Remove(item)
+            mnuCSelectionMove.DropDownItems.Add(item)
+        Next
         ' The placeholder keeps Edit > Move holding an item while closed, so it still shows as a
         ' submenu. The next DropDownOpening clears the placeholder before borrowing the items
         ' again.

@@ -245,5 +245,26 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EditMoveMenu_ShowsTheContextMenuMoveItemsAndLeftMovesTheSelection()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=20, Height:=10)
+            Dim menu = nps.Form.mnuEditMove, left = nps.Form.mnuCSelectionMoveLeft
+            nps.Form.tbRectangularSelect.PerformClick()
+            Drag(nps.Form.Canvas, 4, 2, 10, 7)
+            menu.ShowDropDown()
+            ' Out of the context menu's Move while shown here (else blank under Mono), and back once closed.
+            Dim shownHere = left.GetCurrentParent() Is menu.DropDown AndAlso Not nps.Form.mnuCSelectionMove.DropDownItems.Contains(left)
+            left.PerformClick()
+            menu.HideDropDown()
+            Application.DoEvents()
+            Dim moved = nps.Form.Canvas.GetSelectionBounds()
+            ' Placed first, or closing NPS would ask to save.
+            nps.Form.Canvas.Deselect()
+            Assert.True(shownHere)
+            Assert.Equal(New Drawing.Rectangle(0, 2, 6, 5), moved)
+            Assert.Same(nps.Form.mnuCSelectionMove.DropDown, left.Owner)
+        End Using
+    End Sub
+
 End Class
 End Namespace
