@@ -22,5 +22,16 @@ Public Class ColorSchemePageTests
         End Using
         Assert.Equal("Fire", NPSSettings.ReadSettingString("Interface", "SchemeVariant", ""))
     End Sub
+
+    ''' <summary>The page sizes its sample window from the panel's background image: the sample (menu, toolbar, panels, status bar) fits in it.</summary>
+    <Fact>
+    Public Sub ColorSchemePageShowsTheWholeSampleWindow()
+        UseTempSettings("[Interface]" & vbCrLf & "ColorScheme=Acrylic")
+        Using dlg As New NPSSimpleConfigurationDialog("pagColorScheme", "Color Scheme") With {.ShowInTaskbar = False}
+            Dim pag = CType(dlg.CurPage, pagColorScheme)
+            dlg.Show()
+            Assert.True(pag.SampleWindowPanel.ClientRectangle.Contains(pag.SampleToolStripContainer.Bounds), pag.SampleWindowPanel.Size.ToString())
+        End Using
+    End Sub
 End Class
 End Namespace
