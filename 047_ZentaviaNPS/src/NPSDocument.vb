@@ -1058,9 +1058,10 @@ Public Class NPSDocument : Implements IDisposable
     Private Function StraightTiffPage(ByVal Page As Bitmap) As Bitmap
         If ImageInfo.Format <> NPSImageFormat.TIF OrElse Not IsMono() Then Return Page
         Dim bd As BitmapData = Page.LockBits(New Rectangle(0, 0, Page.Width, Page.Height), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
-        Dim tmp As New Bitmap(New Bitmap(bd.Width, bd.Height, bd.Stride, PixelFormat.Format32bppPArgb, bd.Scan0))
+        Using Premultiplied As New Bitmap(bd.Width, bd.Height, bd.Stride, PixelFormat.Format32bppPArgb, bd.Scan0)
+            StraightTiffPage = New Bitmap(Premultiplied)
+        End Using
         Page.UnlockBits(bd)
-        Return tmp
     End Function
 
     ''' <summary>

@@ -569,8 +569,9 @@ Public Module mdlLayerHelpers
                 DestAlpha = Source(SrcOffset + 3)
 
                 ' Premultiplied buffers (FastBitmap on Mono) are blended as straight colours, and the
-                ' result is written back premultiplied.
-                If Premultiplied Then
+                ' result is written back premultiplied. An opaque pixel reads the same either way, and
+                ' an indexed layer's bytes are palette indices, not colours.
+                If Premultiplied AndAlso DestAlpha < 255 AndAlso ColorMode <> NPSLayerColorMode.Indexed Then
                     Dim s As Color = FastBitmap.Unpremultiply(Color.FromArgb(DestAlpha, Red, Green, Blue))
                     Red = s.R : Green = s.G : Blue = s.B
                 End If
@@ -734,7 +735,7 @@ Public Module mdlLayerHelpers
                 'Sanity check
                 If ResultAlpha > 255 Then Stop
 
-                If Premultiplied Then
+                If Premultiplied AndAlso AlphaDest < 255 Then
                     Dim d As Color = FastBitmap.Unpremultiply(Color.FromArgb(AlphaDest, Dest(DstOffset + CH_R), Dest(DstOffset + CH_G), Dest(DstOffset + CH_B)))
                     Dest(DstOffset + CH_R) = d.R : Dest(DstOffset + CH_G) = d.G : Dest(DstOffset + CH_B) = d.B
                 End If
