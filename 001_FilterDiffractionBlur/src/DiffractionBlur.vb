@@ -169,10 +169,10 @@ Public Class DiffractionBlur
                             tmpA += source(outerXY.X, outerXY.Y, CH_A) * weights(i)
                             tmpW += weights(i)
                         ' The image is mirrored about the edge pixel. With width 10, sidePos -2
-                        ' maps to 2 and sidePos 11 maps to 8.
+                        ' maps to 2 and sidePos 11 maps to 7.
                         Case NPSExtensionEdgeFillMode.Reflection
                             ' 端点から対称位置の色で延長
-                            Dim otherPos As Integer = IIf(sidePos <= 0, Math.Abs(sidePos), maxSidePos - 1 - Math.Abs(sidePos - maxSidePos))
+                            Dim otherPos As Integer = IIf(sidePos <= 0, Math.Abs(sidePos), maxSidePos - 1 - Math.Abs(sidePos - (maxSidePos - 1)))
                             ' 十分に大きい半径のときは範囲内に収める
                             otherPos = Math.Max(0, Math.Min(maxSidePos - 1, otherPos))
                             Dim otherXY As Point
@@ -198,10 +198,12 @@ Public Class DiffractionBlur
             Next
 
             ' 重みつけし整数値に変換した後、ブラー後の色とする。
+            If tmpW > 0 Then
             If Channel_Blue Then rB = ToByte(tmpB / tmpW)
             If Channel_Green Then rG = ToByte(tmpG / tmpW)
             If Channel_Red Then rR = ToByte(tmpR / tmpW)
             If Channel_Alpha Then rA = ToByte(tmpA / tmpW)
+            End If
         End If
 
         dest(x, y, CH_B) = rB

@@ -18,6 +18,12 @@ Public Class AreaFilterTests
     End Sub
 
     <Fact>
+    Public Sub DiffractionBlurLeavesAOnePixelImageAsItIs()
+        ' The only sample inside is the centre, whose weight is 0.
+        AssertImg(Img(1, 1, {10, 20, 30, 40}), Run(New Global.Filter.DiffractionBlur.DiffractionBlur, Img(1, 1, {10, 20, 30, 40}), "BlurRadius", "1"))
+    End Sub
+
+    <Fact>
     Public Sub AverageBlurAveragesTheSamplesInside()
         Dim a = {22, 22, 22, 255}, b = {15, 15, 15, 255}
         AssertImg(Img(3, 3, a, b, a, b, {10, 10, 10, 255}, b, a, b, a), Run(New Global.Filter.AverageBlur.AverageBlur, Dot, "BlurRadius", "1"))
