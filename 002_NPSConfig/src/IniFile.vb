@@ -55,6 +55,7 @@ Public Class IniFile
         strCurrentKey = ""
         strCurrentValue = ""
         Dim segs As String()
+        Try
         Do While objReader.EndOfStream = False
             strLine = objReader.ReadLine.Trim
             If strLine = "" Then Continue Do
@@ -69,9 +70,10 @@ Public Class IniFile
                 ' the other one. Each such line needs one of them.
                 segs = strLine.Split({"="c, ":"c}, 2)
                 strCurrentKey = segs(0).Trim
-                ' Surrounding spaces, double quotes and apostrophes are all stripped, so a value
-                ' written quoted by Save reads back bare.
-                strCurrentValue = segs(1).Trim(" "c, ControlChars.Quote, "'"c)
+                ' Surrounding spaces and one matching pair of double quotes or apostrophes are
+                ' stripped, so a value written quoted by Save reads back bare.
+                strCurrentValue = segs(1).Trim(" "c)
+                If strCurrentValue.Length >= 2 AndAlso (strCurrentValue(0) = ControlChars.Quote OrElse strCurrentValue(0) = "'"c) AndAlso strCurrentValue(strCurrentValue.Length - 1) = strCurrentValue(0) Then strCurrentValue = strCurrentValue.Substring(1, strCurrentValue.Length - 2)
                 ' "\\" is parked in a marker first, so an escaped backslash followed by n is not
                 ' read as a newline. Example: C:\\new becomes C:\new.
                 strCurrentValue = strCurrentValue.Replace("\\", ":??:").Replace("\n", vbCrLf).Replace("\t", vbTab).Replace(":??:", "\")
@@ -82,7 +84,9 @@ Public Class IniFile
         Loop
         ' An existing but empty file counts as sectioned for Default saves.
         If isEmpty Then keepSections = True
+        Finally
         objReader.Close()
+        End Try
     End Sub
 
     Public Sub Save(Optional ByVal FileFormat As NPSConfigFileFormat = NPSConfigFileFormat.Default, Optional SectionDelimiterCount As Integer = 0)
@@ -153,7 +157,7 @@ Public Class IniFile
     End Property
 
     Private Function _GetValue(Section As String, Key As String, [Default] As String) As String
-        Dim ExtKey As String = $"{Section}.{Key}"
+        Dim ExtKey As String = If(Section = "", Key, Section & "." & Key)
         If s_cache.ContainsKey(ExtKey) Then
             Return CStr(s_cache(ExtKey))
         Else
