@@ -38,6 +38,7 @@ Public Class frmRestart
                 ' With a live PID, the form closes on the first tick after exit; DelayTime is not
                 ' used here.
                 If proc.HasExited Then
+                    proc.Dispose()
                     CanClose = True
                     Close()
                 End If
@@ -50,7 +51,9 @@ Public Class frmRestart
                 End If
             End If
         Catch ex As Exception
-
+            ' The process state cannot be read, so fall back to the timed wait.
+            If proc IsNot Nothing Then proc.Dispose()
+            PID = 0
         End Try
 
 
