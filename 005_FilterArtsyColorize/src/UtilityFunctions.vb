@@ -31,8 +31,8 @@ Friend Class UtilityFunctions
         Dim g As Double = Color.G / 255.0
         Dim b As Double = Color.B / 255.0
 
-        Dim maxValue As Double = Math.Round(Max(r, g, b))
-        Dim minValue As Double = Math.Round(Min(r, g, b))
+        Dim maxValue As Double = Max(r, g, b)
+        Dim minValue As Double = Min(r, g, b)
 
         Dim h As Double = (maxValue + minValue) / 2.0
         Dim s As Double = (maxValue + minValue) / 2.0
@@ -71,13 +71,13 @@ Friend Class UtilityFunctions
         ' Clamping first means any input converts without throwing. Hue 360 gives h = 1, which
         ' hue2rgb wraps to the same colour as hue 0.
         Dim h As Double = ToBounds(HSL.Hue, 0, 360) / 360.0
-        Dim s As Double = ToBounds(HSL.Saturation, 1, 256) / 255.0
+        Dim s As Double = ToBounds(HSL.Saturation, 0, 255) / 255.0
         Dim l As Double = ToBounds(HSL.Lightness, 0, 255) / 255.0
 
         If s = 0.0 Then
-            r = 1
-            g = 1
-            b = 1
+            r = l
+            g = l
+            b = l
         Else
             ' Example: l = 0.5 and s = 1 give q = 1 and p = 0, a fully saturated colour.
             Dim q As Double = CType(If(l < 0.5, l * (1 + s), l + s - l * s), Double)
@@ -128,13 +128,13 @@ Friend Class UtilityFunctions
     Public Shared Function Normalize(v As Double, OldMax As Integer, NewMax As Integer, OldMin As Integer, NewMin As Integer) As Double
         Dim NewValue As Double
 
-        v += OldMin
-        OldMax += OldMin
+        v -= OldMin
+        OldMax -= OldMin
 
         NewValue = v
         NewValue /= OldMax
-        NewValue *= NewMax
-        NewValue -= NewMin
+        NewValue *= (NewMax - NewMin)
+        NewValue += NewMin
         NewValue = CType(Math.Round(NewValue), Double)
         Return NewValue
     End Function

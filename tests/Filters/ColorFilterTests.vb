@@ -26,6 +26,8 @@ Public Class ColorFilterTests
         Dim src = Img(1, 1, {0, 0, 255, 77})
         AssertImg(Img(1, 1, {1, 1, 255, 77}), Run(New Global.Filter.ArtsyColorize.ArtsyColorize, src))
         AssertImg(Img(1, 1, {1, 255, 1, 77}), Run(New Global.Filter.ArtsyColorize.ArtsyColorize, src, "Hue", "120"))
+        ' With no shift a colour comes back as it was.
+        AssertImg(Img(1, 1, {50, 100, 200, 77}), Run(New Global.Filter.ArtsyColorize.ArtsyColorize, Img(1, 1, {50, 100, 200, 77})))
     End Sub
 
     <Fact>
