@@ -76,7 +76,9 @@ Public Class PyriteFilterSample
         Dim ScaleFactor As Double = ((tmpWatermark.Width / stringSize.Width) * 0.9)
 
         ' iFontSize is 1, so the new size equals ScaleFactor.
-        positionFont = New Drawing.Font(positionFont.Name, iFontSize * ScaleFactor, positionFont.Style, GraphicsUnit.Pixel, 0)
+        Dim sizedFont As New Drawing.Font(positionFont.Name, iFontSize * ScaleFactor, positionFont.Style, GraphicsUnit.Pixel, 0)
+        positionFont.Dispose()
+        positionFont = sizedFont
 
         NewGraphic.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
         ' SingleBitPerPixel leaves text edges unblended, so pixels are either mark or
@@ -87,10 +89,16 @@ Public Class PyriteFilterSample
         ' Alpha is the opacity and all three colour channels are the lightness, giving grey.
         ' Each must lie in 0 to 255 or FromArgb throws. The text is centred on the square
         ' canvas.
-        NewGraphic.DrawString(iText, positionFont, New SolidBrush(Color.FromArgb(iOpacity, iLightness, iLightness, iLightness)), CSng(bmpSize / 2 - (sizeF.Width / 2)), CSng(bmpSize / 2 - (sizeF.Height / 2)))
+        Using textBrush As New SolidBrush(Color.FromArgb(iOpacity, iLightness, iLightness, iLightness))
+            NewGraphic.DrawString(iText, positionFont, textBrush, CSng(bmpSize / 2 - (sizeF.Width / 2)), CSng(bmpSize / 2 - (sizeF.Height / 2)))
+        End Using
+        positionFont.Dispose()
+        NewGraphic.Dispose()
         ' Mode None keeps the square canvas. Its side is the image diagonal, so the rotated
         ' text stays on it.
-        tmpWatermark = RotateImage(tmpWatermark, iAngle, Color.Transparent, NPSResizeMode.None, Drawing2D.InterpolationMode.NearestNeighbor)
+        Dim rotatedWatermark As Bitmap = RotateImage(tmpWatermark, iAngle, Color.Transparent, NPSResizeMode.None, Drawing2D.InterpolationMode.NearestNeighbor)
+        tmpWatermark.Dispose()
+        tmpWatermark = rotatedWatermark
 
         If ColorMode = NPSGradientColorMode.Overlay Or ColorMode = NPSGradientColorMode.Replace Then
             Dim B = FormsHost.GetBitmap(source, PixelFormat.Format32bppArgb, Nothing)
@@ -127,12 +135,14 @@ Public Class PyriteFilterSample
                     dest(x, y, 2) = source(x, y, 2)
                     dest(x, y, 1) = source(x, y, 1)
                     dest(x, y, 0) = source(x, y, 0)
-                    ' Only index 3 is cut. It is ANDed bitwise, not multiplied, with index 1
-                    ' of the drawn mark, and that index stays 0 where no text was drawn.
-                    dest(x, y, 3) = source(x, y, 3) And WaterData(x, y, 1)
+                    ' Only index 3 is cut. It is scaled by index 1 of the drawn mark, and that
+                    ' index stays 0 where no text was drawn.
+                    dest(x, y, 3) = CByte(CInt(source(x, y, 3)) * WaterData(x, y, 1) \ 255)
                 Next
             Next
+            B2.Dispose()
         End If
+        tmpWatermark.Dispose()
         Return True
 
     End Function
