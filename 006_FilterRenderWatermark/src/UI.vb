@@ -39,7 +39,9 @@ Public Class UI
     End Sub
 
     Private Sub picColor_Paint(sender As Object, e As PaintEventArgs)
-        e.Graphics.FillRectangle(New SolidBrush(CType(sender, PictureBox).BackColor), e.ClipRectangle)
+        Using br As New SolidBrush(CType(sender, PictureBox).BackColor)
+            e.Graphics.FillRectangle(br, e.ClipRectangle)
+        End Using
     End Sub
 
     Private Sub lblFont_Click(sender As Object, e As EventArgs) Handles lblFont.Click
