@@ -93,8 +93,8 @@ Public Class FrostedGlass
                 ElseIf edgeMode = NPSBlurEdgeMode.Reflection Then
                     fx = Math.Abs(fx)
                     fy = Math.Abs(fy)
-                    If fx > srcSize.Width - 1 Then fx = fx - srcSize.Width - 1
-                    If fy > srcSize.Height - 1 Then fy = fy - srcSize.Height - 1
+                    If fx > srcSize.Width - 1 Then fx = 2 * (srcSize.Width - 1) - fx
+                    If fy > srcSize.Height - 1 Then fy = 2 * (srcSize.Height - 1) - fy
                 End If
 
                 ' A sample still outside the image takes the fill colour of the White, Black or
@@ -125,10 +125,10 @@ Public Class FrostedGlass
 
                 ' Clamp to 0..255 first, because CByte throws an OverflowException outside that
                 ' range.
-                dest(x, y, CH_B) = CByte(If(b < 0, 0, If(b > 255, 255, b)))
-                dest(x, y, CH_G) = CByte(If(g < 0, 0, If(g > 255, 255, g)))
-                dest(x, y, CH_R) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
-                dest(x, y, CH_A) = CByte(If(a < 0, 0, If(a > 255, 255, a)))
+                dest(x, y, CH_B) = If(cb, CByte(If(b < 0, 0, If(b > 255, 255, b))), source(x, y, CH_B))
+                dest(x, y, CH_G) = If(cg, CByte(If(g < 0, 0, If(g > 255, 255, g))), source(x, y, CH_G))
+                dest(x, y, CH_R) = If(cr, CByte(If(r < 0, 0, If(r > 255, 255, r))), source(x, y, CH_R))
+                dest(x, y, CH_A) = If(ca, CByte(If(a < 0, 0, If(a > 255, 255, a))), source(x, y, CH_A))
             Next
 
             'calculate progress

@@ -43,9 +43,9 @@ Public Class AreaFilterTests
     Public Sub FrostedGlassSamplesNearbyOrFillsOutside()
         Dim p = {10, 20, 30, 40}
         AssertImg(Img(3, 3, p, p, p, p, p, p, p, p, p), Run(New Global.Filter.FrostedGlass.FrostedGlass, Img(3, 3, p, p, p, p, p, p, p, p, p), "Amount", "4"))
-        ' With an offset of up to 500 pixels a 1x1 image samples outside it.
-        Assert.Equal({0, 0, 0, 255}, Px(Run(New Global.Filter.FrostedGlass.FrostedGlass, Img(1, 1, p), "Amount", "1000", "EdgeMode", "3"), 0, 0))
-        Assert.Equal({0, 0, 0, 0}, Px(Run(New Global.Filter.FrostedGlass.FrostedGlass, Img(1, 1, p), "Amount", "1000", "EdgeMode", "4"), 0, 0))
+        ' With an offset of up to 500 pixels a 1x1 image samples outside it; alpha changes only when its channel is on.
+        Assert.Equal({0, 0, 0, 40}, Px(Run(New Global.Filter.FrostedGlass.FrostedGlass, Img(1, 1, p), "Amount", "1000", "EdgeMode", "3"), 0, 0))
+        Assert.Equal({0, 0, 0, 0}, Px(Run(New Global.Filter.FrostedGlass.FrostedGlass, Img(1, 1, p), "Amount", "1000", "EdgeMode", "4", "Channels.Alpha", "True"), 0, 0))
     End Sub
 
     <Fact>
