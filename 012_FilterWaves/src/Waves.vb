@@ -103,9 +103,9 @@ Public Class Waves
 					SourceY = CInt(PY + (Math.Sin(PX * Frequency) * Amplitude))
 				End If
 
-				' Only sources strictly inside the image are read directly. The first and last row
-				' and column go to the edge fill.
-				If (SourceY > 0) AndAlso (SourceY < srcSize.Height - 1) AndAlso (SourceX > 0) AndAlso (SourceX < srcSize.Width - 1) Then
+				' Only sources inside the image, border rows and columns included, are read directly.
+				' Anything outside goes to the edge fill.
+				If (SourceY >= 0) AndAlso (SourceY <= srcSize.Height - 1) AndAlso (SourceX >= 0) AndAlso (SourceX <= srcSize.Width - 1) Then
 					ScaledRegionRed = source(SourceX, SourceY, 0)
 					ScaledRegionGreen = source(SourceX, SourceY, 1)
 					ScaledRegionBlue = source(SourceX, SourceY, 2)

@@ -54,12 +54,12 @@ Public Class AreaFilterTests
         Dim src(3, 3, 3) As Byte
         For y = 0 To 3 : For x = 0 To 3 : src(x, y, 0) = 10 * y : src(x, y, 1) = 10 * x : src(x, y, 3) = 255 : Next : Next
         Dim d = Run(New Global.Filter.Waves.Waves, src, "EdgeFillMode", "2")
-        ' Sources on or past the border take the Transparency fill: own colour, alpha 0.
-        AssertImg(Img(4, 4, {0, 0, 0, 0}, {10, 10, 0, 255}, {20, 20, 0, 255}, {0, 30, 0, 0},
-                            {10, 0, 0, 0}, {20, 10, 0, 255}, {10, 20, 0, 0}, {10, 30, 0, 0},
-                            {20, 0, 0, 0}, {20, 10, 0, 0}, {20, 20, 0, 0}, {20, 30, 0, 0},
-                            {30, 0, 0, 0}, {30, 10, 0, 0}, {30, 20, 0, 0}, {30, 30, 0, 0}), d)
-        Assert.Equal({10, 20, 0, 255}, Px(Run(New Global.Filter.Waves.Waves, src), 2, 1))
+        ' Sources past the border take the Transparency fill: own colour, alpha 0.
+        AssertImg(Img(4, 4, {0, 0, 0, 255}, {10, 10, 0, 255}, {20, 20, 0, 255}, {30, 30, 0, 255},
+                            {10, 0, 0, 255}, {20, 10, 0, 255}, {30, 20, 0, 255}, {10, 30, 0, 0},
+                            {20, 0, 0, 255}, {30, 10, 0, 255}, {20, 20, 0, 0}, {20, 30, 0, 0},
+                            {30, 0, 0, 255}, {30, 10, 0, 0}, {30, 20, 0, 0}, {30, 30, 0, 0}), d)
+        Assert.Equal({30, 20, 0, 255}, Px(Run(New Global.Filter.Waves.Waves, src), 2, 1))
     End Sub
 
     <Fact>
