@@ -173,17 +173,18 @@ Public Class AverageBlur
 
 
                         Dim srcy As Integer
-                        ' With limit 10, iy 10 maps to 9 and 11 to 8; on the near side, -1 maps to
-                        ' 1. A radius of xy_limit or more gives indexes outside the image.
+                        ' With limit 10, iy 10 maps to 8 and 11 to 7; on the near side, -1 maps to
+                        ' 1. A reflection that still falls outside the image is clamped to the nearest edge.
                         If iy > 0 Then
                             'reflect from edge
-                            srcy = xy_limit - 1 - Math.Abs(iy - xy_limit)
+                            srcy = xy_limit - 1 - Math.Abs(iy - (xy_limit - 1))
 
                         Else
                             'reflect from edge 
                             srcy = Math.Abs(iy)
 
                         End If
+                        srcy = Math.Max(0, Math.Min(xy_limit - 1, srcy))
                         'reflection:
                         'we take our current position, which in this case is at (iy, y)
                         'we reflect it off of the nearest edge and map it onto valid image data

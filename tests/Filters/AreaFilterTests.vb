@@ -30,6 +30,8 @@ Public Class AreaFilterTests
         ' OutermostColor repeats the edge pixel, which is black, so each pass spreads the dot over three samples.
         Dim t = {10, 10, 10, 255}
         AssertImg(Img(3, 3, t, t, t, t, t, t, t, t, t), Run(New Global.Filter.AverageBlur.AverageBlur, Dot, "BlurRadius", "1", "EdgeFillMode", "1"))
+        ' Reflection on an image no wider than the radius stays inside it.
+        AssertImg(Img(1, 1, {10, 20, 30, 40}), Run(New Global.Filter.AverageBlur.AverageBlur, Img(1, 1, {10, 20, 30, 40}), "BlurRadius", "1", "EdgeFillMode", "2"))
     End Sub
 
     <Fact>
