@@ -83,9 +83,9 @@ Public Class RandomBitFlip
             If rand.Next(0, 2) > 0 Then
 
                 c += 1
-                ' The count is checked before the bit is set, so at most maxbits - 1 bits flip,
-                ' and a maxbits of 1 or less flips none.
-                If c >= maxbits Then Exit For
+                ' The count is checked before the bit is set, so at most maxbits bits flip,
+                ' and a maxbits of 0 or less flips none.
+                If c > maxbits Then Exit For
                 mask = mask Or CInt(2 ^ i)
 
             End If

@@ -48,10 +48,10 @@ Public Class RenderFilterTests
     End Sub
 
     <Fact>
-    Public Sub RandomBitFlipFlipsFewerBitsThanMaxBits()
+    Public Sub RandomBitFlipFlipsAtMostMaxBits()
         Dim src = Fill(8, 8, 170, 85, 15, 200)
-        AssertImg(src, Run(New Global.Filter.RandomBitFlip.RandomBitFlip, src, "FlipProbability", "100", "MaxBits", "1"))
-        Dim d = Pixels(Run(New Global.Filter.RandomBitFlip.RandomBitFlip, src, "FlipProbability", "100", "MaxBits", "2")).ToList
+        AssertImg(src, Run(New Global.Filter.RandomBitFlip.RandomBitFlip, src, "FlipProbability", "100", "MaxBits", "0"))
+        Dim d = Pixels(Run(New Global.Filter.RandomBitFlip.RandomBitFlip, src, "FlipProbability", "100", "MaxBits", "1")).ToList
         Dim flips = d.SelectMany(Function(p) {p(0) Xor 170, p(1) Xor 85, p(2) Xor 15}).ToList
         Assert.All(flips, Sub(m) Assert.True(m = 0 OrElse (m And (m - 1)) = 0))
         Assert.Contains(flips, Function(m) m <> 0)
