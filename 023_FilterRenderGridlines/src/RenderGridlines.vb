@@ -71,11 +71,11 @@ Public Class RenderGridlines
                 ' The pattern repeats every spacingX + thickness pixels and the first thickness
                 ' pixels of each period are line. With spacing 2 and thickness 1, columns 0, 3, 6
                 ' are shaded. The sum must not be zero, or Mod throws DivideByZeroException.
-                If drawVertical And x Mod (spacingX + thickness) < thickness Then shade = True
-                If drawHorizontal And y Mod (spacingY + thickness) < thickness Then shade = True
+                If drawVertical And (x + offsetValue) Mod (spacingX + thickness) < thickness Then shade = True
+                If drawHorizontal And (y + offsetValue) Mod (spacingY + thickness) < thickness Then shade = True
                 ' This only clears a pixel where both line sets are enabled and cross. It runs
                 ' before Invert, so with Invert on, the crossings become shaded.
-                If excludeIntersections And drawVertical And x Mod (spacingX + thickness) < thickness And drawHorizontal And y Mod (spacingY + thickness) < thickness Then shade = False
+                If excludeIntersections And drawVertical And (x + offsetValue) Mod (spacingX + thickness) < thickness And drawHorizontal And (y + offsetValue) Mod (spacingY + thickness) < thickness Then shade = False
                 If invert Then shade = Not shade
 
                 If shade Then

@@ -65,6 +65,8 @@ Public Class RenderFilterTests
         AssertImg(Img(4, 4, k, k, k, k, k, w, w, k, k, w, w, k, k, k, k, k), Run(New Global.Filter.RenderGridlines.RenderGridlines, src))
         AssertImg(Img(4, 4, w, k, k, w, k, w, w, k, k, w, w, k, w, k, k, w), Run(New Global.Filter.RenderGridlines.RenderGridlines, src, "ExcludeIntersections", "True"))
         Assert.Equal({255, 255, 0, 255}, Px(Run(New Global.Filter.RenderGridlines.RenderGridlines, src, "ColorMode", "4", "Color", "#FF0000"), 0, 1))
+        ' Offset shifts the lines by their thickness, so they fall on row and column 2.
+        AssertImg(Img(4, 4, w, w, k, w, w, w, k, w, k, k, k, k, w, w, k, w), Run(New Global.Filter.RenderGridlines.RenderGridlines, src, "Offset", "True"))
     End Sub
 
     <Fact>
