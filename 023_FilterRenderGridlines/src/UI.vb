@@ -120,7 +120,9 @@ Public Class UI
     ''' shows that image through.
     ''' </summary>
     Private Sub picColor_Paint(sender As Object, e As PaintEventArgs) Handles picColor.Paint
-        e.Graphics.FillRectangle(New SolidBrush(DirectCast(sender, PictureBox).BackColor), e.ClipRectangle)
+        Using brush As New SolidBrush(DirectCast(sender, PictureBox).BackColor)
+            e.Graphics.FillRectangle(brush, e.ClipRectangle)
+        End Using
     End Sub
 
     Private Sub chkOffset_CheckedChanged(sender As Object, e As EventArgs) Handles chkOffset.CheckedChanged
