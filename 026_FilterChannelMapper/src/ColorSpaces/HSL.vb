@@ -112,14 +112,14 @@ Namespace ColorSpaces
             '    http://www.w3.org/TR/2011/REC-css3-color-20110607/#hsl-color
 
             cHue = CDbl(mdlColor.ToBounds(Hue, 0, 360)) / 360
-            cSat = CDbl(mdlColor.ToBounds(Saturation, 1, 256)) / 255
+            cSat = CDbl(mdlColor.ToBounds(Saturation, 0, 255)) / 255
             ' Lightness is clamped to 0..255 before scaling.
             cLight = CDbl(mdlColor.ToBounds(Lightness, 0, 255)) / 255
 
             If cSat = 0 Then
-                cR = 1
-                cG = 1
-                cB = 1
+                cR = cLight
+                cG = cLight
+                cB = cLight
             Else
                 ' D3DXColorFromHSLCalc2
                 Dim v2 As Double = CDbl(IIf(cLight < 0.5, cLight * (1 + cSat), cLight + cSat - cLight * cSat))
