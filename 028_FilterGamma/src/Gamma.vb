@@ -44,6 +44,7 @@ Public Class Gamma
                 If BlueChannel Then b = (((b / 255.0) ^ (220 / GammaLevel)) * 255.0)
                 If GreenChannel Then g = (((g / 255.0) ^ (220 / GammaLevel)) * 255.0)
                 If RedChannel Then r = (((r / 255.0) ^ (220 / GammaLevel)) * 255.0)
+                If AlphaChannel Then a = (((a / 255.0) ^ (220 / GammaLevel)) * 255.0)
 
                 dest(x, y, CH_B) = If(b < 0, 0, If(b > 255, 255, b))
                 dest(x, y, CH_G) = If(g < 0, 0, If(g > 255, 255, g))
