@@ -220,7 +220,7 @@ Namespace ColorSpaces
 		Public Shared Sub HSLtoRGB(Hue As Integer, Saturation As Integer, Lightness As Integer, ByRef Red As Integer, ByRef Green As Integer, ByRef Blue As Integer)
 			' coeficients into calculation ranges
 			Hue = mdUtilities.ToBounds(Hue, 0, 360)
-			Saturation = mdUtilities.ToBounds(Saturation, 1, 256)
+			Saturation = mdUtilities.ToBounds(Saturation, 0, 255)
 			Lightness = mdUtilities.ToBounds(Lightness, 0, 255)
 
 			Dim r As Double
@@ -232,9 +232,9 @@ Namespace ColorSpaces
 
 			' if there is no saturation
 			If (s = 0) Then
-				r = 1
-				g = 1
-				b = 1
+				r = l
+				g = l
+				b = l
 
 			Else
 				Dim t2 As Double
