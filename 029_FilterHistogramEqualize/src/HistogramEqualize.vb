@@ -92,9 +92,9 @@ Public Class HistogramEqualize
         ' Scales each cumulative count to 0..255. Example: a 100x100 image with 5000 pixels at
         ' or below bin 80 maps bin 80 to 5000*255/10000 = 127.5, which is stored as 128.
         For i As Integer = 0 To 255
-            steps(i, 0) = steps(i, 0) * 255 / (srcSize.Width * srcSize.Height)
-            steps(i, 1) = steps(i, 1) * 255 / (srcSize.Width * srcSize.Height)
-            steps(i, 2) = steps(i, 2) * 255 / (srcSize.Width * srcSize.Height)
+            steps(i, 0) = CLng(steps(i, 0)) * 255 / (srcSize.Width * srcSize.Height)
+            steps(i, 1) = CLng(steps(i, 1)) * 255 / (srcSize.Width * srcSize.Height)
+            steps(i, 2) = CLng(steps(i, 2)) * 255 / (srcSize.Width * srcSize.Height)
         Next
 
         For y = 0 To srcSize.Height - 1

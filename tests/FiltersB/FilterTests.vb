@@ -57,6 +57,8 @@ Public Class FiltersBTests
         Dim d = Run(Make(Of Filter.HistogramEqualize.HistogramEqualize)("ChannelA=True"), Img(2, 1, &HFF0A0508, &H80140508))
         Assert.Equal(&HFF800508, Px(d, 0, 0))
         Assert.Equal(&H80FF0508, Px(d, 1, 0))
+        ' A 9-megapixel photo: all its pixels are at or below bin 10.
+        Assert.Equal(&HFFFF0508, Px(Run(Make(Of Filter.HistogramEqualize.HistogramEqualize)("ChannelA=True"), Img(3000, 3000, &HFF0A0508)), 0, 0))
     End Sub
 
     <Fact>
