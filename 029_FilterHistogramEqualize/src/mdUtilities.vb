@@ -26,15 +26,14 @@ Module mdUtilities
 
     ''' <summary>
     ''' Parses space-separated decimal "A R G B" or "R G B"; anything else returns DefaultColor.
-    ''' The four-part test comes first because any string that matches it also matches the
-    ''' three-part pattern.
+    ''' Each pattern must match the whole string, with every component from 0 to 255.
     ''' </summary>
     Public Function ResolveARGBFromString(ByVal ARGB As String, ByVal DefaultColor As Color) As Color
         Dim sc() As String = Split(ARGB, " ")
 
-        If System.Text.RegularExpressions.Regex.IsMatch(ARGB, "\d{1,3} \d{1,3} \d{1,3} \d{1,3}") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(ARGB, "^(?:25[0-5]|2[0-4]\d|[01]?\d?\d)(?: (?:25[0-5]|2[0-4]\d|[01]?\d?\d)){3}\z") Then
             Return Color.FromArgb(sc(0), sc(1), sc(2), sc(3))
-        ElseIf System.Text.RegularExpressions.Regex.IsMatch(ARGB, "\d{1,3} \d{1,3} \d{1,3}") Then
+        ElseIf System.Text.RegularExpressions.Regex.IsMatch(ARGB, "^(?:25[0-5]|2[0-4]\d|[01]?\d?\d)(?: (?:25[0-5]|2[0-4]\d|[01]?\d?\d)){2}\z") Then
             Return Color.FromArgb(sc(0), sc(1), sc(2))
         Else
             Return DefaultColor
