@@ -76,13 +76,13 @@ Public Class Median
 
                 ' With an even count, count >> 1 picks the upper of the two middle values, so
                 ' 36 samples give index 18.
-                If blues Then dest(x, y, 0) = medianValue(count >> 1, 0)
+                If blues AndAlso count > 0 Then dest(x, y, 0) = medianValue(count >> 1, 0)
 
-                If greens Then dest(x, y, 1) = medianValue(count >> 1, 1)
+                If greens AndAlso count > 0 Then dest(x, y, 1) = medianValue(count >> 1, 1)
 
-                If reds Then dest(x, y, 2) = medianValue(count >> 1, 2)
+                If reds AndAlso count > 0 Then dest(x, y, 2) = medianValue(count >> 1, 2)
 
-                If alphas Then dest(x, y, 3) = medianValue(count >> 1, 3)
+                If alphas AndAlso count > 0 Then dest(x, y, 3) = medianValue(count >> 1, 3)
 
             Next x
             ' Progress and cancel are checked only every fourth row. On cancel, dest keeps the
