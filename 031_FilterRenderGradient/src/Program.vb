@@ -86,6 +86,8 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
 
         Dim GradientOverlay As New Bitmap(GradientSize, GradientSize)
         Dim GradOverlay As Graphics = Graphics.FromImage(GradientOverlay)
+        Dim InnerBrush As New SolidBrush(InnerColor)
+        Dim OuterBrush As New SolidBrush(OuterColor)
 
         Select Case GradientType
             Case NPSGradientType.Linear
@@ -99,28 +101,31 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
                 ' when GradWidth is 0.
                 Dim GradBrush As New LinearGradientBrush(New Point(GradOffset - 1, 0), New Point(GradOffset + GradWidth, 0), InnerColor, OuterColor)
 
-                If FillEdges Then GradOverlay.FillRectangle(New SolidBrush(InnerColor), New Rectangle(0, 0, GradOffset, GradientSize))
+                If FillEdges Then GradOverlay.FillRectangle(InnerBrush, New Rectangle(0, 0, GradOffset, GradientSize))
                 GradOverlay.FillRectangle(GradBrush, New Rectangle(GradOffset, 0, GradWidth, GradientSize))
-                If FillEdges Then GradOverlay.FillRectangle(New SolidBrush(OuterColor), New Rectangle(GradPosition2, 0, GradOffset, GradientSize))
+                GradBrush.Dispose()
+                If FillEdges Then GradOverlay.FillRectangle(OuterBrush, New Rectangle(GradPosition2, 0, GradOffset, GradientSize))
 
             Case NPSGradientType.Reflected
                 Dim GradWidth As Integer = System.Math.Ceiling(GradientSize * Scale)
                 Dim GradOffset As Integer = System.Math.Ceiling(GradientSize * (1 - Scale) / 2)
                 Dim GradPosition2 As Integer = GradOffset + GradWidth
 
-                If FillEdges Then GradOverlay.FillRectangle(New SolidBrush(InnerColor), New Rectangle(0, 0, GradOffset, GradientSize))
+                If FillEdges Then GradOverlay.FillRectangle(InnerBrush, New Rectangle(0, 0, GradOffset, GradientSize))
 
                 ' The two halves run Color1 to Color2 and back to Color1. Both outer edge bands
                 ' use Color1 for that reason.
                 Dim GradBrush As New LinearGradientBrush(New Point(GradOffset - 1, 0), New Point(GradOffset + GradWidth \ 2, 0), InnerColor, OuterColor)
                 GradOverlay.FillRectangle(GradBrush, New Rectangle(GradOffset, 0, GradWidth \ 2, GradientSize))
+                GradBrush.Dispose()
 
                 GradBrush = New LinearGradientBrush(New Point((GradOffset - 1 + GradWidth / 2), 0), New Point(GradOffset + GradWidth, 0), OuterColor, InnerColor)
                 ' Integer division on the first half and Ceiling on the second make the halves add
                 ' up to GradWidth for odd widths. For example, 251 splits into 125 and 126.
                 GradOverlay.FillRectangle(GradBrush, New Rectangle((GradOffset + GradWidth \ 2), 0, System.Math.Ceiling(GradWidth / 2), GradientSize))
+                GradBrush.Dispose()
 
-                If FillEdges Then GradOverlay.FillRectangle(New SolidBrush(InnerColor), New Rectangle(GradPosition2, 0, GradOffset, GradientSize))
+                If FillEdges Then GradOverlay.FillRectangle(InnerBrush, New Rectangle(GradPosition2, 0, GradOffset, GradientSize))
             Case NPSGradientType.Square
                 Dim GradOffset As Integer = System.Math.Ceiling(GradientSize * (1 - Scale) / 2)
                 Dim GradSize As Integer = System.Math.Ceiling(GradientSize * Scale)
@@ -140,10 +145,13 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
                     ' bitmap bounds clip it.
                     FillReg.MakeInfinite()
                     FillReg.Exclude(GradPath)
-                    GradOverlay.FillRegion(New SolidBrush(InnerColor), FillReg)
+                    GradOverlay.FillRegion(InnerBrush, FillReg)
+                    FillReg.Dispose()
                 End If
 
                 GradOverlay.FillRectangle(GradBrush, New Rectangle(GradOffset, GradOffset, GradSize, GradSize))
+                GradBrush.Dispose()
+                GradPath.Dispose()
             Case NPSGradientType.Round
                 Dim GradOffset As Integer = System.Math.Ceiling(GradientSize * (1 - Scale) / 2)
                 Dim GradSize As Integer = System.Math.Ceiling(GradientSize * Scale)
@@ -159,15 +167,23 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
                     Dim FillReg As New Region()
                     FillReg.MakeInfinite()
                     FillReg.Exclude(GradPath)
-                    GradOverlay.FillRegion(New SolidBrush(InnerColor), FillReg)
+                    GradOverlay.FillRegion(InnerBrush, FillReg)
+                    FillReg.Dispose()
                 End If
 
                 GradOverlay.FillRectangle(GradBrush, New Rectangle(GradOffset, GradOffset, GradSize, GradSize))
+                GradBrush.Dispose()
+                GradPath.Dispose()
         End Select
+        GradOverlay.Dispose()
+        InnerBrush.Dispose()
+        OuterBrush.Dispose()
 
         ' NPSResizeMode.None keeps the square size. Corners exposed by the rotation become
         ' transparent.
+        Dim UnrotatedOverlay As Bitmap = GradientOverlay
         GradientOverlay = RotateImage(GradientOverlay, GradientAngle, Color.Transparent, NPSResizeMode.None, InterpolationMode.NearestNeighbor)
+        UnrotatedOverlay.Dispose()
 
         Dim GradientData As BitmapData = Nothing
         Dim GradientPixels As Byte(,,) = FormsHost.GetPixels(GradientOverlay, GradientData)
@@ -195,6 +211,7 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
                     dest(i, j, 3) = ImagePixels(i, j, 3)
                 Next
             Next
+            ImageOverlay.Dispose()
         ElseIf ColorMode = NPSGradientColorMode.Mask Then
             ' A new bitmap starts fully transparent, so any pixel the gradient does not reach
             ' reads 0 and becomes fully transparent.
@@ -211,13 +228,15 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
                     dest(i, j, 2) = source(i, j, 2)
                     dest(i, j, 1) = source(i, j, 1)
                     dest(i, j, 0) = source(i, j, 0)
-                    ' Only channel 1 of the mask is used, and it is combined by bitwise And, not
-                    ' by scaling. For example, 255 And 128 is 128, but 127 And 128 is 0.
-                    dest(i, j, 3) = source(i, j, 3) And MaskPixels(i, j, 1)
+                    ' Only channel 1 of the mask is used, and it scales the alpha. For example,
+                    ' 255 with 128 gives 128, and 128 with 128 gives 64.
+                    dest(i, j, 3) = CByte(CInt(source(i, j, 3)) * MaskPixels(i, j, 1) \ 255)
                 Next
             Next
+            ImageMask.Dispose()
         End If
 
+        GradientOverlay.Dispose()
         Return True
     End Function
 #End Region

@@ -76,8 +76,9 @@ Public Class FiltersBTests
         Dim src = Img(4, 4, &HFF204060)
         ' One colour at both ends: overlay paints it everywhere
         Assert.Equal(&HFFFF0000, Px(Run(Make(Of Filter.RenderGradient.RenderGradient)("Color1=#FF0000", "Color2=#FF0000"), src), 1, 1))
-        ' Mask: alpha And the gradient's green (255 And 128 = 128), colour kept
+        ' Mask: alpha scaled by the gradient's green (255 * 128 \ 255 = 128, 127 * 128 \ 255 = 63), colour kept
         Assert.Equal(&H80204060, Px(Run(Make(Of Filter.RenderGradient.RenderGradient)("ColorMode=2", "Color1=#008000", "Color2=#008000"), src), 2, 2))
+        Assert.Equal(&H3F204060, Px(Run(Make(Of Filter.RenderGradient.RenderGradient)("ColorMode=2", "Color1=#008000", "Color2=#008000"), Img(4, 4, &H7F204060)), 2, 2))
     End Sub
 
     <Fact>
