@@ -29,13 +29,15 @@ Public Class UI
                 ' straight back through FormsHost.SetParameter.
                 cboGradientType.SelectedIndex = CInt(Value)
             Case "Angle"
-                ' Assigning Value raises ValueChanged, not Scroll, so this neither sends the angle
-                ' back nor updates lblAngle.
+                ' Assigning Value raises ValueChanged, not Scroll, so this does not send the angle
+                ' back; lblAngle is updated here instead.
                 sldAngle.Value = CInt(Value)
+                lblAngle.Text = CStr(sldAngle.Value)
             Case "ColorMode"
                 cboColorMode.SelectedIndex = CInt(Value)
             Case "ScaleFactor"
                 sldScale.Value = CInt(Value)
+                lblScale.Text = CStr(sldScale.Value) & "%"
             Case "FillEdges"
                 ' Accepts the "True"/"False" text that CStr(Boolean) produces in
                 ' chkFillEdges_CheckedChanged.
@@ -72,8 +74,11 @@ Public Class UI
         Dim lgBrush As New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(imgGradient.Width, 0), picColor1.BackColor, picColor2.BackColor)
 
         g.FillRectangle(lgBrush, New Rectangle(0, 0, imgGradient.Width, imgGradient.Height))
+        lgBrush.Dispose()
         g.Dispose()
+        Dim oldImage As Image = picGradientPreview.Image
         picGradientPreview.Image = imgGradient
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub cboGradientType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboGradientType.SelectedIndexChanged
@@ -98,10 +103,12 @@ Public Class UI
     Private Sub picColor_Paint(sender As Object, e As PaintEventArgs) Handles picColor1.Paint, picColor2.Paint
         ' Painted over the transparency background, so a colour with alpha below 255 shows that
         ' background through it.
-        e.Graphics.FillRectangle(
-            New SolidBrush(CType(sender, PictureBox).BackColor),
-            e.ClipRectangle
-        )
+        Using br As New SolidBrush(CType(sender, PictureBox).BackColor)
+            e.Graphics.FillRectangle(
+                br,
+                e.ClipRectangle
+            )
+        End Using
     End Sub
 
     Private Sub chkFillEdges_CheckedChanged(sender As Object, e As EventArgs) Handles chkFillEdges.CheckedChanged
