@@ -45,7 +45,7 @@ Public Class SelectiveColor
                 A = source(X, Y, 3)
                 HSL = ColorToHSL(System.Drawing.Color.FromArgb(R, G, B))
                 ' Comparisons are strict, so hues exactly on a window edge turn grey.
-                If HSL.Hue > (_HLevel - _Range) Mod 360 And HSL.Hue < (_HLevel + _Range) Mod 360 Then
+                If Math.Min(Math.Abs(HSL.Hue - _HLevel) Mod 360, 360 - Math.Abs(HSL.Hue - _HLevel) Mod 360) < _Range Then
                     ' The Integer result is rounded. With defaults, 200 - 0.3 = 199.7 is stored as
                     ' 200.
                     HSL.Saturation -= (_Softness / 100 * ToBounds(Math.Abs(_HLevel - _Range), 0, 300))

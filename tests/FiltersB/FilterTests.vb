@@ -96,6 +96,8 @@ Public Class FiltersBTests
         Dim d = Run(Make(Of Filter.SelectiveColor.SelectiveColor)(), Img(2, 1, &HFFFF0000, &H800000FF))
         Assert.Equal(&HFFFF0101, Px(d, 0, 0))
         Assert.Equal(&H80808080, Px(d, 1, 0))
+        ' Hue 345 lies 15 degrees from 0, across 360
+        Assert.Equal(&HFFFF0140, Px(Run(Make(Of Filter.SelectiveColor.SelectiveColor)(), Img(1, 1, &HFFFF0040)), 0, 0))
     End Sub
 
     <Fact>
