@@ -68,15 +68,15 @@ Module mdlFunctions
     End Function
     Function HSLToColor(ByVal HSL As HSLDATA) As Color
         Dim H As Double = ToBounds(HSL.Hue, 0, 360) / 360
-        Dim S As Double = ToBounds(HSL.Saturation, 1, 256) / 255
+        Dim S As Double = ToBounds(HSL.Saturation, 0, 255) / 255
         Dim L As Double = ToBounds(HSL.Lightness, 0, 255) / 255
         Dim r As Double
         Dim g As Double
         Dim b As Double
         If S = 0 Then
-            r = 1
-            g = 1
-            b = 1
+            r = L
+            g = L
+            b = L
         Else
             Dim tQ As Double = IIf(L < 0.5, L * (1 + S), L + S - L * S)
             Dim tP As Double = 2 * L - tQ
