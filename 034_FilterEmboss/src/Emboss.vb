@@ -40,7 +40,7 @@ Public Class Emboss
     Private Sub DirectionToRelief(ByVal Direction As SuiNPS.Enums.Compass,
                                   ByRef ReliefX As Integer, ByRef ReliefY As Integer)
         ' Any direction not matched below leaves the offset at (0, 0), so every pixel becomes
-        ' Abs(lightness), clamped to 0..255.
+        ' lightness, clamped to 0..255.
         ReliefX = 0
         ReliefY = 0
 
@@ -83,12 +83,12 @@ Public Class Emboss
                 If (j + reliefY >= 0 And i + reliefX >= 0 And i < srcSize.Width - reliefX And j < srcSize.Height - reliefY) Then
                     ' take the difference of source pixel and pixel + direction,
                     ' then add the lightness
-                    colB = Math.Abs(CInt(source(i, j, 0)) - source(i + reliefX, j + reliefY, 0) + lightness)
-                    ' Abs folds a negative sum back up before clamping. With lightness 128: 100 -
+                    colB = CInt(source(i, j, 0)) - source(i + reliefX, j + reliefY, 0) + lightness
+                    ' A negative sum is clamped to 0 below. With lightness 128: 100 -
                     ' 180 + 128 = 48, and 200 - 10 + 128 = 318, which is clamped to 255.
-                    colG = Math.Abs(CInt(source(i, j, 1)) - source(i + reliefX, j + reliefY, 1) + lightness)
-                    colR = Math.Abs(CInt(source(i, j, 2)) - source(i + reliefX, j + reliefY, 2) + lightness)
-                    colA = Math.Abs(CInt(source(i, j, 3)) - source(i + reliefX, j + reliefY, 3) + lightness)
+                    colG = CInt(source(i, j, 1)) - source(i + reliefX, j + reliefY, 1) + lightness
+                    colR = CInt(source(i, j, 2)) - source(i + reliefX, j + reliefY, 2) + lightness
+                    colA = CInt(source(i, j, 3)) - source(i + reliefX, j + reliefY, 3) + lightness
                 Else
                     colB = source(i, j, 0)
                     colG = source(i, j, 1)

@@ -111,6 +111,8 @@ Public Class FiltersBTests
         Assert.Equal(&HFF838383, Px(Run(Make(Of Filter.Emboss.Emboss)("Monochrome=True"), src), 0, 0))
         ' East (64): (0,0) compares with (1,0): |100-1+128| = 227, 226, 225
         Assert.Equal(&HFFE3E2E1, Px(Run(Make(Of Filter.Emboss.Emboss)("Direction=64"), src), 0, 0))
+        ' A much brighter neighbour: 10 - 250 + 128 = -112 clamps to 0
+        Assert.Equal(Opaque, Px(Run(Make(Of Filter.Emboss.Emboss)(), Img(2, 2, &HFF0A0A0A, &HFFFAFAFA)), 0, 0))
     End Sub
 
     <Fact>
