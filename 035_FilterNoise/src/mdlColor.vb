@@ -220,7 +220,7 @@ Module mdlColor
     Public Function HSLToColor(ByVal HSL As HSLDATA) As Color
         ' Clamping first keeps H within 0..1, so the ±1/3 offsets below stay within -1/3..4/3.
         Dim H As Double = ToBounds(HSL.Hue, 0, 360) / 360
-        Dim S As Double = ToBounds(HSL.Saturation, 1, 256) / 255
+        Dim S As Double = ToBounds(HSL.Saturation, 0, 255) / 255
         Dim L As Double = ToBounds(HSL.Lightness, 0, 255) / 255
         Dim R As Double
         Dim G As Double
@@ -228,9 +228,9 @@ Module mdlColor
         Dim ReturnColor As Color
 
         If S = 0 Then
-            R = 1
-            G = 1
-            B = 1
+            R = L
+            G = L
+            B = L
         Else
             Dim q As Double = IIf(L < 0.5, L * (1 + S), L + S - L * S)
             Dim p As Double = 2 * L - q
