@@ -58,6 +58,7 @@ Public Class GraphicPen
                 If RedChan Then b = CInt(IIf(gray > 127, 255, 0))
                 If GreenChan Then g = CInt(IIf(gray > 127, 255, 0))
                 If BlueChan Then r = CInt(IIf(gray > 127, 255, 0))
+                If AlphaChan Then a = CInt(IIf(gray > 127, 255, 0))
 
                 ' CByte raises OverflowException outside 0 to 255, so each value is clamped first.
                 dest(x, y, 0) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
