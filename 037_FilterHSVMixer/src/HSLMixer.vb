@@ -52,7 +52,7 @@ Public Class HSLMixer
                 If AbsoluteHue Then
                     Data.Hue = Hue
                 Else
-                    Data.Hue = (Data.Hue + Hue) Mod 360
+                    Data.Hue = ((Data.Hue + Hue) Mod 360 + 360) Mod 360
                 End If
                 If AbsoluteSaturation Then
                     Data.Saturation = Saturation - 100
