@@ -82,8 +82,8 @@ Public Class Pixelize
                         TargetY = y * Radius
 
                     Case NPSPixelizeSourceMode.BottomRight
-                        TargetX = x * Radius + Radius
-                        TargetY = y * Radius + Radius
+                        TargetX = x * Radius + Radius - 1
+                        TargetY = y * Radius + Radius - 1
 
 
                     Case NPSPixelizeSourceMode.Center
@@ -96,9 +96,9 @@ Public Class Pixelize
                     Case NPSPixelizeSourceMode.CornerBlend
 
                         Dim x1 As Integer = x * Radius
-                        Dim x2 As Integer = x * Radius + Radius
+                        Dim x2 As Integer = x * Radius + Radius - 1
                         Dim y1 As Integer = y * Radius
-                        Dim y2 As Integer = y * Radius + Radius
+                        Dim y2 As Integer = y * Radius + Radius - 1
 
                         ' Corners past the right or bottom edge are clamped to the last column
                         ' or row, so partial edge blocks still read inside the image.
@@ -125,9 +125,9 @@ Public Class Pixelize
 
                     Case NPSPixelizeSourceMode.FullBlend
                         Dim x1 As Integer = x * Radius
-                        Dim x2 As Integer = x * Radius + Radius
+                        Dim x2 As Integer = x * Radius + Radius - 1
                         Dim y1 As Integer = y * Radius
-                        Dim y2 As Integer = y * Radius + Radius
+                        Dim y2 As Integer = y * Radius + Radius - 1
 
                         If x1 > (srcSize.Width - 1) Then x1 = srcSize.Width - 1
                         If x2 > (srcSize.Width - 1) Then x2 = srcSize.Width - 1
@@ -274,7 +274,7 @@ Public Class Pixelize
             ' take up to 16 rows of blocks to take effect.
             If y Mod 16 = 0 Then
 
-                ProgressNotifier.Progress = y / srcSize.Height * 100
+                ProgressNotifier.Progress = y * Radius / srcSize.Height * 100
 
                 If CancelFilter Then
                     ' False tells the host the run was cancelled; dest then holds the

@@ -210,6 +210,8 @@ Public Class FiltersBTests
         ' Full blend of blue 0, 40, 80, 120 = 60, then a black grid over the cell's last column and row
         d = Run(Make(Of Filter.Pixelize.Pixelize)("Radius=2", "Grid=1"), Img(2, 2, &HFF000000, &HFF000028, &HFF000050, &HFF000078))
         Assert.Equal({&HFF00003C, Opaque, Opaque, Opaque}, {Px(d, 0, 0), Px(d, 1, 0), Px(d, 0, 1), Px(d, 1, 1)})
+        ' The blend stays inside the cell: (0 + 40) \ 2 = 20, not the next cell's 200
+        Assert.Equal(&HFF000014, Px(Run(Make(Of Filter.Pixelize.Pixelize)("Radius=2"), Img(4, 1, &HFF000000, &HFF000028, &HFF0000C8)), 0, 0))
     End Sub
 
     <Fact>
