@@ -53,14 +53,14 @@ Public Class Subpixels
         Dim rr As Integer, gg As Integer, bb As Integer
         ' With the grid on, each step skips one extra row and column, which is left black. For
         ' example, order 3 steps by 4.
-        For y = 0 To srcSize.Height - 1 - order Step order + showGridInt
+        For y = 0 To srcSize.Height - order - showGridInt Step order + showGridInt
             ' Only rows that are multiples of both 16 and the step report progress. A step of 3
             ' checks every 48 rows.
             If y Mod 16 = 0 Then
                 ProgressNotifier.Progress = CInt(y / srcSize.Height * 100)
                 If CancelFilter Then Return False
             End If
-            For x = 0 To srcSize.Width - 1 - order Step order + showGridInt
+            For x = 0 To srcSize.Width - order - showGridInt Step order + showGridInt
                 rr = 0
                 gg = 0
                 bb = 0

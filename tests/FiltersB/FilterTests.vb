@@ -221,6 +221,8 @@ Public Class FiltersBTests
         Assert.Equal({&HFF5A0000, &HFF003C00, &HFF00001E, 0}, {Px(d, 0, 2), Px(d, 1, 2), Px(d, 2, 2), Px(d, 3, 0)})
         ' With the grid the cell's gap column is cleared to opaque black
         Assert.Equal(Opaque, Px(Run(Make(Of Filter.Subpixels.Subpixels)("ShowGrid=True"), Img(4, 4, &HFF5A3C1E)), 3, 0))
+        ' A 3x3 image is one whole cell
+        Assert.Equal(&HFF5A0000, Px(Run(Make(Of Filter.Subpixels.Subpixels)(), Img(3, 3, &HFF5A3C1E)), 0, 0))
     End Sub
 
     Public Shared ReadOnly Types As Type() = {GetType(Filter.Colorblind.Colorblind), GetType(Filter.Night.NightFilter), GetType(Filter.ChannelMapper.ChannelMapper),
