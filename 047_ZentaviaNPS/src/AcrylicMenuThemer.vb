@@ -40,6 +40,10 @@ Public Module AcrylicMenuThemer
         For Each tDDI As ToolStripItem In mnu.Items
             If TypeOf (tDDI) Is ToolStripMenuItem Then
                 CType(tDDI, ToolStripMenuItem).SetMenuTheme(ScaleFactor)
+            ElseIf TypeOf (tDDI) Is ToolStripDropDownButton Then
+                CType(tDDI, ToolStripDropDownButton).SetMenuTheme(ScaleFactor)
+            ElseIf TypeOf (tDDI) Is ToolStripSplitButton Then
+                CType(tDDI, ToolStripSplitButton).SetMenuTheme(ScaleFactor)
             End If
         Next
     End Sub
