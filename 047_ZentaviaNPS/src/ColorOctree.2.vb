@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Octree over the RGB cube. A leaf holds colours until it has more than MaxPointsPerNode, and then
-''' it splits into eight children.
+''' it splits into eight children, unless a channel of its bounds holds a single value.
 ''' </summary>
 Public Class ColorOctree
 
@@ -30,8 +30,9 @@ Public Class ColorOctree
 
                 node.Points.Add(col) ' Add the point to the node.
 
-                ' The split happens on the ninth colour, not the eighth.
-                If node.Points.Count > MaxPointsPerNode Then ' If the node has more than the maximum number of points.
+                ' The split happens on the ninth colour, not the eighth, and only while every channel of
+                ' the bounds spans more than one value.
+                If node.Points.Count > MaxPointsPerNode AndAlso node.Bounds.Min.R < node.Bounds.Max.R AndAlso node.Bounds.Min.G < node.Bounds.Max.G AndAlso node.Bounds.Min.B < node.Bounds.Max.B Then ' If the node has more than the maximum number of points.
                     Me.Subdivide(node) ' Subdivide the node.
                     ' This must follow Subdivide, because redistribution needs the children to
                     ' exist.
@@ -53,14 +54,14 @@ Public Class ColorOctree
     Private Sub Subdivide(ByVal node As ColorOctreeNode)
         Dim minR As Double = node.Bounds.Min.R
         ' CInt widens the Byte so the sum cannot overflow Byte arithmetic. For example, 0 and 255
-        ' give a midpoint of 127.5.
-        Dim midR As Double = (CInt(node.Bounds.Min.R) + node.Bounds.Max.R) / 2
+        ' give a midpoint of 127, so the lower half is 0 to 127 and the upper half 128 to 255.
+        Dim midR As Double = Math.Floor((CInt(node.Bounds.Min.R) + node.Bounds.Max.R) / 2)
         Dim maxR As Double = node.Bounds.Max.R
         Dim minG As Double = node.Bounds.Min.G
-        Dim midG As Double = (CInt(node.Bounds.Min.G) + node.Bounds.Max.G) / 2
+        Dim midG As Double = Math.Floor((CInt(node.Bounds.Min.G) + node.Bounds.Max.G) / 2)
         Dim maxG As Double = node.Bounds.Max.G
         Dim minB As Double = node.Bounds.Min.B
-        Dim midB As Double = (CInt(node.Bounds.Min.B) + node.Bounds.Max.B) / 2
+        Dim midB As Double = Math.Floor((CInt(node.Bounds.Min.B) + node.Bounds.Max.B) / 2)
         Dim maxB As Double = node.Bounds.Max.B
 
         ' The index bits pick the upper half of each axis: bit 0 for R, bit 1 for G and bit 2 for
@@ -68,13 +69,13 @@ Public Class ColorOctree
         node.Children = New ColorOctreeNode(7) {}
 
         node.Children(0) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, minG, minB), Color.FromArgb(midR, midG, midB))) ' Upper Left Front
-        node.Children(1) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, minG, minB), Color.FromArgb(maxR, midG, midB))) ' Upper Right Front
-        node.Children(2) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG, minB), Color.FromArgb(midR, maxG, midB))) ' Lower Left Front
-        node.Children(3) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, midG, minB), Color.FromArgb(maxR, maxG, midB))) ' Lower Right Front
-        node.Children(4) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, minG, midB), Color.FromArgb(midR, midG, maxB))) ' Upper Left Back
-        node.Children(5) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, minG, midB), Color.FromArgb(maxR, midG, maxB))) ' Upper Right Back
-        node.Children(6) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG, midB), Color.FromArgb(midR, maxG, maxB))) ' Lower Left Back
-        node.Children(7) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR, midG, midB), Color.FromArgb(maxR, maxG, maxB))) ' Lower Right Back
+        node.Children(1) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR + 1, minG, minB), Color.FromArgb(maxR, midG, midB))) ' Upper Right Front
+        node.Children(2) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG + 1, minB), Color.FromArgb(midR, maxG, midB))) ' Lower Left Front
+        node.Children(3) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR + 1, midG + 1, minB), Color.FromArgb(maxR, maxG, midB))) ' Lower Right Front
+        node.Children(4) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, minG, midB + 1), Color.FromArgb(midR, midG, maxB))) ' Upper Left Back
+        node.Children(5) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR + 1, minG, midB + 1), Color.FromArgb(maxR, midG, maxB))) ' Upper Right Back
+        node.Children(6) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(minR, midG + 1, midB + 1), Color.FromArgb(midR, maxG, maxB))) ' Lower Left Back
+        node.Children(7) = New ColorOctreeNode(New ColorBoundingBox(Color.FromArgb(midR + 1, midG + 1, midB + 1), Color.FromArgb(maxR, maxG, maxB))) ' Lower Right Back
     End Sub
 
     ' Redistribute the points in a node to its children
