@@ -97,9 +97,9 @@ Public Class HSL
     ''' <param name="Green">Green target color [0..255]</param>
     ''' <param name="Blue">Blue target color [0..255]</param>
     Public Shared Sub HSLtoRGB(ByVal Hue As Integer, ByVal Saturation As Integer, ByVal Lightness As Integer, ByRef Red As Integer, ByRef Green As Integer, ByRef Blue As Integer)
-        Dim h As Double = mdlMath.ToBounds(Hue, 0, 360) / 360, s As Double = mdlMath.ToBounds(Saturation, 1, 256) / 255, l As Double = mdlMath.ToBounds(Lightness, 0, 255) / 255, r As Double, g As Double, b As Double, q As Double, p As Double
+        Dim h As Double = mdlMath.ToBounds(Hue, 0, 360) / 360, s As Double = mdlMath.ToBounds(Saturation, 0, 255) / 255, l As Double = mdlMath.ToBounds(Lightness, 0, 255) / 255, r As Double, g As Double, b As Double, q As Double, p As Double
         If s = 0 Then
-            r = 1 : g = 1 : b = 1
+            r = l : g = l : b = l
         Else
             ' q and p are the top and bottom of the channel ramp. For example l=0.5, s=1 gives
             ' q=1, p=0.
