@@ -93,7 +93,11 @@ Public Class Airbrush
                         alphaValue = (1 - percentAwayFromCenter) ^ 2 * 255
                         ' Intensity 84 gives a divisor of 1 and keeps the value; intensity 20
                         ' gives 5, cutting 255 to 51.
-                        alphaValue /= (100 - AirbrushIntensity) / 16 'higher divisor value = more of original color is preserved
+                        If AirbrushIntensity <> 100 Then
+                            alphaValue /= (100 - AirbrushIntensity) / 16 'higher divisor value = more of original color is preserved
+                        ElseIf alphaValue > 0 Then
+                            alphaValue = 255
+                        End If
                         alphaValue = ForceBounds(alphaValue, 255, 0)
 
                         Col = BlendColors(PaintForegroundColor, bmpNew.GetPixel(nX, nY), CByte(alphaValue))
@@ -108,6 +112,7 @@ Public Class Airbrush
 
         ' Centres the square on the draw point: LineWidth 10 at (100, 100) starts at (95, 95).
         g.DrawImage(bmpNew, drawX - LineWidth \ 2, drawY - LineWidth \ 2)
+        bmpNew.Dispose()
         InvalidatedRectangle = New Rectangle(drawX - LineWidth \ 2, drawY - LineWidth \ 2, LineWidth, LineWidth)
     End Sub
 
