@@ -36,6 +36,7 @@ Public Class BasicRectangle
 
         ' A Bitmap cannot have a zero side, so a flat drag builds no preview.
         If tProp.Width >= 1 And tProp.Height >= 1 Then
+            If PreviewImage IsNot Nothing Then PreviewImage.Dispose()
             PreviewImage = New System.Drawing.Bitmap(tProp.Width, tProp.Height)
             PreviewPosition = New Point(tProp.X, tProp.Y)
 
@@ -49,7 +50,9 @@ Public Class BasicRectangle
                     ' The background-coloured pen goes down first so PrimaryPen lands on top of
                     ' it.
                     If TwoColorBorderFill Then
-                        PreviewGraphics.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)))
+                        Using bgPen As New Pen(PaintBackgroundColor, LineWidth)
+                            PreviewGraphics.DrawRectangle(bgPen, ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)))
+                        End Using
                     End If
                     PreviewGraphics.DrawRectangle(PrimaryPen, ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(LineWidth / 2, (StartPosition.Y < drawY)))
                 End If
@@ -70,7 +73,11 @@ Public Class BasicRectangle
         End If
 
         If (FillStyle = NPSFillStyle.BorderOnly) Or (FillStyle = NPSFillStyle.BorderFill) Then
-            If TwoColorBorderFill Then g.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+            If TwoColorBorderFill Then
+                Using bgPen As New Pen(PaintBackgroundColor, LineWidth)
+                    g.DrawRectangle(bgPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+                End Using
+            End If
             g.DrawRectangle(PrimaryPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
         End If
 
