@@ -69,7 +69,10 @@ Public Class CustomBrush
 
         ' pX and pY hold the last stamp's corner. With Spacing 10, a 6-pixel move draws nothing
         ' and does not advance the frame.
-        If (Math.Sqrt((drawX - pX) ^ 2 + (drawY - pY) ^ 2) < CurCustomBrush.Spacing) And FirstDraw = False Then Return
+        If (Math.Sqrt((drawX - pX) ^ 2 + (drawY - pY) ^ 2) < CurCustomBrush.Spacing) And FirstDraw = False Then
+            g.CompositingMode = CurrentCopy
+            Return
+        End If
 
         If CurCustomBrush.ColorMode = NPSCustomBrushColorMode.Monochrome Then
             Dim Colorize As New Bitmap(CurrentBrush.Width, CurrentBrush.Height)
@@ -92,16 +95,21 @@ Public Class CustomBrush
             Next nY
 
             If IndexedMode Then
-                Colorize = ToIndexedInternal(New FastBitmap(Colorize), PaletteQuantizer, PaletteIndex, True, True).ImageData
-                g.DrawImageUnscaled(Colorize, drawX, drawY)
+                Dim IndexedColorize As Bitmap = ToIndexedInternal(New FastBitmap(Colorize), PaletteQuantizer, PaletteIndex, True, True).ImageData
+                g.DrawImageUnscaled(IndexedColorize, drawX, drawY)
+                If IndexedColorize IsNot Colorize Then IndexedColorize.Dispose()
             Else
                 g.DrawImageUnscaled(Colorize, drawX, drawY)
             End If
+            Colorize.Dispose()
         Else
             If IndexedMode Then
-                CurrentBrush = ToIndexedInternal(New FastBitmap(CurrentBrush), PaletteQuantizer, PaletteIndex, True, True).ImageData
+                Dim IndexedBrush As Bitmap = ToIndexedInternal(New FastBitmap(CurrentBrush), PaletteQuantizer, PaletteIndex, True, True).ImageData
+                g.DrawImageUnscaled(IndexedBrush, drawX, drawY)
+                If IndexedBrush IsNot CurrentBrush Then IndexedBrush.Dispose()
+            Else
+                g.DrawImageUnscaled(CurrentBrush, drawX, drawY)
             End If
-            g.DrawImageUnscaled(CurrentBrush, drawX, drawY)
         End If
 
         pX = drawX
