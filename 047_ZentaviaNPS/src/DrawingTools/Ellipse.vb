@@ -34,6 +34,7 @@ Public Class Ellipse
 
         ' A Bitmap cannot have a zero side, so a flat drag builds no preview.
         If tProp.Width >= 1 And tProp.Height >= 1 Then
+            If PreviewImage IsNot Nothing Then PreviewImage.Dispose()
             PreviewImage = New System.Drawing.Bitmap(tProp.Width, tProp.Height)
             PreviewPosition = New Point(tProp.X, tProp.Y)
 
@@ -47,7 +48,9 @@ Public Class Ellipse
                 ' LineWidth 7 gives 4 before ConditionalRound sees it.
                 If (FillStyle = NPSFillStyle.BorderOnly) Or (FillStyle = NPSFillStyle.BorderFill) Then
                     If TwoColorBorderFill Then
-                        PreviewGraphics.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)))
+                        Using borderPen As New Pen(PaintBackgroundColor, LineWidth)
+                            PreviewGraphics.DrawEllipse(borderPen, ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)))
+                        End Using
                     End If
                     PreviewGraphics.DrawEllipse(PrimaryPen, ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)), tProp.Width - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.X < drawX)), tProp.Height - LineWidth - ConditionalRound(CInt(LineWidth / 2), (StartPosition.Y < drawY)))
                 End If
@@ -68,7 +71,11 @@ Public Class Ellipse
         End If
 
         If (FillStyle = NPSFillStyle.BorderOnly) Or (FillStyle = NPSFillStyle.BorderFill) Then
-            If TwoColorBorderFill Then g.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+            If TwoColorBorderFill Then
+                Using borderPen As New Pen(PaintBackgroundColor, LineWidth)
+                    g.DrawEllipse(borderPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+                End Using
+            End If
             g.DrawEllipse(PrimaryPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
         End If
 

@@ -148,5 +148,17 @@ Public Class ToolJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Ellipse_TwoColourBorderLeavesTheCornersAlone()
+        Using c = NewCanvas(20, 20)
+            c.FillStyle = NPSFillStyle.BorderOnly
+            c.TwoColorBorderFill = True
+            c.LineWidth = 3
+            UseTool(c, NPSDrawingTool.Ellipse, New DrawingTools.Ellipse())
+            Drag(c, 2, 2, 18, 18)
+            Assert.Equal(Argb(Color.White), Px(c, 2, 2))
+            Assert.Equal(Argb(Color.Black), Px(c, 10, 2))
+        End Using
+    End Sub
 End Class
 End Namespace
