@@ -92,6 +92,7 @@ Public Class Eraser
         ' compositing over them.
         g.CompositingMode = CompositingMode.SourceCopy
         g.DrawImage(s, drawX - LineWidth \ 2, drawY - LineWidth \ 2)
+        s.Dispose()
 
     End Sub
 
