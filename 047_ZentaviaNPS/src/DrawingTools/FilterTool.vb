@@ -63,7 +63,9 @@ Public Class FilterTool
         If IndexedMode Then
             ' Indexed pixels are expanded to colour before filtering and mapped back to the
             ' palette before drawing.
+            Dim oldTb As Bitmap = tb
             tb = FromIndexedInternal(New FastBitmap(tb), PaletteQuantizer.Palette, False).ImageData
+            If oldTb IsNot tb Then oldTb.Dispose()
         End If
 
         Dim fa As New NPSInternalFilterArgs
@@ -87,14 +89,18 @@ Public Class FilterTool
                 Next
             Next
             g.DrawImage(tc, drawX - LineWidth \ 2, drawY - LineWidth \ 2)
+            tc.Dispose()
             g.CompositingMode = CompositingMode.SourceOver
         End If
 
         If IndexedMode Then
+            Dim oldTb As Bitmap = tb
             tb = ToIndexedInternal(New FastBitmap(tb), PaletteQuantizer, PaletteIndex, False, False).ImageData
+            If oldTb IsNot tb Then oldTb.Dispose()
         End If
 
         g.DrawImage(tb, drawX - LineWidth \ 2, drawY - LineWidth \ 2)
+        tb.Dispose()
 
         ' Unlike the eraser, this rectangle is exactly LineWidth square, with no extra pixel.
         InvalidatedRectangle = New Rectangle(drawX - LineWidth \ 2, drawY - LineWidth \ 2, LineWidth, LineWidth)
