@@ -80,6 +80,7 @@ Public Class Gradient
 
                 PreviewGraphics.CompositingMode = CompositingMode.SourceCopy
                 PreviewGraphics.DrawImageUnscaled(b, 0, 0)
+                b.Dispose()
 
             End If
         End If
@@ -109,6 +110,7 @@ Public Class Gradient
 
             g.CompositingMode = CompositingMode.SourceCopy
             g.DrawImageUnscaled(tImageData, 0, 0)
+            tImageData.Dispose()
         Else
 
             DrawGradient(g, StartPosition, New Point(drawX, drawY), PaintForegroundColorTrue, PaintBackgroundColorTrue)
@@ -150,6 +152,7 @@ Public Class Gradient
                 p.Width = w
                 g.DrawLine(p, a, b)
             End Using
+            bh.Dispose()
 
             Using ap As New Pen(aColor)
                 Using bp As New Pen(bColor)
