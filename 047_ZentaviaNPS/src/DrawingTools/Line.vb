@@ -18,7 +18,9 @@ Public Class Line
     Public Overrides Sub BeginDraw(g As Graphics, drawX As Integer, drawY As Integer)
 
         ' The first click paints a dot so a click without a drag still leaves a mark.
-        g.FillEllipse(New SolidBrush(PaintForegroundColor), New Rectangle(CInt(drawX - LineWidth / 2L), CInt(drawY - LineWidth / 2L), LineWidth, LineWidth))
+        Using dotBrush As New SolidBrush(PaintForegroundColor)
+            g.FillEllipse(dotBrush, New Rectangle(CInt(drawX - LineWidth / 2L), CInt(drawY - LineWidth / 2L), LineWidth, LineWidth))
+        End Using
 
         InvalidatedRectangle = New Rectangle(drawX - LineWidth \ 2, drawY - LineWidth \ 2, LineWidth, LineWidth)
         LastInvalidatedRectangle = InvalidatedRectangle
@@ -47,6 +49,7 @@ Public Class Line
         tRect.Height += LineWidth + 1
 
         PreviewPosition = New Point(tRect.X, tRect.Y)
+        If PreviewImage IsNot Nothing Then PreviewImage.Dispose()
         PreviewImage = New Bitmap(tRect.Width, tRect.Height)
         Using tg As Graphics = Graphics.FromImage(PreviewImage)
             tg.CompositingMode = ColorCompositingMode
@@ -55,7 +58,9 @@ Public Class Line
             If TwoColorBorderFill Then
                 ' Coordinates are shifted by PreviewPosition into preview-local space. The
                 ' background-colour line goes under the primary pen.
-                tg.DrawLine(New Pen(PaintBackgroundColor, LineWidth), drawX - PreviewPosition.X, drawY - PreviewPosition.Y, StartPosition.X - PreviewPosition.X, StartPosition.Y - PreviewPosition.Y)
+                Using bgPen As New Pen(PaintBackgroundColor, LineWidth)
+                    tg.DrawLine(bgPen, drawX - PreviewPosition.X, drawY - PreviewPosition.Y, StartPosition.X - PreviewPosition.X, StartPosition.Y - PreviewPosition.Y)
+                End Using
             End If
 
             tg.DrawLine(PrimaryPen, drawX - PreviewPosition.X, drawY - PreviewPosition.Y, StartPosition.X - PreviewPosition.X, StartPosition.Y - PreviewPosition.Y)
@@ -79,7 +84,9 @@ Public Class Line
         End If
 
         If TwoColorBorderFill Then
-            g.DrawLine(New Pen(PaintBackgroundColor, LineWidth), drawX, drawY, StartPosition.X, StartPosition.Y)
+            Using bgPen As New Pen(PaintBackgroundColor, LineWidth)
+                g.DrawLine(bgPen, drawX, drawY, StartPosition.X, StartPosition.Y)
+            End Using
         End If
         g.DrawLine(PrimaryPen, drawX, drawY, StartPosition.X, StartPosition.Y)
 
@@ -92,10 +99,10 @@ Public Class Line
 
             r.X -= LineWidth \ 2
             r.Y -= LineWidth \ 2
-            r.Width += LineWidth
-            r.Height += LineWidth
+            r.Width += LineWidth + 1
+            r.Height += LineWidth + 1
 
-            InvalidatedRectangle = r
+            InvalidatedRectangle = UnionRect(r, LastInvalidatedRectangle)
         Else
             InvalidatedRectangle = New Rectangle(drawX - LineWidth \ 2, drawY - LineWidth \ 2, LineWidth, LineWidth)
         End If
