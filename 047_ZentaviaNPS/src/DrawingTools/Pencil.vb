@@ -26,7 +26,9 @@ Public Class Pencil
         PrimaryPen.EndCap = LineCap.Round
 
         If TwoColorBorderFill Then
-            g.DrawLine(New Pen(PaintBackgroundColor, LineWidth), prevX, prevY, drawX, drawY)
+            Using backPen As New Pen(PaintBackgroundColor, LineWidth)
+                g.DrawLine(backPen, prevX, prevY, drawX, drawY)
+            End Using
         End If
         ' Callers must pass the previous point. The -1 defaults would start the segment at (-1,
         ' -1).
