@@ -51,6 +51,7 @@ Public Class PolygonZ
         ' A Bitmap needs a positive size, so an empty box draws no new preview.
         If Not (tRect.Width < 1 Or tRect.Height < 1) Then
 
+            If PreviewImage IsNot Nothing Then PreviewImage.Dispose()
             PreviewImage = New Bitmap(tRect.Width, tRect.Height)
             PreviewPosition = New Point(tRect.X, tRect.Y)
 
@@ -66,7 +67,9 @@ Public Class PolygonZ
 
                 If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
                     If TwoColorBorderFill Then
-                        tg.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))), tRect.Width - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), tRect.Height - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))))
+                        Using bPen As New Pen(PaintBackgroundColor, LineWidth)
+                            tg.DrawRectangle(bPen, CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))), tRect.Width - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), tRect.Height - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))))
+                        End Using
                     End If
                     tg.DrawRectangle(PrimaryPen, CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))), tRect.Width - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.X < drawX))), tRect.Height - LineWidth - CInt(ConditionalRound(LineWidth / 2.0R, (StartPosition.Y < drawY))))
                 End If
@@ -89,7 +92,9 @@ Public Class PolygonZ
 
         If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
             If TwoColorBorderFill Then
-                g.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+                Using bPen As New Pen(PaintBackgroundColor, LineWidth)
+                    g.DrawRectangle(bPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
+                End Using
             End If
             g.DrawRectangle(PrimaryPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
         End If
