@@ -48,13 +48,15 @@ Namespace DrawingTools
             End If
             ' The brush tiles from the surface origin, so the pattern lines up with the image
             ' rather than with the tip.
-            Dim tb As New System.Drawing.TextureBrush(TextureBrushImage)
-            ' A width of 1 always fills a rectangle, whatever the shape.
-            If DrawShape <> NPSDrawingShape.Round Or LineWidth = 1 Then
-                g.FillRectangle(tb, New Rectangle(drawX, drawY, LineWidth, LineWidth))
-            Else
-                g.FillEllipse(tb, New Rectangle(drawX, drawY, LineWidth, LineWidth))
-            End If
+            Using tb As New System.Drawing.TextureBrush(TextureBrushImage)
+                ' A width of 1 always fills a rectangle, whatever the shape.
+                If DrawShape <> NPSDrawingShape.Round Or LineWidth = 1 Then
+                    g.FillRectangle(tb, New Rectangle(drawX, drawY, LineWidth, LineWidth))
+                Else
+                    g.FillEllipse(tb, New Rectangle(drawX, drawY, LineWidth, LineWidth))
+                End If
+            End Using
+            If IndexedMode Then TextureBrushImage.Dispose()
             pX = drawX
             pY = drawY
             FirstDraw = False
