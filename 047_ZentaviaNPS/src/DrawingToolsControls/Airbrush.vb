@@ -7,8 +7,8 @@ Public Class Airbrush
    Public Property AirbrushIntensity As Integer
       Get
          ' Val reads only the leading number, so "abc" gives 0 and "12.5" rounds to 12 before the
-         ' bounds call. Text over Integer range makes CInt throw an OverflowException.
-         Return ToBounds(CInt(Val(cboAirbrushIntensity.Text)), 1, 99)
+         ' bounds call. The value is held to 1-99 before CInt so text over Integer range stays in bounds.
+         Return ToBounds(CInt(Math.Min(Math.Max(Val(cboAirbrushIntensity.Text), 1), 99)), 1, 99)
       End Get
       Set(value As Integer)
          ' The value is written unchecked. Setting Text fires TextChanged, so listeners hear of

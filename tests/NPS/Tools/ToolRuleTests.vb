@@ -117,5 +117,12 @@ Public Class ToolRuleTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Airbrush_IntensityTooLongForANumberIsHeldAt99()
+        Using a As New DrawingToolsControls.Airbrush()
+            a.cboAirbrushIntensity.Text = "99999999999"
+            Assert.Equal(99, a.AirbrushIntensity)
+        End Using
+    End Sub
 End Class
 End Namespace
