@@ -23,7 +23,9 @@ Public Class TextureBrush
         Dim sndr As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
         ' The preview gets its own copy of the image, independent of the menu item's. The clicked
         ' item must have an Image.
+        Dim oldPreview As Image = Me.picTextureBrushPreview.Image
         Me.picTextureBrushPreview.Image = CType(sndr.Image.Clone, Image)
+        If oldPreview IsNot Nothing Then oldPreview.Dispose()
         Me.picTextureBrushPreview.Refresh()
         ' Items without a Tag update the preview only and raise no TextureChanged.
         If sndr.Tag IsNot Nothing Then
