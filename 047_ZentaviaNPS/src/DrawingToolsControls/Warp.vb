@@ -78,8 +78,8 @@ Public Class Warp
         tsSWarpDirectionNW.Checked = False
         tsSWarpDirectionAuto.Checked = False
 
-        ' Compass.Auto has no case, so it leaves every item unchecked and the button keeps its
-        ' previous icon.
+        ' Each direction, Compass.Auto included, checks its own item and shows its icon on the
+        ' button.
         Select Case Direction
             Case Compass.North
                 tsSWarpDirection.Image = tsSWarpDirectionN.Image
@@ -105,6 +105,9 @@ Public Class Warp
             Case Compass.NorthWest
                 tsSWarpDirection.Image = tsSWarpDirectionNW.Image
                 tsSWarpDirectionNW.Checked = True
+            Case Compass.Auto
+                tsSWarpDirection.Image = tsSWarpDirectionAuto.Image
+                tsSWarpDirectionAuto.Checked = True
         End Select
         ' This is raised on every assignment, even when the direction is unchanged.
         RaiseEvent WarpDirectionChanged(Me, New SingleValueChangedEventArgs(Of Compass)(WarpDirection))
