@@ -89,7 +89,7 @@ Public Class ExtensionHost
     End Function
 
     Public Function InputBoxEx(Prompt As String, Optional DialogTitle As String = "", Optional DefaultText As String = "", Optional AllowExpand As Boolean = False, Optional MultiLine As Boolean = False, Optional AllowBlankText As Boolean = False, Optional AcceptButtonText As String = "", Optional CancelButtonText As String = "") As String Implements INPSExtensionHost.InputBoxEx
-        Return InputBoxEx(Prompt, DialogTitle, DefaultText, AllowExpand, MultiLine, AllowBlankText, AcceptButtonText, CancelButtonText)
+        Return NPS.InputBoxEx(Prompt, DialogTitle, DefaultText, AllowExpand, MultiLine, AllowBlankText, AcceptButtonText, CancelButtonText)
     End Function
 
     Public Function MsgBoxEx(DialogIdentifier As String, MessageTitle As String, MessageText As String, Optional DialogTitle As String = "", Optional Buttons As NPSDialogButtonFlags = NPSDialogButtonFlags.OK, Optional DefaultButton As NPSDialogButtonFlags = NPSDialogButtonFlags.None, Optional IconIndex As NPSDialogIcon = NPSDialogIcon.NoIcon, Optional CustomIcon As Object = Nothing, Optional CanDisable As Boolean = False, Optional DisableDefaultState As Boolean = False, Optional HelpTopic As String = "", Optional DoNotShowText As String = "", Optional YesText As String = "", Optional NoText As String = "", Optional CancelText As String = "", Optional OKText As String = "", Optional AbortText As String = "", Optional RetryText As String = "", Optional IgnoreText As String = "", Optional HelpText As String = "", Optional Owner As System.Windows.Forms.IWin32Window = Nothing) As System.Windows.Forms.DialogResult Implements INPSExtensionHost.MsgBoxEx

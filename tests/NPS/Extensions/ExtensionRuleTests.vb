@@ -50,5 +50,16 @@ Public Class ExtensionRuleTests
         Next
         Assert.Equal(3, runs)
     End Sub
+
+    <Fact>
+    Public Sub Host_InputBoxExReturnsWhatIsTyped()
+        Dim Timers As New List(Of System.Windows.Forms.Timer)
+        OnForm(Of frmInputBox)(Timers, Sub(f)
+                                           f.txtInput.Text = "Star"
+                                           f.cmdOK.PerformClick()
+                                       End Sub)
+        Assert.Equal("Star", New ExtensionHost(Nothing).InputBoxEx("Name"))
+        Timers.ForEach(Sub(t) t.Dispose())
+    End Sub
 End Class
 End Namespace
