@@ -19,9 +19,10 @@ Public Class FastBitmap
             Return _ImageData
         End Get
         Set(value As Bitmap)
-            If value IsNot Nothing Then
+            If value IsNot Nothing AndAlso value IsNot _ImageData Then
                 ' This replaces _ImageData with a new bitmap over Pixels, so the getter returns
-                ' that copy, not value.
+                ' that copy, not value. Assigning the current bitmap back, as a ByRef argument
+                ' does, keeps it.
                 AllocateMemory(value.PixelFormat, value.Width, value.Height)
 
                 Dim bmRect As New Rectangle(0, 0, value.Width, value.Height)
@@ -112,7 +113,14 @@ Public Class FastBitmap
                 Throw New FormatException("The stream does not contain enough pixel data for the bitmap dimensions")
             End If
             AllocateMemory(Imaging.PixelFormat.Format32bppArgb, nWidth, nHeight)
-            br.Read(Pixels, 0, Pixels.Length)
+            Dim nRead As Integer = 0
+            Do While nRead < Pixels.Length
+                Dim nChunk As Integer = br.Read(Pixels, nRead, Pixels.Length - nRead)
+                If nChunk = 0 Then
+                    Throw New IO.EndOfStreamException("The stream does not contain enough pixel data for the bitmap dimensions")
+                End If
+                nRead += nChunk
+            Loop
         End Using
     End Sub
 
@@ -123,15 +131,25 @@ Public Class FastBitmap
             bw.Write(Text.Encoding.ASCII.GetBytes(NPS_RAW_BITMAP_HEADER))
             bw.Write(Width)
             bw.Write(Height)
-            bw.Write(Pixels)
+            If PxFmSize = 4 Then
+                bw.Write(Pixels)
+            Else
+                Using tBmp As Bitmap = _ImageData.Clone(New Rectangle(0, 0, Width, Height), Imaging.PixelFormat.Format32bppArgb), tFast As New FastBitmap(tBmp)
+                    bw.Write(tFast.Pixels)
+                End Using
+            End If
         End Using
     End Sub
 
     Private Sub AllocateMemory(PixelFormat As Imaging.PixelFormat, Width As Integer, Height As Integer)
+        If _ImageData IsNot Nothing Then
+            _ImageData.Dispose()
+            _ImageData = Nothing
+        End If
         DeallocateMemory()
         PxFmSize = Image.GetPixelFormatSize(PixelFormat) \ 8
         ' For example, 32bpp at width 100 gives 4 bytes per pixel and a stride of 400.
-        Stride = Width * PxFmSize
+        Stride = ((Width * PxFmSize + 3) \ 4) * 4
         ReDim Me.Pixels(Stride * Height - 1)
         ' Pinning keeps the address handed to the Bitmap valid while the GC compacts memory.
         Handle = System.Runtime.InteropServices.GCHandle.Alloc(Me.Pixels, Runtime.InteropServices.GCHandleType.Pinned)
