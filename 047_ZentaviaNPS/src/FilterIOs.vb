@@ -225,7 +225,8 @@ Public Class MockNPSFilter
 	End Sub
 
 	Public Function ApplyFilter(source(,,) As Byte, dest(,,) As Byte, srcSize As Size, fullSize As Size, clipRegion As Rectangle) As Boolean Implements INPSFilter.ApplyFilter
-		dest = source.Clone
+		Array.Copy(source, dest, source.Length)
+		Return True
 	End Function
 End Class
 
