@@ -65,13 +65,13 @@ Public Class PaletteColorCycler
                 End If
             Case NPSPaletteColorCyclingMode.GradVertical
                 'WIDTH = RowLen
-                Dim Height As Integer = SwatchPalette.Count \ SwatchPalette.CurrentPaletteInfo.ItemsPerRow
                 If LastIndex = -1 Then LastIndex = 0
                 ' This moves down one row in the same column.
                 LastIndex += SwatchPalette.CurrentPaletteInfo.ItemsPerRow
                 'HEIGHT = Rows
                 If LastIndex > (SwatchPalette.Count - 1) Then
-                    LastIndex = LastIndex Mod (Height) + 1
+                    LastIndex = (LastIndex Mod SwatchPalette.CurrentPaletteInfo.ItemsPerRow + 1) Mod SwatchPalette.CurrentPaletteInfo.ItemsPerRow
+                    If LastIndex > (SwatchPalette.Count - 1) Then LastIndex = 0
                 End If
             Case NPSPaletteColorCyclingMode.Random
                 LastIndex = r.Next(SwatchPalette.Count)

@@ -75,5 +75,21 @@ Public Class PaletteJobTests
             Next
         End Using
     End Sub
+
+    <Fact>
+    Public Sub VerticalGradientCyclesAPaletteShorterThanARow()
+        NPSTestSettings.UseTempSettings()
+        Using host As New Form
+            Dim sp As New NPSSwatchPalette With {.Dock = DockStyle.Fill}
+            host.Controls.Add(sp)
+            sp.NewPalette(New NPSPaletteInfo With {.Name = "Test", .ItemsPerRow = 6, .TileHeight = 14, .Version = "2"})
+            For Each c In {"#FF0000", "#00FF00", "#0000FF"}
+                sp.AddSwatch(c)
+            Next
+            ' Down a column and on to the top of the next: 0, 1, 2, then back to 0.
+            Dim cycler As New PaletteColorCycler(sp, NPSPaletteColorCyclingMode.GradVertical)
+            Assert.Equal({sp(1), sp(2), sp(0)}, {cycler.NextColor(), cycler.NextColor(), cycler.NextColor()})
+        End Using
+    End Sub
 End Class
 End Namespace
