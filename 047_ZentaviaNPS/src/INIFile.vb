@@ -65,6 +65,7 @@ Public Class INIFile
                 Exit Sub
             End If
         End Try
+        Try
         Do While Not sReader.EndOfStream
             sLine = sReader.ReadLine.Trim
             If sLine = "" Then Continue Do
@@ -92,7 +93,9 @@ Public Class INIFile
                     ' Single quotes are always stripped from both ends. Double quotes are stripped
                     ' only when the value starts with one.
                     sValue = sArr(1).Trim(" "c, "'"c)
-                    If startchar = """" Then sValue = sValue.Trim(""""c)
+                    If startchar = """" Then
+                        If sValue.Length >= 2 AndAlso sValue.EndsWith("""") Then sValue = sValue.Substring(1, sValue.Length - 2) Else sValue = sValue.Trim(""""c)
+                    End If
                     ' "\\" is parked as a placeholder first so that "\\n" becomes a backslash plus
                     ' "n" and not a line break. Unquoted values keep their escapes as written.
                     If startchar = "'" Or startchar = """" Then _
@@ -109,7 +112,9 @@ Public Class INIFile
         Loop
         ' A file with no usable lines still counts as sectioned, so Save writes headers.
         If isEmpty Then keepSections = True
+        Finally
         sReader.Close()
+        End Try
     End Sub
 
     Sub Save(Optional FileFormat As NPSConfigFileFormat = NPSConfigFileFormat.Default, Optional SectionDelimiterCount As Integer = 0)
@@ -184,7 +189,7 @@ Public Class INIFile
             If FileFormat <> NPSConfigFileFormat.Legacy Then
                 ' Backslashes are doubled before \n and \t are inserted, so those escapes are not
                 ' doubled. This is the reverse of the decoding in Load.
-                save_value = save_value.Replace("\", "\\").Replace(vbCrLf, "\n").Replace(vbTab, "\t")
+                save_value = save_value.Replace("\", "\\").Replace(vbCrLf, "\n").Replace(vbCr, "\n").Replace(vbLf, "\n").Replace(vbTab, "\t")
                 Dim testinumeric As String = save_value
                 Dim testnumeric_double As Double = 0.0
                 ' Numbers under the current culture, and true, false and null in any case, stay
@@ -201,7 +206,7 @@ Public Class INIFile
                 Case NPSConfigFileFormat.Sectioned
                     sWriter.WriteLine(preferredKey + " = " & save_value)
                 Case NPSConfigFileFormat.Flat
-                    sWriter.WriteLine(preferredSection + "." + preferredKey + " = " & save_value)
+                    sWriter.WriteLine(CType(IIf(preferredSection = "", "", preferredSection & "."), String) + preferredKey + " = " & save_value)
                 Case Else
                     Throw New Exception("Bad setting format")
             End Select
@@ -231,7 +236,7 @@ Public Class INIFile
             For Each pair As KeyValuePair(Of String, String) In s_cache
                 ' The trailing dot keeps "ab.x" out of section "a". Returned keys lose the prefix,
                 ' so "a.b.c" under "a" becomes "b.c".
-                If pair.Key.StartsWith(SectionKey & ".") Then
+                If pair.Key.StartsWith(SectionKey & ".", StringComparison.OrdinalIgnoreCase) Then
                     retDic.Add(pair.Key.Substring(SectionKey.Length + 1), pair.Value)
                 End If
             Next
@@ -316,7 +321,11 @@ Public Class INIFile
     Function GetFloat(Key As String, [Default] As Single) As Single
         ' CStr may format the default with a comma under the current culture. Replacing commas
         ' lets both "1,5" and "1.5" parse as 1.5.
-        Return CSng(Convert.ToSingle(_GetValue(Key, CStr([Default])).Replace(",", "."), CultureInfo.InvariantCulture))
+        Try
+            Return CSng(Convert.ToSingle(_GetValue(Key, CStr([Default])).Replace(",", "."), CultureInfo.InvariantCulture))
+        Catch ex As FormatException
+            Return [Default]
+        End Try
     End Function
 
     Function GetBoolean(Section As String, Key As String, [Default] As Boolean) As Boolean

@@ -46,5 +46,14 @@ Public Class SettingsPageTests
             Assert.Equal(2, pag.cboUpdateSchedule.SelectedIndex)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AValueWithQuotesIsReadBackWhole()
+        Dim dir = UseTempSettings()
+        Dim ini As New INIFile(dir & "nps.ini", False)
+        ini.WriteString("Text", "Last", "say ""hi""")
+        ini.Save()
+        Assert.Equal("say ""hi""", New INIFile(dir & "nps.ini", False).GetString("Text", "Last", ""))
+    End Sub
 End Class
 End Namespace
