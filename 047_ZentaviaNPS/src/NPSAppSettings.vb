@@ -44,21 +44,20 @@ Public Class NPSAppSettings
 
 #Region "Deprecated compatibility functions"
     Public Function ReadSettingString(Section As String, Key As String, Optional DefaultValue As String = "") As String
-        ' An empty Section gives the key ".Key", whereas the deprecated WriteSetting drops the
-        ' dot.
-        Return ReadSetting(Section & "." & Key, DefaultValue)
+        ' An empty Section gives just "Key", as the deprecated WriteSetting does.
+        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
     End Function
 
     Public Function ReadSettingInt(Section As String, Key As String, Optional DefaultValue As Integer = 0) As Integer
-        Return ReadSetting(Section & "." & Key, DefaultValue)
+        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
     End Function
 
     Public Function ReadSettingFloat(Section As String, Key As String, Optional DefaultValue As Single = 0) As Single
-        Return ReadSetting(Section & "." & Key, DefaultValue)
+        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
     End Function
 
     Public Function ReadSettingBool(Section As String, Key As String, Optional DefaultValue As Boolean = False) As Boolean
-        Return ReadSetting(Section & "." & Key, DefaultValue)
+        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
     End Function
 
     Public Sub WriteSetting(Section As String, Key As String, Value As Object)
