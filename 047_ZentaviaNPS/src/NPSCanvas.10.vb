@@ -19,11 +19,11 @@ Partial Public Class NPSCanvas
 
             ' Snap the clip outward to whole document pixels so each document pixel fills a full
             ' zoom block. At ZoomLevel 4, a clip of X=8, Width=6 gives document X=2,
-            ' Width=ceiling(1.5)=2, and ClipRectangleF becomes X=8, Width=8.
+            ' Width=ceiling(14/4)-2=2, and ClipRectangleF becomes X=8, Width=8.
             PaddedClipRectangle.X = Math.Floor(PaddedClipRectangle.X / ZoomLevel)
             PaddedClipRectangle.Y = Math.Floor(PaddedClipRectangle.Y / ZoomLevel)
-            PaddedClipRectangle.Width = Math.Ceiling((ClipRectangleF.Width / ZoomLevel))
-            PaddedClipRectangle.Height = Math.Ceiling(ClipRectangleF.Height / ZoomLevel)
+            PaddedClipRectangle.Width = Math.Ceiling((ClipRectangleF.X + ClipRectangleF.Width) / ZoomLevel) - PaddedClipRectangle.X
+            PaddedClipRectangle.Height = Math.Ceiling((ClipRectangleF.Y + ClipRectangleF.Height) / ZoomLevel) - PaddedClipRectangle.Y
             ClipRectangleF.X = PaddedClipRectangle.X * ZoomLevel
             ClipRectangleF.Y = PaddedClipRectangle.Y * ZoomLevel
             ClipRectangleF.Width = PaddedClipRectangle.Width * ZoomLevel
@@ -53,9 +53,13 @@ Partial Public Class NPSCanvas
                 ' An opaque TransparentBackgroundColor replaces the backing texture; any alpha
                 ' below 255 tiles the texture for the chosen mode.
                 If TransparentBackgroundColor.A <> 255 Then
-                    Graphics.FillRectangle(New TextureBrush(backtexture), ClipRectangleF.X, ClipRectangleF.Y, ClipRectangleF.Width, ClipRectangleF.Height)
+                    Using texBrush As New TextureBrush(backtexture)
+                        Graphics.FillRectangle(texBrush, ClipRectangleF.X, ClipRectangleF.Y, ClipRectangleF.Width, ClipRectangleF.Height)
+                    End Using
                 Else
-                    Graphics.FillRectangle(New SolidBrush(TransparentBackgroundColor), ClipRectangleF.X, ClipRectangleF.Y, ClipRectangleF.Width, ClipRectangleF.Height)
+                    Using backBrush As New SolidBrush(TransparentBackgroundColor)
+                        Graphics.FillRectangle(backBrush, ClipRectangleF.X, ClipRectangleF.Y, ClipRectangleF.Width, ClipRectangleF.Height)
+                    End Using
                 End If
 
                 ' While resizing, the strips right of and below CurrentDocument.Size are filled
@@ -75,6 +79,8 @@ Partial Public Class NPSCanvas
             Catch ex As Exception
                 ShowError("picPaintArea_Paint", ex, "NPSCanvas", "Draw transparency backing", False, False)
                 Exit Sub
+            Finally
+                If TransBackMode = mdlGraphics.NPSTransparencyBackgroundMode.White Then backtexture.Dispose()
             End Try
 
             ' In FrameMode everything outside the active layer's bounds is covered with the
@@ -155,7 +161,9 @@ Partial Public Class NPSCanvas
                                         If SelectionCompositingMode = mdlGraphics.NPSCompositingMode.Overwrite Then
                                             zGraphics.CompositingMode = System.Drawing.Drawing2D.CompositingMode.SourceCopy
                                             Dim tRect As New Rectangle(Offs.X, Offs.Y, .Width, .Height)
-                                            zGraphics.FillRectangle(New SolidBrush(Color.Transparent), tRect)
+                                            Using clearBrush As New SolidBrush(Color.Transparent)
+                                                zGraphics.FillRectangle(clearBrush, tRect)
+                                            End Using
                                             zGraphics.CompositingMode = CompositingMode.SourceOver
                                         End If
                                         zGraphics.DrawImage(Selection, Offs, New Rectangle(0, 0, CInt(PaddedClipRectangle.Width), CInt(PaddedClipRectangle.Height)), GraphicsUnit.Pixel)
@@ -189,6 +197,9 @@ Partial Public Class NPSCanvas
                             End If
                         Catch ex As Exception
                             ShowError("picPaintArea_Paint", ex, "NPSCanvas", "Draw selection preview", False, False)
+                            zGraphics.Dispose()
+                            tImage.Dispose()
+                            If sMask IsNot Nothing Then sMask.Dispose()
                             Exit Sub
                         End Try
 
@@ -221,6 +232,8 @@ Partial Public Class NPSCanvas
                         End If
                     Catch ex As Exception
                         ShowError("picPaintArea_Paint", ex, "NPSCanvas", "Draw layers", False, False)
+                        tImage.Dispose()
+                        If sMask IsNot Nothing Then sMask.Dispose()
                         Exit Sub
                     End Try
 
@@ -279,6 +292,7 @@ Partial Public Class NPSCanvas
                                 End Using
 
                                 DrawComplexOutline(Graphics, cx, New Point(CInt(ClipRectangle.Location.X + (picSelection.Location.X)), CInt((ClipRectangle.Location.Y + (picSelection.Location.Y)))), True, ClipRectangle)
+                                cx.Dispose()
                             End If
                         ElseIf (Not DrawSelectionRect.Width = 0) And (Not DrawSelectionRect.Height = 0) And Not picText.Visible And Not picSelection.Visible And Not SelectionSizing Then
                             Using p As New Pen(SelectionOutlineColor)
@@ -330,6 +344,7 @@ Partial Public Class NPSCanvas
                     lp.DashPattern = New Single() {4, 4}
                     Graphics.DrawLine(lp, New Point(CInt(pBezier1.Left + off), CInt(pBezier1.Top + off)), New Point(CInt(pBezier2.Left + off), CInt(pBezier2.Top + off)))
                     Graphics.DrawLine(lp, New Point(CInt(pBezier3.Left + off), CInt(pBezier3.Top + off)), New Point(CInt(pBezier4.Left + off), CInt(pBezier4.Top + off)))
+                    lp.Dispose()
                 End If
 
                 If DoCursor AndAlso ShowCursorOutline Then
@@ -367,6 +382,7 @@ Partial Public Class NPSCanvas
                             tp.Color = Color.Black
                             Graphics.DrawRectangle(tp, rc)
                         End If
+                        tp.Dispose()
                     End If
                 End If
 
@@ -412,6 +428,7 @@ Partial Public Class NPSCanvas
             End Using
 
             DrawComplexOutline(Graphics, cx, New Point(ClipRectangle.X, ClipRectangle.Y), False, ClipRectangle)
+            cx.Dispose()
         End If
     End Sub
 

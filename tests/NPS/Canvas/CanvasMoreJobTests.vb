@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Reflection
 Imports Xunit
 Imports Zentavia.NPS
 
@@ -36,6 +37,17 @@ Public Class CanvasMoreJobTests
             Assert.Equal(Argb(Color.Lime), Px(c, 10, 5))
             Assert.Equal(Argb(Color.Black), c.SelectionMaskImage.GetPixel(10, 5).ToArgb())
             Assert.Equal(Argb(Color.White), c.SelectionMaskImage.GetPixel(22, 13).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Paint_ClipOffTheZoomGridIsPaintedToItsEnd()
+        Using c = NewCanvas(8, 8), b As New Bitmap(32, 32), g = Graphics.FromImage(b)
+            c.SetZoomLevel(4)
+            g.Clear(Color.Blue)
+            ' Screen X 10 to 14 ends inside document pixel 3, which is painted whole.
+            GetType(NPSCanvas).GetMethod("RenderPaintArea", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {g, New Rectangle(10, 8, 4, 4), Point.Empty})
+            Assert.NotEqual(Argb(Color.Blue), b.GetPixel(14, 10).ToArgb())
         End Using
     End Sub
 
