@@ -23,6 +23,7 @@ Partial Public Class NPSCanvas
         For y As Integer = 0 To Rect.Height
             g.DrawLine(p, 0, Rect.Y + (y * ZoomLevel), Rect.Width + Rect.X, Rect.Y + (y * ZoomLevel))
         Next
+        p.Dispose()
     End Sub
 
     Private Sub UpdatePicSize()
@@ -41,14 +42,19 @@ Partial Public Class NPSCanvas
         ' Fills only the right and bottom strips outside the old image: white in Alpha mode,
         ' PaintBackgroundColor in Keyed mode. Any other mode leaves them transparent.
         If TransparencyEditingMode = mdlGraphics.NPSTransparencyEditingMode.Alpha Then
-            g.FillRectangle(New SolidBrush(Color.White), New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
-            g.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+            Using b As New SolidBrush(Color.White)
+                g.FillRectangle(b, New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
+                g.FillRectangle(b, New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+            End Using
         ElseIf TransparencyEditingMode = mdlGraphics.NPSTransparencyEditingMode.Keyed Then
-            g.FillRectangle(New SolidBrush(PaintBackgroundColor), New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
-            g.FillRectangle(New SolidBrush(PaintBackgroundColor), New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+            Using b As New SolidBrush(PaintBackgroundColor)
+                g.FillRectangle(b, New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
+                g.FillRectangle(b, New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+            End Using
         End If
         ' Must run before the old bitmap is disposed below.
         g.DrawImage(tmpData1, 0, 0)
+        g.Dispose()
         picPaintArea.Invalidate()
         CurrentDocument.BackgroundLayer.ImageData.Dispose()
         tmpData1 = Nothing
@@ -87,7 +93,9 @@ Partial Public Class NPSCanvas
             picPaintArea.Invalidate()
             IsImageModified = True
         Else
-            Graphics.FromImage(picSelection.Image).Clear(PaintBackgroundColor)
+            Using g As Graphics = Graphics.FromImage(picSelection.Image)
+                g.Clear(PaintBackgroundColor)
+            End Using
             picSelection.Invalidate()
         End If
     End Sub
@@ -462,6 +470,8 @@ Partial Public Class NPSCanvas
             ' Closes the multi-undo step on failure so it is not left open, then rethrows.
             If Not MultiPart Then TryEndMultiUndoStep()
             Throw
+        Finally
+            g.Dispose()
         End Try
         FitCanvasToDocument(Nothing, False)
         RaiseEvent LayerDataUpdated(Me, New LayerEventArgs(CurrentDocument.BackgroundLayer))
