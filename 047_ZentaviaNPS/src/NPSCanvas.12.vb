@@ -46,7 +46,7 @@ Partial Public Class NPSCanvas
         qo.PixelOffsetMode = PixelOffsetMode.Half
         newsvg = New Bitmap(newwidth, newheight)
         qs = Graphics.FromImage(newsvg)
-        qo.PixelOffsetMode = PixelOffsetMode.Half
+        qs.PixelOffsetMode = PixelOffsetMode.Half
         Dim newx As Integer
         Dim newy As Integer
         Select Case resizeargs.Alignment
@@ -88,7 +88,9 @@ Partial Public Class NPSCanvas
         If SelectionMask IsNot Nothing Then
             qs.DrawImageUnscaled(SelectionMask, New Point(newx, newy))
         Else
-            qs.FillRectangle(New SolidBrush(Color.White), New Rectangle(newx, newy, picSelection.Image.Width, picSelection.Image.Height))
+            Using WhiteBrush As New SolidBrush(Color.White)
+                qs.FillRectangle(WhiteBrush, New Rectangle(newx, newy, picSelection.Image.Width, picSelection.Image.Height))
+            End Using
         End If
         ' Outline points are shifted by the same offset so they stay on the same pixels of the
         ' moved image.
@@ -519,6 +521,7 @@ Partial Public Class NPSCanvas
                                     ' before the union is taken. Right and Bottom are exclusive,
                                     ' so they feed straight into the width and height below.
                                     Dim LayerContentBounds As Rectangle = mdlGraphics.GetContentBounds(Layer.ImageData, Nothing)
+                                    If LayerContentBounds.Width = 0 Or LayerContentBounds.Height = 0 Then Continue For
 
                                     LayerContentBounds.X += Layer.Location.X
                                     LayerContentBounds.Y += Layer.Location.Y
@@ -565,6 +568,11 @@ Partial Public Class NPSCanvas
                                 End If
                             End If
                         Next
+
+                        If VisibleContentRight < VisibleContentLeft OrElse VisibleContentBottom < VisibleContentTop Then
+                            MsgBoxEx("", "There is nothing to crop to", "There are no visible layers other than the background layer.", "", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", ParentForm)
+                            Exit Sub
+                        End If
 
                         Dim r As New Rectangle(VisibleContentLeft, VisibleContentTop, VisibleContentRight - VisibleContentLeft, VisibleContentBottom - VisibleContentTop)
 

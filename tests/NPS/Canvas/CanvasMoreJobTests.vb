@@ -52,6 +52,17 @@ Public Class CanvasMoreJobTests
     End Sub
 
     <Fact>
+    Public Sub Image_CropCanvasToAllLayerContentSkipsAnEmptyLayer()
+        Using c = NewCanvas(20, 20)
+            c.SetActiveLayer(c.AddLayer())
+            Paint(c, New Rectangle(5, 5, 5, 5), Color.Lime)
+            c.AddLayer()
+            c.CropFit(mdlGraphicsCropFit.CropFitTarget.Canvas, mdlGraphicsCropFit.CropFitSource.AllLayerContent)
+            Assert.Equal(New Size(5, 5), c.CurrentDocument.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Image_NearestNeighbourResizeKeepsTheColours()
         Using c = NewCanvas(7, 5)
             Paint(c, New Rectangle(0, 0, 3, 5), Color.Blue)
