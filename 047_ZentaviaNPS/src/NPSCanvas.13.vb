@@ -97,6 +97,7 @@ Partial Public Class NPSCanvas
         ' built from the transformed result.
         picSelection.Image.Dispose()
         picSelection.Image = New Bitmap(new_layer)
+        new_layer.Dispose()
         ' A skew or rotation can enlarge the bounds, so the size is taken from the new image.
         picSelection.Width = picSelection.Image.Width * ZoomLevel
         picSelection.Height = picSelection.Image.Height * ZoomLevel
@@ -156,6 +157,7 @@ Partial Public Class NPSCanvas
         Next
         picSelection.Image.Dispose()
         picSelection.Image = New Bitmap(new_layer)
+        new_layer.Dispose()
         picSelection.Width = picSelection.Image.Width * ZoomLevel
         picSelection.Height = picSelection.Image.Height * ZoomLevel
         UpdateSelectionAfterMove()
@@ -365,6 +367,7 @@ Partial Public Class NPSCanvas
         ' The previous zoom is needed below to turn the overlay controls' screen positions back
         ' into document pixels.
         Dim oldzoom As Double = ZoomLevel
+        Static Recovering As Boolean = False
         Try
             SuspendLayoutProperly(PaintAreaPanel.Handle)
             ZoomLevel = NewZoomLevel
@@ -416,8 +419,15 @@ Partial Public Class NPSCanvas
             Exit Sub
         Catch ex As Exception
             ShowError("SetZoomLevel", ex, "", "", False, False)
-            'Try recovering.  This will run this sub again if it fails.
-            SetZoomLevel(oldzoom)
+            'Try recovering once.  A failure during recovery is not retried.
+            If Not Recovering Then
+                Recovering = True
+                Try
+                    SetZoomLevel(oldzoom)
+                Finally
+                    Recovering = False
+                End Try
+            End If
         End Try
     End Sub
     Public Sub AdjustMaxZoom()
