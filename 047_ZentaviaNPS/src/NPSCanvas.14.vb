@@ -176,6 +176,7 @@ Partial Public Class NPSCanvas
             TextArgs = ets.TextArgs
             UpdateTextTool()
         End If
+        ets.Dispose()
     End Sub
 
     Private Sub picText_MouseMove(sender As Object, e As MouseEventArgs) Handles picText.MouseMove
@@ -227,8 +228,8 @@ Partial Public Class NPSCanvas
     ''' </summary>
     Private Sub picText_Paint(sender As Object, e As PaintEventArgs) Handles picText.Paint
         e.Graphics.PixelOffsetMode = PixelOffsetMode.Half
-        Dim xZoom As Double = picText.Width / ZoomLevel / picText.Image.Width
-        Dim yZoom As Double = picText.Height / ZoomLevel / picText.Image.Height
+        Dim xZoom As Double = If(picText.Image Is Nothing, 1.0, picText.Width / ZoomLevel / picText.Image.Width)
+        Dim yZoom As Double = If(picText.Image Is Nothing, 1.0, picText.Height / ZoomLevel / picText.Image.Height)
         Dim ZoomedClipRect = e.ClipRectangle
         Dim ClipRect = e.ClipRectangle
         ' The clip rectangle is turned into canvas pixels (start floored, size rounded up), then
@@ -236,8 +237,8 @@ Partial Public Class NPSCanvas
         ' Width 10 gives canvas X 3, Width 3, which is redrawn as screen X 12, Width 12.
         ClipRect.X = Math.Floor((ClipRect.X / ZoomLevel))
         ClipRect.Y = Math.Floor((ClipRect.Y / ZoomLevel))
-        ClipRect.Width = Math.Ceiling(ClipRect.Width / ZoomLevel)
-        ClipRect.Height = Math.Ceiling(ClipRect.Height / ZoomLevel)
+        ClipRect.Width = Math.Ceiling(e.ClipRectangle.Right / ZoomLevel) - ClipRect.X
+        ClipRect.Height = Math.Ceiling(e.ClipRectangle.Bottom / ZoomLevel) - ClipRect.Y
 
         ZoomedClipRect.X = Math.Round(ClipRect.X * ZoomLevel)
         ZoomedClipRect.Y = Math.Round(ClipRect.Y * ZoomLevel)
@@ -270,8 +271,11 @@ Partial Public Class NPSCanvas
                 If TransparentBackgroundColor.A <> 255 Then
                     e.Graphics.FillRectangle(TransBackBrush, ZoomedClipRect.X, ZoomedClipRect.Y, ZoomedClipRect.Width, ZoomedClipRect.Height)
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(TransparentBackgroundColor), ZoomedClipRect.X, ZoomedClipRect.Y, ZoomedClipRect.Width, ZoomedClipRect.Height)
+                    Using BackBrush As New SolidBrush(TransparentBackgroundColor)
+                        e.Graphics.FillRectangle(BackBrush, ZoomedClipRect.X, ZoomedClipRect.Y, ZoomedClipRect.Width, ZoomedClipRect.Height)
+                    End Using
                 End If
+                TransBackBrush.Dispose()
 
                 Dim tba = GetTextToolBounds(False)
                 Dim TextRender As New FastBitmap(ClipRect.Width, ClipRect.Height)
@@ -307,7 +311,10 @@ Partial Public Class NPSCanvas
                 ' that combined image.
                 Dim TextBitmap As Bitmap = CurrentDocument.GetFlattenedImage(TextBounds, NPSDocument.NPSLayerRange.All, ActiveLayer, TextRender, PaintBackgroundColor, Nothing, False, Nothing)
                 e.Graphics.DrawImage(TextBitmap, New RectangleF(ZoomedClipRect.X, ZoomedClipRect.Y, ZoomedClipRect.Width, ZoomedClipRect.Height), New Rectangle(New Point(0, 0), ClipRect.Size), GraphicsUnit.Pixel)
+                TextBitmap.Dispose()
+                TextRender.Dispose()
             End If
+            TransBack.Dispose()
 
             If ShowGrid Then
                 ' Draw gridlines
@@ -323,6 +330,7 @@ Partial Public Class NPSCanvas
             SelectionPen.Color = Color.Black
             SelectionPen.DashPattern = {4, 4}
             e.Graphics.DrawRectangle(SelectionPen, 1, 1, picText.ClientRectangle.Width - 1, picText.ClientRectangle.Height - 1)
+            SelectionPen.Dispose()
         End If
 
     End Sub
@@ -387,8 +395,8 @@ Partial Public Class NPSCanvas
             If picText.Image IsNot Nothing Then picText.Image.Dispose()
             ' Converts screen position and size to canvas pixels. Assigning a Double to an Integer
             ' rounds the value: at ZoomLevel 3, Left 100 gives 33.
-            Dim x As Integer = picText.Left / ZoomLevel - ActiveLayer.Location.X
-            Dim y As Integer = picText.Top / ZoomLevel - ActiveLayer.Location.Y
+            Dim x As Integer = picText.Left / ZoomLevel
+            Dim y As Integer = picText.Top / ZoomLevel
             Dim w As Integer = picText.Width / ZoomLevel
             Dim h As Integer = picText.Height / ZoomLevel
             Dim VisRect = Rectangle.Intersect(New Rectangle(x, y, w, h), New Rectangle(ActiveLayer.Location, ActiveLayer.Size))
@@ -476,7 +484,7 @@ Partial Public Class NPSCanvas
             End If
             ' The region is worked out before ClearSelection, while picSelection still holds the
             ' old bounds.
-            Dim SelectedRegion = New Rectangle((picSelection.Left * ZoomLevel), (picSelection.Top * ZoomLevel), (picSelection.Width * ZoomLevel), (picSelection.Height * ZoomLevel))
+            Dim SelectedRegion = New Rectangle(picSelection.Left, picSelection.Top, picSelection.Width, picSelection.Height)
             ClearSelection()
             picPaintArea.Invalidate(SelectedRegion)
         End If
@@ -519,9 +527,13 @@ Partial Public Class NPSCanvas
         Using g = Graphics.FromImage(img)
             ' Order matters: layers below, then the floating image, then layers above, each drawn
             ' at the origin so all three line up.
-            g.DrawImageUnscaled(CurrentDocument.GetFlattenedImage(ScreenBounds, NPSDocument.NPSLayerRange.BelowTargetLayer, ActiveLayer, Nothing, PaintBackgroundColor, Nothing, False, Nothing), New Point(0, 0))
+            Using Below = CurrentDocument.GetFlattenedImage(ScreenBounds, NPSDocument.NPSLayerRange.BelowTargetLayer, ActiveLayer, Nothing, PaintBackgroundColor, Nothing, False, Nothing)
+                g.DrawImageUnscaled(Below, New Point(0, 0))
+            End Using
             g.DrawImageUnscaled(Source.Image, New Point(0, 0))
-            g.DrawImageUnscaled(CurrentDocument.GetFlattenedImage(ScreenBounds, NPSDocument.NPSLayerRange.AboveTargetLayer, ActiveLayer, Nothing, PaintBackgroundColor, Nothing, False, Nothing), New Point(0, 0))
+            Using Above = CurrentDocument.GetFlattenedImage(ScreenBounds, NPSDocument.NPSLayerRange.AboveTargetLayer, ActiveLayer, Nothing, PaintBackgroundColor, Nothing, False, Nothing)
+                g.DrawImageUnscaled(Above, New Point(0, 0))
+            End Using
         End Using
         If SelectionMask IsNot Nothing Then
             NPSClipboard.SetImage(New NPSClipboardSelection(img, SelectionMask, SelectionPoints))
