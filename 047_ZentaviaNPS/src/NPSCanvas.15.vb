@@ -21,8 +21,8 @@ Partial Public Class NPSCanvas
         'create a new selection
         Using sel
             ' When the user cancels, the paste is dropped. Using still disposes sel.
-            If Not PromptResizeCanvasOnPaste(CType(sel.img, Bitmap)) Then Exit Sub
             If sel.img Is Nothing Then Exit Sub
+            If Not PromptResizeCanvasOnPaste(CType(sel.img, Bitmap)) Then Exit Sub
             Dim img2 As Bitmap
             ' Indexed layers get the image quantized to the current palette before it floats.
             If GetCurrentColorMode() = NPSLayerColorMode.Indexed Then
@@ -119,8 +119,8 @@ Partial Public Class NPSCanvas
         End If
         Do
             UpdateStatus("Searching from " & LastFound.X & "," & LastFound.Y & "...")
-            For ActiveLayerY As Integer = 0 To ActiveLayer.ImageData.Height - PixelsToFind.Height - 1
-                For ActiveLayerX As Integer = 0 To ActiveLayer.ImageData.Width - PixelsToFind.Width - 1
+            For ActiveLayerY As Integer = 0 To ActiveLayer.ImageData.Height - PixelsToFind.Height
+                For ActiveLayerX As Integer = 0 To ActiveLayer.ImageData.Width - PixelsToFind.Width
                     ' The first cell of the scan jumps straight to LastFound. The comparison
                     ' resumes at the next X, so the previous match is skipped and repeated calls
                     ' step forward.
@@ -291,7 +291,7 @@ Partial Public Class NPSCanvas
                 ' Areas the old mask does not reach are filled white. The old mask is offset by
                 ' the layer location minus the selection origin.
                 g.Clear(Color.White)
-                g.DrawImageUnscaledAndClipped(ActiveLayer.Mask.ImageData, New Rectangle(ActiveLayer.Location.X - selectionBounds.X, ActiveLayer.Location.Y - selectionBounds.Y, selectionBounds.Width, selectionBounds.Height))
+                g.DrawImageUnscaledAndClipped(ActiveLayer.Mask.ImageData, New Rectangle(ActiveLayer.Location.X - selectionBounds.X, ActiveLayer.Location.Y - selectionBounds.Y, ActiveLayer.Mask.ImageData.Width, ActiveLayer.Mask.ImageData.Height))
             End Using
         End If
         ReplaceActiveLayer(img, MaskImg, "_Crop to Selection", True)
@@ -473,12 +473,16 @@ Partial Public Class NPSCanvas
                 'resize everything
                 Dim wRatio As Double = (picSelection.Width / ZoomLevel) / picSelection.Image.Width
                 Dim hRatio As Double = (picSelection.Height / ZoomLevel) / picSelection.Image.Height
-                picSelection.Image = ResizeImage(picSelection.Image, CInt(picSelection.Image.Width * wRatio), CInt(picSelection.Image.Height * hRatio), Drawing2D.InterpolationMode.NearestNeighbor)
+                Dim oldImage As Image = picSelection.Image
+                picSelection.Image = ResizeImage(oldImage, CInt(oldImage.Width * wRatio), CInt(oldImage.Height * hRatio), Drawing2D.InterpolationMode.NearestNeighbor)
+                If oldImage IsNot picSelection.Image AndAlso oldImage IsNot PixelsToFind Then oldImage.Dispose()
                 If SelectionMask IsNot Nothing Then
                     ' The mask is resized to exactly the new image size, and the outline points
                     ' are scaled by the same ratios, so all three stay aligned. Nearest neighbour
                     ' keeps hard pixel edges in both.
+                    Dim oldMask As Image = SelectionMask
                     SelectionMask = ResizeImage(SelectionMask, picSelection.Image.Width, picSelection.Image.Height, Drawing2D.InterpolationMode.NearestNeighbor)
+                    If oldMask IsNot SelectionMask Then oldMask.Dispose()
                     For i As Integer = 0 To SelectionPoints.Count - 1
                         SelectionPoints.Item(i) = New Point(CInt(SelectionPoints.Item(i).X * wRatio), CInt(SelectionPoints.Item(i).Y * hRatio))
                     Next
