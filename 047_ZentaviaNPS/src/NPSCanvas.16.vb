@@ -104,6 +104,7 @@ Partial Public Class NPSCanvas
             Dim rect1 As Rectangle = New Rectangle(lx * ZoomLevel, ly * ZoomLevel, Abs(lx1 - lx) * ZoomLevel, Abs(ly1 - ly) * ZoomLevel)
             ' Bitmap rejects a zero size. Four collinear points with LineWidth 0 give a zero
             ' height, so both sides are clamped to at least 1.
+            If tBitmap IsNot Nothing Then tBitmap.Dispose()
             tBitmap = New Bitmap(ToBounds(rect1.Width, 1, Integer.MaxValue), ToBounds(rect1.Height, 1, Integer.MaxValue))
 
             Using g As Graphics = Graphics.FromImage(tBitmap)
@@ -200,6 +201,7 @@ Partial Public Class NPSCanvas
             g.Clear(Color.Transparent)
             g.DrawImageUnscaled(nbmp, New Point(0, 0))
             g.Dispose()
+            nbmp.Dispose()
             picSelection.Refresh()
         Else
             PickChannels(ActiveLayer, Channels, False)
@@ -252,7 +254,9 @@ Partial Public Class NPSCanvas
             SetUndoStep("Make Opaque")
 
             Using g = Graphics.FromImage(ActiveLayer.ImageData)
-                g.FillRectangle(New SolidBrush(Me.PaintBackgroundColor), New Rectangle(0, 0, CurrentDocument.Size.Width, CurrentDocument.Size.Height))
+                Using b As New SolidBrush(Me.PaintBackgroundColor)
+                    g.FillRectangle(b, New Rectangle(0, 0, CurrentDocument.Size.Width, CurrentDocument.Size.Height))
+                End Using
                 g.DrawImageUnscaled(tBmp, New Point(0, 0))
             End Using
 
@@ -335,7 +339,7 @@ Partial Public Class NPSCanvas
         ' Val returns 0 for a cancelled or non-numeric entry. The loop runs 0 To Count, so it
         ' always performs at least one operation.
         Dim Count As Integer = Val(InputBox("Enter the number of random operations you would like to perform.", "Random Draw", "100"))
-        Dim StartTime As Long = Now.ToOADate * 100000000
+        Dim StartTime As Long = Now.Ticks \ TimeSpan.TicksPerMillisecond
         Dim CX As Integer = Rnd() * picPaintArea.Width
         Dim CY As Integer = Rnd() * picPaintArea.Height
 
@@ -359,7 +363,7 @@ Partial Public Class NPSCanvas
 
         Next
 
-        Dim msTime As Long = (Now.ToOADate * 100000000) - StartTime
+        Dim msTime As Long = (Now.Ticks \ TimeSpan.TicksPerMillisecond) - StartTime
         MsgBoxEx("Completed " & Count & " operations in " & msTime & " milliseconds", MsgBoxStyle.Information, Nothing)
         UpdateStatus("Ready")
 
