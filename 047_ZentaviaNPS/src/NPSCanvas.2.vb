@@ -91,9 +91,11 @@ Partial Public Class NPSCanvas
 
                 Dim SelectionBounds As Rectangle = GetSelectionBounds()
 
-                Dim SelectionBitmap As Bitmap = ComposeSelection()
+                Using SelectionBitmap As Bitmap = ComposeSelection()
 
-                g.DrawImage(SelectionBitmap, SelectionBounds.Location)
+                    g.DrawImage(SelectionBitmap, SelectionBounds.Location)
+
+                End Using
 
             End If
 
@@ -103,7 +105,13 @@ Partial Public Class NPSCanvas
         ' what indexed layers can hold.
         If GetCurrentColorMode() = NPSLayerColorMode.Indexed Then
 
-            img = New Bitmap(FromIndexedInternal(New FastBitmap(img), GetCurrentPaletteQuantizer().Palette, True).ImageData)
+            Using SourceFast As New FastBitmap(img), IndexedFast As FastBitmap = FromIndexedInternal(SourceFast, GetCurrentPaletteQuantizer().Palette, True)
+
+                img.Dispose()
+
+                img = New Bitmap(IndexedFast.ImageData)
+
+            End Using
 
         End If
 
@@ -333,13 +341,13 @@ Partial Public Class NPSCanvas
 
             If MergeToAverage Then
 
-                ' Layer i gets opacity 255 / i, so layer 1 gets 255, layer 2 gets 127.5 and layer
-                ' 3 gets 85. Starting at 1 avoids division by zero.
+                ' Layer i gets opacity 255 / (i + 1), so layer 1 gets 127.5, layer 2 gets 85 and
+                ' layer 3 gets 63.75. Starting at 1 leaves the background at full opacity.
                 For i = 1 To CurrentDocument.Layers.Count - 1
 
                     UpdateStatus("Calculating opacity for layer " & i & " of " & CurrentDocument.Layers.Count)
 
-                    SetLayerOpacity(CurrentDocument.Layers(i), 1 / i * 255)
+                    SetLayerOpacity(CurrentDocument.Layers(i), 1 / (i + 1) * 255)
 
                 Next
 
@@ -575,10 +583,13 @@ Partial Public Class NPSCanvas
         Dim g As NPSLayer = Nothing
         Dim b As NPSLayer = Nothing
 
-        ' Any layer met before all three channels are found must be a channel layer with l's
+        ' Non-channel layers above l are skipped until the first channel is found. Any other
+        ' layer met before all three channels are found must be a channel layer with l's
         ' bounds and no duplicate channel. Once all three are found, posB becomes the lowest of
         ' them.
         For i As Integer = posB To Math.Max(0, CurrentDocument.ResolvePosition(l) - 2) Step -1
+
+            If i > CurrentDocument.ResolvePosition(l) AndAlso r Is Nothing AndAlso g Is Nothing AndAlso b Is Nothing AndAlso CurrentDocument.Layers(i).BlendingMode <> NPSLayerBlendingMode.RGBRed AndAlso CurrentDocument.Layers(i).BlendingMode <> NPSLayerBlendingMode.RGBGreen AndAlso CurrentDocument.Layers(i).BlendingMode <> NPSLayerBlendingMode.RGBBlue Then Continue For
 
             If CurrentDocument.Layers(i).Location <> l.Location Then HasErrors = True : Exit For
             If CurrentDocument.Layers(i).ImageData.Size <> l.ImageData.Size Then HasErrors = True : Exit For

@@ -109,6 +109,17 @@ Public Class CanvasJobTests
     End Sub
 
     <Fact>
+    Public Sub Layers_MergeToAverage()
+        Using c = NewCanvas(1, 1)
+            c.SetActiveLayer(c.AddLayer())
+            Paint(c, New Rectangle(0, 0, 1, 1), Color.Black)
+            c.Flatten(True)
+            ' White and black at equal weight.
+            Assert.InRange(CInt(c.CurrentDocument.Layers(0).ImageDataFast.GetPixel(0, 0).R), 126, 129)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Colours_InvertAverageAndPickChannels()
         Using c = NewCanvas(2, 1)
             Paint(c, New Rectangle(0, 0, 2, 1), Color.FromArgb(255, 10, 20, 30))
