@@ -201,10 +201,13 @@ Partial Public Class NPSCanvas
             'copy the active layer's image data
             Dim bmparea As New Bitmap(ActiveLayer.ImageData)
 
+            Dim bmpindexed As FastBitmap = Nothing
             ' Indexed data is converted to RGB first, so resizing and requantizing start from real
             ' colors.
             If ActiveLayer.ColorMode = NPSLayerColorMode.Indexed Then
-                bmparea = FromIndexedInternal(ActiveLayer.ImageDataFast, ActiveLayer.Palette, True).ImageData
+                bmparea.Dispose()
+                bmpindexed = FromIndexedInternal(ActiveLayer.ImageDataFast, ActiveLayer.Palette, True)
+                bmparea = bmpindexed.ImageData
             End If
 
             'begin invisible modal progress
@@ -268,6 +271,9 @@ Partial Public Class NPSCanvas
                     End If
                 Next
             Next
+
+            bmparea.Dispose()
+            bmpindexed?.Dispose()
 
             'release invisible progress
             HideGenericProgress()
@@ -626,9 +632,8 @@ Partial Public Class NPSCanvas
             For Each Layer In CurrentDocument.Layers
                 If Layer.Palette IsNot Nothing Then
                     ' Each palette is copied, so changes to the returned lists don't reach the
-                    ' layers. Keys must be unique, because two layers with the same display name
-                    ' make Add throw.
-                    dic.Add("Layer: " & CurrentDocument.GetLayerDisplayName(Layer), New List(Of Color)(Layer.Palette))
+                    ' layers. A second layer with the same display name is skipped.
+                    If Not dic.ContainsKey("Layer: " & CurrentDocument.GetLayerDisplayName(Layer)) Then dic.Add("Layer: " & CurrentDocument.GetLayerDisplayName(Layer), New List(Of Color)(Layer.Palette))
                 End If
             Next
             ' Callers get Nothing, not an empty dictionary, when no layer has a palette.
