@@ -87,7 +87,9 @@ Partial Public Class NPSCanvas
         If Not Committing Then
             If PendingUndoStepsExist() Then
                 DebMsg("One or more queued undo steps were not committed properly. Committing them now, but they might be in the wrong order.", NPSDebugMessageType.Warning)
+#If DEBUG Then
                 Stop
+#End If
                 CommitPendingUndoSteps()
             End If
         End If
@@ -293,6 +295,7 @@ Partial Public Class NPSCanvas
                 End If
                 UpdateUndoMenu()
             Catch ex As Exception
+                BlockVisualUpdates = False
                 ShowError("Undo", ex, "", "", False, False)
             End Try
         End If
@@ -489,11 +492,12 @@ Partial Public Class NPSCanvas
                     Throw New NotImplementedException("ApplyUndoState(" + undo.Action.ToString + ")")
 
             End Select
-            _UndoInProgress = False
         Catch ex As Exception
             ' The failing action's name is added, with the original exception kept as the inner
             ' exception.
             Throw New Exception("Unable to apply undo action " + undo.Action.ToString(), ex)
+        Finally
+            _UndoInProgress = False
         End Try
     End Sub
 
