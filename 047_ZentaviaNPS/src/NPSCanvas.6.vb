@@ -72,6 +72,8 @@ Partial Public Class NPSCanvas
             ' A Bitmap cannot have zero width or height, so no preview is drawn until the box is
             ' at least 1x1.
             If Not (PolygonBoundingBox.Width < 1 Or PolygonBoundingBox.Height < 1) Then
+                If tGraphics IsNot Nothing Then tGraphics.Dispose()
+                If tBitmap IsNot Nothing Then tBitmap.Dispose()
                 tBitmap = New Bitmap(PolygonBoundingBox.Width, PolygonBoundingBox.Height)
                 tGraphics = Graphics.FromImage(tBitmap)
                 tGraphics.CompositingMode = ColorCompositingMode
@@ -79,12 +81,16 @@ Partial Public Class NPSCanvas
                 tBitmapY = PolygonBoundingBox.Y
                 tGraphics.Clear(Color.Transparent)
                 If FillStyle = mdlPaintForm.NPSFillStyle.FillOnly Or FillStyle = mdlPaintForm.NPSFillStyle.BorderFill Then
-                    tGraphics.FillPath(fillBrush, New GraphicsPath(rpts, ptypes2))
+                    Using gp As New GraphicsPath(rpts, ptypes2)
+                        tGraphics.FillPath(fillBrush, gp)
+                    End Using
                 End If
                 If FillStyle = mdlPaintForm.NPSFillStyle.BorderOnly Or FillStyle = mdlPaintForm.NPSFillStyle.BorderFill Then
                     ' The border is drawn twice: first at LineWidth in the background color, then
                     ' with pPen over it.
-                    tGraphics.DrawLines(New Pen(PaintBackgroundColor, LineWidth), rpts)
+                    Using bp As New Pen(PaintBackgroundColor, LineWidth)
+                        tGraphics.DrawLines(bp, rpts)
+                    End Using
                     tGraphics.DrawLines(pPen, rpts)
                 End If
                 If DebugDisableHighPerformanceRedraw Then
@@ -115,10 +121,14 @@ Partial Public Class NPSCanvas
                 rpts(i) = New Point(rpts(i).X + sX, rpts(i).Y + sY)
             Next
             If FillStyle = mdlPaintForm.NPSFillStyle.FillOnly Or FillStyle = mdlPaintForm.NPSFillStyle.BorderFill Then
-                pGraphics.FillPath(fillBrush, New GraphicsPath(rpts, ptypes))
+                Using gp As New GraphicsPath(rpts, ptypes)
+                    pGraphics.FillPath(fillBrush, gp)
+                End Using
             End If
             If FillStyle = mdlPaintForm.NPSFillStyle.BorderOnly Or FillStyle = mdlPaintForm.NPSFillStyle.BorderFill Then
-                pGraphics.DrawLines(New Pen(PaintBackgroundColor, LineWidth), rpts)
+                Using bp As New Pen(PaintBackgroundColor, LineWidth)
+                    pGraphics.DrawLines(bp, rpts)
+                End Using
                 pGraphics.DrawLines(pPen, rpts)
             End If
             If tBitmap IsNot Nothing Then tBitmap.Dispose()
@@ -232,13 +242,18 @@ Partial Public Class NPSCanvas
             Using g As Graphics = Graphics.FromImage(ActiveLayer.ImageData)
                 ' With TwoColorBorderFill a background-colored stroke is drawn under the
                 ' foreground one.
-                If TwoColorBorderFill Then g.DrawBezier(New Pen(GetCurrentDrawingColorForPixels(PaintBackgroundColor), LineWidth), pt1, pt2, pt3, pt4)
+                If TwoColorBorderFill Then
+                    Using bp As New Pen(GetCurrentDrawingColorForPixels(PaintBackgroundColor), LineWidth)
+                        g.DrawBezier(bp, pt1, pt2, pt3, pt4)
+                    End Using
+                End If
                 Using p As New Pen(GetCurrentDrawingColorForPixels(PaintForegroundColor), LineWidth)
                     p.StartCap = pPen.StartCap
                     p.EndCap = pPen.EndCap
                     g.DrawBezier(p, pt1, pt2, pt3, pt4)
                 End Using
             End Using
+            If tBitmap IsNot Nothing Then tBitmap.Dispose()
             tBitmap = Nothing
             BezierDrawing = False
             BezierPlaced = False
@@ -255,6 +270,7 @@ Partial Public Class NPSCanvas
     ''' </summary>
     Public Sub ClearBezier()
         If BezierPlaced Then
+            If tBitmap IsNot Nothing Then tBitmap.Dispose()
             tBitmap = Nothing
             BezierDrawing = False
             BezierPlaced = False
@@ -276,7 +292,10 @@ Partial Public Class NPSCanvas
         ' Once the handles are shown, only a mouse release does anything, and it commits the
         ' curve.
         If BezierPlaced Then 'If placed (need to drag into place), end
-            If EndDraw Then tBitmap = Nothing : PlaceBezier() : Exit Sub
+            If EndDraw Then
+                If tBitmap IsNot Nothing Then tBitmap.Dispose()
+                tBitmap = Nothing : PlaceBezier() : Exit Sub
+            End If
         Else
             If BeginDraw Then 'If first drag, set up
                 BezierDrawing = True
@@ -310,6 +329,7 @@ Partial Public Class NPSCanvas
                                        Math.Abs(bezierW - bezierX) + LineWidth, Math.Abs(bezierH - bezierY) + LineWidth)
                 tBitmapX = bezierX
                 tBitmapY = bezierY
+                If tBitmap IsNot Nothing Then tBitmap.Dispose()
                 ' Clamped to at least 1 because a Bitmap cannot be 0 wide or tall.
                 tBitmap = New Bitmap(ToBounds(r.Width, 1, Integer.MaxValue), ToBounds(r.Height, 1, Integer.MaxValue))
                 Using g As Graphics = Graphics.FromImage(tBitmap)
@@ -330,7 +350,7 @@ Partial Public Class NPSCanvas
                 If DebugDisableHighPerformanceRedraw Then
                     RefreshPaintArea()
                 Else
-                    picPaintArea.Invalidate(New Rectangle(r.X * ZoomLevel, r.Y * ZoomLevel, r.Width * ZoomLevel, r.Height * ZoomLevel))
+                    picPaintArea.Invalidate(New Rectangle((r.X + ActiveLayer.Location.X) * ZoomLevel, (r.Y + ActiveLayer.Location.Y) * ZoomLevel, r.Width * ZoomLevel, r.Height * ZoomLevel))
                     picPaintArea.Update()
                 End If
             End If
@@ -413,9 +433,9 @@ Partial Public Class NPSCanvas
             If DebugDisableHighPerformanceRedraw Then
                 picPaintArea.Invalidate()
             Else
-                ' LineWidth 5 invalidates 6 px and LineWidth 4 invalidates 4 px, scaled by
+                ' LineWidth 5 invalidates 6 px and LineWidth 4 invalidates 5 px, scaled by
                 ' ZoomLevel.
-                picPaintArea.Invalidate(New Rectangle((drawX - LineWidth \ 2) * ZoomLevel, (drawY - LineWidth \ 2) * ZoomLevel, (LineWidth \ 1 + IIf(LineWidth Mod 2 = 0, 0, 1)) * ZoomLevel, (LineWidth \ 1 + IIf(LineWidth Mod 2 = 0, 0, 1)) * ZoomLevel))
+                picPaintArea.Invalidate(New Rectangle((drawX - LineWidth \ 2) * ZoomLevel, (drawY - LineWidth \ 2) * ZoomLevel, (LineWidth \ 1 + 1) * ZoomLevel, (LineWidth \ 1 + 1) * ZoomLevel))
             End If
         End If
         ' The snapshot lives for one stroke; BeginDraw makes a new one.
