@@ -73,6 +73,7 @@ Partial Public Class NPSCanvas
                 ' layer at (10, 20) and a selection at (15, 25), copying starts at layer pixel (5,
                 ' 5). Nearest-neighbour keeps pixel values unblended.
                 SelGraphics.DrawImage(ActiveLayer.ImageData, New RectangleF(0, 0, Width, Height), New RectangleF(x - ActiveLayer.Location.X, y - ActiveLayer.Location.Y, Width, Height), GraphicsUnit.Pixel)
+                SelGraphics.Dispose()
                 picSelection.Image = b
             Else
                 picSelection.Image = Image
@@ -298,13 +299,13 @@ Partial Public Class NPSCanvas
             Case mdlPaintForm.NPSObjectMoveType.Bottom
                 MoveSelection(New Point((SelectionBounds.X), (ActiveLayer.Location.Y + ActiveLayer.ImageData.Height) - SelectionBounds.Height))
             Case mdlPaintForm.NPSObjectMoveType.Center
-                ' Integer division centres on half of the layer's far edge. With the layer at 0,
+                ' Integer division centres on the layer's middle. With the layer at 0,
                 ' width 101 and a 10-wide selection, X is 50 - 5 = 45.
-                MoveSelection(New Point((ActiveLayer.Location.X + ActiveLayer.ImageData.Width) \ 2 - (SelectionBounds.Width \ 2), (ActiveLayer.Location.Y + ActiveLayer.ImageData.Height) \ 2 - (SelectionBounds.Height \ 2)))
+                MoveSelection(New Point(ActiveLayer.Location.X + ActiveLayer.ImageData.Width \ 2 - (SelectionBounds.Width \ 2), ActiveLayer.Location.Y + ActiveLayer.ImageData.Height \ 2 - (SelectionBounds.Height \ 2)))
             Case mdlPaintForm.NPSObjectMoveType.CenterHorizontal
-                MoveSelection(New Point((ActiveLayer.Location.X + ActiveLayer.ImageData.Width) \ 2 - (SelectionBounds.Width \ 2), (SelectionBounds.Y)))
+                MoveSelection(New Point(ActiveLayer.Location.X + ActiveLayer.ImageData.Width \ 2 - (SelectionBounds.Width \ 2), (SelectionBounds.Y)))
             Case mdlPaintForm.NPSObjectMoveType.CenterVertical
-                MoveSelection(New Point((SelectionBounds.X), (ActiveLayer.Location.Y + ActiveLayer.ImageData.Height) \ 2 - (SelectionBounds.Height \ 2)))
+                MoveSelection(New Point((SelectionBounds.X), ActiveLayer.Location.Y + ActiveLayer.ImageData.Height \ 2 - (SelectionBounds.Height \ 2)))
             Case mdlPaintForm.NPSObjectMoveType.OriginCanvas
                 MoveSelection(New Point(0, 0))
             Case mdlPaintForm.NPSObjectMoveType.OriginLayer
@@ -320,6 +321,7 @@ Partial Public Class NPSCanvas
                     UpdateSelectionAfterMove()
                 ElseIf IsTextActive() = True Then
                     picText.Location = LeftTop
+                    UpdateTextToolAfterMove()
                 End If
         End Select
     End Sub

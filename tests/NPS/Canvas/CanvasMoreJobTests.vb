@@ -63,6 +63,17 @@ Public Class CanvasMoreJobTests
     End Sub
 
     <Fact>
+    Public Sub Selection_CentreOnAnOffsetLayer()
+        Using c = NewCanvas(40, 10)
+            c.SetLayerLocation(c.ActiveLayer, New Point(10, 0))
+            c.MakeSelection(10, 0, 4, 2)
+            c.MoveSelection(NPSObjectMoveType.Center)
+            ' The layer spans 10 to 50 and 0 to 10, so the 4x2 selection starts at (30 - 2, 5 - 1).
+            Assert.Equal(New Point(28, 4), c.GetSelectionBounds().Location)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Image_NearestNeighbourResizeKeepsTheColours()
         Using c = NewCanvas(7, 5)
             Paint(c, New Rectangle(0, 0, 3, 5), Color.Blue)
