@@ -78,10 +78,12 @@ Partial Public Class NPSCanvas
                 ' drawn rectangle.
                 g.DrawImage(SelectionImage, New Rectangle(picSelection.Left / ZoomLevel - ActiveLayer.Location.X, picSelection.Top / ZoomLevel - ActiveLayer.Location.Y, picSelection.ClientRectangle.Width / ZoomLevel, picSelection.ClientRectangle.Height / ZoomLevel), 0, 0, picSelection.Image.Width, picSelection.Image.Height, GraphicsUnit.Pixel)
             End Using
+            SelectionImage.Dispose()
 
             ActiveLayerPreSelectionData = Nothing
             picSelection.Image = Nothing
             SelectionMask = Nothing
+            Dim PlacedSize As Size = picSelection.Size
             picSelection.Width = 0
             picSelection.Height = 0
             ' A value of -1 means no mode is pending restore. With NoUndo the mode is also left as
@@ -95,8 +97,8 @@ Partial Public Class NPSCanvas
             picPaintArea.Invalidate()
             picPaintArea.Update()
             picSelection.Visible = False
-            ' The size is already zero at this point, so listeners always receive an empty size.
-            RaiseEvent ObjectPlaced(Me, New ObjectMovedResizedEventArgs("Selection", picSelection.Location, picSelection.Size))
+            ' The size was taken before it was reset, so listeners receive the placed size.
+            RaiseEvent ObjectPlaced(Me, New ObjectMovedResizedEventArgs("Selection", picSelection.Location, PlacedSize))
 
         End If
 
@@ -316,6 +318,9 @@ Partial Public Class NPSCanvas
         ReturnImage.UnlockBits(Bm1Data)
         Bm2.UnlockBits(Bm2Data)
         If ScaleSelection AndAlso Bm3 IsNot Nothing Then Bm3.UnlockBits(Bm3Data)
+        Bm2.Dispose()
+        If Bm3 IsNot Nothing Then Bm3.Dispose()
+        If TempImage IsNot picSelection.Image Then TempImage.Dispose()
 
 
         BmBytes1 = Nothing
@@ -462,6 +467,7 @@ Partial Public Class NPSCanvas
         Else
             pGraphics.FillEllipse(TempBrush, New Rectangle(drawX, drawY, LineWidth, LineWidth))
         End If
+        TempBrush.Dispose()
 
         ' The last stamped position is kept in gw and gx.
         gw = drawX
