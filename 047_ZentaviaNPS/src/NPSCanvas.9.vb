@@ -21,8 +21,8 @@ Partial Public Class NPSCanvas
 
         Dim sr As Rectangle = e.ClipRectangle
 
-        Dim Scale_H As Double = picSelection.Width / ZoomLevel / picSelection.Image.Width
-        Dim Scale_V As Double = picSelection.Height / ZoomLevel / picSelection.Image.Height
+        Dim Scale_H As Double = If(picSelection.Image Is Nothing, 1.0, picSelection.Width / ZoomLevel / picSelection.Image.Width)
+        Dim Scale_V As Double = If(picSelection.Image Is Nothing, 1.0, picSelection.Height / ZoomLevel / picSelection.Image.Height)
 
         ' Turns the clip rectangle from screen pixels into image pixels and widens it by ZoomLevel
         ' image pixels on each side. For example, with ZoomLevel 4 and clip X 10, Width 10, sr.X
@@ -69,7 +69,14 @@ Partial Public Class NPSCanvas
             ' corner.
             backbrush.TranslateTransform(SnapF(picSelection.Left, bc.Width) - picSelection.Left, SnapF(picSelection.Top, bc.Height) - picSelection.Top)
             ' An opaque background colour replaces the checker texture with a solid fill.
-            If TransparentBackgroundColor.A <> 255 Then e.Graphics.FillRectangle(backbrush, SRect.X, SRect.Y, SRect.Width, SRect.Height) Else e.Graphics.FillRectangle(New SolidBrush(TransparentBackgroundColor), SRect.X, SRect.Y, SRect.Width, SRect.Height)
+            If TransparentBackgroundColor.A <> 255 Then
+                e.Graphics.FillRectangle(backbrush, SRect.X, SRect.Y, SRect.Width, SRect.Height)
+            Else
+                Using solidBack As New SolidBrush(TransparentBackgroundColor)
+                    e.Graphics.FillRectangle(solidBack, SRect.X, SRect.Y, SRect.Width, SRect.Height)
+                End Using
+            End If
+            backbrush.Dispose()
 
             Dim SelBounds = GetSelectionBounds(False)
 
@@ -101,7 +108,7 @@ Partial Public Class NPSCanvas
                         ' is below instead of blending. The mode is reset to SourceOver right
                         ' after.
                         If SelectionCompositingMode = NPSCompositingMode.Overwrite Then .CompositingMode = Drawing2D.CompositingMode.SourceCopy
-                        If SelBit Is Nothing = False Then .DrawImage(SelBit, New Rectangle(0, 0, SLRect.Width, SLRect.Height), SLRect, GraphicsUnit.Pixel)  'put the selection in its place
+                        If SelBit Is Nothing = False Then .DrawImage(SelBit, New Rectangle(0, 0, SLRect.Width, SLRect.Height), SLRect, GraphicsUnit.Pixel) : SelBit.Dispose() 'put the selection in its place
                         .CompositingMode = Drawing2D.CompositingMode.SourceOver
 
                     End If
@@ -118,8 +125,10 @@ Partial Public Class NPSCanvas
             sFB = Nothing
 
             e.Graphics.DrawImage(bmd, New RectangleF(SRect.X, SRect.Y, SRect.Width, SRect.Height), New Rectangle(0, 0, sr.Width, sr.Height), GraphicsUnit.Pixel)
+            bmd.Dispose()
 
         End If
+        bc.Dispose()
 
         If ShowGrid = True Then
             DrawZoomGrid(e.ClipRectangle, e.Graphics)
@@ -149,6 +158,7 @@ Partial Public Class NPSCanvas
                 p.DashPattern = {4, 4}
 #Enable Warning BC42016 ' Conversão de "Double" para "Integer".
                 e.Graphics.DrawLines(p, pts)
+                p.Dispose()
             Else
                 If SelectionMask Is Nothing = False Then
                     Dim msk As New FastBitmap(e.ClipRectangle.Width, e.ClipRectangle.Height)
@@ -163,15 +173,17 @@ Partial Public Class NPSCanvas
                         End With
                     End Using
                     DrawComplexOutline(e.Graphics, msk, e.ClipRectangle.Location, True, New Rectangle(0, 0, SelectionMask.Width, SelectionMask.Height))
+                    msk.Dispose()
                 Else
                     Dim p As New Pen(Color.Black)
                     p.Color = Color.White
                     ' Inset by one pixel so the outline stays inside the control.
-                    e.Graphics.DrawRectangle(p, 1, 1, picSelection.Width - 1, picSelection.Height - 1)
+                    e.Graphics.DrawRectangle(p, 1, 1, picSelection.Width - 3, picSelection.Height - 3)
                     p.Color = Color.Black
                     p.DashPattern = {4, 4}
 
-                    e.Graphics.DrawRectangle(p, 1, 1, picSelection.Width - 1, picSelection.Height - 1)
+                    e.Graphics.DrawRectangle(p, 1, 1, picSelection.Width - 3, picSelection.Height - 3)
+                    p.Dispose()
                 End If
 
 #Disable Warning BC42016 ' Conversão de "Double" para "Integer".
@@ -189,9 +201,13 @@ Partial Public Class NPSCanvas
         Dim BrushDash As TextureBrush
 
         If Dash = True Then
-            BrushDash = New TextureBrush(My.Resources.ants)
+            Using antsBmp As Bitmap = My.Resources.ants
+                BrushDash = New TextureBrush(antsBmp)
+            End Using
         Else
-            BrushDash = New TextureBrush(My.Resources.ants2)
+            Using antsBmp As Bitmap = My.Resources.ants2
+                BrushDash = New TextureBrush(antsBmp)
+            End Using
         End If
 
         Dim prevState As Boolean = False
@@ -215,7 +231,7 @@ Partial Public Class NPSCanvas
                     End If
                 Else
                     If state <> prevState Then
-                        g.FillRectangle(BrushDash, New Rectangle(offset.X + CInt(i + 1), offset.Y + CInt(j), 1, 1))
+                        g.FillRectangle(BrushDash, New Rectangle(offset.X + CInt(i - 1), offset.Y + CInt(j), 1, 1))
                     Else
                         'ignore
                     End If
@@ -239,7 +255,7 @@ Partial Public Class NPSCanvas
                     End If
                 Else
                     If state <> prevState Then
-                        g.FillRectangle(BrushDash, New Rectangle(offset.X + i, offset.Y + (j + 1), 1, 1))
+                        g.FillRectangle(BrushDash, New Rectangle(offset.X + i, offset.Y + (j - 1), 1, 1))
                     Else
                         'ignore
                     End If
@@ -248,6 +264,7 @@ Partial Public Class NPSCanvas
             Next
         Next
 
+        BrushDash.Dispose()
     End Sub
 
     Private Sub picPaintArea_Paint(sender As Object, e As PaintEventArgs) Handles picPaintArea.Paint
