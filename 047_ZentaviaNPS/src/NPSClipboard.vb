@@ -256,20 +256,23 @@ Public Class NPSClipboard
             handle.Free()
             Throw New ArgumentException("Invalid bitmap data.", NameOf(data))
         End If
-        Dim lastRowOffset As Long = CLng(dibV5.bV5Size) + CLng(dibV5.bV5Height - 1) * CLng(dibV5.bV5SizeImage \ dibV5.bV5Height)
+        Dim rowBytes As Long = If(dibV5.bV5SizeImage = 0, CLng(dibV5.bV5Width) * 4, CLng(dibV5.bV5SizeImage \ dibV5.bV5Height))
+        Dim lastRowOffset As Long = CLng(dibV5.bV5Size) + CLng(dibV5.bV5Height - 1) * rowBytes
         If lastRowOffset + CLng(dibV5.bV5Width) * 4 > data.Length Then
             handle.Free()
             Throw New ArgumentException("Invalid bitmap data.", NameOf(data))
         End If
 
         Dim bitmap As Bitmap = New Bitmap(
-            dibV5.bV5Width, dibV5.bV5Height, -CInt(dibV5.bV5SizeImage \ dibV5.bV5Height),
-             Imaging.PixelFormat.Format32bppArgb, New IntPtr(handle.AddrOfPinnedObject().ToInt32() + dibV5.bV5Size + (dibV5.bV5Height - 1) * CInt(dibV5.bV5SizeImage \ dibV5.bV5Height))
+            dibV5.bV5Width, dibV5.bV5Height, -CInt(rowBytes),
+             Imaging.PixelFormat.Format32bppArgb, New IntPtr(handle.AddrOfPinnedObject().ToInt64() + lastRowOffset)
             )
 
+        Dim result As Bitmap = bitmap.Clone(New Rectangle(0, 0, dibV5.bV5Width, dibV5.bV5Height), Imaging.PixelFormat.Format32bppArgb)
+        bitmap.Dispose()
         handle.Free()
 
-        Return bitmap
+        Return result
     End Function
 
     Public Shared Sub Clear()
