@@ -27,7 +27,6 @@ Public Class NPSConfigurationDialog
         MyBase.ScaleControl(factor, specified)
 
         If DidScale = True Then Exit Sub
-        DidScale = True
 
         If DidScale = False Then
             FormScaleFactor = New SizeF(FormScaleFactor.Width * factor.Width, FormScaleFactor.Height * factor.Height)
@@ -60,6 +59,7 @@ Public Class NPSConfigurationDialog
             ' A page that fails to construct is cached as Nothing, so the failure surfaces later
             ' in LoadPage.
             NewPage = Nothing
+            Me.PageErrorList(PageName) = ex
         End Try
         ' Adding the same page name twice throws, since Dictionary.Add rejects duplicate keys.
         Me.PageList.Add(PageName, NewPage)
@@ -70,12 +70,12 @@ Public Class NPSConfigurationDialog
         ' below instead.
         Me.CurPage = Me.PageList(PageName)
         Me.CurConfig = CurPage
-        If Me.CurPage Is Nothing Then
-            Throw New Exception("The class does not exist")
-        End If
-
         If Me.PageErrorList.ContainsKey(PageName) Then
             Throw Me.PageErrorList(PageName)
+        End If
+
+        If Me.CurPage Is Nothing Then
+            Throw New Exception("The class does not exist")
         End If
 
         ' IsLoading is True only while the page fills its controls from the stored settings.
@@ -151,7 +151,7 @@ ErrHandler:
             End Select
         Next
         Select Case LCase(SettingName)
-            Case "interface>schemevariant", "interface>panelgradient", "interface>systemcolormenu", "interface>titlebarmode", "interface>iconset", ">interface.schemevariant", ">interface.panelgradient", ">interface.systemcolormenu", ">interface.titlebarmode", ">interface.iconset", "interface.schememode", ">interface.schememode"
+            Case "interface>schemevariant", "interface>panelgradient", "interface>systemcolormenu", "interface>titlebarmode", "interface>iconset", ">interface.schemevariant", ">interface.panelgradient", ">interface.systemcolormenu", ">interface.titlebarmode", ">interface.iconset", "interface>schememode", ">interface.schememode"
                 If DidApplySettingSkin = False Then
                     SkinUtils.UpdateCurrentSkin()
                     DidApplySettingSkin = True
