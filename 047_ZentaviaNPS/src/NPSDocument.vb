@@ -45,6 +45,15 @@ Public Class NPSDocument : Implements IDisposable
         Me.ImageInfo = New NPSImageInfo(doc.ImageInfo)
         Me.IsReadOnly = doc.IsReadOnly
         Me.Metadata = New Dictionary(Of String, String)(doc.Metadata)
+        Me.FrameMode = doc.FrameMode
+        Me.GlobalColorMode = doc.GlobalColorMode
+        Me.SupportsAnimation = doc.SupportsAnimation
+        Me.AnimationLoopCount = doc.AnimationLoopCount
+        Me.SupportsSemitransparentPalette = doc.SupportsSemitransparentPalette
+        Me.TransparentBackgroundColor = doc.TransparentBackgroundColor
+        Me.LayerFileFormat = doc.LayerFileFormat
+        Me.ActiveLayerIndex = doc.ActiveLayerIndex
+        Me.SaveThumbnail = doc.SaveThumbnail
 
         'Copy layers
         Layers = New List(Of NPSLayer)
@@ -222,7 +231,7 @@ Public Class NPSDocument : Implements IDisposable
                     Case 2 'flip horizontal
                         Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipX
                     Case 4 'flip vertical
-                        Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipX
+                        Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipY
                     Case 5 'transpose
                         Me.ImageInfo.Orientation = RotateFlipType.Rotate90FlipX
                     Case 6 'rotate 90 degrees clockwise
@@ -464,33 +473,35 @@ Public Class NPSDocument : Implements IDisposable
         'Extract the Zip file
         Dim extractdir As String = NPSDir("Temp", False, False) & "npsd-" & tempGUID & "\"
         System.IO.Directory.CreateDirectory(extractdir)
-        Dim NPSDLoader As String = NPSExtensionsConfig.GetString("FileFormat.NPSD.Loader", "DotNetZip")
-        If NPSDLoader.ToLower = "dotnetzip" Then
-            Using zip As Ionic.Zip.ZipFile = ZipFile.Read(FileName)
-                If Not Password = "" Then zip.Password = Password
-                Dim extractroot As String = Path.GetFullPath(extractdir)
-                For Each entry As ZipEntry In zip
-                    Dim entrytarget As String = Path.GetFullPath(Path.Combine(extractroot, entry.FileName))
-                    If Not entrytarget.StartsWith(extractroot, StringComparison.OrdinalIgnoreCase) Then
-                        Throw New NPSImageFormatException("This is not a valid NPS Document file: invalid entry path " & entry.FileName)
-                    End If
-                Next
-                zip.ExtractAll(extractdir)
-            End Using
-        ElseIf NPSDLoader.ToLower = "7zip" Then
-            Dim ZA As String = NPSExtensionsConfig.GetString("FileFormat.NPSD.7zPath", "")
-            If ZA = "" Then Throw New Exception("NPSD loader 7-zip path was not specified")
-            Dim zHelp As New ProcessStartInfo(ZA)
-            zHelp.Arguments = "x " & Chr(34) & FileName & Chr(34) & " -o" & Chr(34) & extractdir & Chr(34) & " * -r"
-            Process.Start(zHelp).WaitForExit()
-        Else
-            Throw New Exception("Invalid NPSD loader: " & NPSDLoader)
-        End If
+        Try
+            Dim NPSDLoader As String = NPSExtensionsConfig.GetString("FileFormat.NPSD.Loader", "DotNetZip")
+            If NPSDLoader.ToLower = "dotnetzip" Then
+                Using zip As Ionic.Zip.ZipFile = ZipFile.Read(FileName)
+                    If Not Password = "" Then zip.Password = Password
+                    Dim extractroot As String = Path.GetFullPath(extractdir)
+                    For Each entry As ZipEntry In zip
+                        Dim entrytarget As String = Path.GetFullPath(Path.Combine(extractroot, entry.FileName))
+                        If Not entrytarget.StartsWith(extractroot, StringComparison.OrdinalIgnoreCase) Then
+                            Throw New NPSImageFormatException("This is not a valid NPS Document file: invalid entry path " & entry.FileName)
+                        End If
+                    Next
+                    zip.ExtractAll(extractdir)
+                End Using
+            ElseIf NPSDLoader.ToLower = "7zip" Then
+                Dim ZA As String = NPSExtensionsConfig.GetString("FileFormat.NPSD.7zPath", "")
+                If ZA = "" Then Throw New Exception("NPSD loader 7-zip path was not specified")
+                Dim zHelp As New ProcessStartInfo(ZA)
+                zHelp.Arguments = "x " & Chr(34) & FileName & Chr(34) & " -o" & Chr(34) & extractdir & Chr(34) & " * -r"
+                Process.Start(zHelp).WaitForExit()
+            Else
+                Throw New Exception("Invalid NPSD loader: " & NPSDLoader)
+            End If
 
-        LoadNPSDFromFolder(extractdir, ProgressNotifier)
-
-        'Remove NPSD temp directory
-        Directory.Delete(extractdir, True)
+            LoadNPSDFromFolder(extractdir, ProgressNotifier)
+        Finally
+            'Remove NPSD temp directory
+            Directory.Delete(extractdir, True)
+        End Try
 
         If Not ProgressNotifier Is Nothing Then
             If ProgressNotifier.IsCanceled Then
@@ -784,7 +795,7 @@ Public Class NPSDocument : Implements IDisposable
                             End Try
                         End If
 
-                        Metadata = layerfile.GetSection("Meta")
+                        layer.Metadata = layerfile.GetSection("Meta")
 
                         'Enumerate all remaining keys in INI file
                         Dim LayerDirectives As Dictionary(Of String, String) = layerfile.GetSection("Layer")
@@ -839,7 +850,7 @@ Public Class NPSDocument : Implements IDisposable
 
         If ProgressNotifier.IsCanceled Then Return
         ActiveLayerIndex = docfile.GetInteger("Document.ActiveLayer", 0)
-        If ActiveLayerIndex - 1 > Layers.Count Then
+        If ActiveLayerIndex >= Layers.Count Then
             ErrorList.Add(String.Format("Invalid active layer index {0} in document with {1} layers", ActiveLayerIndex, Layers.Count))
             ActiveLayerIndex = 0
         End If
@@ -886,7 +897,10 @@ Public Class NPSDocument : Implements IDisposable
                 Return doc
             End If
         ElseIf FileFormat = NPSImageFormat.ICO Then
-            Dim Frames As List(Of NPSLayer) = ExternalFileWrappers.GetAllBitmapsFromIcon(New System.Drawing.Icon(FileName))
+            Dim Frames As List(Of NPSLayer)
+            Using ico As New System.Drawing.Icon(FileName)
+                Frames = ExternalFileWrappers.GetAllBitmapsFromIcon(ico)
+            End Using
 
             Dim icoinfo As New NPSImageInfo
             icoinfo.Format = NPSImageFormat.ICO
@@ -1305,7 +1319,7 @@ Public Class NPSDocument : Implements IDisposable
 
                         Dim md As InPlaceBitmapMetadataWriter = m.CreateInPlaceBitmapMetadataWriter
                         If md IsNot Nothing Then
-                            md.SetQuery("/grctlext/Delay", l.AnimationFrameDelay)
+                            md.SetQuery("/grctlext/Delay", l.AnimationFrameDelay \ 10)
                             md.SetQuery("/grctlext/Disposal", l.AnimationFrameDisposal)
                             md.SetQuery("/imgdesc/Left", l.Location.X)
                             md.SetQuery("/imgdesc/Top", l.Location.Y)
@@ -1548,14 +1562,14 @@ Public Class NPSDocument : Implements IDisposable
             If Not i Is Nothing Then
                 'If the image format does not support transparency and the background
                 'is clear, add a proper background color
-                Dim tmp As Bitmap
-                tmp = New Bitmap(i)
-                If Not FormatSupportsTransparency(ImageInfo.Format) AndAlso Me.TransparentBackgroundColor.A = 255 Then
-                    Using g2 As Graphics = Graphics.FromImage(i)
-                        g2.Clear(Me.TransparentBackgroundColor)
-                        g2.DrawImageUnscaled(tmp, New Point(0, 0))
-                    End Using
-                End If
+                Using tmp As Bitmap = New Bitmap(i)
+                    If Not FormatSupportsTransparency(ImageInfo.Format) AndAlso Me.TransparentBackgroundColor.A = 255 Then
+                        Using g2 As Graphics = Graphics.FromImage(i)
+                            g2.Clear(Me.TransparentBackgroundColor)
+                            g2.DrawImageUnscaled(tmp, New Point(0, 0))
+                        End Using
+                    End If
+                End Using
 
                 'Save image
                 SaveImageToFile(i, FileName, ImageInfo, False)
@@ -1962,7 +1976,7 @@ Public Class NPSDocument : Implements IDisposable
 
                     'Replace mask with rendered version if it exists
                     If LayerVisible AndAlso Not PrerenderedTargetLayer Is Nothing Then
-                        g.DrawImage(PrerenderedTargetLayer.ImageData, New Rectangle(0, 0, ClipRectangle.Width, ClipRectangle.Height), New Rectangle(0, 0, ClipRectangle.Width, ClipRectangle.Height), GraphicsUnit.Pixel)
+                        g.DrawImage(PrerenderedTargetLayer.ImageData, New Rectangle(0, 0, img.Width, img.Height), New Rectangle(0, 0, img.Width, img.Height), GraphicsUnit.Pixel)
                         Continue For
                     End If
                 End If
