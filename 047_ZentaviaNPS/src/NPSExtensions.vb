@@ -272,7 +272,7 @@ End Class
 
     ''' <summary>
     ''' Called by the manager before a state is dropped from its lists. It deletes the file behind
-    ''' IMGD: and LAYR: states, disposes an in-memory Bitmap, and always clears _State.
+    ''' IMGD:, IMGF: and LAYR: states, disposes an in-memory Bitmap, and always clears _State.
     ''' </summary>
     Public Sub Destroy()
         ' we will be deleting the Temporary file when needed, so lets make sure we do that
@@ -285,6 +285,7 @@ End Class
                 sData = s.Substring(5)
 
                 If sType = "IMGD:" Or
+                    sType = "IMGF:" Or
                     sType = "LAYR:" Then
                     ' In the case of data that is a temporary file, delete the file
                     IO.File.Delete(sData)
@@ -600,7 +601,7 @@ End Class
     End Property
 
     Public Function GetStateActionName(ByVal StateIndex As Integer) As String
-        If StateIndex - SkippedUndoSteps < 0 Or StateIndex - SkippedUndoSteps - 1 > UndoHistory.Count Then Return ""
+        If StateIndex - SkippedUndoSteps < 0 Or StateIndex - SkippedUndoSteps > UndoHistory.Count - 1 Then Return ""
         Return UndoHistory(StateIndex - SkippedUndoSteps + 0).Description
 
     End Function
