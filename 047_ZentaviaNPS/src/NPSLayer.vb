@@ -37,10 +37,15 @@ Public Class NPSLayer
     ''' </summary>
     Public Property Palette As List(Of Color)
         Set(value As List(Of Color))
+            If value IsNot Nothing AndAlso PaletteQuantizer IsNot Nothing AndAlso Not value.SequenceEqual(PaletteQuantizer.Palette) Then
+                PaletteIndex = Nothing
+                PaletteQuantizer = Nothing
+            End If
             _Palette = value
             If _Palette IsNot Nothing Then
-                ' The index and quantizer are only created when not yet present. Assigning Nothing
-                ' drops both, so the next palette gets fresh ones.
+                ' The index and quantizer are only created when not yet present. Assigning Nothing,
+                ' or colours other than the quantizer's, drops both, so the next palette gets fresh
+                ' ones; a caller that sets both for the new colours first keeps them.
                 If PaletteIndex Is Nothing Then PaletteIndex = mdlLayerHelpers.GenerateInverseLookupIndex(_Palette)
                 If PaletteQuantizer Is Nothing Then
                     PaletteQuantizer = New PaletteQuantizer(_Palette)
@@ -152,6 +157,8 @@ Public Class NPSLayer
         ImageData = New Bitmap(Source.ImageData)
         Location = Source.Location
         Visible = Source.Visible
+        Locked = Source.Locked
+        UnknownBlendingModeKey = Source.UnknownBlendingModeKey
         Outline = Source.Outline
         If Source.Mask IsNot Nothing Then Mask = New FastBitmap(Source.Mask.ImageData)
         MaskEnabled = Source.MaskEnabled
@@ -306,8 +313,8 @@ Public Class NPSLayer
     End Sub
 
     Public Sub Deserialize(ms As Stream)
-        ' Disposing this reader also closes ms, unlike the writer in Serialize.
-        Using reader As BinaryReader = New BinaryReader(ms)
+        ' Disposing this reader leaves ms open, like the writer in Serialize.
+        Using reader As BinaryReader = New BinaryReader(ms, System.Text.Encoding.UTF8, True)
             If System.Text.Encoding.ASCII.GetString(reader.ReadBytes(4)) <> "LAYR" Then Throw New FormatException("The stream does not contain a serialized NPSLayer")
             Me.Location = New Point(reader.ReadInt32(), reader.ReadInt32())
             Me.Visible = reader.ReadBoolean()
@@ -337,7 +344,9 @@ Public Class NPSLayer
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
-                Me.ImageData.Dispose()
+                ' FastBitmap.Dispose disposes its bitmap too.
+                If Me.ImageDataFast IsNot Nothing Then Me.ImageDataFast.Dispose()
+                If Me.Mask IsNot Nothing Then Me.Mask.Dispose()
             End If
 
         End If
