@@ -127,7 +127,9 @@ Public Class NPSLayerControl
                 bmp = GenerateXPlaceholderImage(picThumbnail.ClientRectangle.Width, picThumbnail.ClientRectangle.Height)
             End Try
 
+            Dim oldThumbnail = picThumbnail.Image
             picThumbnail.Image = bmp
+            If oldThumbnail IsNot Nothing AndAlso oldThumbnail IsNot bmp Then oldThumbnail.Dispose()
             picThumbnail.Refresh()
 
         End If
@@ -161,10 +163,10 @@ Public Class NPSLayerControl
             bmp = ComposeMask(bmp, maskbmp)
         End If
 
-        Using g = Graphics.FromImage(bmp)
+        Using g = Graphics.FromImage(bmp), BorderPen As New Pen(SkinColorTable.ButtonSelectedBorder)
             g.InterpolationMode = Drawing2D.InterpolationMode.Low
             ' The height is one less so the bottom edge of the border falls inside the bitmap.
-            g.DrawRectangle(New Pen(SkinColorTable.ButtonSelectedBorder), New Rectangle(r.X, r.Y, r.Width, r.Height - 1))
+            g.DrawRectangle(BorderPen, New Rectangle(r.X, r.Y, r.Width, r.Height - 1))
         End Using
         Return bmp
     End Function
@@ -211,7 +213,9 @@ Public Class NPSLayerControl
     Private Sub tbShowHide_Paint(sender As Object, e As PaintEventArgs) Handles tbShowHide.Paint
         If Not tbShowHide.Checked Then
             'show a line over the image
-            e.Graphics.DrawLine(New Pen(Color.Black, 2), New Point(7, 12), New Point(16, 3))
+            Using linePen As New Pen(Color.Black, 2)
+                e.Graphics.DrawLine(linePen, New Point(7, 12), New Point(16, 3))
+            End Using
         End If
     End Sub
 
