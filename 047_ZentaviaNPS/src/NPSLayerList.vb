@@ -184,6 +184,9 @@ Public Class NPSLayerList
     End Sub
 
     Private Sub ClearLayerControls()
+        Do While pnlLayersInner.Controls.Count > 0
+            pnlLayersInner.Controls(0).Dispose()
+        Loop
         pnlLayersInner.Controls.Clear()
         OrderedLayers.Clear()
         UpdateControlLayout()
@@ -809,6 +812,7 @@ Public Class NPSLayerList
         If Canvas.CurrentDocument IsNot Nothing Then
 
             tbFrameMode.Checked = Canvas.CurrentDocument.FrameMode
+            tbFrameMode.Enabled = True
 
             ' Show All and Hide All are off in frame mode, matching the Visible menu item, which
             ' is also disabled there.
@@ -888,20 +892,28 @@ Public Class NPSLayerList
 
         If tb Is CurrentHoverMenu Then
 
-            e.Graphics.FillRectangle(New SolidBrush(SkinColorTable.MenuItemSelected),
+            Using br As New SolidBrush(SkinColorTable.MenuItemSelected)
+                e.Graphics.FillRectangle(br,
                                      New Rectangle(1, 1, tb.Width - 2, tb.Height - 2))
+            End Using
 
-            e.Graphics.DrawRectangle(New Pen(SkinColorTable.MenuItemBorder),
+            Using p As New Pen(SkinColorTable.MenuItemBorder)
+                e.Graphics.DrawRectangle(p,
                                      New Rectangle(1, 1, tb.Width - 3, tb.Height - 2))
+            End Using
         End If
 
         If tb.Checked = True Then
             ' The check square is tb.Height - 2 on each side, so it stays square at any scale.
-            e.Graphics.FillRectangle(New SolidBrush(If(tb Is CurrentHoverMenu, SkinColorTable.CheckSelectedBackground, SkinColorTable.CheckBackground)),
+            Using br As New SolidBrush(If(tb Is CurrentHoverMenu, SkinColorTable.CheckSelectedBackground, SkinColorTable.CheckBackground))
+                e.Graphics.FillRectangle(br,
                                      New Rectangle(1, 1, tb.Height - 2, tb.Height - 2))
+            End Using
 
-            e.Graphics.DrawRectangle(New Pen(SkinColorTable.ButtonSelectedBorder),
+            Using p As New Pen(SkinColorTable.ButtonSelectedBorder)
+                e.Graphics.DrawRectangle(p,
                                     New Rectangle(2, 1, tb.Height - 3, tb.Height - 3))
+            End Using
 
             If tb.Image Is Nothing Then e.Graphics.DrawImage(My.Resources.CheckTS,
                                                              New Point(3, (tb.Height / 2) - (My.Resources.CheckTS.Height / 2)))

@@ -266,5 +266,17 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LayerListFrameMode_IsOfferedAgainOnceADocumentIsOpen()
+        Using nps As New ExtensionsTests.RunningNPS()
+            Dim overflow = nps.Form.LayerList.tsOperations.OverflowButton
+            nps.Form.ExecAction("closedocument")
+            overflow.ShowDropDown() : overflow.HideDropDown()
+            nps.Form.ExecAction("opendocument " & IO.Path.Combine(nps.DataDir, "start.png"))
+            overflow.ShowDropDown() : overflow.HideDropDown()
+            Assert.True(nps.Form.LayerList.tbFrameMode.Enabled)
+        End Using
+    End Sub
+
 End Class
 End Namespace
