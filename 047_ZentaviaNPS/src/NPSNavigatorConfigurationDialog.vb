@@ -74,7 +74,7 @@ Public Class NPSNavigatorConfigurationDialog
         ' The base size is scaled by the form factor. At 1.5 it becomes 1076 x 573 * 1.5 = 860,
         ' because CInt rounds 1075.5 and 859.5 to the even integer.
         Size = New Size(CInt(717 * FormScaleFactor.Width), CInt(573 * FormScaleFactor.Height))
-        SetToolstripButtonSize(tsCommands, CInt(cmdOK.Width * FormScaleFactor.Height), CInt(cmdOK.Height * FormScaleFactor.Height))
+        SetToolstripButtonSize(tsCommands, CInt(cmdOK.Width * FormScaleFactor.Width), CInt(cmdOK.Height * FormScaleFactor.Height))
         SplitContainer.SplitterDistance = CInt(208 * FormScaleFactor.Width)
 
         ' A control has only one parent. Adding sb to c removes it from the bottom panel, and the
@@ -406,8 +406,9 @@ Public Class NPSNavigatorConfigurationDialog
 
 
     Private Sub mnuHelpAbout_Click(sender As System.Object, e As System.EventArgs) Handles mnuHelpAbout.Click
-        Dim dlg As New frmConfigurationDialogAbout
-        dlg.ShowDialog(Me)
+        Using dlg As New frmConfigurationDialogAbout
+            dlg.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub mnuProperties_Click(sender As System.Object, e As System.EventArgs) Handles mnuEditProperties.Click
