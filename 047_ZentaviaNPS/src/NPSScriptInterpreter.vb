@@ -65,7 +65,10 @@ Public Class NPSScriptInterpreter
                     Throw New Exception("Syntax error: Set keyword expects an expression")
                 End If
                 ' "x = 5" gives name "x" and text "5".
-                Dim SetArgs As String() = KeyItems(1).Split("="c)
+                Dim SetArgs As String() = KeyItems(1).Split({"="c}, 2)
+                If SetArgs.Length < 2 Then
+                    Throw New Exception("Syntax error: Variable assignment must contain a valid expression on the right hand side of the assignment operator")
+                End If
                 Dim Varname As String = SetArgs(0).Trim
                 Dim Vartext As String = SetArgs(1).Trim
 
@@ -134,53 +137,59 @@ Public Class NPSScriptInterpreter
                 End If
 
                 LoopInterpreting = False
-                Select Case LoopState.ToLower
-                    Case "repeat"
-                        ' A count of 0 or less runs the body zero times, and a non-numeric count
-                        ' fails in CDbl.
-                        For i As Integer = 0 To CDbl(LoopArgument) - 1
-                            DebMsg("Script loop iteration " & i, NPSDebugMessageType.PlainText)
-                            For Each cmd In LoopCommands
-                                DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
-                                ' A 0 from any body line ends the whole script, not just the loop.
-                                ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
-                                If ExecAction(cmd) = 0 OrElse AbortScript Then
-                                    LoopState = ""
-                                    Return 0
-                                End If
+                Try
+                    Select Case LoopState.ToLower
+                        Case "repeat"
+                            ' A count of 0 or less runs the body zero times, and a non-numeric count
+                            ' fails in CDbl.
+                            For i As Integer = 0 To CDbl(LoopArgument) - 1
+                                DebMsg("Script loop iteration " & i, NPSDebugMessageType.PlainText)
+                                For Each cmd In LoopCommands
+                                    DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
+                                    ' A 0 from any body line ends the whole script, not just the loop.
+                                    ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                    If ExecAction(cmd) = 0 OrElse AbortScript Then
+                                        LoopState = ""
+                                        Return 0
+                                    End If
+                                Next
                             Next
-                        Next
-                    Case "foreach"
-                        If PaintForm Is Nothing Then
-                            Throw New Exception("ForEach Layer requires an open document")
-                        End If
+                        Case "foreach"
+                            If PaintForm Is Nothing Then
+                                Throw New Exception("ForEach Layer requires an open document")
+                            End If
 
-                        If PaintForm.Canvas.IsDocumentOpen = False Then
-                            Throw New Exception("ForEach Layer requires an open document")
-                        End If
+                            If PaintForm.Canvas.IsDocumentOpen = False Then
+                                Throw New Exception("ForEach Layer requires an open document")
+                            End If
 
-                        ' Remembered so the user's active layer is restored after every layer has
-                        ' been visited.
-                        Dim CurrentLayerIndex As Integer = PaintForm.Canvas.CurrentDocument.ActiveLayerIndex
-                        ' The upper bound is evaluated once, so the layer count is fixed when the
-                        ' loop starts.
-                        For LayerIndex As Integer = 0 To PaintForm.Canvas.CurrentDocument.Layers.Count - 1
-                            PaintForm.Canvas.SetActiveLayer(LayerIndex, False)
-                            For Each cmd In LoopCommands
-                                DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
-                                ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
-                                If ExecAction(cmd) = 0 OrElse AbortScript Then
-                                    LoopState = ""
-                                    Return 0
-                                End If
-                            Next
-                        Next
-                        PaintForm.Canvas.SetActiveLayer(CurrentLayerIndex, False)
-                End Select
+                            ' Remembered so the user's active layer is restored after every layer has
+                            ' been visited.
+                            Dim CurrentLayerIndex As Integer = PaintForm.Canvas.CurrentDocument.ActiveLayerIndex
+                            ' The upper bound is evaluated once, so the layer count is fixed when the
+                            ' loop starts.
+                            Try
+                                For LayerIndex As Integer = 0 To PaintForm.Canvas.CurrentDocument.Layers.Count - 1
+                                    PaintForm.Canvas.SetActiveLayer(LayerIndex, False)
+                                    For Each cmd In LoopCommands
+                                        DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
+                                        ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                        If ExecAction(cmd) = 0 OrElse AbortScript Then
+                                            LoopState = ""
+                                            Return 0
+                                        End If
+                                    Next
+                                Next
+                            Finally
+                                PaintForm.Canvas.SetActiveLayer(CurrentLayerIndex, False)
+                            End Try
+                    End Select
+                Finally
 
-                LoopState = ""
-                LoopArgument = ""
-                LoopPosition = 0
+                    LoopState = ""
+                    LoopArgument = ""
+                    LoopPosition = 0
+                End Try
             ' Matches names like filter.Blur and any loaded extension's internal name, such as
             ' Alpha.ColorToAlpha. The full first word goes to handlers as the extension name.
             Case UpUntil(KeyItems(0), ".", 0).ToLower = "extension" Or UpUntil(KeyItems(0), ".", 0).ToLower = "filter" Or GetLoadedExtensionByInternalName(KeyItems(0)) IsNot Nothing

@@ -52,6 +52,20 @@ Public Class ExtensionRuleTests
     End Sub
 
     <Fact>
+    Public Sub Script_ALoopWhoseBodyFailsLetsTheNextLoopRun()
+        Dim script As New NPSScriptInterpreter(Nothing)
+        Dim runs As Integer = 0
+        AddHandler script.MethodInvoked, Sub(s, e) runs += 1
+        script.ExecAction("repeat 2")
+        script.ExecAction("set x")
+        Assert.ThrowsAny(Of Exception)(Function() script.ExecAction("endrepeat"))
+        For Each line In {"repeat 2", "tick", "endrepeat"}
+            script.ExecAction(line)
+        Next
+        Assert.Equal(2, runs)
+    End Sub
+
+    <Fact>
     Public Sub Host_InputBoxExReturnsWhatIsTyped()
         Dim Timers As New List(Of System.Windows.Forms.Timer)
         OnForm(Of frmInputBox)(Timers, Sub(f)
