@@ -40,9 +40,11 @@ Public Class NPSSimpleConfigurationDialog
 
     Private Sub pnlControls_Paint(sender As Object, e As PaintEventArgs) Handles pnlControls.Paint
         ' Draws the border along the strip's top edge.
-        e.Graphics.DrawLine(New Pen(mdlSkin.SkinColorTable.PanelBorder),
-                            New Point(0, 0),
-                            New Point(pnlControls.Width, 0))
+        Using BorderPen As New Pen(mdlSkin.SkinColorTable.PanelBorder)
+            e.Graphics.DrawLine(BorderPen,
+                                New Point(0, 0),
+                                New Point(pnlControls.Width, 0))
+        End Using
 
     End Sub
 
