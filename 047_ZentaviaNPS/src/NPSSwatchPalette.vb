@@ -17,6 +17,7 @@ Public Class NPSSwatchPalette
     Dim PaletteDelta As Integer
     Dim PaletteRelX As Integer
     Dim PaletteRelY As Integer
+    Dim DragCursor As Cursor
 
     Dim PaletteDeleteMode As Boolean
     Public Property CurPaletteModified
@@ -237,6 +238,8 @@ Public Class NPSSwatchPalette
 
                         End If
 
+                    Else
+                        Continue Do
                     End If
 
                     ResolveColor(CurColor)
@@ -354,7 +357,12 @@ Public Class NPSSwatchPalette
                 PaletteRelY = e.Y
                 PaletteDeleteMode = False
 
-                Cursor.Current = New Cursor(New System.IO.MemoryStream(My.Resources.cursor_drag))
+                If DragCursor Is Nothing Then
+                    Using ms As New System.IO.MemoryStream(My.Resources.cursor_drag)
+                        DragCursor = New Cursor(ms)
+                    End Using
+                End If
+                Cursor.Current = DragCursor
                 ' Every BeginSwatchDrag is paired with an EndSwatchDrag in swatch_MouseUp.
                 RaiseEvent BeginSwatchDrag(Me, New EventArgs)
             End If
@@ -426,6 +434,9 @@ Public Class NPSSwatchPalette
                     End If
 
 
+                    ' The hit test below works in panel coordinates.
+                    Dest.Y -= pnlPalette.Top
+
                     ' Dest is clamped into the occupied grid so the hit test lands on a swatch.
                     If Dest.X < 1 Then
                         Dest.X = 1
@@ -478,6 +489,8 @@ Public Class NPSSwatchPalette
 
                 If PaletteDeleteMode Then
                     pnlPalette.Controls.Remove(sender)
+                    SwatchToolTip.SetToolTip(CType(sender, Control), Nothing)
+                    CType(sender, Control).Dispose()
                     CurPaletteModified = True
                     UpdateSwatchScrollbar()
                 End If
@@ -535,6 +548,7 @@ Public Class NPSSwatchPalette
             End Using
 
             e.Graphics.DrawRectangle(p, r)
+            p.Dispose()
         Else
             Using NewBrush As New TextureBrush(My.Resources.transparency_back)
                 e.Graphics.FillRectangle(NewBrush, sw.ClientRectangle)
@@ -632,6 +646,7 @@ Public Class NPSSwatchPalette
 
         End Try
 
+        p.Dispose()
     End Sub
 
 
@@ -736,11 +751,11 @@ Public Class NPSSwatchPalette
 
     Public Sub NewPalette(ByVal pinf As NPSPaletteInfo)
         CurrentPaletteInfo = pinf
-        ' TileWidth uses the same pitch rule as the Columns key but without the scale divide. For
-        ' example, 94 px and 6 columns give 15 + 1 - 2 = 14. TileHeight is taken from pinf as
-        ' given.
+        ' TileWidth uses the same pitch rule as the Columns key, scale divide included. For
+        ' example, 94 px and 6 columns at scale 1 give 15 + 1 - 2 = 14. TileHeight is taken from
+        ' pinf as given.
         CurrentPaletteInfo.FileName = CurrentPaletteInfo.Name & ".npl"
-        CurrentPaletteInfo.TileWidth = Math.Floor(pnlSwatchBack.ClientSize.Width / CurrentPaletteInfo.ItemsPerRow) + 1 - 2
+        CurrentPaletteInfo.TileWidth = Math.Floor((Math.Floor(pnlSwatchBack.ClientSize.Width / CurrentPaletteInfo.ItemsPerRow) + 1) / FormScaleFactor.Width) - 2
 
         Me.BeginUpdate()
 
@@ -753,13 +768,13 @@ Public Class NPSSwatchPalette
 
     Public Sub UpdateTileSizes()
         ' The width is recomputed from the current viewport width, and TileHeight is kept.
-        CurrentPaletteInfo.TileWidth = Math.Floor(pnlSwatchBack.ClientSize.Width / CurrentPaletteInfo.ItemsPerRow) + 1 - 2
+        CurrentPaletteInfo.TileWidth = Math.Floor((Math.Floor(pnlSwatchBack.ClientSize.Width / CurrentPaletteInfo.ItemsPerRow) + 1) / FormScaleFactor.Width) - 2
 
         pnlPalette.SuspendLayout()
 
         For Each c As Control In pnlPalette.Controls
-            c.Width = CurrentPaletteInfo.TileWidth
-            c.Height = CurrentPaletteInfo.TileHeight
+            c.Width = Math.Ceiling(CurrentPaletteInfo.TileWidth * FormScaleFactor.Width)
+            c.Height = Math.Ceiling(CurrentPaletteInfo.TileHeight * FormScaleFactor.Height)
 
         Next
 
