@@ -45,7 +45,7 @@ Public Class NPSWebConfigurationDialogScriptHandler
             Case "layers.renderer"
                 Return "NPS"
             Case "drawing.defaulttool"
-                Return 0
+                Return ""
             Case "interface.colorscheme"
                 Return "acrylic"
             Case "interface.titlebarmode"
