@@ -138,6 +138,7 @@ Public Class PaletteQuantizerH
 
         Dim original = CacheOnLookup
         CacheOnLookup = False
+        Dim Completed As Integer = 0
 
         'Kickoff
         For n = 0 To NumProcessors - 1
@@ -148,11 +149,17 @@ Public Class PaletteQuantizerH
                                               e.Argument * (256 \ NumProcessors), (e.Argument + 1) * (256 \ NumProcessors) - 1)
                                       End Sub
             AddHandler worker.RunWorkerCompleted, Sub(sender, e)
-                                                      For Each col As KeyValuePair(Of Integer, Integer) In e.Result
-                                                          If _NearestColorHashCache.ContainsKey(col.Key) = False Then
-                                                              _NearestColorHashCache.Add(col.Key, col.Value)
-                                                          End If
-                                                      Next
+                                                      Try
+                                                          SyncLock _NearestColorHashCache
+                                                              For Each col As KeyValuePair(Of Integer, Integer) In e.Result
+                                                                  If _NearestColorHashCache.ContainsKey(col.Key) = False Then
+                                                                      _NearestColorHashCache.Add(col.Key, col.Value)
+                                                                  End If
+                                                              Next
+                                                          End SyncLock
+                                                      Finally
+                                                          System.Threading.Interlocked.Increment(Completed)
+                                                      End Try
                                                   End Sub
             threads.Add(worker)
 
@@ -169,6 +176,7 @@ Public Class PaletteQuantizerH
                     Exit For
                 End If
             Next
+            If System.Threading.Volatile.Read(Completed) < NumProcessors Then IsWorking = True
             ' When called on the UI thread, completion handlers are posted to its message loop.
             ' Pumping it lets them merge results and clear IsBusy, so the loop can end.
             Application.DoEvents()
@@ -231,6 +239,7 @@ Public Class PaletteQuantizerH
 
     'Generates a complete cache of nearest colors (could be as big as 256 * 256 * 256 = 16,777,216 entries)
     Public Sub GenerateFullColorCache()
+        GenerateOptimizedLookupCache()
         GenerateFullLookupCacheMT()
     End Sub
     Public Sub ClearFullColorCache()
@@ -304,7 +313,7 @@ Public Class PaletteQuantizerH
                 Next
             Next
         Catch ex As Exception
-            Stop
+            Throw
         End Try
 
         Return NC
@@ -412,7 +421,9 @@ Public Class PaletteQuantizerH
         ' Here Palette is the list of occupied bucket hashes, not the color palette.
         If Palette Is Nothing Or Palette.Count < 1 Then Throw New Exception("Palette must contain at least one color")
 
-        If _NearestColorHashCache.ContainsKey(Hash) Then Return _NearestColorHashCache(Hash)
+        SyncLock _NearestColorHashCache
+            If _NearestColorHashCache.ContainsKey(Hash) Then Return _NearestColorHashCache(Hash)
+        End SyncLock
 
         Dim nearest = Palette(0)
         Dim nearestDistance = Integer.MaxValue
