@@ -14,6 +14,7 @@ Module TipOfTheDay
                 tips.Add(buffer)
             End If
         Loop
+        tipfile.Close()
 
         ' LastTip is 1-based; an out-of-range stored value wraps to the first tip going forward,
         ' or the last going back.
