@@ -215,6 +215,7 @@ Partial Public Class WelcomeScreen
             e.Graphics.FillEllipse(DotBrush, New Rectangle(dx, dy, ds, ds))
             e.Graphics.FillEllipse(DotBrush, New Rectangle(dx, dy + ds * 2, ds, ds))
             e.Graphics.FillEllipse(DotBrush, New Rectangle(dx, dy - ds * 2, ds, ds))
+            DotBrush.Dispose()
         End If
 
         If b.Enabled Then
@@ -228,6 +229,14 @@ Partial Public Class WelcomeScreen
         ' The caption is centered horizontally and bottom-aligned 8 scaled pixels above the
         ' button's lower edge.
         e.Graphics.DrawString(b.Text, b.Font, ForeBrush, New PointF((b.Width - ts.Width) / 2, b.Height - ts.Height - 8.0F * FormScaleFactor.Height))
+
+        ForeBrush.Dispose()
+        ForePen.Dispose()
+        BackBrush.Dispose()
+        DisabledBrush.Dispose()
+        HoverBrush.Dispose()
+        ClickBrush.Dispose()
+        bmp.Dispose()
     End Sub
 
     Private Sub pnlWelcomeDialog_Paint(sender As Object, e As PaintEventArgs) Handles pnlWelcomeDialog.Paint
