@@ -196,6 +196,7 @@ Public Class WelcomeScreenWeb
 					t.Add("title", "Clipboard")
 					t.Add("width", clip.Width)
 					t.Add("height", clip.Height)
+					clip.Dispose()
 				Else
 					t.Add("title", "Clipboard (empty)")
 					t.Add("width", 0)
@@ -240,6 +241,7 @@ Public Class WelcomeScreenWeb
 					Dim DeskSize As Rectangle = GetFullDesktopBounds()
 					Dim CBBmp As Bitmap = NPSClipboard.GetImage(False, True)
 					clipFromScreenshot = CBBmp.Width = DeskSize.Width AndAlso CBBmp.Height = DeskSize.Height
+					CBBmp.Dispose()
 
 					' Choosing a monitor only makes sense when the screenshot spans more than one
 					' screen.
