@@ -35,7 +35,7 @@ Public Class frmBasicTemplate : Implements ISkinnable
 		txtWidth.Value = Template.Size.Width
 		txtHeight.Value = Template.Size.Height
 
-		picColor.BackColor = ResolveColor(Template.BackColor)
+		SetTemplateColor(Template.BackColor)
 
 		cboSizeUnits.SelectedIndex = 0
 		cboSizeUnits2.SelectedIndex = 0
@@ -101,6 +101,7 @@ Public Class frmBasicTemplate : Implements ISkinnable
 		If IsLoading = False Then 
 			Template.Name = txtName.Text
 		End If 
+		UpdateControls()
 	End Sub
 
 

@@ -47,5 +47,15 @@ Public Class ColorPickerControlTests
             Assert.Equal(1, changed)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TemplateDialogShowsTheTemplatesColourChoiceAndNeedsTheName()
+        Using dlg As New frmBasicTemplate With {.Template = New DocumentTemplate("t", New Size(64, 48), "Black"), .ShowName = True, .RequireName = True}
+            dlg.Show()
+            Assert.True(dlg.optColorBlack.Checked)
+            dlg.txtName.Text = ""
+            Assert.False(dlg.cmdOK.Enabled)
+        End Using
+    End Sub
 End Class
 End Namespace
