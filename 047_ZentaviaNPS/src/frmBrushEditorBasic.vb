@@ -12,7 +12,7 @@ Public Class frmBrushEditorBasic
         If bm IsNot Nothing Then
             LoadForEditing(bm)
         End If
-        MyBase.ShowDialog()
+        MyBase.ShowDialog(owner)
     End Sub
 
     Public Overloads Function ShowDialog(bm As Bitmap, bih As BrushInfoHeader, Optional owner As IWin32Window = Nothing) As BrushInfoHeader
@@ -21,7 +21,7 @@ Public Class frmBrushEditorBasic
         Else
             Throw New Exception("Brush bitmap cannot be null")
         End If
-        If MyBase.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If MyBase.ShowDialog(owner) = Windows.Forms.DialogResult.OK Then
             ' Only the fields edited here are filled; the rest of the returned header keeps its
             ' defaults.
             Dim oHeader As New BrushInfoHeader
@@ -44,12 +44,13 @@ Public Class frmBrushEditorBasic
 
     Private Overloads Sub LoadForEditing(FileName As String)
         txtFilename.Text = FileName
-        braw?.Dispose()
         Try
             ' The file's bytes are read into memory first, and the stream stays open because
             ' Image.FromStream needs it for the image's lifetime.
             Dim ms As New MemoryStream(File.ReadAllBytes(txtFilename.Text))
-            braw = Image.FromStream(ms)
+            Dim bmNew As Bitmap = Image.FromStream(ms)
+            braw?.Dispose()
+            braw = bmNew
         Catch ex As Exception
             MsgBox("Error loading image.", vbExclamation, Text)
             Return
@@ -130,7 +131,9 @@ Public Class frmBrushEditorBasic
             ' Any failure, such as curTile outside 0 to TileCount - 1, only beeps and leaves the
             ' previous tile and buttons showing.
             Dim bmImage = GetObsidianBrushImage(braw, bih, curTile)
+            Dim oldImage = picBrush.Image
             picBrush.Image = bmImage
+            oldImage?.Dispose()
             ' Disabling the arrow buttons at either end is what keeps curTile within the tile
             ' range.
             If curTile = bih.TileCount - 1 Then
