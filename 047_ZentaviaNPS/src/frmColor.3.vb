@@ -280,10 +280,13 @@ Partial Public Class frmColor
         ' color mode and clears the evaluator text or screen history.
         If LoadedOnce Then
             MyScaleForm()
-            ' Transparency is only ever forced off here, never re-enabled.
+            ' Transparency is forced off when alpha is disallowed, and enabled and checked again otherwise.
             If Not AllowAlpha Then
                 mnuColorAllowTransparency.Checked = False
                 mnuColorAllowTransparency.Enabled = False
+            Else
+                mnuColorAllowTransparency.Enabled = True
+                mnuColorAllowTransparency.Checked = True
             End If
             LoadColorModeSettings()
             Dim sp As DialogPage = CurrentSelectorPage
