@@ -77,6 +77,8 @@ Partial Public Class frmColor
             ShowError("LoadForm", ex, "frmColor", "Load settings", False, False)
         End Try
         ApplyExplorerTheme(lvwSelectors.Handle)
+        RemoveHandler ToolStripContainer.ContentPanel.Paint, AddressOf ToolStripContainer_ContentPanel_Paint
+        AddHandler ToolStripContainer.ContentPanel.Paint, AddressOf ToolStripContainer_ContentPanel_Paint
 
         ' These steps run outside the Try blocks, so the menu is re-enabled and the status reset
         ' even when loading settings failed.
@@ -299,6 +301,7 @@ Partial Public Class frmColor
                 CType(page, DialogPage).DoUnload(Me, New EventArgs)
             End If
             pnlColorSelectors.Controls.Remove(page)
+            page.Dispose()
         End If
     End Sub
 
@@ -313,6 +316,7 @@ Partial Public Class frmColor
 
         tsSColorTabs.Items.Clear() 'might not delete
         mnuMode.DropDownItems.Clear()
+        lvwSelectors.Items.Clear()
         tbAddToFavorites.Enabled = False
         ' In safe mode no selectors are created, so the strip stays empty and the safe panel is
         ' shown below.
@@ -492,7 +496,7 @@ Partial Public Class frmColor
         cmdCancel_Click(sender, e)
     End Sub
 
-    Private Sub ToolStripContainer_ContentPanel_Paint(sender As Object, e As PaintEventArgs) Handles ToolStripContainer.Paint
+    Private Sub ToolStripContainer_ContentPanel_Paint(sender As Object, e As PaintEventArgs)
         DrawPanelGradient(ToolStripContainer.ContentPanel, e.Graphics, LinearGradientMode.Vertical)
     End Sub
 
