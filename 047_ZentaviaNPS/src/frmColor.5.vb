@@ -137,11 +137,12 @@ Partial Public Class frmColor
         pnlBottom.Refresh()
 
         IsShowingSelector = False
-        ' Any exception here, including the case where no page is current, switches the pane to
-        ' the error panel with the exception message.
+        ' Any exception here switches the pane to the error panel with the exception message.
         Try
             ' set the initialize values
-            DirectCast(CObj(CurrentSelectorPage), IColorPicker).InitializeWithColor(CurColor)
+            If Not CurrentSelectorPage Is Nothing Then
+                DirectCast(CObj(CurrentSelectorPage), IColorPicker).InitializeWithColor(CurColor)
+            End If
             pnlColorSelectors.Visible = True
         Catch ex As Exception
             ColorSelectorLoadError("The dialog page """ & SelectorName & """ could not be initialized." & vbCrLf & vbCrLf & ex.Message, Nothing)
@@ -531,15 +532,23 @@ mnuColorNamedColors.Click
         ' With a half-pixel offset, integer rectangles cover whole pixels.
         e.Graphics.PixelOffsetMode = PixelOffsetMode.Half
         ' The checkerboard is drawn first so that translucent colours show it through.
-        e.Graphics.FillRectangle(New TextureBrush(My.Resources.transparency_back), picColor.ClientRectangle)
+        Using backImage = My.Resources.transparency_back, backBrush As New TextureBrush(backImage)
+            e.Graphics.FillRectangle(backBrush, picColor.ClientRectangle)
+        End Using
         If mnuViewShowSolid.Checked Then
 
             ' The left half shows BackColor and the right half shows the actual colour. The +1
             ' covers rounding: for width 51, the halves are 0–25 and 25–51.
-            e.Graphics.FillRectangle(New SolidBrush(picColor.BackColor), New Rectangle(0, 0, picColor.ClientRectangle.Width \ 2 + 0, picColor.ClientRectangle.Height + 1))
-            e.Graphics.FillRectangle(New SolidBrush(CurColorActual), New Rectangle(picColor.ClientRectangle.Width \ 2, 0, picColor.ClientRectangle.Width \ 2 + 1, picColor.ClientRectangle.Height + 1))
+            Using leftBrush As New SolidBrush(picColor.BackColor)
+                e.Graphics.FillRectangle(leftBrush, New Rectangle(0, 0, picColor.ClientRectangle.Width \ 2 + 0, picColor.ClientRectangle.Height + 1))
+            End Using
+            Using rightBrush As New SolidBrush(CurColorActual)
+                e.Graphics.FillRectangle(rightBrush, New Rectangle(picColor.ClientRectangle.Width \ 2, 0, picColor.ClientRectangle.Width \ 2 + 1, picColor.ClientRectangle.Height + 1))
+            End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(picColor.BackColor), e.ClipRectangle)
+            Using backColorBrush As New SolidBrush(picColor.BackColor)
+                e.Graphics.FillRectangle(backColorBrush, e.ClipRectangle)
+            End Using
         End If
 
     End Sub
@@ -578,7 +587,9 @@ mnuColorNamedColors.Click
     End Sub
 
     Private Sub sb_Paint(sender As Object, e As PaintEventArgs) Handles sb.Paint
-        e.Graphics.DrawLine(New Pen(SkinColorTable.PanelBorder), New Point(0, 0), New Point(sb.ClientSize.Width, 0))
+        Using borderPen As New Pen(SkinColorTable.PanelBorder)
+            e.Graphics.DrawLine(borderPen, New Point(0, 0), New Point(sb.ClientSize.Width, 0))
+        End Using
 
     End Sub
 
@@ -624,8 +635,9 @@ mnuColorNamedColors.Click
         If Not TypeOf CurrentSelectorPage Is pagEval Then
 
             ' validate
-            CurColor = ResolveColor(StringColor)
-            If CurColor <> Color.Empty Then
+            Dim NewColor = ResolveColor(StringColor)
+            If NewColor <> Color.Empty Then
+                CurColor = NewColor
                 ' Reloading the same selector still calls InitializeWithColor, which pushes the
                 ' new colour into the page.
                 LoadSelectorByName(ColorSelectorName)

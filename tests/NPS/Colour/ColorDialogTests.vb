@@ -134,5 +134,18 @@ Public Class ColorDialogTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PasteOfTextThatIsNoColourKeepsTheColour()
+        Dim kept As Color
+        OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
+                                                  Clipboard.SetText("no colour")
+                                                  f.tbPaste.PerformClick()
+                                                  kept = f.CurColor
+                                                  f.cmdCancel2.PerformClick()
+                                              End Sub)
+        mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS)
+        Assert.Equal(Start, kept)
+    End Sub
 End Class
 End Namespace
