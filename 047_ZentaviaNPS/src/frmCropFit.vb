@@ -90,7 +90,7 @@ Public Class frmCropFit
             SetWarning("The current selection will be placed before performing this action.")
         ElseIf ContainsHiddenLayer And CropFitTarget = CropFitTarget.Canvas Then
             SetWarning("Hidden layers will not be used for determining canvas size.")
-        ElseIf ContainsHiddenLayer And CropFitTarget = CropFitTarget.AllLayers Then
+        ElseIf (ContainsHiddenLayer Or ContainsUneditableLayer) And CropFitTarget = CropFitTarget.AllLayers Then
             SetWarning("Hidden or locked layers will not be resized.")
         Else
             SetWarning("")
@@ -136,6 +136,9 @@ Public Class frmCropFit
     ''' <remarks></remarks>
     Private Sub GenerateSourceControls(Target As CropFitTarget)
 
+        While pnlSource.Controls.Count > 0
+            pnlSource.Controls(0).Dispose()
+        End While
         pnlSource.Controls.Clear()
 
         Dim Sources = GetAvailableCropFitActions(Target, SelectionActive, ActiveLayerIndex, LayerCount)
