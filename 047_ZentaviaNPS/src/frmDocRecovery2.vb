@@ -266,8 +266,9 @@ Public Class frmDocRecovery2
             Select Case NPSAction.ToLower
 
                 Case "recover"
-                    ' The row is removed, but the entry stays in DocumentList.
+                    ' The row and the entry in DocumentList are both removed.
                     LaunchRecoveredDocument(NPSDir("Temp", False, False) & InstanceID & ".session")
+                    DocumentList.RemoveAll(Function(d As NPSDocumentRecoveryInformation) d.InstanceID = InstanceID)
                     Try
                         RemoveRow(InstanceID)
                     Catch
@@ -283,6 +284,7 @@ Public Class frmDocRecovery2
                     For Each d As NPSDocumentRecoveryInformation In DLC
                         Try
                             LaunchRecoveredDocument(NPSDir("Temp", False, False) & d.InstanceID & ".session")
+                            DocumentList.Remove(d)
                             RemoveRow(d.InstanceID)
                         Catch
                         End Try
