@@ -9,7 +9,9 @@ Public Class frmExtensionAbout
         DrawPanelGradient(pnlDialog, e.Graphics, LinearGradientMode.Vertical)
         With e.Graphics
             ' Height - 1 puts the separator on the last visible pixel row of the panel.
-            .DrawLine(New Pen(SkinColorTable.PanelBorder), 0, pnlDialog.Height - 1, pnlDialog.Width, pnlDialog.Height - 1)
+            Using borderPen As New Pen(SkinColorTable.PanelBorder)
+                .DrawLine(borderPen, 0, pnlDialog.Height - 1, pnlDialog.Width, pnlDialog.Height - 1)
+            End Using
         End With
     End Sub
 End Class
