@@ -190,19 +190,18 @@ Public Class frmGeneratePalette
 
         'Add any additional palettes
         Try
-            ' Add throws on a duplicate key, such as an additional palette named like a swatch
-            ' entry. The catch then skips filling the combo, so none of the dynamic palettes are
-            ' listed.
+            ' A key that is already present, such as an additional palette named like a swatch
+            ' entry, is skipped so the remaining dynamic palettes are still listed.
             PredefinedPalettes = New Dictionary(Of String, Object)()
             If Me.AdditionalPalettes IsNot Nothing Then
                 For Each item As KeyValuePair(Of String, List(Of Color)) In Me.AdditionalPalettes
-                    PredefinedPalettes.Add(item.Key, item.Value)
+                    If Not PredefinedPalettes.ContainsKey(item.Key) Then PredefinedPalettes.Add(item.Key, item.Value)
                 Next
             End If
 
             For Each item As mdlColorPalettes.NPSColorPalette In mdlColorPalettes.NPSPalettes
                 ' Keys double as combo text, and the selection is looked up by its displayed text.
-                PredefinedPalettes.Add("Swatch: " & item.Name, item)
+                If Not PredefinedPalettes.ContainsKey("Swatch: " & item.Name) Then PredefinedPalettes.Add("Swatch: " & item.Name, item)
             Next
 
             For Each item As KeyValuePair(Of String, Object) In PredefinedPalettes
@@ -210,7 +209,7 @@ Public Class frmGeneratePalette
             Next
 
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
     End Sub
@@ -295,12 +294,16 @@ Public Class frmGeneratePalette
                     ' Fill parts with colors
                     For i As Integer = 0 To Palette.Count - 1
                         Dim c As Color = Palette(i)
-                        g.FillRectangle(New SolidBrush(c), New Rectangle(i * w, 0, w, img.Height))
+                        Using br As New SolidBrush(c)
+                            g.FillRectangle(br, New Rectangle(i * w, 0, w, img.Height))
+                        End Using
                     Next
                 End If
 
                 ' Put bitmap on screen
+                Dim oldImg As Image = Me.picPalettePreview.Image
                 Me.picPalettePreview.Image = img
+                If oldImg IsNot Nothing Then oldImg.Dispose()
                 Me.picPalettePreview.Refresh()
             End Using
         End If
