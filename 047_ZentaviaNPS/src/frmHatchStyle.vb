@@ -64,8 +64,11 @@ Public Class frmHatchStyle
         End If
         g.FillRectangle(b, New Rectangle(0, 0, bmp.Width, bmp.Height))
         ' The preview gets a copy, so bmp can be disposed below.
+        Dim oldImage As Image = picHatchPreview.Image
         picHatchPreview.Image = New Bitmap(bmp)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         picHatchPreview.Refresh()
+        b.Dispose()
         g.Dispose()
         bmp.Dispose()
     End Sub
