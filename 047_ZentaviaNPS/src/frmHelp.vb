@@ -184,7 +184,8 @@ Public Class frmHelp
     End Sub
     Private Sub ShowErrorPage()
         If wb.Url Is Nothing Then
-            wb.Navigate("about:blank")
+            wb.DocumentText = ReplaceCSSVars(My.Resources.HelpError)
+            Exit Sub
         End If
         ' The bundled error page is written into a blank document.
         wb.Document.OpenNew(True)
