@@ -20,8 +20,8 @@ Public Class frmImageOffset
             ' set.
             cboSizeUnits.SelectedIndex = mdlSettings.NPSSettings.ReadSettingInt("ImageOffset", "Units", 0)
             cboSizeUnits2.SelectedIndex = cboSizeUnits.SelectedIndex
-            txtOffsetX.Value = NPSSettings.ReadSettingInt("ImageOffset", "X", 0)
-            txtOffsetY.Value = NPSSettings.ReadSettingInt("ImageOffset", "Y", 0)
+            txtOffsetX.Value = Math.Min(txtOffsetX.Maximum, Math.Max(txtOffsetX.Minimum, CDec(NPSSettings.ReadSettingInt("ImageOffset", "X", 0))))
+            txtOffsetY.Value = Math.Min(txtOffsetY.Maximum, Math.Max(txtOffsetY.Minimum, CDec(NPSSettings.ReadSettingInt("ImageOffset", "Y", 0))))
         Catch ex As Exception
             ' If reading the settings fails, the unit falls back to pixels.
             cboSizeUnits.SelectedIndex = 0
