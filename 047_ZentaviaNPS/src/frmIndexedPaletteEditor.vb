@@ -41,7 +41,11 @@ Public Class frmIndexedPaletteEditor
             Throw New ArgumentException("Palette must be specified")
         End If
         SuspendLayoutProperly(pnlSwatches.Handle)
+        Dim oldControls As Control() = pnlSwatches.Controls.Cast(Of Control)().ToArray()
         pnlSwatches.Controls.Clear()
+        For Each oldCtl As Control In oldControls
+            oldCtl.Dispose()
+        Next
 
         ' Shows at most 256 swatches even if Palette holds more.
         For i = 0 To Math.Min(Palette.Count, 256) - 1
@@ -107,8 +111,12 @@ Public Class frmIndexedPaletteEditor
     ''' Draws the transparency pattern first so that semitransparent colours are shown over it.
     ''' </summary>
     Private Sub ctl_Paint(sender As Control, e As System.Windows.Forms.PaintEventArgs)
-        e.Graphics.DrawImage(My.Resources.transparency_back, New Point(0, 0))
-        e.Graphics.FillRectangle(New SolidBrush(sender.BackColor), e.ClipRectangle)
+        Using back As Image = My.Resources.transparency_back
+            e.Graphics.DrawImage(back, New Point(0, 0))
+        End Using
+        Using fillBrush As New SolidBrush(sender.BackColor)
+            e.Graphics.FillRectangle(fillBrush, e.ClipRectangle)
+        End Using
     End Sub
     Private Sub ctl_Click(sender As Control, e As EventArgs)
         Try
@@ -231,6 +239,7 @@ Public Class frmIndexedPaletteEditor
             End If
             Palette.RemoveAt(index)
             pnlSwatches.Controls.Remove(ctrol)
+            ctrol.Dispose()
             ' At 255 the palette was full before the delete, so the plus button had been removed
             ' and must come back.
             If Palette.Count = 255 Then
@@ -331,6 +340,9 @@ Public Class frmIndexedPaletteEditor
         Dim InternalPalette As List(Of Color) = GetPaletteFromUI()
         ' Removes the run of entries that equal the last colour and keeps one. For example, [A, B,
         ' C, C, C] becomes [A, B, C].
+        If InternalPalette.Count = 0 Then
+            Return
+        End If
         Dim LastColor As Color = InternalPalette(Palette.Count - 1)
         For i = InternalPalette.Count - 2 To 0 Step -1
             If InternalPalette(i).ToArgb = LastColor.ToArgb Then

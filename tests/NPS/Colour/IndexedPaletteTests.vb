@@ -81,5 +81,14 @@ Public Class IndexedPaletteTests
         Assert.Equal(Color.Lime.ToArgb, mdlColor.ResolveColor(si.Color).ToArgb)
         Assert.Equal("Leaf", si.Name)
     End Sub
+
+    <Fact>
+    Public Sub TrimOnAnEmptyPaletteChangesNothing()
+        Using ed As New frmIndexedPaletteEditor With {.Palette = New List(Of Color)}
+            ed.Show()
+            ed.mnuTrim.PerformClick()
+            Assert.Empty(ed.Palette)
+        End Using
+    End Sub
 End Class
 End Namespace
