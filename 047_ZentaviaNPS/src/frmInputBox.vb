@@ -137,7 +137,7 @@ Public Class frmInputBox
             End If
 
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
     End Sub
