@@ -65,7 +65,7 @@ Public Class frmMessageBox
                 ButtonWidth += ActiveControl.Width + 8
             End If
         Next ActiveControl
-        Graphics.FromHwnd(Handle)
+        Dim g As Graphics = Graphics.FromHwnd(Handle)
         Dim MaxStringWidth As Integer = Math.Max(TextRenderer.MeasureText(txtMessageTitle.Text, txtMessageTitle.Font).Width, TextRenderer.MeasureText(txtMessageBody.Text, txtMessageBody.Font).Width)
         Dim MinWidth1 As Integer = txtMessageBody.Left + MaxStringWidth + ElementSpacing
         ' The check box shares the button row on its left, so its width and left offset count
@@ -76,7 +76,8 @@ Public Class frmMessageBox
         If Owner Is Nothing = False Then CurrentScreen = Screen.FromHandle(Owner.Handle)
         ' The width is capped at 768 logical pixels scaled to the DPI (1152 at 144 DPI). It is
         ' also capped at the screen's working width less the window frame.
-        DialogWidth = Math.Min(DialogWidth, Math.Min(768 * (Graphics.FromHwnd(Handle).DpiX / 96), CurrentScreen.WorkingArea.Width - (Me.Width - Me.ClientSize.Width)))
+        DialogWidth = Math.Min(DialogWidth, Math.Min(768 * (g.DpiX / 96), CurrentScreen.WorkingArea.Width - (Me.Width - Me.ClientSize.Width)))
+        g.Dispose()
 
         txtMessageTitle.Width = DialogWidth - txtMessageBody.Left - ElementSpacing
         txtMessageBody.Width = txtMessageTitle.Width
