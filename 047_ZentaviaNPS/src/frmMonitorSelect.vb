@@ -144,7 +144,9 @@ Public Class frmMonitorSelect
         ' A button that is not hovered, including one never hovered, gets a half-transparent grey
         ' overlay, so only the hovered monitor shows undimmed.
         If Not HoverTracker.ContainsKey(thisbutton.Name) OrElse Not (HoverTracker(thisbutton.Name)) Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(128, 128, 128, 128)), ClientRect)
+            Using overlayBrush As New SolidBrush(Color.FromArgb(128, 128, 128, 128))
+                e.Graphics.FillRectangle(overlayBrush, ClientRect)
+            End Using
         End If
     End Sub
 
