@@ -19,7 +19,7 @@ Public Class frmNewInstance
         Label1.Text = "Starting new instance of " & GetAppTitle(, True) & "..."
         ' Label1 auto-sizes to the new text, so the form widens to fit it with 16 pixels to spare
         ' but never shrinks.
-        ClientSize = New Size(Math.Max(ClientSize.Width, Label1.Width + 16), ClientSize.Height)
+        ClientSize = New Size(Math.Max(ClientSize.Width, Label1.Right + 16), ClientSize.Height)
         UseWaitCursor = True 'Ensure cursor remains wait instead of default when incoming images are processed.
     End Sub
 End Class
