@@ -143,7 +143,7 @@ Partial Public Class frmPaint : Inherits Form : Implements ISkinnable, IWarningD
     Public Function ExecScript(FileName As String) As Boolean
         Dim lines() As String = File.ReadAllLines(FileName)
 
-        Return ExecScript(lines)
+        Return ExecScript(lines, FileName)
     End Function
 
     Public Function ExecScript(Commands() As String, Optional FileName As String = "") As Boolean

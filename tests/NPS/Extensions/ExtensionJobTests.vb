@@ -133,5 +133,21 @@ Public Class ExtensionJobTests
             Assert.Equal(before, nps.Pixel(3, 2))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Script_ExecScriptFindsAScriptBesideTheRunningScriptFile()
+        Using nps As New RunningNPS()
+            Dim main As String = Path.Combine(nps.DataDir, "main.npss")
+            File.WriteAllLines(main, {"execscript sub.npss"})
+            File.WriteAllLines(Path.Combine(nps.DataDir, "sub.npss"), {"addlayer"})
+            Using tmr As New Windows.Forms.Timer With {.Interval = 50}
+                ' A script not found shows a message box: the timer closes it, so the test fails and does not hang.
+                AddHandler tmr.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of frmMessageBox)().ToList().ForEach(Sub(f) f.Close())
+                tmr.Start()
+                Assert.True(nps.Form.ExecScript(main))
+            End Using
+            Assert.Equal(2, nps.Form.Canvas.CurrentDocument.Layers.Count)
+        End Using
+    End Sub
 End Class
 End Namespace
