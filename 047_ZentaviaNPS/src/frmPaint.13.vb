@@ -105,6 +105,7 @@ Partial Public Class frmPaint
         mdlSkin.SetDropdownSkin(tbTransparencyEditingMode)
         mdlSkin.SetDropdownSkin(sbZoom)
 
+        If TypeOf mdlSkin.NPSProRender Is NPSAcrylicRenderer Then
         AcrylicMenuThemer.SetMenuTheme(mnuCColorPicker, FormScaleFactor)
         AcrylicMenuThemer.SetMenuTheme(mnuCToolbars, FormScaleFactor)
         AcrylicMenuThemer.SetMenuTheme(mnuCSelection, FormScaleFactor)
@@ -123,6 +124,7 @@ Partial Public Class frmPaint
         AcrylicMenuThemer.SetMenuTheme(tbColorCompositingMode, FormScaleFactor)
         AcrylicMenuThemer.SetMenuTheme(tbTransparencyEditingMode, FormScaleFactor)
         AcrylicMenuThemer.SetMenuTheme(sbZoom, FormScaleFactor)
+        End If
 
         ' Tooltips on these four dropdowns are cleared each time the skin is applied.
         tbPaletteLoad.ToolTipText = ""
