@@ -9,12 +9,14 @@ Partial Public Class frmPaint
 
         ' Draws the shortcut text right-aligned. For example, width 200, text width 50 and right
         ' padding 2 give x = 200 - 50 - 2 - 27 = 121.
-        e.Graphics.DrawString(
-            MenuItem.ShortcutKeyDisplayString,
-            MenuItem.Font,
-            New SolidBrush(MenuItem.ForeColor),
-            New Point((MenuItem.Width - e.Graphics.MeasureString(MenuItem.ShortcutKeyDisplayString, MenuItem.Font).Width - MenuItem.Padding.Right - 27), MenuItem.Padding.Top)
-        )
+        Using TextBrush As New SolidBrush(MenuItem.ForeColor)
+            e.Graphics.DrawString(
+                MenuItem.ShortcutKeyDisplayString,
+                MenuItem.Font,
+                TextBrush,
+                New Point((MenuItem.Width - e.Graphics.MeasureString(MenuItem.ShortcutKeyDisplayString, MenuItem.Font).Width - MenuItem.Padding.Right - 27), MenuItem.Padding.Top)
+            )
+        End Using
     End Sub
 
     Private Sub cmdMessageClose_Click(sender As Object, e As EventArgs) Handles cmdMessageClose.Click
@@ -48,15 +50,17 @@ Partial Public Class frmPaint
             Dim message As ToolStripMenuItem = New ToolStripMenuItem("Window management not available")
             message.Visible = True
             message.Enabled = False
+            message.Name = "mnuWindowNotice"
+            mnuWindow.DropDownItems.RemoveByKey(message.Name)
             mnuWindow.DropDownItems.Add(message)
             mnuWindowRestoreAll.Enabled = False
             mnuWindowCloseAll.Enabled = False
         End If
 
         ' Window entries are the items with a non-Nothing Tag. Untagged items are skipped here.
-        For i = 0 To mnuWindow.DropDownItems.Count - 1
+        For i = mnuWindow.DropDownItems.Count - 1 To 0 Step -1
             If i > mnuWindow.DropDownItems.Count - 0 Then Exit For
-            Dim Item As ToolStripItem = mnuWindow.DropDownItems(0)
+            Dim Item As ToolStripItem = mnuWindow.DropDownItems(i)
             If Item.Tag Is Nothing Then Continue For
             Item.Dispose()
         Next
