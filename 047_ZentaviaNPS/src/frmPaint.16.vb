@@ -334,11 +334,11 @@ Partial Public Class frmPaint
                 Exit Sub
             End If
         Loop
-        ' After Save As the method continues no matter how that dialog ended; only Cancel here
-        ' stops the paste.
+        ' A cancelled or failed Save As stops the paste, as Cancel here does.
         Dim answer As DialogResult = PromptSave(Canvas.IsImageModified, GetDocumentName(), Me)
         If answer = DialogResult.Yes Then
             mnuFileSaveAs_Click(sender, e)
+            If Canvas.IsImageModified Then Exit Sub
         ElseIf answer = DialogResult.No Then
             'do nothing
         ElseIf answer = DialogResult.Cancel Then
@@ -347,6 +347,7 @@ Partial Public Class frmPaint
         Dim clp As Bitmap = NPSClipboard.GetImage()
         If clp Is Nothing Then
             MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, 1, 0, 2, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+            Exit Sub
         End If
         ' A non-empty clipboard title becomes the document's Title metadata.
         Dim DataTitle As String = NPSClipboard.GetImageTitle()
@@ -380,6 +381,7 @@ Partial Public Class frmPaint
         Dim answer As DialogResult = PromptSave(Canvas.IsImageModified, GetDocumentName(), Me)
         If answer = DialogResult.Yes Then
             mnuFileSaveAs_Click(sender, e)
+            If Canvas.IsImageModified Then Opening = False : Exit Sub
         ElseIf answer = DialogResult.No Then
             'do nothing
         ElseIf answer = DialogResult.Cancel Then
@@ -412,6 +414,7 @@ ErrorHandler:
         Dim answer As DialogResult = PromptSave(Canvas.IsImageModified, GetDocumentName(), Me)
         If answer = DialogResult.Yes Then
             mnuFileSaveAs_Click(sender, e)
+            If Canvas.IsImageModified Then Opening = False : Exit Sub
         ElseIf answer = DialogResult.No Then
             'do nothing
         ElseIf answer = DialogResult.Cancel Then
