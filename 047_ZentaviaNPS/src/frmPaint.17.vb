@@ -123,7 +123,7 @@ Partial Public Class frmPaint
                 If strFileName <> "" Then
                     .InitialDirectory = My.Computer.FileSystem.GetParentPath(strFileName)
                 Else
-                    .FileName = NeWImageFilename() & ImageFormatToString(Canvas.CurrentDocument.ImageInfo.Format)
+                    .FileName = NeWImageFilename() & "." & ImageFormatToString(Canvas.CurrentDocument.ImageInfo.Format)
                 End If
                 If .ShowDialog() = DialogResult.OK Then
                     Dim ImageInfo = New NPSImageInfo(Canvas.CurrentDocument.ImageInfo)
@@ -178,7 +178,7 @@ Partial Public Class frmPaint
     ''' <summary>
     ''' Runs the pre-save warnings in a fixed order, then writes the file. Each warning can go on,
     ''' cancel by throwing DialogCanceledException (callers catch it), call UiFileSaveAs and return,
-    ''' or return quietly. The selection, text and brush steps return quietly.
+    ''' or return quietly. The brush step returns quietly.
     ''' </summary>
     Public Sub SaveCurrentDocument(Optional OverrideFileName As String = "", Optional OverrideImageInfo As NPSImageInfo = Nothing)
         Dim result As MsgBoxResult
@@ -240,9 +240,9 @@ Partial Public Class frmPaint
                 Case MsgBoxResult.Yes
                     Canvas.PlaceSelection(True)
                 Case MsgBoxResult.No
-                ' Cancel or closing the dialog returns without saving and without an exception.
+                ' Cancel or closing the dialog cancels the save by throwing DialogCanceledException.
                 Case Else
-                    Exit Sub
+                    Throw New DialogCanceledException
             End Select
         End If
 
@@ -260,7 +260,7 @@ Partial Public Class frmPaint
                     Canvas.PlaceText()
                 Case MsgBoxResult.No
                 Case Else
-                    Exit Sub
+                    Throw New DialogCanceledException
             End Select
         End If
         If Not FormatSupportsMultiLayer(ImageInfo.Format) AndAlso Canvas.CurrentDocument.HasMultipleLayers Then
