@@ -83,11 +83,12 @@ Partial Public Class frmPaint
     End Sub
     Private Sub OpenDocumentMRU(ByVal FileName As String)
         Dim blnSuccess As Boolean = False
-        ' Yes saves through Save As and then still opens the file. No opens it without saving, and
-        ' only Cancel stops.
+        ' Yes saves through Save As and opens the file only if the image was saved. No opens it
+        ' without saving, and Cancel stops.
         Select Case PromptSave(Canvas.IsImageModified, GetDocumentName(), Me)
             Case DialogResult.Yes
                 UiFileSaveAs()
+                If Canvas.IsImageModified Then Exit Sub
             Case DialogResult.No
             Case DialogResult.Cancel
                 Exit Sub
@@ -150,11 +151,11 @@ Partial Public Class frmPaint
         AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("720p", New Size(1280, 720), "White", True), IncludeDeleted)
         AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("1080p", New Size(1920, 1080), "White", True), IncludeDeleted)
         AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("UHD (4K)", New Size(3840, 2160), "White", True), IncludeDeleted)
-        AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("UHD (8K)", New Size(8192, 4320), "White", True), IncludeDeleted)
+        AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("UHD (8K)", New Size(7680, 4320), "White", True), IncludeDeleted)
         GetDocumentTemplateMenus.Add(New ToolStripSeparator())
         ' 816x1056 is 8.5x11 inches at 96 pixels per inch (8.5 × 96 = 816, 11 × 96 = 1056).
         AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("Letter, 8.5x11""", New Size(816, 1056), "White", True), IncludeDeleted)
-        AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("A4, 210x297mm", New Size(797, 1123), "White", True), IncludeDeleted)
+        AddBuiltInTemplateMenuItem(GetDocumentTemplateMenus, New DocumentTemplate("A4, 210x297mm", New Size(794, 1123), "White", True), IncludeDeleted)
         Dim separatorAdded As Boolean = False
         Dim templates As List(Of FileInfo) = GetFiles("Templates", IncludeDeleted)
         For Each finf As FileInfo In templates
@@ -221,6 +222,7 @@ Partial Public Class frmPaint
                 If promptScreen.ShowDialog(Me) = DialogResult.OK Then
                     NewDocument(promptScreen.Template)
                 End If
+                promptScreen.Dispose()
                 Exit Sub
             ElseIf dt.Source.ToLower.EndsWith(".ini") Then
                 ' The template is read again from disk, so edits made since the menu was built are
