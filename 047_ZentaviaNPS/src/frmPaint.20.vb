@@ -122,6 +122,8 @@ Partial Public Class frmPaint
             End If
         Catch ex As Exception
             ShowError("UIFormatFont", ex)
+        Finally
+            FdlgFont.Dispose()
         End Try
     End Sub
 
