@@ -104,6 +104,7 @@ Partial Public Class frmPaint
         ' from the shade shown under the cursor.
         Dim GradientBrush As New LinearGradientBrush(New RectangleF(0, 0, picPGradient.Width, picPGradient.Height), picForeColor.BackColor, picFillColor.BackColor, LinearGradientMode.Horizontal)
         e.Graphics.FillRectangle(GradientBrush, New RectangleF(0, 0, picPGradient.Width, picPGradient.Height))
+        GradientBrush.Dispose()
     End Sub
 #End Region
 
@@ -638,11 +639,12 @@ End Sub
                 'check the selection size and if it is image size and if it is a multi-layer image at this point
                 If Canvas.SelectionImage IsNot Nothing AndAlso Canvas.SelectionImage.Size = Canvas.CurrentDocument.Size AndAlso Canvas.CurrentDocument.Layers.Count > 1 Then
                     'check the user's preferences for asking if they want to merge
-                    If MsgBoxEx("CopyPossibleMerged", "Are you trying to copy everything in the image?", "The selection only applies to the active layer. Choose Copy Merged if you want to copy the entire visible image instead.", "Copy Merged", NPSDialogButtonFlags.btnCancel Or NPSDialogButtonFlags.btnNo Or NPSDialogButtonFlags.btnYes, NPSDialogButtonFlags.btnNone, NPSDialogIcon.Information, Nothing, True, False, "", "Always copy active layer only", "Copy Active Layer Only", "Copy Merged", "", "", "", "", "", "", Me) = DialogResult.No Then
-                        ' Only a No result copies merged. Yes, Cancel and any other result copy
-                        ' the active layer only.
+                    Dim CopyChoice As DialogResult = MsgBoxEx("CopyPossibleMerged", "Are you trying to copy everything in the image?", "The selection only applies to the active layer. Choose Copy Merged if you want to copy the entire visible image instead.", "Copy Merged", NPSDialogButtonFlags.btnCancel Or NPSDialogButtonFlags.btnNo Or NPSDialogButtonFlags.btnYes, NPSDialogButtonFlags.btnNone, NPSDialogIcon.Information, Nothing, True, False, "", "Always copy active layer only", "Copy Active Layer Only", "Copy Merged", "", "", "", "", "", "", Me)
+                    If CopyChoice = DialogResult.No Then
+                        ' Only a No result copies merged. Cancel copies nothing, and Yes or any
+                        ' other result copies the active layer only.
                         Canvas.CopyMerged()
-                    Else
+                    ElseIf CopyChoice <> DialogResult.Cancel Then
                         Canvas.Copy()
                     End If
                 Else
