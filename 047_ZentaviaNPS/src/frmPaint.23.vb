@@ -107,6 +107,7 @@ Partial Public Class frmPaint
         mnuImageCropToSelection.Enabled = False
         mnuImageClearImage.Enabled = Canvas.IsDocumentOpen
         mnuEditMove.Enabled = False
+        mnuCSelectionMoveOriginLayer.Enabled = False
 
         'Filter menu items by current state
         If Canvas.IsSelectionActive = True Then
@@ -253,12 +254,15 @@ ErrHandler:
         If result = DialogResult.OK Then
 
             Dim b As Bitmap = LoadFromFile(dlgOpen.FileName)
-            If Not Canvas.PromptResizeCanvasOnPaste(b) Then Exit Sub
-            Canvas.ReplaceSelection(b)
+            If Canvas.PromptResizeCanvasOnPaste(b) Then
+                Canvas.ReplaceSelection(b)
 
-            ' set paste blending mode
-            Canvas.ResetSelectionCompositingMode = Canvas.SelectionCompositingMode
-            SetSelectionCompositingMode(NPSCompositingMode.Blend)
+                ' set paste blending mode
+                Canvas.ResetSelectionCompositingMode = Canvas.SelectionCompositingMode
+                SetSelectionCompositingMode(NPSCompositingMode.Blend)
+            Else
+                b.Dispose()
+            End If
 
         End If
 
@@ -274,7 +278,7 @@ ErrHandler:
         ' Nothing means no clipping was taken, so nothing is pasted.
         If b Is Nothing Then Exit Sub
         If Canvas.IsDocumentOpen Then
-            If Not Canvas.PromptResizeCanvasOnPaste(b) Then Exit Sub
+            If Not Canvas.PromptResizeCanvasOnPaste(b) Then b.Dispose() : Exit Sub
             Canvas.ReplaceSelection(b)
 
             ' set paste blending mode
@@ -644,8 +648,8 @@ ErrHandler:
                         newFolder.Text = scriptd.Name
 
                         ' load dir in correct place
-                        ParentMenu.DropDownItems.Insert(ParentMenu.DropDownItems.IndexOf(mnuScriptSepEnd), newFolder)
-                        LoadScriptMenus(scriptd.Name, newFolder)
+                        ParentMenu.DropDownItems.Insert(If(ParentMenu Is mnuScript, ParentMenu.DropDownItems.IndexOf(mnuScriptSepEnd), ParentMenu.DropDownItems.Count), newFolder)
+                        LoadScriptMenus(Path.Combine(DirName, scriptd.Name), newFolder)
 
                         'Set theme for subitem
                         AcrylicMenuThemer.SetMenuTheme(newFolder, FormScaleFactor)
