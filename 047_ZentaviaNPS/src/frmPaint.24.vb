@@ -121,10 +121,11 @@ Partial Public Class frmPaint
             End If
         End If
         ' A closing separator is only added when some item follows mnu.
+        nAfter = mnuParent.DropDownItems.IndexOf(mnu) + 1
         If EndsGroup = True And nAfter >= 0 And nAfter < mnuParent.DropDownItems.Count Then
             If Not TypeOf mnuParent.DropDownItems(nAfter) Is System.Windows.Forms.ToolStripSeparator Then
                 mnuSep = New ToolStripSeparator
-                mnuParent.DropDownItems.Insert(nAfter + 1, mnuSep)
+                mnuParent.DropDownItems.Insert(nAfter, mnuSep)
             End If
         End If
 
