@@ -153,7 +153,7 @@ Partial Public Class frmPaint
                 Try
                     For Each typ In asm.GetExportedTypes()
                         DebMsg("Probing for type implementing INPSFilter: " & typ.ToString, NPSDebugMessageType.PlainText)
-                        If TypeOf typ Is INPSFilter Then
+                        If GetType(INPSFilter).IsAssignableFrom(typ) Then
                             libraryname = typ.ToString
                             DebMsg("Autoloader: found INPSFilter: " & libraryname, NPSDebugMessageType.Success)
                             Exit For
@@ -169,6 +169,7 @@ Partial Public Class frmPaint
                                     Exit For
                                 End If
                             Next
+                            If libraryname <> "$auto$" Then Exit For
                         End If
                     Next
                 Catch ex As Exception
@@ -201,7 +202,7 @@ Partial Public Class frmPaint
                     eh.SetSkinColorTable(SkinColorTable)
                     CType(filter, INPSHostedExtension).ExtensionHost = eh
                 End If
-                Dim frm As New frmPyriteFilter()
+                Using frm As New frmPyriteFilter()
                 frm.Filter = filter
                 frm.HideChannelPicker = inifile.GetBoolean("UI.HideChannelPicker", False)
                 frm.DisableAlphaChannelPicker = inifile.GetBoolean("UI.DisableAlphaChannelPicker", False)
@@ -257,7 +258,7 @@ Partial Public Class frmPaint
                             Try
                                 For Each typ In asm.GetExportedTypes()
                                     DebMsg("Probing for type implementing INPSFormsUI: " & typ.ToString, NPSDebugMessageType.PlainText)
-                                    If TypeOf typ Is INPSFormsUI Then
+                                    If GetType(INPSFormsUI).IsAssignableFrom(typ) Then
                                         uname = typ.ToString
                                         DebMsg("Autoloader: found INPSFilter: " & libraryname, NPSDebugMessageType.Success)
                                         Exit For
@@ -272,6 +273,7 @@ Partial Public Class frmPaint
                                                 Exit For
                                             End If
                                         Next
+                                        If uname <> "$auto$" Then Exit For
                                     End If
                                 Next
                             Catch ex As Exception
@@ -301,6 +303,7 @@ Partial Public Class frmPaint
                         End If
                     Case Else
                         ShowError("ExecExtension", -1, "Invalid UI type specified: " & uitype, "", "", False, False)
+                        Return False
                 End Select
                 If Canvas.IsSelectionActive Then
                     If Canvas.GetCurrentColorMode() = NPSLayerColorMode.Indexed Then
@@ -437,6 +440,7 @@ Partial Public Class frmPaint
                                 ' The pixel indices stay as they are and only the palette has
                                 ' changed, so the method returns here, before the pixel
                                 ' replacement below.
+                                If Not Silent Then frm.cfgf.Save(NPSConfigFileFormat.Sectioned, 1)
                                 Return True
                             Case NPSExtensionIndexedImageBehavior.ModifiesPositionOnly ' ModPosOnly
                                 Dim bmp As Bitmap
@@ -466,6 +470,7 @@ Partial Public Class frmPaint
                 ' stored.
                 If Not Silent Then frm.cfgf.Save(NPSConfigFileFormat.Sectioned, 1)
                 Return dr
+                End Using
             End If
         Else ' vbprogram
             DebMsg("Extension type is Obsidian", NPSDebugMessageType.PlainText)
@@ -546,6 +551,9 @@ Partial Public Class frmPaint
             ' run extension
             If Not IO.File.Exists(extensionpath2) Then
                 MsgBoxEx("", "Invalid extension specified: " & InternalName, "Please double-check the name of the extension, and that you have permission to execute from the following path: " & extensionpath2, "", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                PreventClose = False
+                Canvas.Enabled = True
+                Return False
             End If
             ' The program receives the main window handle as a decimal string, followed by the
             ' quoted config path.
@@ -556,6 +564,7 @@ Partial Public Class frmPaint
             While Not prc.HasExited = True
                 Application.DoEvents()
             End While
+            prc.Dispose()
             DebMsg("Extension has finished processing", NPSDebugMessageType.Return)
             PreventClose = False
             Canvas.Enabled = True
@@ -576,8 +585,8 @@ Partial Public Class frmPaint
             Dim returncode As String = LCase(cfgf.GetString("Return", "DialogResult", "OK"))
             If returncode = "ok" Or returncode = "yes" Then
                 ' check for known known errors (missing SDK files will not properly return here)
-                Dim errNum As Integer = inifile.GetInteger("Return", "ErrorCode", 0)
-                Dim errDesc As String = inifile.GetString("Return", "ErrorDescription", "")
+                Dim errNum As Integer = cfgf.GetInteger("Return", "ErrorCode", 0)
+                Dim errDesc As String = cfgf.GetString("Return", "ErrorDescription", "")
                 If errNum <> 0 Then
                     MsgBoxEx("ExtensionError", "Error " & errNum & " occurred in extension " & displayname & ".", "Provided error details: " & errDesc & vbCrLf & vbCrLf & "If this problem persists, please contact the vendor of the extension.", "Error in extension """ & displayname & """", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                     DebMsg("Error occurred: " & Err.Description, NPSDebugMessageType.Error)
@@ -633,7 +642,7 @@ Partial Public Class frmPaint
                                         Canvas.SetLayerPalette(Canvas.ActiveLayer, newpal, lidx, pq, False, displayname & " (Palette)")
                                     End If
                                     HideGenericProgress()
-                                    Return True
+                                    indexedOutput = Nothing
                                 Case NPSExtensionIndexedImageBehavior.ModifiesPositionOnly ' ModPosOnly
                                     Dim bmp As Bitmap
                                     If Canvas.IsSelectionActive Then
