@@ -28,12 +28,13 @@ Partial Public Class frmPaint
         PreventClose = True
         ' The extension gets this window's handle as a decimal number, then the parameter file
         ' path in quotes so a path with spaces stays one argument.
-        Dim secProc As Process = Process.Start(extPath, Handle.ToString() + " """ & ParamFilePath & """")
+        Using secProc As Process = Process.Start(extPath, Handle.ToString() + " """ & ParamFilePath & """")
         ' This busy-waits while pumping messages, so the window keeps painting until the process
         ' exits, but the loop uses CPU the whole time.
         While Not secProc.HasExited
             System.Windows.Forms.Application.DoEvents()
         End While
+        End Using
         DebMsg("Extension has finished secondary processing", NPSDebugMessageType.Return)
         PreventClose = False
         ' The extension writes its results into the parameter file, so the file is loaded again
