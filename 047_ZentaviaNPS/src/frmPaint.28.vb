@@ -19,9 +19,9 @@ Partial Public Class frmPaint
             If Silent = False Then
                 MsgBox("Validation needs to replace the current document. Please save and close it first.", MsgBoxStyle.Critical, "Validation")
             End If
-            ' This returns the empty string without running any step, which is the same value a
-            ' successful run returns.
-            Return ""
+            ' This returns a non-empty message without running any step, so it is never mistaken
+            ' for a successful run.
+            Return "Validation needs to replace the current document. Please save and close it first."
         End If
 
         ' step8 always names the step now running. Every step assigns it before doing any work, so
@@ -434,7 +434,9 @@ Partial Public Class frmPaint
     Private Sub ScrollToToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ScrollToToolStripMenuItem.Click
         ' Input such as "10,20" splits into x 10 and y 20.
         Dim p() As String = Split(InputBoxEx("Enter x,y coordinate pair of pixel to scroll to", "", "0,0", False, False, False, "&Scroll", "", Me), ",")
-        Me.Canvas.ScrollTo(New Point(CInt(p(0)), CInt(p(1))))
+        Dim x, y As Integer
+        If p.Length < 2 OrElse Not Integer.TryParse(p(0), x) OrElse Not Integer.TryParse(p(1), y) Then Exit Sub
+        Me.Canvas.ScrollTo(New Point(x, y))
     End Sub
 
     Private Sub GetCurrentScrollPositionToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GetCurrentScrollPositionToolStripMenuItem.Click
