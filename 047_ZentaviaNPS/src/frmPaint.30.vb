@@ -158,6 +158,7 @@ Partial Public Class frmPaint
                 .lblZ.Enabled = False
                 .txtX.Value = 0
                 .txtY.Value = 0
+                .txtZ.Minimum = 0
                 .txtZ.Value = 0
                 ' This block runs after the frame-mode block. In frame mode, visibility and lock
                 ' are therefore enabled again here in all-layer mode.
@@ -220,7 +221,7 @@ Partial Public Class frmPaint
             If DialogFake.chkMask.Enabled AndAlso DialogFake.chkMask.Checked <> Canvas.ActiveLayer.UseMask Then
                 Canvas.SetMaskEnabled(Canvas.ActiveLayer, DialogFake.chkMask.Checked, False)
             End If
-            If Not Canvas.ActiveLayer Is Canvas.CurrentDocument.BackgroundLayer AndAlso DialogFake.txtZ.Value <> Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer) Then
+            If DialogFake.txtZ.Enabled AndAlso Not Canvas.ActiveLayer Is Canvas.CurrentDocument.BackgroundLayer AndAlso DialogFake.txtZ.Value <> Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer) Then
                 Canvas.MoveLayerTo(Canvas.ActiveLayer, DialogFake.txtZ.Value, False)
             End If
             If DialogFake.cboBlendingMode.Enabled AndAlso DialogFake.cboBlendingMode.SelectedIndex >= 0 Then
@@ -296,8 +297,10 @@ Partial Public Class frmPaint
                                     ' Uses the active layer's palette, which was set or confirmed
                                     ' in the block above. That is why the active layer is handled
                                     ' before this loop.
-                                    Canvas.SetLayerPalette(CurrentLayer, Canvas.ActiveLayer.Palette, False, "")
-                                    Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                                    If LayerHasPalette(Canvas.ActiveLayer) Then
+                                        Canvas.SetLayerPalette(CurrentLayer, Canvas.ActiveLayer.Palette, False, "")
+                                        Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                                    End If
                                 Else
                                     Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
                                 End If
@@ -376,21 +379,31 @@ Partial Public Class frmPaint
         If ShowLayersHover Then
             ' The pressed colour shows only while the pointer is over the button as well as held
             ' down.
-            e.Graphics.FillRectangle(New SolidBrush(If(ShowLayersDown, SkinColorTable.ButtonPressedGradientMiddle, SkinColorTable.ButtonSelectedHighlight)), e.ClipRectangle)
+            Using Fill As New SolidBrush(If(ShowLayersDown, SkinColorTable.ButtonPressedGradientMiddle, SkinColorTable.ButtonSelectedHighlight))
+                e.Graphics.FillRectangle(Fill, e.ClipRectangle)
+            End Using
             ' Width - 1 and Height - 1 keep the border inside the control, because DrawRectangle
             ' draws one pixel past the given size.
-            e.Graphics.DrawRectangle(New Pen(SkinColorTable.ButtonSelectedBorder), New Rectangle(0, 0, cmdShowLayers.ClientRectangle.Width - 1, cmdShowLayers.ClientRectangle.Height - 1))
+            Using Border As New Pen(SkinColorTable.ButtonSelectedBorder)
+                e.Graphics.DrawRectangle(Border, New Rectangle(0, 0, cmdShowLayers.ClientRectangle.Width - 1, cmdShowLayers.ClientRectangle.Height - 1))
+            End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(SkinColorTable.ToolStripGradientMiddle), e.ClipRectangle)
+            Using Fill As New SolidBrush(SkinColorTable.ToolStripGradientMiddle)
+                e.Graphics.FillRectangle(Fill, e.ClipRectangle)
+            End Using
         End If
 
         ' The arrow is centred vertically. For example, a 48 px button with a 16 px image puts it
         ' at y = 16.
-        e.Graphics.DrawImage(My.Resources.arrowu, New Point(16, cmdShowLayers.Height / 2 - My.Resources.arrowu.Height / 2))
+        Using Arrow As Image = My.Resources.arrowu
+            e.Graphics.DrawImage(Arrow, New Point(16, cmdShowLayers.Height / 2 - Arrow.Height / 2))
+        End Using
         Dim sz As SizeF = e.Graphics.MeasureString(cmdShowLayers.Text, cmdShowLayers.Font)
         ' The text is centred horizontally, with its bottom 4 px above the button's bottom edge,
         ' scaled by the form's scale factor.
-        e.Graphics.DrawString(cmdShowLayers.Text, cmdShowLayers.Font, New SolidBrush(SkinColorTable.ControlText), New PointF((cmdShowLayers.Width - sz.Width) / 2, cmdShowLayers.Height - sz.Height - 4 * FormScaleFactor.Height))
+        Using TextBrush As New SolidBrush(SkinColorTable.ControlText)
+            e.Graphics.DrawString(cmdShowLayers.Text, cmdShowLayers.Font, TextBrush, New PointF((cmdShowLayers.Width - sz.Width) / 2, cmdShowLayers.Height - sz.Height - 4 * FormScaleFactor.Height))
+        End Using
     End Sub
 
     Private Sub cmdShowLayers_Click(sender As Object, e As EventArgs) Handles cmdShowLayers.Click

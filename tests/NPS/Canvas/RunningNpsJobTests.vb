@@ -278,5 +278,17 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AllLayerProperties_OKKeepsTheLayerOrder()
+        Using nps As New ExtensionsTests.RunningNPS()
+            nps.Form.ExecScript({"addlayer", "addlayer"})
+            Dim active = nps.Form.Canvas.ActiveLayer
+            Assert.Equal(2, nps.Form.Canvas.CurrentDocument.Layers.IndexOf(active))
+            ClickWithDialog(Of frmLayerProperties)(nps.Form.mnuImageLayerOperationsSetAllProperties, Sub(f)
+                                                                                                       End Sub)
+            Assert.Equal(2, nps.Form.Canvas.CurrentDocument.Layers.IndexOf(active))
+        End Using
+    End Sub
+
 End Class
 End Namespace
