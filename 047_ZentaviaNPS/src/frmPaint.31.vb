@@ -316,11 +316,12 @@ Partial Public Class frmPaint
         e.Graphics.Clear(Color.Red)
 
         Using sb As New SolidBrush(Color.White)
-            Dim sf As New StringFormat()
-            ' Center the text...'
-            sf.Alignment = StringAlignment.Center
-            sf.LineAlignment = StringAlignment.Center
-            e.Graphics.DrawString(sbStop.Text, sbStop.Font, sb, sbStop.ContentRectangle, sf)
+            Using sf As New StringFormat()
+                ' Center the text...'
+                sf.Alignment = StringAlignment.Center
+                sf.LineAlignment = StringAlignment.Center
+                e.Graphics.DrawString(sbStop.Text, sbStop.Font, sb, sbStop.ContentRectangle, sf)
+            End Using
         End Using
     End Sub
 
@@ -386,7 +387,7 @@ Partial Public Class frmPaint
             Dim p = PromptForIndexedPalette(Canvas.ActiveLayer.ImageDataFast, Canvas.CurrentDocument.SupportsSemitransparentPalette, Canvas.GetRelevantAdditionalPalettes(), MyBase.ParentForm)
             If p IsNot Nothing Then
                 ' If ToPalette throws, ReplaceActiveLayer is never reached and the layer stays as
-                ' it was. The catch only closes the progress dialog so it is not left open.
+                ' it was. The catch closes the progress dialog so it is not left open, then shows the error.
                 Try
                     ShowGenericProgress("Quantizing image...", -1, MyBase.ParentForm, True)
                     Dim pq As New PaletteQuantizer(p)
@@ -399,6 +400,7 @@ Partial Public Class frmPaint
                     pq.ClearFullColorCache()
                 Catch ex As Exception
                     HideGenericProgress()
+                    MsgBoxEx("", "The color depth could not be reduced", ex.Message, "Reduce Color Depth", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                 End Try
             End If
         End If
