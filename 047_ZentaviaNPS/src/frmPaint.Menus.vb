@@ -291,9 +291,10 @@ Partial Public Class frmPaint
         Dim SenderPanel As Panel = DirectCast(sender, Panel)
 
         'Fill with a vertical gradient and draw a 1px border blended from the info color and black
-        Dim FillBrush As New LinearGradientBrush(New RectangleF(0, 0, SenderPanel.Width, SenderPanel.Height), Color.White, BackColor, LinearGradientMode.Vertical)
-        e.Graphics.FillRectangle(FillBrush, New RectangleF(0, 0, SenderPanel.Width, SenderPanel.Height))
-        e.Graphics.DrawRectangle(New Pen(BlendColors(SystemColors.Info, Color.Black, 192), 1), New Rectangle(0, 0, SenderPanel.Width - 1, SenderPanel.Height - 1))
+        Using FillBrush As New LinearGradientBrush(New RectangleF(0, 0, SenderPanel.Width, SenderPanel.Height), Color.White, BackColor, LinearGradientMode.Vertical), BorderPen As New Pen(BlendColors(SystemColors.Info, Color.Black, 192), 1)
+            e.Graphics.FillRectangle(FillBrush, New RectangleF(0, 0, SenderPanel.Width, SenderPanel.Height))
+            e.Graphics.DrawRectangle(BorderPen, New Rectangle(0, 0, SenderPanel.Width - 1, SenderPanel.Height - 1))
+        End Using
     End Sub
 
     Private Sub mnuViewFullScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewFullScreen.Click
@@ -355,7 +356,9 @@ Partial Public Class frmPaint
     Private Sub StatusBar_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles StatusBar.Paint
         'The only thing we draw is the top border for the status bar.
         'All panels have their own border defined in their EditPanelProperties subroutine.
-        e.Graphics.DrawLine(New Pen(SkinColorTable.PanelBorder), 0, 0, StatusBar.ClientSize.Width, 0)
+        Using BorderPen As New Pen(SkinColorTable.PanelBorder)
+            e.Graphics.DrawLine(BorderPen, 0, 0, StatusBar.ClientSize.Width, 0)
+        End Using
     End Sub
 
     Private Sub mnuToolsBrushEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsBrushEditor.Click, pnlToolsCustomBrush.BrushEdited
@@ -400,6 +403,7 @@ Partial Public Class frmPaint
         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
             Canvas.MarkDirty()
         End If
+        f.Dispose()
 
         ' The name is written whatever the dialog result, so the recorded name follows any change
         ' made there.
@@ -437,7 +441,7 @@ Partial Public Class frmPaint
         ' document open.
         Select Case PromptSave(Canvas.IsImageModified Or Canvas.IsSelectionActive Or Canvas.IsTextActive, GetDocumentName(), Me)
             Case Windows.Forms.DialogResult.Yes
-                UiFileSaveAs()
+                If Not UiFileSaveAs() Then Exit Sub
             Case Windows.Forms.DialogResult.No
             Case Windows.Forms.DialogResult.Cancel
                 'The user cancelled, so the document stays open
@@ -484,6 +488,7 @@ Partial Public Class frmPaint
         Select Case PromptSave(Canvas.IsImageModified, GetDocumentName(), Me)
             Case Windows.Forms.DialogResult.Yes
                 mnuFileSaveAs_Click(Nothing, Nothing)
+                If Canvas.IsImageModified Then Exit Sub
             Case Windows.Forms.DialogResult.No
             Case Windows.Forms.DialogResult.Cancel
                 'The user clicked Cancel in the save prompt, so we stop here
@@ -505,8 +510,10 @@ Partial Public Class frmPaint
         UpdateFormTitle()
 
         '--Start monitoring instance for open image operations
-        InstanceMonitor.WriteString("Instance", "DocumentName", GetDocumentName())
-        InstanceMonitor.Save(NPSConfigFileFormat.Default, 0)
+        If InstanceMonitor IsNot Nothing Then
+            InstanceMonitor.WriteString("Instance", "DocumentName", GetDocumentName())
+            InstanceMonitor.Save(NPSConfigFileFormat.Default, 0)
+        End If
 
     End Sub
 

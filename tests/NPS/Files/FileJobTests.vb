@@ -198,5 +198,18 @@ Public Class FileJobTests
             Assert.Equal(Color.Blue.ToArgb(), b.GetPixel(0, 0).ToArgb())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CloseWithSave_CancelledSaveAsKeepsTheDocumentOpen()
+        Using nps As New ExtensionsTests.RunningNPS()
+            Dim Timers As New List(Of Windows.Forms.Timer)
+            OnForm(Of frmMessageBox)(Timers, Sub(f) f.cmdYes.PerformClick())
+            OnForm(Of Windows.Forms.Form)(Timers, Function(f) f.Modal AndAlso Not TypeOf f Is frmMessageBox, Sub(f) f.DialogResult = Windows.Forms.DialogResult.Cancel)
+            nps.Form.Canvas.MarkDirty()
+            nps.Form.mnuFileClose.PerformClick()
+            Timers.ForEach(Sub(t) t.Dispose())
+            Assert.True(nps.Form.Canvas.IsDocumentOpen)
+        End Using
+    End Sub
 End Class
 End Namespace
