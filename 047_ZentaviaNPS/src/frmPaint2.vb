@@ -433,6 +433,9 @@ Partial Public Class frmPaint
                     bmToSave = ToNativeIndexed(bmToSave, palette, False)
                 End If
                 SaveImageToFile(bmToSave, Path.Combine(f.SelectedPath, strFileName & ".png"), NPSImageFormat.PNG)
+                If clrmode = NPSLayerColorMode.Indexed AndAlso bmToSave IsNot lThis.ImageData Then
+                    bmToSave.Dispose()
+                End If
                 If lThis.Mask IsNot Nothing Then
                     ' The mask is written next to its layer as "<name>_mask.png".
                     SaveImageToFile(lThis.Mask.ImageData, Path.Combine(f.SelectedPath, strFileName & "_mask.png"), NPSImageFormat.PNG)
