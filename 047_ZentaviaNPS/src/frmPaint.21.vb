@@ -26,7 +26,9 @@ Partial Public Class frmPaint
     Private Sub picForeFillColor_Paint(sender As Object, e As PaintEventArgs) Handles picForeColor.Paint, picFillColor.Paint
         If TypeOf sender Is PictureBox Then
             With DirectCast(sender, PictureBox)
-                e.Graphics.FillRectangle(New SolidBrush(.BackColor), e.ClipRectangle)
+                Using br As New SolidBrush(.BackColor)
+                    e.Graphics.FillRectangle(br, e.ClipRectangle)
+                End Using
             End With
         End If
     End Sub
