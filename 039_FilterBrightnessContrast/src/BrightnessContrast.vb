@@ -134,6 +134,10 @@ Public Class BrightnessContrast
                     B = ToByte(B * ConL + 128 - ConL * 128)
                     B = ToByte(B + BrightnessLevel)
                 End If
+                If EnableAlpha Then
+                    A = ToByte(A * ConL + 128 - ConL * 128)
+                    A = ToByte(A + BrightnessLevel)
+                End If
 
                 dest(x, y, CH_B) = If(B < 0, 0, If(B > 255, 255, B))
                 dest(x, y, CH_G) = If(G < 0, 0, If(G > 255, 255, G))
