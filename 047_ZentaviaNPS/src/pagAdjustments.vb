@@ -153,8 +153,8 @@ Public Class pagAdjustments
                 Dim H As Integer, S As Integer, L As Integer
                 ColorSpaces.HSL.RGBtoHSL(CurColor.R, CurColor.G, CurColor.B, H, S, L)
 
-                ' Wraps hues above 359, e.g. 350 + 16 gives 6.
-                Return ColorSpaces.HSL.HSLtoColor((H + ClrVal) Mod 360, S, L)
+                ' Wraps hues above 359 and below 0, e.g. 350 + 16 gives 6 and 10 - 16 gives 354.
+                Return ColorSpaces.HSL.HSLtoColor(((H + ClrVal) Mod 360 + 360) Mod 360, S, L)
 
             Case "SATURATION"
                 Dim H As Integer, S As Integer, L As Integer
