@@ -1357,12 +1357,16 @@ Public Module mdlSkin
         ' so then every panel paints as inactive.
         If NPSSettings.ReadSetting("Interface.EnableInactiveEffects", False) = True Then
             If Not SkinColorTable.PanelGradientInactive = Color.Empty AndAlso Form.ActiveForm IsNot Panel.FindForm() Then
-                Graphics.FillRectangle(New SolidBrush(SkinColorTable.PanelGradientInactive), Panel.ClientRectangle)
+                Using b As New SolidBrush(SkinColorTable.PanelGradientInactive)
+                    Graphics.FillRectangle(b, Panel.ClientRectangle)
+                End Using
                 Exit Sub
             End If
         End If
         ' The normal fill is the solid PanelGradientMiddle colour.
-        Graphics.FillRectangle(New SolidBrush(SkinColorTable.PanelGradientMiddle), Panel.ClientRectangle)
+        Using b As New SolidBrush(SkinColorTable.PanelGradientMiddle)
+            Graphics.FillRectangle(b, Panel.ClientRectangle)
+        End Using
     End Sub
 
 
