@@ -258,6 +258,7 @@ Partial Public Class frmPaint
                             Select Case PromptSave(Canvas.IsImageModified, GetDocumentName, Me)
                                 Case DialogResult.Yes
                                     UiFileSaveAs() 'keep going!
+                                    If Canvas.IsImageModified Then Exit Sub
                                 Case DialogResult.Cancel
                                     Exit Sub
                             End Select
@@ -397,6 +398,7 @@ Partial Public Class frmPaint
                 Select Case PromptSave(Canvas.IsImageModified, GetDocumentName, Me)
                     Case DialogResult.Yes
                         mnuFileSaveAs_Click(Me, Nothing) 'keep going!
+                        If Canvas.IsImageModified Then Exit Sub
                     Case DialogResult.Cancel
                         Exit Sub
                 End Select
@@ -430,6 +432,7 @@ Partial Public Class frmPaint
                 Select Case PromptSave(Canvas.IsImageModified, GetDocumentName, Me)
                     Case DialogResult.Yes
                         mnuFileSaveAs_Click(Me, Nothing) 'keep going!
+                        If Canvas.IsImageModified Then Exit Sub
                     Case DialogResult.Cancel
                         Exit Sub
                 End Select
