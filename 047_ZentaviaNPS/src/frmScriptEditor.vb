@@ -641,7 +641,7 @@ Public Class frmScriptEditor
                         End If
                         ' Subfolders are added before files, so categories list above loose
                         ' scripts at each level.
-                        LoadScriptMenus(subDir.Name, NewMenu)
+                        LoadScriptMenus(Path.Combine(DirName, subDir.Name), NewMenu)
                         AcrylicMenuThemer.SetMenuTheme(NewMenu, FormScaleFactor)
                     End If
                 Catch ex As Exception
