@@ -36,6 +36,7 @@ Namespace DrawingTools
             If tR.Width >= 1 And tR.Height >= 1 Then
                 ' Skipped when the span is under one pixel, because a Bitmap cannot have a zero
                 ' size. PreviewImage then keeps its previous value.
+                If PreviewImage IsNot Nothing Then PreviewImage.Dispose()
                 PreviewImage = New Bitmap(tR.Width, tR.Height)
                 PreviewPosition = New Point(tR.X, tR.Y)
                 Using PreviewGraphics As Graphics = System.Drawing.Graphics.FromImage(PreviewImage)
@@ -45,7 +46,11 @@ Namespace DrawingTools
                     ' one pixel smaller than the border.
                     If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(PreviewGraphics, rBrush, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - DrawRect.X) - 1, Math.Abs(DrawRect.Bottom - DrawRect.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
                     If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
-                        If TwoColorBorderFill Then PreviewGraphics.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer), tR.Width - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), tR.Height - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer))
+                        If TwoColorBorderFill Then
+                            Using bPen As New Pen(PaintBackgroundColor, LineWidth)
+                                PreviewGraphics.DrawRectangle(bPen, CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer), tR.Width - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.X < drawX), Integer), tR.Height - LineWidth - CType(ConditionalRound(LineWidth / 2, StartPosition.Y < drawY), Integer))
+                            End Using
+                        End If
                         DrawRoundedRectangle(PreviewGraphics, PrimaryPen, New Rectangle(CInt(Math.Floor(LineWidth / 2)), CInt(Math.Floor(LineWidth / 2)), Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
                     End If
                 End Using
@@ -59,7 +64,11 @@ Namespace DrawingTools
         Public Overrides Sub EndDraw(g As Graphics, drawX As Integer, drawY As Integer)
             If FillStyle = NPSFillStyle.FillOnly Or FillStyle = NPSFillStyle.BorderFill Then FillRoundedRectangle(g, rBrush, New Rectangle(DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X) - 1, Math.Abs(DrawRect.Bottom - DrawRect.Y) - 1), 30, Drawing2D.SmoothingMode.HighSpeed)
             If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
-                If TwoColorBorderFill Then g.DrawRectangle(New Pen(PaintBackgroundColor, LineWidth), DrawRect.X, DrawRect.Y, CType(Math.Abs(DrawRect.Right - DrawRect.X), Integer), CType(Math.Abs(DrawRect.Bottom - DrawRect.Y), Integer))
+                If TwoColorBorderFill Then
+                    Using bPen As New Pen(PaintBackgroundColor, LineWidth)
+                        g.DrawRectangle(bPen, DrawRect.X, DrawRect.Y, CType(Math.Abs(DrawRect.Right - DrawRect.X), Integer), CType(Math.Abs(DrawRect.Bottom - DrawRect.Y), Integer))
+                    End Using
+                End If
                 DrawRoundedRectangle(g, PrimaryPen, New Rectangle(DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
             End If
             ' When a preview exists, the final bounds are the drag rectangle grown by LineWidth \
