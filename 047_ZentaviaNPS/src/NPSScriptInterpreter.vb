@@ -147,9 +147,8 @@ Public Class NPSScriptInterpreter
                                 For Each cmd In LoopCommands
                                     DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
                                     ' A 0 from any body line ends the whole script, not just the loop.
-                                    ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                    ' A Stop (AbortScript) ends the loop too; the Finally below clears the state so the next script can loop.
                                     If ExecAction(cmd) = 0 OrElse AbortScript Then
-                                        LoopState = ""
                                         Return 0
                                     End If
                                 Next
@@ -173,9 +172,8 @@ Public Class NPSScriptInterpreter
                                     PaintForm.Canvas.SetActiveLayer(LayerIndex, False)
                                     For Each cmd In LoopCommands
                                         DebMsg(">> " & cmd, NPSDebugMessageType.PlainText)
-                                        ' A Stop (AbortScript) ends the loop too; the state is cleared so the next script can loop.
+                                        ' A Stop (AbortScript) ends the loop too; the Finally below clears the state so the next script can loop.
                                         If ExecAction(cmd) = 0 OrElse AbortScript Then
-                                            LoopState = ""
                                             Return 0
                                         End If
                                     Next
