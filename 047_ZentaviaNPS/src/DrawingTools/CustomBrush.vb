@@ -97,7 +97,7 @@ Public Class CustomBrush
             If IndexedMode Then
                 Dim IndexedColorize As Bitmap = ToIndexedInternal(New FastBitmap(Colorize), PaletteQuantizer, PaletteIndex, True, True).ImageData
                 g.DrawImageUnscaled(IndexedColorize, drawX, drawY)
-                If IndexedColorize IsNot Colorize Then IndexedColorize.Dispose()
+                IndexedColorize.Dispose()
             Else
                 g.DrawImageUnscaled(Colorize, drawX, drawY)
             End If
@@ -106,7 +106,7 @@ Public Class CustomBrush
             If IndexedMode Then
                 Dim IndexedBrush As Bitmap = ToIndexedInternal(New FastBitmap(CurrentBrush), PaletteQuantizer, PaletteIndex, True, True).ImageData
                 g.DrawImageUnscaled(IndexedBrush, drawX, drawY)
-                If IndexedBrush IsNot CurrentBrush Then IndexedBrush.Dispose()
+                IndexedBrush.Dispose()
             Else
                 g.DrawImageUnscaled(CurrentBrush, drawX, drawY)
             End If

@@ -65,7 +65,7 @@ Public Class FilterTool
             ' palette before drawing.
             Dim oldTb As Bitmap = tb
             tb = FromIndexedInternal(New FastBitmap(tb), PaletteQuantizer.Palette, False).ImageData
-            If oldTb IsNot tb Then oldTb.Dispose()
+            oldTb.Dispose()
         End If
 
         Dim fa As New NPSInternalFilterArgs
@@ -96,7 +96,7 @@ Public Class FilterTool
         If IndexedMode Then
             Dim oldTb As Bitmap = tb
             tb = ToIndexedInternal(New FastBitmap(tb), PaletteQuantizer, PaletteIndex, False, False).ImageData
-            If oldTb IsNot tb Then oldTb.Dispose()
+            oldTb.Dispose()
         End If
 
         g.DrawImage(tb, drawX - LineWidth \ 2, drawY - LineWidth \ 2)
