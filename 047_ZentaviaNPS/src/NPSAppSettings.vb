@@ -43,27 +43,30 @@ Public Class NPSAppSettings
     End Sub
 
 #Region "Deprecated compatibility functions"
+    ' For example, Section "View" and Key "Zoom" give "View.Zoom", while an empty Section gives
+    ' just "Zoom". The deprecated readers and WriteSetting all use it.
+    Private Shared Function SettingKey(Section As String, Key As String) As String
+        Return (If(Section.Length > 0, Section & ".", "")) & Key
+    End Function
+
     Public Function ReadSettingString(Section As String, Key As String, Optional DefaultValue As String = "") As String
-        ' An empty Section gives just "Key", as the deprecated WriteSetting does.
-        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
+        Return ReadSetting(SettingKey(Section, Key), DefaultValue)
     End Function
 
     Public Function ReadSettingInt(Section As String, Key As String, Optional DefaultValue As Integer = 0) As Integer
-        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
+        Return ReadSetting(SettingKey(Section, Key), DefaultValue)
     End Function
 
     Public Function ReadSettingFloat(Section As String, Key As String, Optional DefaultValue As Single = 0) As Single
-        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
+        Return ReadSetting(SettingKey(Section, Key), DefaultValue)
     End Function
 
     Public Function ReadSettingBool(Section As String, Key As String, Optional DefaultValue As Boolean = False) As Boolean
-        Return ReadSetting((If(Section.Length > 0, Section & ".", "")) & Key, DefaultValue)
+        Return ReadSetting(SettingKey(Section, Key), DefaultValue)
     End Function
 
     Public Sub WriteSetting(Section As String, Key As String, Value As Object)
-        ' For example, Section "View" and Key "Zoom" give "View.Zoom", while an empty Section
-        ' gives just "Zoom".
-        Dim FullKey As String = (If(Section.Length > 0, Section & ".", "")) & Key
+        Dim FullKey As String = SettingKey(Section, Key)
 
         If Value Is Nothing Then
             ' Nothing is stored as an empty string.
