@@ -633,7 +633,8 @@ Partial Public Class NPSCanvas
                 If Layer.Palette IsNot Nothing Then
                     ' Each palette is copied, so changes to the returned lists don't reach the
                     ' layers. A second layer with the same display name is skipped.
-                    If Not dic.ContainsKey("Layer: " & CurrentDocument.GetLayerDisplayName(Layer)) Then dic.Add("Layer: " & CurrentDocument.GetLayerDisplayName(Layer), New List(Of Color)(Layer.Palette))
+                    Dim Key As String = "Layer: " & CurrentDocument.GetLayerDisplayName(Layer)
+                    If Not dic.ContainsKey(Key) Then dic.Add(Key, New List(Of Color)(Layer.Palette))
                 End If
             Next
             ' Callers get Nothing, not an empty dictionary, when no layer has a palette.

@@ -201,7 +201,8 @@ Public Class frmGeneratePalette
 
             For Each item As mdlColorPalettes.NPSColorPalette In mdlColorPalettes.NPSPalettes
                 ' Keys double as combo text, and the selection is looked up by its displayed text.
-                If Not PredefinedPalettes.ContainsKey("Swatch: " & item.Name) Then PredefinedPalettes.Add("Swatch: " & item.Name, item)
+                Dim Key As String = "Swatch: " & item.Name
+                If Not PredefinedPalettes.ContainsKey(Key) Then PredefinedPalettes.Add(Key, item)
             Next
 
             For Each item As KeyValuePair(Of String, Object) In PredefinedPalettes
