@@ -72,7 +72,7 @@ Public Class frmPaletteEditor
                 Dim y As Integer = CType(sender, Control).Top + e.Y
                 If x < 0 Or y < 0 Or x > pnlPalette.ClientSize.Width Or y > (pnlPalette.ClientRectangle.Height) Then
                     ' if the mouse is outside the pnlPalette
-                    If y < lblDelete.Top + lblDelete.Height - pnlPalette.Top - 0 And y > lblDelete.Top - pnlPalette.Top - 0 And x < lblDelete.Left + lblDelete.Width - pnlPalette.Left - 0 And x > lblDelete.Left - pnlPalette.Left - 0 Then
+                    If lblDelete.Parent.RectangleToScreen(lblDelete.Bounds).Contains(pnlPalette.PointToScreen(New Point(x, y))) Then
                         ' if mouse is over lblDelete
                         DeleteMode = True
                         ' The swatch is hidden while over the delete label, so it looks removed
@@ -91,8 +91,8 @@ Public Class frmPaletteEditor
                 ' likely to land on a swatch.
                 If x < 1 Then x = 1
                 If y < 1 Then y = 1
-                If x > SwatchWidth * SwatchesPerRow - 1 Then x = SwatchWidth * SwatchesPerRow - 1
-                If y > Math.Ceiling(pnlPalette.Controls.Count / SwatchesPerRow) * SwatchHeight - 1 Then y = Math.Ceiling(pnlPalette.Controls.Count / SwatchesPerRow) * SwatchHeight - 1
+                If x > (SwatchWidth + 1) * SwatchesPerRow - 1 Then x = (SwatchWidth + 1) * SwatchesPerRow - 1
+                If y > Math.Ceiling(pnlPalette.Controls.Count / SwatchesPerRow) * (SwatchHeight + 1) - 1 Then y = Math.Ceiling(pnlPalette.Controls.Count / SwatchesPerRow) * (SwatchHeight + 1) - 1
 
                 lblDelete.BackColor = IIf(DeleteMode, Color.Red, SystemColors.Control)
 
@@ -113,6 +113,7 @@ Public Class frmPaletteEditor
             If DeleteMode Then
                 ' The scroll range is recomputed because removing a swatch may drop a row.
                 pnlPalette.Controls.Remove(sender)
+                CType(sender, Control).Dispose()
                 UpdateSwatchScroll()
             End If
             pnlPalette.SuspendLayout()
@@ -141,18 +142,19 @@ Public Class frmPaletteEditor
         Dim sw As Control = sender
         ' While dragging, each swatch is drawn inset with a black border instead of the grid.
         If isDrag Then
-            Dim linePen As New Pen(Color.Black)
+            Using linePen As New Pen(Color.Black), swBrush As New SolidBrush(sw.BackColor)
             Dim rect As New Rectangle(2, 2, sw.ClientRectangle.Width - 3, sw.ClientRectangle.Height - 3)
             e.Graphics.Clear(sw.Parent.BackColor)
-            e.Graphics.FillRectangle(New SolidBrush(sw.BackColor), rect)
+            e.Graphics.FillRectangle(swBrush, rect)
             e.Graphics.DrawRectangle(linePen, rect)
+            End Using
         End If
     End Sub
 
     Private Sub pnlPalette_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles pnlPalette.Paint
         If isDrag Then Exit Sub ' don't bother with grid if we're dragging
 
-        Dim linePen As New Pen(Color.Black)
+        Using linePen As New Pen(Color.Black)
         Dim swc As Integer = pnlPalette.Controls.Count
         Dim rows As Integer = Math.Ceiling(swc / SwatchesPerRow)
         Dim cols As Integer = Math.Min(SwatchesPerRow, swc)
@@ -186,6 +188,7 @@ Public Class frmPaletteEditor
             e.Graphics.DrawLine(linePen, 0, (i) * (SwatchHeight + 1), x, (i) * (SwatchHeight + 1))
             If i = 1 Then e.Graphics.DrawLine(linePen, 0, (i - 1) * (SwatchHeight + 1), x, (i - 1) * (SwatchHeight + 1))
         Next
+        End Using
 
     End Sub
 
@@ -214,9 +217,9 @@ Public Class frmPaletteEditor
     Private Sub UpdateSwatchScroll()
         If pnlPalette.Height > pnlSwatchBack.ClientRectangle.Height Then
             SwatchScroll.Visible = True
-            ' The maximum is counted in rows, e.g. a 200-pixel panel in a 128-pixel back gives
-            ' ceiling(72 / 12) = 6.
-            SwatchScroll.Maximum = Math.Ceiling((pnlPalette.Height - pnlSwatchBack.ClientRectangle.Height) / (SwatchHeight + 1))
+            ' The scrollable range is counted in rows, e.g. a 200-pixel panel in a 128-pixel back
+            ' gives ceiling(72 / 12) = 6 rows beyond the visible area.
+            SwatchScroll.Maximum = Math.Ceiling((pnlPalette.Height - pnlSwatchBack.ClientRectangle.Height) / (SwatchHeight + 1)) + SwatchScroll.LargeChange - 1
             Me.Text = SwatchScroll.Maximum
         Else
             ' When everything fits, the panel is reset so no row stays scrolled off.
@@ -253,7 +256,14 @@ Public Class frmPaletteEditor
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim oldSwatches(pnlPalette.Controls.Count - 1) As Control
+        pnlPalette.Controls.CopyTo(oldSwatches, 0)
         pnlPalette.Controls.Clear()
+        For Each oldSwatch As Control In oldSwatches
+            oldSwatch.Dispose()
+        Next
+        SwatchScroll.Value = SwatchScroll.Minimum
+        UpdateSwatchScroll()
         pnlPalette.Refresh()
     End Sub
 End Class
