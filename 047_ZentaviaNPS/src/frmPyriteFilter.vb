@@ -268,7 +268,9 @@ CancelOnErr:
         DrawPanelGradient(pnlDialog, e.Graphics, LinearGradientMode.Vertical)
 
         ' Draws a bottom border one pixel above the panel edge so that it stays visible.
-        e.Graphics.DrawLine(New Pen(SkinColorTable.PanelBorder), 0, pnlDialog.Height - 1, pnlDialog.Width, pnlDialog.Height - 1)
+        Using BorderPen As New Pen(SkinColorTable.PanelBorder)
+            e.Graphics.DrawLine(BorderPen, 0, pnlDialog.Height - 1, pnlDialog.Width, pnlDialog.Height - 1)
+        End Using
     End Sub
 
     ''' <summary>
@@ -1031,6 +1033,7 @@ CancelOnErr:
         If IsBusy Then Exit Sub
         IsBusy = True
         UpdateStatus("Working")
+        Dim OldPreview As Image = picFilterPreview.Image
         If chkFitToFrame.Checked Then
             ' Filtering works on a clone, so CurThumbnail keeps the unfiltered pixels that later
             ' previews start from.
@@ -1049,6 +1052,7 @@ CancelOnErr:
             End If
             picFilterPreview.Image = CType(CurThumbnail.Clone, Bitmap)
         End If
+        If OldPreview IsNot Nothing AndAlso OldPreview IsNot CurThumbnail AndAlso OldPreview IsNot ThumbnailBitmap AndAlso OldPreview IsNot MainBitmap Then OldPreview.Dispose()
         ' This is the viewport origin in full-image coordinates, taken from how far the large
         ' image has been dragged. It is 0 on any axis where the image fits in the box.
         Dim l = CInt(IIf(MainBitmap.Width > pnlPreviewBox.ClientRectangle.Width, -picFilterPreviewL.Left, 0))
@@ -1062,9 +1066,11 @@ CancelOnErr:
             viewportRect = New Rectangle(l, t, picFilterPreview.Image.Width, picFilterPreview.Image.Height)
         End If
 
+        Dim PreviewClone As Image = picFilterPreview.Image
         Dim NewBuffer As Bitmap = PyriteExtensionRunner.ApplyFilter(Filter, picFilterPreview.Image, False, MainBitmap.Size, viewportRect)
         ' If the filter returns Nothing, the unfiltered clone stays on screen.
         If NewBuffer IsNot Nothing Then picFilterPreview.Image = NewBuffer
+        If NewBuffer IsNot Nothing AndAlso NewBuffer IsNot PreviewClone Then PreviewClone.Dispose()
 
         picFilterPreview.Refresh()
         UpdateStatus("")
@@ -1074,6 +1080,7 @@ CancelOnErr:
 MsgBoxErr:
         MsgBox("The following error occurred while attempting to display a preview: " & vbNewLine & Err.Description & " (" & Err.Number & ")", MsgBoxStyle.Critical, Me.Text)
         UpdateStatus("")
+        IsBusy = False
     End Sub
 
     ''' <summary>
