@@ -107,7 +107,7 @@ Public Class frmResize
 			Case 4
 				resizeargs.InterpolationMode = InterpolationMode.HighQualityBicubic
 			Case 5
-				If Convert.ToSingle(txtWidth.Value) < resizeargs.Width And Convert.ToSingle(txtHeight.Value) < resizeargs.Height Then
+				If resizeargs.Width < If(cboSizeUnits.SelectedIndex = 0, CSng(ConstrX), 100.0F) And resizeargs.Height < If(cboSizeUnits.SelectedIndex = 0, CSng(ConstrY), 100.0F) Then
 					resizeargs.InterpolationMode = InterpolationMode.HighQualityBicubic
 				Else
 					resizeargs.InterpolationMode = InterpolationMode.Bicubic
@@ -206,11 +206,19 @@ Public Class frmResize
 			If cboSizeUnits.SelectedIndex = 0 Then
 				' 50 percent of an 800 width gives 400 pixels. The reverse branch turns 400 back
 				' into 50.
-				txtWidth.Value = CType(Convert.ToSingle(txtWidth.Value / 100) * resizeargs.Width, Decimal)
-				txtHeight.Value = CType(Convert.ToSingle(txtHeight.Value / 100) * resizeargs.Height, Decimal)
+				If chkRelative.Checked Then
+					txtWidth.Minimum = CDec(-resizeargs.Width + 1.0F)
+					txtHeight.Minimum = CDec(-resizeargs.Height + 1.0F)
+				End If
+				txtWidth.Value = Math.Max(txtWidth.Minimum, CType(Convert.ToSingle(txtWidth.Value / 100) * resizeargs.Width, Decimal))
+				txtHeight.Value = Math.Max(txtHeight.Minimum, CType(Convert.ToSingle(txtHeight.Value / 100) * resizeargs.Height, Decimal))
 			ElseIf cboSizeUnits.SelectedIndex = 1 Then
 				txtWidth.Value = CType(Convert.ToSingle(txtWidth.Value) / resizeargs.Width * 100.0F, Decimal)
 				txtHeight.Value = CType(Convert.ToSingle(txtHeight.Value) / resizeargs.Height * 100.0F, Decimal)
+				If chkRelative.Checked Then
+					txtWidth.Minimum = CDec(-99.9)
+					txtHeight.Minimum = CDec(-99.9)
+				End If
 			End If
 			HeightInc = False
 			WidthInc = False

@@ -92,6 +92,36 @@ Public Class CanvasJobTests
         End Using
     End Sub
 
+    ''' <summary>The resize dialog: a relative shrink of -50 percent, switched to pixels and to absolute, with Optimal interpolation.</summary>
+    <Fact>
+    Public Sub Image_ResizeDialogRelativePercentToPixels()
+        NPSTestSettings.UseTempSettings("[ImageResize]" & vbCrLf & "Relative=True" & vbCrLf & "Units=1" & vbCrLf)
+        Dim dlg As New frmResize
+        Dim err As Exception = Nothing
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     If Not dlg.Visible Then Return
+                                     tmr.Stop()
+                                     Try
+                                         dlg.txtWidth.Value = -50
+                                         dlg.txtHeight.Value = -50
+                                         dlg.cboSizeUnits.SelectedIndex = 0
+                                         dlg.chkRelative.Checked = False
+                                         dlg.cboInterpolationMode.SelectedIndex = 5
+                                     Catch ex As Exception
+                                         err = ex
+                                     End Try
+                                     dlg.DialogResult = DialogResult.OK
+                                 End Sub
+            tmr.Start()
+            Dim r = dlg.ShowDialog(New Bitmap(800, 600))
+            Assert.Null(err)
+            Assert.Equal(New SizeF(400, 300), New SizeF(r.Width, r.Height))
+            Assert.Equal(NPSImageUnits.Pixels, r.Units)
+            Assert.Equal(Drawing2D.InterpolationMode.HighQualityBicubic, r.InterpolationMode)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Layers_AddMergeDownAndDelete()
         Using c = NewCanvas(4, 4)
