@@ -211,11 +211,19 @@ Public Class frmResizeCanvas
             If cboSizeUnits.SelectedIndex = 0 Then  '  pixels
                 ' Converts in place against the original size: 50% of 800 gives 400 px, and 400 px
                 ' of 800 gives 50%.
-                txtWidth.Value = CType(txtWidth.Value / 100@, Single) * resizeargs.Width
-                txtHeight.Value = CType(txtHeight.Value / 100@, Single) * resizeargs.Height
+                If chkRelative.Checked Then
+                    txtWidth.Minimum = -resizeargs.Width + 1
+                    txtHeight.Minimum = -resizeargs.Height + 1
+                End If
+                txtWidth.Value = Math.Max(txtWidth.Minimum, CDec(CType(txtWidth.Value / 100@, Single) * resizeargs.Width))
+                txtHeight.Value = Math.Max(txtHeight.Minimum, CDec(CType(txtHeight.Value / 100@, Single) * resizeargs.Height))
             ElseIf cboSizeUnits.SelectedIndex = 1 Then  ' percent
                 txtWidth.Value = CType(txtWidth.Value, Single) / resizeargs.Width * 100
                 txtHeight.Value = CType(txtHeight.Value, Single) / resizeargs.Height * 100
+                If chkRelative.Checked Then
+                    txtWidth.Minimum = -99.9@
+                    txtHeight.Minimum = -99.9@
+                End If
             End If
             HeightInc = False
             WidthInc = False
@@ -291,6 +299,7 @@ Public Class frmResizeCanvas
         ' the late-bound Tag string compares against the enum. Changing a Tag breaks this mapping
         ' and the saved alignment.
         resizeargs.Alignment = sender.tag
+        Dim oldImages As Image() = {btnTopLeft.Image, btnTopCenter.Image, btnTopRight.Image, btnMiddleLeft.Image, btnMiddleCenter.Image, btnMiddleRight.Image, btnBottomLeft.Image, btnBottomCenter.Image, btnBottomRight.Image}
         Select Case sender.tag
             ' Arrows go only on the anchor's neighbours and point away from it, showing where new
             ' area is added. The anchor button and the far cells stay blank.
@@ -385,6 +394,9 @@ Public Class frmResizeCanvas
                 btnBottomCenter.Image = ResizeImage(My.Resources.arrow_middle_left, FormScaleFactor)
                 btnBottomRight.Image = Nothing
         End Select
+        For Each img As Image In oldImages
+            If img IsNot Nothing Then img.Dispose()
+        Next
     End Sub
 
 End Class
