@@ -102,7 +102,11 @@ Public Class frmRotateCustom
                 ' The preview always fills with transparency, whatever cboFillWith says, and shows
                 ' over the checkered background set in Load. Its angle sign follows the same rule
                 ' as the returned Angle.
-                Me.picSample.Image = ResizeImage(RotateImage(Me.picPreviewSource.Image, CType(IIf(Me.optClockwise.Checked = True, Me.txtAngle.Value, -Me.txtAngle.Value), Double), Color.Transparent, IIf(Me.chkGrow.Checked = True, NPSResizeMode.AutomaticEnlarge, NPSResizeMode.Crop), GetInterpolationMode(Me.cboInterpolationMode.SelectedIndex)), FormScaleFactor)
+                Dim rotated = RotateImage(Me.picPreviewSource.Image, CType(IIf(Me.optClockwise.Checked = True, Me.txtAngle.Value, -Me.txtAngle.Value), Double), Color.Transparent, IIf(Me.chkGrow.Checked = True, NPSResizeMode.AutomaticEnlarge, NPSResizeMode.Crop), GetInterpolationMode(Me.cboInterpolationMode.SelectedIndex))
+                Dim oldImage As Image = Me.picSample.Image
+                Me.picSample.Image = ResizeImage(rotated, FormScaleFactor)
+                If rotated IsNot Nothing AndAlso rotated IsNot Me.picSample.Image AndAlso rotated IsNot Me.picPreviewSource.Image Then rotated.Dispose()
+                If oldImage IsNot Nothing AndAlso oldImage IsNot Me.picSample.Image AndAlso oldImage IsNot Me.picPreviewSource.Image Then oldImage.Dispose()
                 Me.picSample.Refresh()
             End If
         End If
