@@ -28,6 +28,7 @@ Public Class frmScriptNamePrompt
 
         txtScriptName.Text = ScriptName
         cboCategory.Text = ScriptCategory
+        cmdOK.Enabled = txtScriptName.Text <> ""
     End Sub
 
     Private Sub pnlControls_Paint(sender As Object,
