@@ -97,7 +97,15 @@ Public Class frmSkew
                 Dim p2 As New Point(Convert.ToInt32((txtBottomLeftX.Value / OrigSize.Width) * picPreviewSource.Image.Width), Convert.ToInt32((txtBottomLeftY.Value / OrigSize.Height) * picPreviewSource.Image.Height))
                 ' The preview always uses a transparent fill so the transparency backdrop shows
                 ' through, whatever cboFillWith says.
-                picSample.Image = ResizeImage(SkewImage(picPreviewSource.Image, p0, p1, p2, Color.Transparent, IIf(chkGrow.Checked, NPSResizeMode.Canvas, NPSResizeMode.ImageOnly), GetInterpolationMode(cboInterpolationMode.SelectedIndex)), FormScaleFactor)
+                Dim skewed As Image = SkewImage(picPreviewSource.Image, p0, p1, p2, Color.Transparent, IIf(chkGrow.Checked, NPSResizeMode.Canvas, NPSResizeMode.ImageOnly), GetInterpolationMode(cboInterpolationMode.SelectedIndex))
+                Dim oldImage As Image = picSample.Image
+                picSample.Image = ResizeImage(skewed, FormScaleFactor)
+                If skewed IsNot Nothing AndAlso skewed IsNot picSample.Image AndAlso skewed IsNot picPreviewSource.Image Then
+                    skewed.Dispose()
+                End If
+                If oldImage IsNot Nothing AndAlso oldImage IsNot picSample.Image AndAlso oldImage IsNot picPreviewSource.Image Then
+                    oldImage.Dispose()
+                End If
                 picSample.Refresh()
             End If
 
