@@ -60,7 +60,7 @@ Public Class frmSnip
                 Exit Sub
             End If
             IsSelecting = False
-            If SelectionRectangle.Width < 4 And SelectionRectangle.Height < 4 Then
+            If SelectionRectangle.Width < 1 Or SelectionRectangle.Height < 1 Then
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
                 Exit Sub
             End If

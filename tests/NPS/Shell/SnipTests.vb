@@ -31,5 +31,21 @@ Public Class SnipTests
             Assert.Equal(Color.Red.ToArgb(), f.ClippedImage.GetPixel(29, 29).ToArgb())
         End Using
     End Sub
+
+    ''' <summary>A straight horizontal drag selects no rows, so the snip is cancelled instead of failing.</summary>
+    <Fact>
+    Public Sub SnipOfNoHeightCancels()
+        Using f As New frmSnip With {.SourceImage = New Bitmap(100, 80), .SourceBounds = New Rectangle(0, 0, 100, 80), .ShowInTaskbar = False}
+            f.Show()
+            Dim Mouse = Sub(Name As String, X As Integer, Y As Integer)
+                            GetType(Control).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
+                        End Sub
+            Mouse("OnMouseDown", 20, 10)
+            Mouse("OnMouseMove", 50, 10)
+            Mouse("OnMouseUp", 50, 10)
+            Assert.Equal(DialogResult.Cancel, f.DialogResult)
+            Assert.Null(f.ClippedImage)
+        End Using
+    End Sub
 End Class
 End Namespace
