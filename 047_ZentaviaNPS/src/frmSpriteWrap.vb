@@ -31,6 +31,8 @@ Public Class frmSpriteWrap
 
         ' Enter and Escape map to cmdOK and cmdCancel, which set this result.
         offsetargs.DialogResult = MyBase.ShowDialog(owner)
+        offsetargs.OffsetX = CInt(txtOffsetX.Value)
+        offsetargs.OffsetY = CInt(txtOffsetY.Value)
         Return offsetargs
     End Function
 
