@@ -71,8 +71,14 @@ Public Class frmTest
             .Filter = ".NET Supported Image Formats|*.bmp;*.jpg;*.gif;*.png;*.tif|All files (*.*)|*.*"
             If .ShowDialog = DialogResult.OK Then
                 bm = BitmapFromFile(.FileName)
-                Dim tests As Integer = InputBoxEx("Enter the number of iterations: ", cmdTestFormatPerformance.Text,
+                Dim reply As String = InputBoxEx("Enter the number of iterations: ", cmdTestFormatPerformance.Text,
                                                    "100")
+                If Not IsNumeric(reply) Then
+                    bm.Dispose() : .Dispose()
+                    Text = oldText
+                    Exit Sub
+                End If
+                Dim tests As Integer = CInt(reply)
                 t1 = microtime()
                 For i As Integer = 1 To tests
                     ' Each save works on a fresh copy of bm, disposed afterwards, so every
@@ -122,12 +128,14 @@ Public Class frmTest
                     My.Computer.FileSystem.DeleteFile(tempfile)
                 Next i
                 Dim RawBitmapTime As Integer = microtime() - t1
+                bm.Dispose()
 
                 MsgBox("Completed benchmark " & CStr(tests) & " iterations: " & vbCrLf & vbCrLf &
                        "BMP: " & CStr(BMPTime / 1000) & " seconds" & vbCrLf &
                        "PNG: " & CStr(PNGTime / 1000) & " seconds" & vbCrLf &
                        "Raw: " & CStr(RawBitmapTime / 1000) & " seconds")
             End If
+            .Dispose()
         End With
         ' The old title comes back even when the file dialog is cancelled.
         Text = oldText
@@ -138,6 +146,7 @@ Public Class frmTest
         ' 5.
         Dim result() As String = Split(InputBoxEx("Enter the number of iterations and the maximum number of nesting levels, separated by a space.",
                                                   Text, "100 5"), " ")
+        If UBound(result) < 1 OrElse Not IsNumeric(result(0)) OrElse Not IsNumeric(result(1)) Then Exit Sub
         Dim mxSlv As Integer = CInt(result(1)), Iters As Integer = CInt(result(0))
         Dim starttime As Long, timeTaken As Long, query As String
         Dim output As String = ""
