@@ -61,7 +61,7 @@ Public Class frmTextTool
         If (e.Modifiers And Keys.Control And e.KeyCode = Keys.Enter) Then
             ' KeyPreview is on, so this fires even while the text box has focus. Setting
             ' DialogResult closes the dialog as if OK were clicked.
-            DialogResult = Windows.Forms.DialogResult.OK
+            If cmdOK.Enabled Then DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 
