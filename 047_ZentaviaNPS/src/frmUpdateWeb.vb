@@ -417,7 +417,7 @@ Public Class frmUpdateWeb
 
 enditall:
         Try
-            wb.Navigate(NPSURL("UpdateFormUI") & String.Format("?version={0}&variant={1}&channel={2}&state={3}&extra={4}&os={5}&debug={6}", vVer, vInstallVariant, vChan, vMode, vExtra, vOS, vDebug))
+            wb.Navigate(NPSURL("UpdateFormUI") & String.Format("?version={0}&variant={1}&channel={2}&state={3}&extra={4}&os={5}&debug={6}", vVer, vInstallVariant, vChan, vMode, HttpUtility.UrlEncode(vExtra), vOS, vDebug))
         Catch ex As Exception
             Try
                 ShowErrorPage("An error occurred while processing your request.<br><br>" & vbNewLine & vbNewLine & ex.Message)
