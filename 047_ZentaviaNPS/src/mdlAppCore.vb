@@ -329,7 +329,9 @@ Err_Proc:
             ' File.Copy throws if NewName already exists in the user layer. The old name is then
             ' masked with a deletion marker because the shipped file cannot be renamed for one
             ' user.
-            File.Copy(PrimaryPath & OldName, OverridePath & NewName)
+            Dim SourcePath As String = OverridePath & OldName
+            If Not File.Exists(SourcePath) Then SourcePath = PrimaryPath & OldName
+            File.Copy(SourcePath, OverridePath & NewName)
             DeleteUserFile(NPSDirName, OldName, True)
         Else
             My.Computer.FileSystem.RenameFile(PrimaryPath & OldName, NewName)
@@ -346,7 +348,7 @@ Err_Proc:
         If LCase(Name) = "bin" And RawCharValue = "" Then RawCharValue = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         ' An unset "User…" name falls back to the name without the prefix, which makes the user
         ' path equal the shipped one.
-        If Name.Length >= 4 AndAlso LCase(Name.Substring(0, 4)) = "user" And RawCharValue = "" Then Name = Name.Substring(4)
+        If Name.Length >= 4 AndAlso LCase(Name.Substring(0, 4)) = "user" And RawCharValue = "" Then Name = Name.Substring(4) : RawCharValue = NPSSettingsPaths.GetString("Paths", Name, "")
         If LCase(Name) = "temp" And RawCharValue = "" Then RawCharValue = "%temp%/NPS"
         If LCase(Name) = "update" And RawCharValue = "" Then RawCharValue = "%temp%/NPS/Update"
         If LCase(Name) = "inifile" And RawCharValue = "" Then RawCharValue = "%apppath%/nps.ini"

@@ -154,5 +154,24 @@ Public Class FileRuleTests
             Assert.Equal(Color.Red.ToArgb(), c.ActiveLayer.ImageData.GetPixel(5, 5).ToArgb())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RenamingAUserEditedFile_KeepsTheEdits()
+        Dim dir = UseTempSettings()
+        mdlSettings.NPSSettingsPaths.WriteString("Paths", "UserColors", dir & "UserColors")
+        Directory.CreateDirectory(dir & "Colors")
+        Directory.CreateDirectory(dir & "UserColors")
+        File.WriteAllText(dir & "Colors/Warm.npl", "shipped")
+        File.WriteAllText(dir & "UserColors/Warm.npl", "edited")
+        RenameUserFile("Colors", "Warm.npl", "Hot.npl")
+        Assert.Equal("edited", File.ReadAllText(dir & "UserColors/Hot.npl"))
+    End Sub
+
+    <Fact>
+    Public Sub UnsetUserPath_IsTheConfiguredShippedPath()
+        Dim dir = UseTempSettings()
+        mdlSettings.NPSSettingsPaths.WriteString("Paths", "Brushes", dir & "Shipped")
+        Assert.Equal(dir & "Shipped" & Path.DirectorySeparatorChar, GetUserFilePath("Brushes", "", False))
+    End Sub
 End Class
 End Namespace
