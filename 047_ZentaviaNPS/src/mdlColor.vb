@@ -528,7 +528,9 @@ Partial Public Module mdlColor
 
         ElseIf ColorStr.ToLower() = "aerobase" Then
             'Color matches whatever aero color the user is using
-            Dim cc = My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\DWM").GetValue("ColorizationColor")
+            Dim dwmKey = My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\DWM")
+            Dim cc = dwmKey.GetValue("ColorizationColor")
+            dwmKey.Close()
 
             'Appears the colors are set as ARGB, so if alpha isn't set, then ARGB will be negative
             'This is the default
