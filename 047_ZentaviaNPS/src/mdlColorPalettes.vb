@@ -24,6 +24,7 @@ Module mdlColorPalettes
     Public Sub LoadColorPalettes()
         '"Reload" the Color Palettes menu
         ColorPalettesMenu.DropDownItems.Clear()
+        NPSPalettes.Clear()
 
         Dim NewPalette As NPSColorPalette
 
