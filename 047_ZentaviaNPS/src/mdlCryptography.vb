@@ -35,10 +35,13 @@ Module mdlCryptography
 
             hasher = System.Security.Cryptography.MD5.Create()
             fs = File.OpenRead(Filename)
-            fs.Position = 0
+            Try
+                fs.Position = 0
 
-            arrHash = hasher.ComputeHash(fs)
-            fs.Close()
+                arrHash = hasher.ComputeHash(fs)
+            Finally
+                fs.Close()
+            End Try
 
             Return MD5ByteArrayToString(arrHash)
         Catch ex As Exception
