@@ -211,8 +211,8 @@ Public Module mdlFileLoading
             OpenReadOnly = True
         ElseIf (filename.Length >= 5 AndAlso filename.Substring(0, 5).ToLower = "http:") Or
                (filename.Length >= 6 AndAlso filename.Substring(0, 6).ToLower = "https:") Then
-            Dim wc As New WebClient
-            Dim client_stream = wc.OpenRead(filename)
+            Using wc As New WebClient
+            Using client_stream = wc.OpenRead(filename)
             Dim b(1024) As Byte
             Dim nb As Integer
 
@@ -224,6 +224,8 @@ Public Module mdlFileLoading
                 nb = client_stream.Read(b, 0, b.Length)
                 ms.Write(b, 0, nb)
             Loop Until nb = 0
+            End Using
+            End Using
 
             ms.Seek(0, SeekOrigin.Begin)
             OpenReadOnly = True
