@@ -74,6 +74,7 @@ Module mdlFilesystem
                 End If
             End If
             ' This keeps the first two segments and the last one.
+            If ABits.Length <= 3 Then Return Path
             ReadyS = ABits(0) & strD & ABits(1) & strD & "..." & strD & ABits(ABits.Length - 1)
         End If
         Return ReadyS
@@ -202,11 +203,8 @@ Module mdlFilesystem
             Part = Replace(Part, "<", ReplaceChar)
             Part = Replace(Part, ">", ReplaceChar)
             Part = Replace(Part, "|", ReplaceChar)
-            If Mid(Part, 2) = ":" Then
-                Part = Replace(Part, ":", ReplaceChar, 2)
-            Else
-                Part = Replace(Part, ":", ReplaceChar)
-            End If
+            ' A part that is only a drive letter and its colon, such as "C:", stays as it is.
+            If Mid(Part, 2) <> ":" Then Part = Replace(Part, ":", ReplaceChar)
             AReturn(I) = Part
         Next
         Return Join(AReturn, mdlCrossPlatform.PathSeparator)
