@@ -11,9 +11,9 @@ Public Module mdlGeneral
             ' Numeric names are compared as integers so that "10" sorts after "9". A mixed pair
             ' falls back to a string compare.
             If IsNumeric(x.Name) AndAlso IsNumeric(y.Name) Then
-                If CInt(x.Name) < CInt(y.Name) Then
+                If CDbl(x.Name) < CDbl(y.Name) Then
                     Return -1
-                ElseIf CInt(x.Name) > CInt(y.Name) Then
+                ElseIf CDbl(x.Name) > CDbl(y.Name) Then
                     Return 1
                 Else
                     Return 0
@@ -61,7 +61,7 @@ Public Module mdlGeneral
             ' first, then dates, then plain strings.
             If m_SortOrder = SortOrder.Ascending Then
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
-                    Return Val(string_x).CompareTo(Val(string_y))
+                    Return CDbl(string_x).CompareTo(CDbl(string_y))
                 Else
                     If IsDate(string_x) And IsDate(string_y) Then
                         Return Date.Parse(string_x).CompareTo(Date.Parse(string_y))
@@ -71,7 +71,7 @@ Public Module mdlGeneral
                 End If
             Else
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
-                    Return Val(string_y).CompareTo(Val(string_x))
+                    Return CDbl(string_y).CompareTo(CDbl(string_x))
                 Else
                     If IsDate(string_x) And IsDate(string_y) Then
                         Return Date.Parse(string_y).CompareTo(Date.Parse(string_x))
@@ -105,7 +105,7 @@ Public Module mdlGeneral
             If DoEvents Then
                 Application.DoEvents()
             End If
-        Loop Until Math.Round((Now.ToOADate - TargetTime) * 100000000) >= Milliseconds
+        Loop Until Math.Round((Now.ToOADate - TargetTime) * 86400000) >= Milliseconds
     End Sub
 
     Public Function microtime() As Long
@@ -194,7 +194,7 @@ Public Module mdlGeneral
         Dim Passed As Single
 
         Do
-            Passed = Math.Round((Now.ToOADate - TargetTime) * 100000000) / Duration 'Zero to One
+            Passed = Math.Round((Now.ToOADate - TargetTime) * 86400000) / Duration 'Zero to One
             frm.Opacity = CDbl(Passed)
             Application.DoEvents()
         Loop Until Passed >= (FadeAmount / 100)
@@ -209,7 +209,7 @@ Public Module mdlGeneral
         Dim Passed As Single
 
         Do
-            Passed = Math.Round((Now.ToOADate - TargetTime) * 100000000) / Duration 'Zero to One
+            Passed = Math.Round((Now.ToOADate - TargetTime) * 86400000) / Duration 'Zero to One
             ' Opacity starts at FadeAmount/100 and falls as time passes.
             frm.Opacity = (FadeAmount / 100) - Passed
             Application.DoEvents()
@@ -312,13 +312,13 @@ Public Module mdlGeneral
                                         ByVal DefaultValue As Double,
                                         ByVal Overwrite As Boolean) As Double
         ' Static, so the stored values live for the whole process. The first value seen for a key
-        ' is kept and later calls get that value back. This lets repeated rescaling multiply the
+        ' is kept and later calls get that value back, unless Overwrite stores the new value. This lets repeated rescaling multiply the
         ' original size, not the size from the last scaling.
         Static Dictionary As Dictionary(Of String, Double) = New Dictionary(Of String, Double)
-        If Dictionary.ContainsKey(key) Then
+        If Dictionary.ContainsKey(key) AndAlso Not Overwrite Then
             RetrieveIdempotent = Dictionary.Item(key)
         Else
-            Dictionary.Add(key, DefaultValue)
+            Dictionary.Item(key) = DefaultValue
             RetrieveIdempotent = DefaultValue
         End If
     End Function
@@ -374,7 +374,7 @@ Public Module mdlGeneral
         Next
         ' Example: 3 per row, width 24, item 0 margins 1+1, strip padding 2+2, scale 1 gives 3*26
         ' + 4 + 1 = 83. Only item 0's margins are used.
-        ToolStrip.Width = (ButtonsPerRow * (ButtonWidth + ToolStrip.Items(0).Margin.Left + ToolStrip.Items(0).Margin.Right)) * ScaleX + (ToolStrip.Padding.Left + ToolStrip.Padding.Right) * ScaleX + Math.Ceiling(ScaleX)
+        ToolStrip.Width = (ButtonsPerRow * (ButtonWidth * ScaleX + ToolStrip.Items(0).Margin.Left + ToolStrip.Items(0).Margin.Right)) + (ToolStrip.Padding.Left + ToolStrip.Padding.Right) * ScaleX + Math.Ceiling(ScaleX)
         ' Rows are rounded up: 7 counted buttons at 3 per row make 3 rows.
         ToolStrip.Height = Math.Ceiling(VisibleButtonCount / ButtonsPerRow) * (ButtonHeight * ScaleY + ToolStrip.Items(0).Margin.Top + ToolStrip.Items(0).Margin.Bottom) + (ToolStrip.Padding.Top + ToolStrip.Padding.Bottom) * ScaleY + Math.Ceiling(ScaleY)
         ' A strip that holds just one combo box is sized to that box instead of to the button
