@@ -38,7 +38,7 @@ Module mdlHelpSystem
                 ' NOTE: This is a modeless form! Take care not to call any functions that would cause deadlock 
                 '       between the calling code and this modal UI (such as upgrade checking).
                 hform.Show(ParentWindow)
-                Exit Function
+                Return True
             Else
                 HelpFileName = NPSSettings.ReadSettingString("Help", "HelpFile", "Online Copy")
 
@@ -117,7 +117,7 @@ If you want to use a Help file from another location, click ""Locate Help File""
                     Help.ShowHelp(CType(ParentWindow, Control), FullHelpFileName, navigator, HelpTopic)
                 End If
 
-                Exit Function
+                Return True
 
             End If
 
