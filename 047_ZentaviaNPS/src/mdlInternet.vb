@@ -19,6 +19,7 @@ Module mdlInternet
         Dim content As String = ""
         Dim ln As String = ""
 
+        Try
         ' Blank lines after the first are skipped, and every kept line ends with vbNewLine. The
         ' body runs once before EndOfStream is checked.
         ln = reader.ReadLine()
@@ -29,8 +30,10 @@ Module mdlInternet
                 content = content + ln + vbNewLine
             End If
         Loop Until reader.EndOfStream
+        Finally
         reader.Close()
         wc.Dispose()
+        End Try
         DownloadURL = content
 
     End Function
@@ -75,6 +78,7 @@ Module mdlInternet
 
         L0:
 
+        If dataStream IsNot Nothing Then dataStream.Close()
         Return Nothing
 
     End Function
