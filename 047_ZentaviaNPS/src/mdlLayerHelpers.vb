@@ -242,7 +242,7 @@ Public Module mdlLayerHelpers
     End Sub
 
     Public Function PromptForIndexedPalette(ImageData As FastBitmap, Optional AllowSemitransparentColors As Boolean = False, Optional AdditionalPalettes As Dictionary(Of String, List(Of Color)) = Nothing, Optional Owner As IWin32Window = Nothing) As List(Of Color)
-        Dim frm As New frmGeneratePalette
+        Using frm As New frmGeneratePalette
         frm.AdditionalPalettes = AdditionalPalettes
         Dim newPalette As List(Of Color)
 
@@ -256,6 +256,7 @@ Public Module mdlLayerHelpers
                 ' These indexes must follow the item order of cboGenerateMethod.
                 Select Case frm.cboGenerateMethod.SelectedIndex
                     Case 0 'Median Cut
+                        If AllowTransparent Then NumColors -= 1
                         newPalette = MedianCutQuantizer.GeneratePaletteMedianCut(ImageData, NumColors)
                     Case 1 'Uniform RGB
                         newPalette = UniformQuantizer.GeneratePaletteUniform(ImageData, NPSColorSpace.RGB)
@@ -277,7 +278,7 @@ Public Module mdlLayerHelpers
                     If AllowTransparent Then
                         ' A full palette gives up entry 254. With 256 colors, the transparent
                         ' color then lands at index 255, and the list stays at 256.
-                        If newPalette.Count < 255 Then
+                        If newPalette.Count < 256 Then
                             newPalette.Add(Color.Transparent)
                         Else
                             newPalette.RemoveAt(254)
@@ -287,7 +288,7 @@ Public Module mdlLayerHelpers
                 End If
             ElseIf frm.optFixed.Checked Then
                 newPalette = frm.Palette
-                If frm Is Nothing Then Throw New Exception("Palette was not loaded")
+                If newPalette Is Nothing Then Throw New Exception("Palette was not loaded")
             ElseIf frm.optManual.Checked Then
                 newPalette = New List(Of Color)
             Else
@@ -295,7 +296,7 @@ Public Module mdlLayerHelpers
             End If
 
             If frm.chkEditAfterCreating.Checked OrElse frm.optManual.Checked Then
-                Dim frmPalette As New frmIndexedPaletteEditor
+                Using frmPalette As New frmIndexedPaletteEditor
                 ' The editor gets a copy, so cancelling it leaves newPalette unchanged.
                 frmPalette.Palette = New List(Of Color)(newPalette)
 
@@ -312,6 +313,7 @@ Public Module mdlLayerHelpers
                 Else
                     Return Nothing
                 End If
+                End Using
             Else
                 HideGenericProgress()
                 Return newPalette
@@ -319,6 +321,7 @@ Public Module mdlLayerHelpers
         Else
             Return Nothing
         End If
+        End Using
     End Function
 
     Public Function PromptImportPalette() As List(Of Color)
@@ -721,6 +724,7 @@ Public Module mdlLayerHelpers
                     End If
                 Else
                     DestAlpha = DestAlpha * GlobalAlpha \ 255
+                    If DestAlpha = 0 Then Continue For
                 End If
 
                 ''' Calculate our alpha components.

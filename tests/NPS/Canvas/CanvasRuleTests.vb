@@ -67,6 +67,15 @@ Public Class CanvasRuleTests
     End Sub
 
     <Fact>
+    Public Sub Blending_FaintPixelAtLowOpacityOverAClearPixelLeavesItClear()
+        ' Alpha 1 at opacity 100 rounds to 0; the clear pixel below stays as it was.
+        Dim src As Byte() = {10, 20, 30, 1}, dst As Byte() = {0, 0, 0, 0}
+        Dim r As New Rectangle(0, 0, 1, 1)
+        mdlLayerHelpers.BlendPixels(src, dst, r, r, r, r, Rectangle.Empty, 4, 4, 1, NPSLayerBlendingMode.Normal, 100)
+        Assert.Equal({0, 0, 0, 0}, dst.Select(Function(b) CInt(b)))
+    End Sub
+
+    <Fact>
     Public Sub UndoRedo_LayerCreateOpacityAndLocation()
         Using c = NewCanvas(4, 4)
             Dim l = c.AddLayer()
