@@ -488,10 +488,10 @@ Module mdlMath
     ''' <returns>Normalized value</returns>
     Public Function Normalize(ByVal v As Double, ByVal OldMax As Integer, ByVal NewMax As Integer, ByVal OldMin As Integer, ByVal NewMin As Integer) As Double
 
-        v += OldMin
-        OldMax += OldMin
+        v -= OldMin
+        OldMax -= OldMin
 
-        Return Math.Round((v / OldMax) * NewMax - NewMin)
+        Return Math.Round((v / OldMax) * (NewMax - NewMin) + NewMin)
 
     End Function
 
@@ -719,7 +719,7 @@ Module mdlMath
 
         Dim Y As Int32, dX As Int32
         Dim Dec As Single, Angle As Single
-        Dim Length As Int32
+        Dim Length As Double
 
         Dim W As Int32 = Width
 
@@ -727,7 +727,7 @@ Module mdlMath
         Y = b.Y - a.Y
 
         ' a and b must differ, or Length is 0 and the divisions below have no usable result.
-        Length = CInt(Math.Sqrt(dX * dX + Y * Y))
+        Length = Math.Sqrt(dX * dX + Y * Y)
 
         ' Dec and Angle form the normal (-dy, dx) / Length, and the ends lie Width/2 either side
         ' of a. For example, a (0,0), b (10,0) and Width 4 give (0,2) and (0,-2).
