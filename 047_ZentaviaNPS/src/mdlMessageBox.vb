@@ -80,14 +80,19 @@ Public Module mdlMessageBox
         Catch
         End Try
         DebMsg("Message box returned dialog result " & MsgBox.DialogResult, NPSDebugMessageType.Return)
-        Return MsgBox.DialogResult
+        Dim Result As DialogResult = MsgBox.DialogResult
+        MsgBox.Dispose()
+        Return Result
     End Function
 
     Public Function InputBoxEx(Prompt As String, Optional DialogTitle As String = "", Optional DefaultText As String = "", Optional AllowExpand As Boolean = False, Optional MultiLine As Boolean = False, Optional AllowBlankText As Boolean = False, Optional AcceptButtonText As String = "", Optional CancelButtonText As String = "", Optional Owner As IWin32Window = Nothing) As String
         Dim Dlg As New frmInputBox
         Dlg.ShowDialog(Prompt, DialogTitle, DefaultText, AllowExpand, MultiLine, AllowBlankText, AcceptButtonText, CancelButtonText, Owner)
-        If Dlg.DialogResult = DialogResult.OK Then
-            Return Dlg.txtInput.Text
+        Dim Result As DialogResult = Dlg.DialogResult
+        Dim InputText As String = Dlg.txtInput.Text
+        Dlg.Dispose()
+        If Result = DialogResult.OK Then
+            Return InputText
         Else
             ' When a blank entry is valid input, "" cannot also mean cancel, so cancelling throws
             ' instead.
