@@ -49,7 +49,7 @@ Module mdlNPSConfigurationDialog
     End Function
     Public Function GetConfigurationDialog(Name As String) As NPSConfigurationDialog
         Static ConfigDialogs As Dictionary(Of String, NPSConfigurationDialog) = New Dictionary(Of String, NPSConfigurationDialog)
-        If ConfigDialogs.ContainsKey(Name) AndAlso Not ConfigDialogs(Name).IsDisposed AndAlso ConfigDialogs(Name) IsNot Nothing Then
+        If ConfigDialogs.ContainsKey(Name) AndAlso Not ConfigDialogs(Name).IsDisposed AndAlso ConfigDialogs(Name) IsNot Nothing AndAlso ConfigDialogs(Name).Visible Then
             Return ConfigDialogs(Name)
         Else
             Dim dlg As NPSConfigurationDialog = CreateConfigurationDialogFromFile(NPSDir("ConfigurationDialogs", False, False) & Name & ".ini")
@@ -57,6 +57,7 @@ Module mdlNPSConfigurationDialog
             dlg.DefaultPage = NPSSettings.ReadSetting(Name & ".LastPage", "")
 
             If ConfigDialogs.ContainsKey(Name) Then ConfigDialogs.Remove(Name)
+            ConfigDialogs.Add(Name, dlg)
 
             Return dlg
         End If

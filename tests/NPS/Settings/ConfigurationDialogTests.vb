@@ -36,6 +36,17 @@ Public Class ConfigurationDialogTests
     End Sub
 
     <Fact>
+    Public Sub AnOpenDialogIsReturnedAgainNotBuiltTwice()
+        UseTempSettings()
+        Using nav = GetConfigurationDialog("Options")
+            nav.Show()
+            ' The menu brings this one forward instead of opening a second window.
+            Assert.Same(nav, GetConfigurationDialog("Options"))
+            nav.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BadDialogTypeOrBadSettingValueIsReported()
         Dim dir = UseTempSettings("[Updater]" & vbCrLf & "Frequency=often")
         File.WriteAllLines(dir & "Bad.ini", {"[ConfigurationDialog]", "DialogType=Bogus"})
