@@ -19,7 +19,7 @@ Module mdlObsidianSharedObject
             ' The fixed name _mnuTitle lets UnloadSharedMenuItems remove this line by key.
             Dim tmpTitleItem As New ToolStripMenuItem With {
                 .Name = "_mnuTitle",
-                .Text = SourceMenu.Text,
+                .Text = Title,
                 .BackColor = SystemColors.Info,
                 .ForeColor = SystemColors.InfoText
             }
