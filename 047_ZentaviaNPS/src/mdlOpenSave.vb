@@ -135,7 +135,7 @@ Module GdiGifEncoder
         Dim loopProperty As Imaging.PropertyItem = CType(FormatterServices.GetUninitializedObject(GetType(Imaging.PropertyItem)), Imaging.PropertyItem)
         loopProperty.Id = 20737        ' PropertyTagLoopCount = 20737 in gdiplusimaging.h
         loopProperty.Type = 3          ' PropertyTypeShort = 3
-        loopProperty.Len = 1
+        loopProperty.Len = 2
         ' A loop count of 0 makes the animation repeat endlessly.
         loopProperty.Value = BitConverter.GetBytes(CUShort(0))
         Using gifStream As FileStream = New FileStream(FileName, FileMode.Create)
