@@ -86,11 +86,12 @@ Module mdlPrerelease
     Public Function ShowFeedbackDialog(Optional Title As String = "", Optional ProblemDescription As String = "",
                                        Optional StepsToReproduce As String = "")
 
-        With New frmFeedbackWeb With {
+        Using frmFeedback As New frmFeedbackWeb With {
                 .Title = Title,
                 .ProblemDescription = ProblemDescription,
                 .StepsToReproduce = StepsToReproduce
             }
+        With frmFeedback
 
             Dim res = .ShowDialog()
 
@@ -105,6 +106,7 @@ Module mdlPrerelease
             End If
 
         End With
+        End Using
 
     End Function
 
