@@ -13,7 +13,7 @@ Public Class PerfProfiler
     Dim sw As New Stopwatch
 
     Dim CurrentStep As String
-    Dim StepList As New Dictionary(Of String, Integer)
+    Dim StepList As New Dictionary(Of String, Long)
 
     Public Sub BeginStep(StepName As String)
         ' Starting a step ends any open one, so only one step is ever timed at a time.
@@ -44,7 +44,7 @@ Public Class PerfProfiler
     Public Function GetPerfString() As String
         Dim sb As New StringBuilder
         For Each [step] In StepList.Keys
-            sb.AppendLine([step] & ": " & StepList.Item([step]) / 10000 & " ms")
+            sb.AppendLine([step] & ": " & StepList.Item([step]) * 1000 / Stopwatch.Frequency & " ms")
         Next
         Return sb.ToString
     End Function
