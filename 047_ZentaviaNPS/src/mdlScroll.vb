@@ -8,10 +8,13 @@ Module mdlScroll
 
     Private Sub SendRequest(ByVal uri As String, ByVal data As String)
         ' Opens a new connection for every request and closes it after one write.
-        Dim client As New TcpClient()
-        client.Connect("!27.0.0.1", 59243)
-        Dim writer As New StreamWriter(client.GetStream())
-        writer.WriteLine(data)
-        client.Close()
+        Using client As New TcpClient()
+            client.Connect("!27.0.0.1", 59243)
+            Using writer As New StreamWriter(client.GetStream())
+                writer.WriteLine(data)
+                writer.Flush()
+            End Using
+            client.Close()
+        End Using
     End Sub
 End Module
