@@ -64,14 +64,17 @@ Module mdlSnip
         Dim SourceBitmap As New Bitmap(DesktopBounds.Width, DesktopBounds.Height)
         If FromClipboard Then
             If Not Clipboard.ContainsImage Then
+                SourceBitmap.Dispose()
                 Throw New Exception("The clipboard does not contain an image")
             End If
             Dim ClipBitmap As Bitmap = Clipboard.GetImage
             ' The size must match exactly, because overlay client coordinates map one to one onto
             ' source pixels.
             If ClipBitmap.Width = SourceBitmap.Width And ClipBitmap.Height = SourceBitmap.Height Then
+                SourceBitmap.Dispose()
                 SourceBitmap = ClipBitmap
             Else
+                SourceBitmap.Dispose()
                 Throw New Exception("The image on the clipboard does not match the size of the desktop")
             End If
         Else
@@ -89,10 +92,13 @@ Module mdlSnip
         TempSnipper.Size = DesktopBounds.Size
         TempSnipper.ShowDialog()
         ' Escape, Exit, double-click and closing all leave a non-OK result.
+        Dim Result As Bitmap = Nothing
         If TempSnipper.DialogResult = Windows.Forms.DialogResult.OK Then
-            Return TempSnipper.ClippedImage
+            Result = TempSnipper.ClippedImage
         End If
-        Return Nothing
+        TempSnipper.Dispose()
+        SourceBitmap.Dispose()
+        Return Result
     End Function
 
 End Module
