@@ -30,7 +30,8 @@ Module mdlSprite
         ' The default is floor(sqrt(layers)); for example, 10 layers gives 3 per row.
         newform.DefaultItemsPerRow = Math.Floor(Math.Sqrt(Canvas.CurrentDocument.Layers.Count))
         If newform.ShowDialog(Owner) = DialogResult.OK Then
-            Return New Size(newform.txtItemsPerRow.Value, newform.txtItemsPerRow.Value)
+            Dim itemsPerRow As Integer = newform.txtItemsPerRow.Value
+            Return New Size(itemsPerRow, (Canvas.CurrentDocument.Layers.Count + itemsPerRow - 1) \ itemsPerRow)
         Else
             Return New Size(0, 0)
         End If
