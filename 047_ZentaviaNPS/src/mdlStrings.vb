@@ -137,7 +137,7 @@ Module mdlStrings
         ' Only vbCrLf splits lines here, so a lone vbLf or vbCr stays inside a line.
         Dim Lines() As String = Split(Text, vbCrLf)
 
-        Return UBound(Lines)
+        Return UBound(Lines) + 1
 
     End Function
 
