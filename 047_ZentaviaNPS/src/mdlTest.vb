@@ -162,7 +162,7 @@ Module mdlTest
 
                             Using g = Graphics.FromImage(bmp)
                                 g.Clear(Color.White)
-                                Dim fnt As New Font("Arial", 8)
+                                Using fnt As New Font("Arial", 8)
                                 g.DrawString("NOT AN IMAGE - ATTEMPTED STRING EXTRACTION", fnt, Brushes.Blue, New Point(0, 0))
 
                                 Try
@@ -195,6 +195,7 @@ Module mdlTest
                                 Catch exx As Exception
                                     g.DrawString("Unable to extract strings", fnt, Brushes.Red, New Point(0, 10))
                                 End Try
+                                End Using
 
                             End Using
 
