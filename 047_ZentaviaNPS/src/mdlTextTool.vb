@@ -66,7 +66,9 @@ Public Module mdlTextTool
 
             StringLayout.Alignment = TextArgs.Alignment
             StringLayout.LineAlignment = TextArgs.LineAlignment
-            g.DrawString(Text, TextArgs.Font, New SolidBrush(Color.Black), New RectangleF(0, 0, TextArgs.Bounds.Width, TextArgs.Bounds.Height), StringLayout)
+            Using TextBrushBlack As New SolidBrush(Color.Black)
+                g.DrawString(Text, TextArgs.Font, TextBrushBlack, New RectangleF(0, 0, TextArgs.Bounds.Width, TextArgs.Bounds.Height), StringLayout)
+            End Using
 
         End Using
 
@@ -196,6 +198,7 @@ Public Module mdlTextTool
                     mdlInternalFilters.GaussianBlurApproximate(ShadowLayer, CType(TextArgs.Font.Size / 8, Integer))
                     mdlInternalFilters.AdjustAlphaProportional(ShadowLayer, 128)
                     g.DrawImage(ShadowLayer.ImageData, TextArgs.Font.Size / 10, TextArgs.Font.Size / 10)
+                    ShadowLayer.Dispose()
                     g.DrawImage(TextCutoutBMP_Col.ImageData, 0, 0)
                 Case NPSTextEffect.Glow
                     Dim GlowLayer As FastBitmap
@@ -211,6 +214,7 @@ Public Module mdlTextTool
                     ' text so only the spread shows around it.
                     mdlInternalFilters.GaussianBlurApproximate(GlowLayer, CType(TextArgs.Font.Size / 4, Integer))
                     g.DrawImage(GlowLayer.ImageData, 0, 0)
+                    GlowLayer.Dispose()
                     g.DrawImage(TextCutoutBMP_Col.ImageData, 0, 0)
                 Case NPSTextEffect.GradientH, NPSTextEffect.GradientV
                     For y = 0 To TextCutoutBMP_Col.Height - 1
@@ -286,7 +290,9 @@ Public Module mdlTextTool
 
             StringLayout.Alignment = TextArgs.Alignment
             StringLayout.LineAlignment = TextArgs.LineAlignment
-            g.DrawString(Text, TextArgs.Font, New SolidBrush(Color.Black), New RectangleF(0, 0, TextArgs.Bounds.Width, TextArgs.Bounds.Height), StringLayout)
+            Using TextBrushBlack As New SolidBrush(Color.Black)
+                g.DrawString(Text, TextArgs.Font, TextBrushBlack, New RectangleF(0, 0, TextArgs.Bounds.Width, TextArgs.Bounds.Height), StringLayout)
+            End Using
         End Using
         Dim Args As New mdlInternalFilters.NPSInternalFilterArgs
         Dim bmd As Imaging.BitmapData
