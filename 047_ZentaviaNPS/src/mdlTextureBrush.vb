@@ -21,9 +21,9 @@ Module mdlTextureBrush
         ' The blank spacer gives folder and placeholder items the same scaled image width as
         ' texture thumbnails, so labels line up.
         Spacer32 = New Bitmap(CInt(32 * mdlPaintForm.PaintFormScaleFactor.Width), CInt(32 * mdlPaintForm.PaintFormScaleFactor.Height))
-        ' Clearing the menu keeps a reload from duplicating items. NPSTextures is not cleared
-        ' here.
+        ' Clearing the menu and NPSTextures keeps a reload from duplicating items.
         TextureBrushesMenu.DropDownItems.Clear()
+        NPSTextures.Clear()
 
         mdlStartup.UpdateSplashProgressLarge("Loading textures", False)
         mdlDebug.DebMsg("Loading textures", mdlDebug.NPSDebugMessageType.PlainText)
@@ -71,8 +71,7 @@ Module mdlTextureBrush
                 End If
                 Dim DirectoryPath As String = ""
                 Dim SelectorItemText As String
-                ' The relative path is built only for depths 0 to 2. Deeper images get an empty
-                ' FileName.
+                ' The relative path is built from the image's folders up to the Textures folder.
                 Select Case DirLevel
                     Case 0
                         DirectoryPath = _Fi.Name
@@ -80,6 +79,13 @@ Module mdlTextureBrush
                         DirectoryPath = _Fi.Directory.Name & mdlCrossPlatform.PathSeparator & _Fi.Name
                     Case 2
                         DirectoryPath = _Fi.Directory.Parent.Name & mdlCrossPlatform.PathSeparator & _Fi.Directory.Name & mdlCrossPlatform.PathSeparator & _Fi.Name
+                    Case Else
+                        DirectoryPath = _Fi.Name
+                        Dim PathDir As IO.DirectoryInfo = _Fi.Directory
+                        For lvl As Integer = 1 To DirLevel
+                            DirectoryPath = PathDir.Name & mdlCrossPlatform.PathSeparator & DirectoryPath
+                            PathDir = PathDir.Parent
+                        Next
                 End Select
                 ' For example, "Wood.png" becomes "Wood".
                 SelectorItemText = Left(_Fi.Name, Len(_Fi.Name) - Len(_Fi.Extension))

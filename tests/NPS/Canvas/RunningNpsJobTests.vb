@@ -144,6 +144,23 @@ Public Class RunningNpsJobTests
         End Using
     End Sub
 
+    ''' <summary>Options' reload of the textures (textures>reload) lists each texture once.</summary>
+    <Fact>
+    Public Sub Textures_AReloadListsEachTextureOnce()
+        Using nps As New ExtensionsTests.RunningNPS(Width:=8, Height:=8)
+            Dim dir = NPSDir("Textures", False, False)
+            IO.Directory.CreateDirectory(dir)
+            Using b As New Drawing.Bitmap(1, 1)
+                b.SetPixel(0, 0, Drawing.Color.Lime)
+                b.Save(IO.Path.Combine(dir, "grass.png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+            LoadTextures()
+            Dim n = NPSTextures.Count
+            LoadTextures()
+            Assert.Equal(n, NPSTextures.Count)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Text_RightAlignedWithShadowFromTheFormatMenu()
         Using nps As New ExtensionsTests.RunningNPS(Width:=120, Height:=60)
