@@ -58,8 +58,11 @@ Public Module mdlUI
             sf.Alignment = StringAlignment.Center
             ' Removing every ampersand hides mnemonic markers, and it also drops a literal "&&"
             ' completely. The text is centred on the whole client area, not the inset rect.
-            g.DrawString(btn.Text.Replace("&", ""), Font, New SolidBrush(ForeColor), btn.ClientRectangle, sf)
+            Using TextBrush As New SolidBrush(ForeColor)
+                g.DrawString(btn.Text.Replace("&", ""), Font, TextBrush, btn.ClientRectangle, sf)
+            End Using
         End Using
+        If Font IsNot btn.Font Then Font.Dispose()
     End Sub
 
     ''' <summary>
