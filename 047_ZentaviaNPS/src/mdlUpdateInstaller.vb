@@ -59,8 +59,8 @@ Module mdlUpdateInstaller
             Catch ex As Exception
                 LastUpdateFailReason = ex.Message
                 UpdateNotifier.SetUpdateStatus(NPSUpdateStatus.DownloadFailed, upd)
+                activeClient = Nothing
             End Try
-            activeClient = Nothing
 
         Catch ex As Exception
             LastUpdateFailReason = ex.Message
@@ -87,6 +87,10 @@ Module mdlUpdateInstaller
             End If
             CleanUpUpdateFiles()
             UpdateNotifier.SetUpdateStatus(NPSUpdateStatus.NoUpdate, Nothing)
+            Return
+        ElseIf e.Error IsNot Nothing Then
+            LastUpdateFailReason = e.Error.Message
+            UpdateNotifier.SetUpdateStatus(NPSUpdateStatus.DownloadFailed, upd)
             Return
         Else
             If Not NPSSettings.ReadSettingBool("Updater", "SkipValidation", False) Then

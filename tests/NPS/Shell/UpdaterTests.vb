@@ -91,6 +91,22 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub AFailedDownloadIsNotReadyToInstallAlsoWithValidationSkipped()
+        ' The server names a file it does not have: the download ends with an error (404).
+        Dim data = ServerData(NewerVersion())
+        File.Delete(Path.Combine(data, "NPSUpdate.bin"))
+        Using srv As New StandInServer(data)
+            srv.Start()
+            Dim dir = UseTempSettings("[Updater]" & vbCrLf & "SkipValidation=True", srv.URLSettings())
+            CheckForUpdatesOnServer(False)
+            DownloadUpdate()
+            WaitWhileDownloading()
+            Assert.Equal(NPSUpdateStatus.DownloadFailed, UpdateNotifier.GetUpdateStatus())
+            Assert.False(File.Exists(Path.Combine(dir, "Update", "update.ini")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InstallHandsOverToNPSConfigWhichRunsTheInstallerAndRestartsNPS()
         ' NPS.exe run as a program, its data in dir and its Update folder in dir/NPS/Update (TMPDIR):
         ' the downloaded update installs at start (Mode=3); a script stands in for the new version's installer.
