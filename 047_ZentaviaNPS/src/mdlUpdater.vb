@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Globalization
 Imports System.Net
 
 Public Module mdlUpdater
@@ -31,7 +32,7 @@ Public Module mdlUpdater
         Dim frequency As Integer = NPSSettings.ReadSettingInt("Updater", "Frequency", CStr(7))
         Dim tmpLastCheck As String = NPSSettings.ReadSettingString("Updater", "LastCheck", "")
         Dim tmpLastCheckDate As Date
-        Dim test = Date.TryParse(tmpLastCheck, tmpLastCheckDate)
+        Dim test = Date.TryParseExact(tmpLastCheck, "MM/dd/yyyy", CultureInfo.CurrentCulture, DateTimeStyles.None, tmpLastCheckDate)
         If Not test Then
             tmpLastCheckDate = New Date(0)
         End If
