@@ -25,11 +25,11 @@ Module mdlValidation
             .Height = 64
         }
         CenterForm(validationForm, Nothing)
-        validationForm.Show()
 
         validationForm.SilentMode = True
         validationForm.Opacity = 0
         validationForm.InstanceID = GenerateInstanceID()
+        validationForm.Show()
 
         validationForm.CommandLineArgs = New ReadOnlyCollection(Of String)(New String() {"/validate"})
         ' Extensions are loaded only if none are loaded yet, so an earlier load is not repeated.
@@ -37,8 +37,13 @@ Module mdlValidation
 
         validationForm.Hide()
         UpdateSplashProgressLarge("Validating installation", False)
-        Dim strReport As String = validationForm.ValidateInstall(True)
-        validationForm.Close()
+        Dim strReport As String = Nothing
+        Try
+            strReport = validationForm.ValidateInstall(True)
+        Finally
+            validationForm.Close()
+            validationForm.Dispose()
+        End Try
 
         Return strReport
     End Function
