@@ -126,7 +126,7 @@ Module mdlWarnings
                                        RemoveWarning("Validation")
                                        mdlMessageBox.MsgBoxEx("", "Validation succeeded", "", "", Buttons:=NPSDialogButtonFlags.OK, IconIndex:=NPSDialogIcon.Check, Owner:=Owner)
                                    Else
-                                       ValidationComponents = GetValidationComponents(ValidationLogContent)
+                                       ValidationComponents = GetValidationComponents(FailedSteps)
                                        mdlMessageBox.MsgBoxEx("", "Validation failed", If(String.IsNullOrEmpty(FailedSteps), "", "Failed steps:" & vbNewLine & FailedSteps), "", Buttons:=NPSDialogButtonFlags.OK, IconIndex:=NPSDialogIcon.Warning, Owner:=Owner)
                                    End If
                                ElseIf Result = DialogResult.No Then
