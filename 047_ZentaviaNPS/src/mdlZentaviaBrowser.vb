@@ -15,10 +15,10 @@ Public Sub ShowBrowserForBrowsing(Optional owner As IWin32Window = Nothing)
     ShowBrowserWindow(NPSSettings.ReadSettingString("Browser", "HomePage", "http://homepage.example/portal.php?action=nps.browserhome"), , , owner, , , , , True)
 End Sub
 Public Function ProcessZentaviabrowserCommand(ByVal Command As String, Optional ByVal OwnerBrowserForm As Form = Nothing, Optional ByVal ParentWindow As IWin32Window = Nothing) As Integer
-    On Error Resume Next
+    On Error GoTo ErrorHandler
     Dim tmpCommand As String
     'Strip the "ZentaviaBrowser" thing from the command, otherwise the functions run on a command "zentaviabrowser:close()" will not be able to identify the command as "close()"
-    If LCase(Left(Command, 14)) = "zentaviabrowser" Then tmpCommand = Mid(Command, 16) Else tmpCommand = Command
+    If LCase(Left(Command, 15)) = "zentaviabrowser" Then tmpCommand = Mid(Command, 17) Else tmpCommand = Command
     ' The name is lowercased, so commands match in any case; the argument keeps its case and is
     ' passed on unchanged.
     Dim FunctionName As String = LCase(UpUntil(tmpCommand, "(", 0))
@@ -37,6 +37,7 @@ Public Function ProcessZentaviabrowserCommand(ByVal Command As String, Optional 
         Exit Function
     End Select
     'Error handler
+ErrorHandler:
     MsgBoxEx("", "An error occurred while processing the command """ & tmpCommand & """.", "ZentaviaBrowser encountered an error while processing the aforementioned command." & vbCrLf & "Error details: " & Err.Description & " (" & CStr(Err.Number) & ")", "NPS Browser", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error)
 End Function
 ''' <summary>
