@@ -38,13 +38,15 @@ Public Class pagBackupRestore
         sfd.FileName = "Config1.ini-bak"
 
         If sfd.ShowDialog = DialogResult.OK Then
-            Dim srConfig As New IO.StreamReader(NPSSettingsMain.FileName)
-            ' False overwrites any existing file at the chosen path instead of appending.
-            Dim swConfig As New IO.StreamWriter(sfd.FileName, False)
+            Using srConfig As New IO.StreamReader(NPSSettingsMain.FileName)
+                ' False overwrites any existing file at the chosen path instead of appending.
+                Using swConfig As New IO.StreamWriter(sfd.FileName, False)
 
-            swConfig.Write(srConfig.ReadToEnd)
-            srConfig.Close()
-            swConfig.Close()
+                    swConfig.Write(srConfig.ReadToEnd)
+                    srConfig.Close()
+                    swConfig.Close()
+                End Using
+            End Using
         End If
 
     End Sub
@@ -60,12 +62,14 @@ Public Class pagBackupRestore
             ' Cancel here leaves the settings file untouched even though a backup was already
             ' chosen.
             If MsgBoxEx("", "Restoring settings will require you to restart NPS IMMEDIATELY.", "If you have any documents open, please cancel this operation, save the documents, and try again.", "NPS Reset", NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Index2, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Restore and Restart", "", "", "", "", Nothing) = Windows.Forms.DialogResult.OK Then
-                Dim srConfig As New IO.StreamReader(ofd.FileName)
-                Dim swConfig As New IO.StreamWriter(NPSSettingsMain.FileName, False)
+                Using srConfig As New IO.StreamReader(ofd.FileName)
+                    Using swConfig As New IO.StreamWriter(NPSSettingsMain.FileName, False)
 
-                swConfig.Write(srConfig.ReadToEnd)
-                srConfig.Close()
-                swConfig.Close()
+                        swConfig.Write(srConfig.ReadToEnd)
+                        srConfig.Close()
+                        swConfig.Close()
+                    End Using
+                End Using
 
                 ' Runs only after the writer is closed, since closing flushes the copied text to
                 ' disk.
