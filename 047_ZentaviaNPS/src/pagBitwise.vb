@@ -81,7 +81,7 @@ Public Class pagBitwise
         ' Tiles exist only after Load. Before then, only CurColor is stored, and Load reads it.
         If pnlBitwiseBits.Controls.ContainsKey("bit1") Then
             Dim ival1 As Integer = CurColor.ToArgb
-            ival1 = ((ival1 And &HFF) << 16) Or (ival1 And &HFF00) Or ((ival1 And &HFF0000) >> &H10)
+            ival1 = ((ival1 And &HFF) << 16) Or (ival1 And &HFF00) Or ((ival1 And &HFF0000) >> &H10) Or (ival1 And &HFF000000)
             For cnt As Integer = 0 To 31
                 Dim lblbit As Label
                 lblbit = CType(pnlBitwiseBits.Controls("bit" & cnt), Label)
@@ -91,6 +91,13 @@ Public Class pagBitwise
                     lblbit.Text = "0"
                 End If
             Next
+            If chkBitwiseEnableAlpha.Checked Then
+                lblBitwiseDecimal.Text = ival1
+                lblBitwiseHex.Text = "0x" & Hex(ival1).PadLeft(8, "0")
+            Else
+                lblBitwiseDecimal.Text = ival1 And &HFFFFFF
+                lblBitwiseHex.Text = "0x" & Hex(ival1 And &HFFFFFF).PadLeft(6, "0")
+            End If
             RaiseEvent ColorChanged(Me, New ColorChangeEventArgs(CurColor, False, False, False))
         End If
     End Sub
@@ -159,10 +166,12 @@ Public Class pagBitwise
     Private Sub BitwiseItemPaintHandler(sender As Object, e As PaintEventArgs)
         Dim lblControl As Label
         lblControl = CType(sender, Label)
-        e.Graphics.FillRectangle(New SolidBrush(lblControl.BackColor), lblControl.ClientRectangle)
-        ' The border is inset by one pixel so the right and bottom edges stay visible.
-        e.Graphics.DrawRectangle(New Pen(lblControl.ForeColor), New Rectangle(lblControl.ClientRectangle.X, lblControl.ClientRectangle.Y, lblControl.ClientRectangle.Width - 1, lblControl.ClientRectangle.Height - 1))
-        e.Graphics.DrawString(lblControl.Text, lblControl.Font, New SolidBrush(lblControl.ForeColor), 0, 0)
+        Using backBrush As New SolidBrush(lblControl.BackColor), borderPen As New Pen(lblControl.ForeColor), textBrush As New SolidBrush(lblControl.ForeColor)
+            e.Graphics.FillRectangle(backBrush, lblControl.ClientRectangle)
+            ' The border is inset by one pixel so the right and bottom edges stay visible.
+            e.Graphics.DrawRectangle(borderPen, New Rectangle(lblControl.ClientRectangle.X, lblControl.ClientRectangle.Y, lblControl.ClientRectangle.Width - 1, lblControl.ClientRectangle.Height - 1))
+            e.Graphics.DrawString(lblControl.Text, lblControl.Font, textBrush, 0, 0)
+        End Using
     End Sub
 
     Private Sub chkBitwiseEnableAlpha_CheckedChanged(sender As Object, e As EventArgs) Handles chkBitwiseEnableAlpha.CheckedChanged

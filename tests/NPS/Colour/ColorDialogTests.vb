@@ -147,5 +147,22 @@ Public Class ColorDialogTests
         mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS)
         Assert.Equal(Start, kept)
     End Sub
+    ''' <summary>The bitwise page shows a colour set from outside; with alpha on, the colour stays opaque and an alpha bit can be cleared.</summary>
+    <Fact>
+    Public Sub BitwisePageShowsTheColourAndEditsAlpha()
+        Using host As New Form
+            Dim pg As New pagBitwise
+            Dim picked As Color
+            AddHandler pg.ColorChanged, Sub(s, e) picked = e.Color
+            host.Controls.Add(pg)
+            host.Show()
+            pg.InitializeWithColor(Start)
+            Assert.Equal("0x3264C8", pg.lblBitwiseHex.Text) ' bit 0 is red's lowest
+            pg.chkBitwiseEnableAlpha.Checked = True
+            Assert.Equal(Start.ToArgb, picked.ToArgb)
+            GetType(pagBitwise).GetMethod("BitwiseItemClickHandler", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pg, {pg.pnlBitwiseBits.Controls("bit31"), EventArgs.Empty})
+            Assert.Equal(Color.FromArgb(127, Start).ToArgb, picked.ToArgb)
+        End Using
+    End Sub
 End Class
 End Namespace
