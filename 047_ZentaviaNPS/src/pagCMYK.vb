@@ -34,9 +34,13 @@ Public Class pagCMYK
     End Sub
 
     Private Sub DrawGradients()
+        If picCMYK_C.Image IsNot Nothing Then picCMYK_C.Image.Dispose()
         picCMYK_C.Image = New Bitmap(picCMYK_C.Width, picCMYK_C.Height)
+        If picCMYK_M.Image IsNot Nothing Then picCMYK_M.Image.Dispose()
         picCMYK_M.Image = New Bitmap(picCMYK_M.Width, picCMYK_M.Height)
+        If picCMYK_Y.Image IsNot Nothing Then picCMYK_Y.Image.Dispose()
         picCMYK_Y.Image = New Bitmap(picCMYK_Y.Width, picCMYK_Y.Height)
+        If picCMYK_K.Image IsNot Nothing Then picCMYK_K.Image.Dispose()
         picCMYK_K.Image = New Bitmap(picCMYK_K.Width, picCMYK_K.Height)
 
         DrawBasicGradient(picCMYK_C.Image, Color.White, Color.FromArgb(0, 255, 255), False, Host)
