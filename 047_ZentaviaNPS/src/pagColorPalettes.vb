@@ -161,10 +161,15 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
             If intWdth = 0 Then intWdth = 1
             For r = 0 To colPalette.Count - 1
                 Dim clrS As Color = colPalette(r)
-                g.FillRectangle(New SolidBrush(clrS), New Rectangle(r * intWdth, 0, intWdth, pic.Height))
+                Using brS As New SolidBrush(clrS)
+                    g.FillRectangle(brS, New Rectangle(r * intWdth, 0, intWdth, pic.Height))
+                End Using
             Next r
         End If
+        g.Dispose()
+        Dim oldPic As Image = picPalettePreview.Image
         picPalettePreview.Image = pic
+        If oldPic IsNot Nothing Then oldPic.Dispose()
         Me.picPalettePreview.Refresh()
         ' Details
         lblPaletteDetails.Text = colPalette.Count & " colors in palette"
@@ -188,7 +193,7 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
         dlgImportDialog.Filter = "NPS Image Editor Palette (*.npl)|*.npl"
         dlgImportDialog.FileName = lvwPalettes.SelectedItems(0).Text & ".npl"
         If dlgImportDialog.ShowDialog = DialogResult.OK Then
-            My.Computer.FileSystem.CopyFile(lvwPalettes.SelectedItems(0).SubItems(2).Text, dlgImportDialog.FileName)
+            My.Computer.FileSystem.CopyFile(lvwPalettes.SelectedItems(0).SubItems(2).Text, dlgImportDialog.FileName, True)
         End If
     End Sub
 
@@ -211,10 +216,11 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
 
     Private Sub cmdPaletteCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPaletteCopy.Click
         Dim strNewName = InputBoxEx("Please enter a name for the new palette", Me.Text, lvwPalettes.SelectedItems(0).Text & "1", False, False, False, "", "", Nothing)
-        ' A name that is already taken gets one "1" appended.
-        If My.Computer.FileSystem.FileExists(NPSDir("Colors", False, False) & strNewName & ".npl") Then
+        If strNewName = "" Then Exit Sub
+        ' A name that is already taken gets "1" appended until it is free.
+        While My.Computer.FileSystem.FileExists(NPSDir("Colors", False, False) & strNewName & ".npl")
             strNewName &= "1"
-        End If
+        End While
         strNewName &= ".npl"
         My.Computer.FileSystem.CopyFile(lvwPalettes.SelectedItems(0).SubItems(2).Text, NPSDir("Colors", False, False) & strNewName)
         LoadPalette(NPSDir("Colors", False, False) & strNewName)
