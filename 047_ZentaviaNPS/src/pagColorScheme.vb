@@ -35,13 +35,16 @@ Public Class pagColorScheme
 
         cboColorScheme.Items.Clear()
 
-        For Each tdir As System.IO.DirectoryInfo In BaseDirectory.GetDirectories
-            SkinDirCt += 1
+        Try
+            For Each tdir As System.IO.DirectoryInfo In BaseDirectory.GetDirectories
+                SkinDirCt += 1
 
-            Dim SchemeStr As String = tdir.Name
+                Dim SchemeStr As String = tdir.Name
 
-            cboColorScheme.Items.Add(SchemeStr)
-        Next
+                cboColorScheme.Items.Add(SchemeStr)
+            Next
+        Catch
+        End Try
 
         ' The scheme is set first because selecting it fires its handler, which rebuilds the
         ' variant list. Only then can the saved variant be found. Errors from either line are
@@ -102,10 +105,10 @@ Public Class pagColorScheme
                 ' nothing and raises no event, yet the preview and queue must still run.
                 cboSchemeVariant_SelectedIndexChanged(sender, e)
             Else
-                cboSchemeVariant.SelectedIndex = 0
+                If cboSchemeVariant.Items.Count > 0 Then cboSchemeVariant.SelectedIndex = 0
             End If
         Else
-            cboSchemeVariant.SelectedIndex = 0
+            If cboSchemeVariant.Items.Count > 0 Then cboSchemeVariant.SelectedIndex = 0
         End If
 
         ' A list holding only the blank placeholder or a single variant leaves nothing to choose.
@@ -215,9 +218,13 @@ Public Class pagColorScheme
 
         e.Graphics.FillRectangle(gBrushA, New RectangleF(0, 0, gp.Width, gp.Height / 2))
         e.Graphics.FillRectangle(gBrushB, New RectangleF(0, gp.Height / 2, gp.Width, gp.Height / 2))
+        gBrushA.Dispose()
+        gBrushB.Dispose()
 
-        e.Graphics.DrawLine(New Pen(PreviewSkinColorTable.ToolStripBorder), 0, 0, 0, SampleGradientPanel.Height)
-        e.Graphics.DrawLine(New Pen(PreviewSkinColorTable.ToolStripBorder), 0, 0, SampleGradientPanel.Width, 0)
+        Dim borderPen As New Pen(PreviewSkinColorTable.ToolStripBorder)
+        e.Graphics.DrawLine(borderPen, 0, 0, 0, SampleGradientPanel.Height)
+        e.Graphics.DrawLine(borderPen, 0, 0, SampleGradientPanel.Width, 0)
+        borderPen.Dispose()
     End Sub
 
     Private Sub chkInterfaceEnableGradient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkInterfaceEnableGradient.CheckedChanged

@@ -33,5 +33,19 @@ Public Class ColorSchemePageTests
             Assert.True(pag.SampleWindowPanel.ClientRectangle.Contains(pag.SampleToolStripContainer.Bounds), pag.SampleWindowPanel.Size.ToString())
         End Using
     End Sub
+    ''' <summary>The page opens without a skins folder, and a scheme folder that holds no variant file can be chosen.</summary>
+    <Fact>
+    Public Sub ColorSchemePageTakesMissingSkinsAndASchemeWithoutVariants()
+        Dim dir As String = UseTempSettings("[Interface]" & vbCrLf & "ColorScheme=Acrylic")
+        mdlSettings.NPSSettingsPaths.WriteString("Paths", "Skins", dir & "Skins")
+        Using dlg As New NPSSimpleConfigurationDialog("pagColorScheme", "Color Scheme") With {.ShowInTaskbar = False}
+            Dim pag = CType(dlg.CurPage, pagColorScheme)
+            Assert.Equal(0, pag.cboColorScheme.Items.Count)
+            IO.Directory.CreateDirectory(dir & "Skins" & IO.Path.DirectorySeparatorChar & "Plain")
+            pag.LoadSettings()
+            pag.cboColorScheme.SelectedItem = "Plain"
+            Assert.False(pag.cboSchemeVariant.Enabled)
+        End Using
+    End Sub
 End Class
 End Namespace
