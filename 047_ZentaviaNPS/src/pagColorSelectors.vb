@@ -11,6 +11,7 @@ Public Class pagColorSelectors
     Dim IsLoading As Boolean
     Public Sub LoadSettings() Implements IConfigurationEditor.LoadSettings
         lstColorSelectors.Items.Clear()
+        SelectorNameMap.Clear()
         Dim selectors = mdlColorPicker.GetAllColorSelectors(True)
         ' Stops ItemCheck from queueing the stored values as the list is filled.
         IsLoading = True
