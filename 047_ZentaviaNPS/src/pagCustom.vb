@@ -112,7 +112,8 @@ Public Class pagCustom
             ' Clamping keeps drags outside the box from reading past the client area.
             CustomGradient_X = mdlMath.ToBounds(e.X, 0, picCustomGradient.ClientSize.Width - 1)
             CustomGradient_Y = mdlMath.ToBounds(e.Y, 0, picCustomGradient.ClientSize.Height - 1)
-            CurColor = CType(picCustomGradient.Image, Bitmap).GetPixel(CustomGradient_X, CustomGradient_Y)
+            Dim GradientBitmap = CType(picCustomGradient.Image, Bitmap)
+            CurColor = GradientBitmap.GetPixel(CustomGradient_X * GradientBitmap.Width \ picCustomGradient.ClientSize.Width, CustomGradient_Y * GradientBitmap.Height \ picCustomGradient.ClientSize.Height)
             ColorChangedInternal()
             ' Refresh repaints the crosshair at the new point.
             picCustomGradient.Refresh()
@@ -132,8 +133,10 @@ Public Class pagCustom
         ' The crosshair uses the inverse of the picked colour so it stands out against the pixel
         ' under it.
         TmpColor = Color.FromArgb(255 - CurColor.R, 255 - CurColor.G, 255 - CurColor.B)
-        e.Graphics.DrawLine(New Pen(TmpColor), CustomGradient_X, 0, CustomGradient_X, picCustomGradient.Height)
-        e.Graphics.DrawLine(New Pen(TmpColor), 0, CustomGradient_Y, picCustomGradient.Width, CustomGradient_Y)
+        Using CrossPen As New Pen(TmpColor)
+            e.Graphics.DrawLine(CrossPen, CustomGradient_X, 0, CustomGradient_X, picCustomGradient.Height)
+            e.Graphics.DrawLine(CrossPen, 0, CustomGradient_Y, picCustomGradient.Width, CustomGradient_Y)
+        End Using
     End Sub
 
     Private Sub picCustomColor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picCustomColor1.Click, picCustomColor2.Click

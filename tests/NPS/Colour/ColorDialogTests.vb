@@ -164,5 +164,27 @@ Public Class ColorDialogTests
             Assert.Equal(Color.FromArgb(127, Start).ToArgb, picked.ToArgb)
         End Using
     End Sub
+
+    ''' <summary>A click on the custom gradient (a square bitmap stretched to the box) picks the colour shown under the pointer.</summary>
+    <Fact>
+    Public Sub CustomGradientPicksTheColourShown()
+        Using host As New Form
+            Dim pg As New pagCustom
+            Dim picked As Color
+            AddHandler pg.ColorChanged, Sub(s, e) picked = e.Color
+            host.Controls.Add(pg)
+            host.Show()
+            Dim box = pg.picCustomGradient
+            Dim pt As New Point(box.ClientSize.Width \ 2, box.ClientSize.Height - 10)
+            Dim shown As Color
+            Using bmp As New Bitmap(box.Width, box.Height)
+                box.DrawToBitmap(bmp, New Rectangle(Point.Empty, box.Size))
+                Dim border As Integer = (box.Width - box.ClientSize.Width) \ 2
+                shown = bmp.GetPixel(pt.X + border, pt.Y + border)
+            End Using
+            GetType(pagCustom).GetMethod("picCustomGradient_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pg, {box, New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)})
+            Assert.True(Near(shown, picked), shown.ToString & " / " & picked.ToString)
+        End Using
+    End Sub
 End Class
 End Namespace
