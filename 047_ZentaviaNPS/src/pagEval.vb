@@ -49,6 +49,8 @@ Public Class pagEval
         ' Color.Empty from ResolveColor counts as a failed evaluation.
         Dim UseColor As Boolean = EvalColor <> Color.Empty
 
+        Dim OldStatusImage As Image = picEvalStatus.Image
+
         If Trim(txtEvalColor.Text) = "" Then
             picEvalStatus.Image = Nothing
             lblEvalHint.Visible = False
@@ -102,6 +104,8 @@ Public Class pagEval
                 lblEvalHint.Visible = False
             End If
         End If
+
+        If OldStatusImage IsNot Nothing AndAlso OldStatusImage IsNot picEvalStatus.Image Then OldStatusImage.Dispose()
 
         ' The event is raised only for a resolved color, so invalid input keeps CurColor at the
         ' last valid color.
