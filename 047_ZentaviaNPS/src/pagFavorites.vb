@@ -19,6 +19,8 @@ Public Class pagFavorites
 
     Dim QuickPalette As List(Of String)
     Dim RecentPalette As List(Of String)
+    Dim QuickLoadFailed As Boolean
+    Dim RecentLoadFailed As Boolean
 
     Public Property Host As IColorPickerHost Implements IColorPicker.Host
         Get
@@ -53,10 +55,12 @@ Public Class pagFavorites
             ' shown.
             QuickPalette = mdlPaletteLoader.LoadColorsFromFile(NPSDir("ColorPicker", False, False) & "QuickPalette.npl", Integer.MaxValue)
         Catch
+            QuickLoadFailed = IO.File.Exists(NPSDir("ColorPicker", False, False) & "QuickPalette.npl")
         End Try
         Try
             RecentPalette = mdlPaletteLoader.LoadColorsFromFile(NPSDir("ColorPicker", False, False) & "RecentlyUsed.npl", Integer.MaxValue)
         Catch
+            RecentLoadFailed = IO.File.Exists(NPSDir("ColorPicker", False, False) & "RecentlyUsed.npl")
         End Try
 
 
@@ -83,10 +87,10 @@ Public Class pagFavorites
             ' The folder must exist before the files are written. Any failure here is ignored and
             ' the lists are not saved.
             IO.Directory.CreateDirectory(NPSDir("ColorPicker", False, False))
-            If QuickPalette IsNot Nothing Then
+            If QuickPalette IsNot Nothing AndAlso Not QuickLoadFailed Then
                 SaveColorsToFile(NPSDir("ColorPicker", False, False) & "QuickPalette.npl", QuickPalette)
             End If
-            If RecentPalette IsNot Nothing Then
+            If RecentPalette IsNot Nothing AndAlso Not RecentLoadFailed Then
                 SaveColorsToFile(NPSDir("ColorPicker", False, False) & "RecentlyUsed.npl", RecentPalette)
             End If
         Catch ex As Exception
@@ -146,7 +150,7 @@ Public Class pagFavorites
             RecentPalette.RemoveAt(RecentPalette.Count - 1)
         Loop
 
-        UpdatePaletteDisplay(True)
+        UpdatePaletteDisplay(CurrentPalette <> "*RECENT*")
     End Sub
 
     Public Sub AddColorQuick(col As String)
@@ -197,6 +201,9 @@ Public Class pagFavorites
             End If
         Else
             SuspendLayoutProperly(pnlTempColors.Handle)
+            Do While pnlTempColors.Controls.Count > 0
+                pnlTempColors.Controls(0).Dispose()
+            Loop
             pnlTempColors.Controls.Clear()
             For Each iColor In ActivePalette
                 CreateColorLabel(iColor, pnlTempColors)
@@ -249,8 +256,12 @@ Public Class pagFavorites
     Private Sub PaletteColorPaint(sender As System.Windows.Forms.Control, e As System.Windows.Forms.PaintEventArgs)
         ' The tiled background is painted first so that a partly transparent color shows the
         ' pattern through it.
-        e.Graphics.FillRectangle(New TextureBrush(My.Resources.transparency_back, WrapMode.Tile), sender.ClientRectangle)
-        e.Graphics.FillRectangle(New SolidBrush(sender.BackColor), sender.ClientRectangle)
+        Using backBmp As Bitmap = My.Resources.transparency_back, backBrush As New TextureBrush(backBmp, WrapMode.Tile)
+            e.Graphics.FillRectangle(backBrush, sender.ClientRectangle)
+        End Using
+        Using colorBrush As New SolidBrush(sender.BackColor)
+            e.Graphics.FillRectangle(colorBrush, sender.ClientRectangle)
+        End Using
     End Sub
 
     Private Sub pnlMain_Paint(sender As Object, e As PaintEventArgs) Handles pnlMain.Paint

@@ -136,6 +136,19 @@ Public Class ColorDialogTests
     End Sub
 
     <Fact>
+    Public Sub Favorites_ShownRecentListShowsTheNewColourFirst()
+        Using host As New Form
+            Dim pg As New pagFavorites
+            host.Controls.Add(pg)
+            host.Show()
+            pg.tbPaletteRecent.PerformClick()
+            pg.AddColorRecent("#0000FF")
+            pg.AddColorRecent("#FF0000")
+            Assert.Equal(Color.Red.ToArgb, pg.pnlTempColors.Controls(0).BackColor.ToArgb)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PasteOfTextThatIsNoColourKeepsTheColour()
         Dim kept As Color
         OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
