@@ -89,6 +89,7 @@ Public Class pagFilters
                 While aboutprocess.HasExited = False
                     Application.DoEvents()
                 End While
+                aboutprocess.Dispose()
             ElseIf exepath.ToLower().EndsWith(".dll") Then
                 Dim copyright As String = ""
                 Dim version As String = ""
