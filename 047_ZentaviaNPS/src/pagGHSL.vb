@@ -79,12 +79,12 @@ Public Class pagGHSL
                 GHSLPosX = highres.Saturation / 255 * picGHSLGradient.Width
                 GHSLPosY = (1 - highres.Lightness / 255) * picGHSLGradient.Height
             Case 1
-                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Height
-                GHSLPosY = (1 - highres.Saturation / 255) * picGHSLGradient.Width
-                GHSLPosZ = (1 - highres.Lightness / 255) * picGHSLGradient.Height
+                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Width
+                GHSLPosY = (1 - highres.Lightness / 255) * picGHSLGradient.Height
+                GHSLPosZ = (1 - highres.Saturation / 255) * picGHSLGradient.Height
             Case 2
-                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Height
-                GHSLPosY = (1 - highres.Saturation / 255) * picGHSLGradient.Width
+                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Width
+                GHSLPosY = (1 - highres.Saturation / 255) * picGHSLGradient.Height
                 GHSLPosZ = (1 - highres.Lightness / 255) * picGHSLGradient.Height
         End Select
 
@@ -140,9 +140,12 @@ Public Class pagGHSL
                 mCol = ColorSpaces.HSL.HSLtoColor(GHSLPosX / picGHSLGradient.Image.Width * 360, 255 - GHSLPosY / picGHSLGradient.Image.Height * 255, 255 - y / picGHSLPrimary.Image.Height * 255)
             End If
 
-            g.DrawLine(New Pen(mCol), 0, y, picGHSLPrimary.Image.Width, y)
+            Using p As New Pen(mCol)
+                g.DrawLine(p, 0, y, picGHSLPrimary.Image.Width, y)
+            End Using
 
         Next y
+        g.Dispose()
 
         picGHSLPrimary.Refresh()
         If GHSLBase = 0 Then
@@ -321,9 +324,9 @@ Public Class pagGHSL
 
         ' A white 8-pixel circle inside a black 10-pixel one keeps the marker visible on both
         ' light and dark areas.
-        e.Graphics.DrawEllipse(New Pen(Color.White), New Rectangle(mX - rad / 2, mY - rad / 2, rad, rad))
+        e.Graphics.DrawEllipse(Pens.White, New Rectangle(mX - rad / 2, mY - rad / 2, rad, rad))
         rad += 2
-        e.Graphics.DrawEllipse(New Pen(Color.Black), New Rectangle(mX - rad / 2, mY - rad / 2, rad, rad))
+        e.Graphics.DrawEllipse(Pens.Black, New Rectangle(mX - rad / 2, mY - rad / 2, rad, rad))
     End Sub
 
     Private Sub tsSGHSLBase_Click(sender As Object, e As EventArgs) _

@@ -149,6 +149,21 @@ Public Class ColorDialogTests
     End Sub
 
     <Fact>
+    Public Sub GradientHSL_SaturationAxisKeepsTheColour()
+        Using host As New Form
+            Dim pg As New pagGHSL
+            host.Controls.Add(pg)
+            host.Show()
+            Dim got As Color
+            AddHandler pg.ColorChanged, Sub(s, e) got = e.Color
+            ' The axis button re-picks the colour from the marker's new place.
+            pg.tsSGHSLBase_S.PerformClick()
+            pg.InitializeWithColor(Start)
+            Assert.True(Near(Start, got), got.ToString)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PasteOfTextThatIsNoColourKeepsTheColour()
         Dim kept As Color
         OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
