@@ -144,8 +144,11 @@ Public Class pagGRGB
                 ElseIf GRGBBase = 2 Then
                     Col = Color.FromArgb(GRGB_R, GRGB_G, ((fullHeight - I) / fullHeight) * 255)
                 End If
-                picGraphics.DrawLine(New Pen(Col), 0, I, picGRGBBase.ClientSize.Width, I)
+                Using LinePen As New Pen(Col)
+                    picGraphics.DrawLine(LinePen, 0, I, picGRGBBase.ClientSize.Width, I)
+                End Using
             Next
+            picGraphics.Dispose()
             picGRGBBase.Refresh()
         End If
     End Sub
@@ -249,9 +252,9 @@ Public Class pagGRGB
         S = GRGBSelectorWidth
 
         ' A white ring inside a black one keeps the marker visible on both light and dark areas.
-        e.Graphics.DrawEllipse(New Pen(System.Drawing.Color.White), New Rectangle(x - S / 2, y - S / 2, S, S))
+        e.Graphics.DrawEllipse(Pens.White, New Rectangle(x - S / 2, y - S / 2, S, S))
         S += 2
-        e.Graphics.DrawEllipse(New Pen(System.Drawing.Color.Black), New Rectangle(x - S / 2, y - S / 2, S, S))
+        e.Graphics.DrawEllipse(Pens.Black, New Rectangle(x - S / 2, y - S / 2, S, S))
     End Sub
 
     Private Sub tsSGRGBBase_Click(sender As Object, e As EventArgs) Handles tsSGRGBBase_R.Click, tsSGRGBBase_G.Click, tsSGRGBBase_B.Click
@@ -273,7 +276,7 @@ Public Class pagGRGB
             tsSGRGBBase_B.Checked = True
             GRGBBase = 2
         End If
-        DrawGRGBGradient()
+        InitializeWithColor(CurColor)
     End Sub
 
     Public Property Host As IColorPickerHost Implements IColorPicker.Host

@@ -164,6 +164,24 @@ Public Class ColorDialogTests
     End Sub
 
     <Fact>
+    Public Sub GradientRGB_StripPressAtTheArrowAfterABaseSwitchKeepsTheColour()
+        Using host As New Form
+            Dim pg As New pagGRGB
+            host.Controls.Add(pg)
+            host.Show()
+            pg.InitializeWithColor(Start)
+            pg.tsSGRGBBase_G.PerformClick()
+            Dim got As Color
+            AddHandler pg.ColorChanged, Sub(s, e) got = e.Color
+            Dim row As Integer = pg.picGRGBArrow1.Top + pg.picGRGBArrow1.Height \ 2 - pg.picGRGBBase.Top
+            For Each handler In {"picGRGBBase_MouseDown", "picGRGBBase_MouseUp"}
+                GetType(pagGRGB).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pg, {pg.picGRGBBase, New MouseEventArgs(MouseButtons.Left, 1, 0, row, 0)})
+            Next
+            Assert.True(Near(Start, got), got.ToString)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PasteOfTextThatIsNoColourKeepsTheColour()
         Dim kept As Color
         OnForm(Of frmColor)(Timers, AddressOf Loaded, Sub(f)
