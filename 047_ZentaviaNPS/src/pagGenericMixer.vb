@@ -501,11 +501,13 @@ Public MustInherit Class pagGenericMixer
                 Temp = Host.QuantizeToCurrentMode(Temp)
 
                 'Commence drawing!
-                If IsHorizontal Then
-                    G.DrawLine(New Pen(Temp), 0, RX, Loc, RX)
-                Else
-                    G.DrawLine(New Pen(Temp), RX, 0, RX, Loc)
-                End If
+                Using LinePen As New Pen(Temp)
+                    If IsHorizontal Then
+                        G.DrawLine(LinePen, 0, RX, Loc, RX)
+                    Else
+                        G.DrawLine(LinePen, RX, 0, RX, Loc)
+                    End If
+                End Using
             Next
         End Using
     End Sub
@@ -676,9 +678,13 @@ Public MustInherit Class pagGenericMixer
         Pos2 = (1 - Pos2) * picGradient.Height
 
         ' A white ring inside a black one keeps the marker visible on both light and dark colours.
-        e.Graphics.DrawEllipse(New Pen(Color.White), New Rectangle(Pos1 - (RX / 2), Pos2 - (RX / 2), RX, RX))
+        Using WhitePen As New Pen(Color.White)
+            e.Graphics.DrawEllipse(WhitePen, New Rectangle(Pos1 - (RX / 2), Pos2 - (RX / 2), RX, RX))
+        End Using
         RX += 2
-        e.Graphics.DrawEllipse(New Pen(Color.Black), New Rectangle(Pos1 - (RX / 2), Pos2 - (RX / 2), RX, RX))
+        Using BlackPen As New Pen(Color.Black)
+            e.Graphics.DrawEllipse(BlackPen, New Rectangle(Pos1 - (RX / 2), Pos2 - (RX / 2), RX, RX))
+        End Using
     End Sub
 
 #Region "Menu handler"
@@ -733,6 +739,7 @@ Public MustInherit Class pagGenericMixer
             pnlSliders.Visible = False
             DrawBaseGradient()
             DrawPlaneGradient()
+            UpdateBaseArrows()
         ElseIf b = SelectorBase.Static Or
                b = SelectorBase.Dynamic Then
             pnlPlane.Visible = False
