@@ -23,6 +23,13 @@ Public Class pagGray
 
     Private Sub pagGray_Unload(sender As Object, e As EventArgs) Handles Me.Unload
 
+        Dim oldGradient As Image = picGrayGradient.Image
+        picGrayGradient.Image = Nothing
+        If oldGradient IsNot Nothing Then oldGradient.Dispose()
+
+        Dim oldBias As Image = picGrayBias.Image
+        picGrayBias.Image = Nothing
+        If oldBias IsNot Nothing Then oldBias.Dispose()
 
     End Sub
 
@@ -114,13 +121,15 @@ Public Class pagGray
         Dim X As Integer = Gray_Value / 255 * W - 1
         Dim M As Integer = H / 2 - 8
 
-        e.Graphics.DrawLine(New Pen(Color.White), X, 0, X, M)
-        e.Graphics.DrawLine(New Pen(Color.White), X, M + 8, X, H)
-        e.Graphics.DrawEllipse(New Pen(Color.Black), X - 4, M, 8, 8)
+        Using WhitePen As New Pen(Color.White), BlackPen As New Pen(Color.Black)
+            e.Graphics.DrawLine(WhitePen, X, 0, X, M)
+            e.Graphics.DrawLine(WhitePen, X, M + 8, X, H)
+            e.Graphics.DrawEllipse(BlackPen, X - 4, M, 8, 8)
 
-        e.Graphics.DrawLine(New Pen(Color.Black), X - 1, 0, X - 1, M)
-        e.Graphics.DrawLine(New Pen(Color.Black), X - 1, M + 8, X - 1, H)
-        e.Graphics.DrawEllipse(New Pen(Color.White), X - 3, M + 1, 6, 6)
+            e.Graphics.DrawLine(BlackPen, X - 1, 0, X - 1, M)
+            e.Graphics.DrawLine(BlackPen, X - 1, M + 8, X - 1, H)
+            e.Graphics.DrawEllipse(WhitePen, X - 3, M + 1, 6, 6)
+        End Using
 
     End Sub
     Private Sub DrawGrayscaleBiasGradient()
@@ -132,7 +141,9 @@ Public Class pagGray
                 ' level.
                 Dim N As Integer = ToBounds(Gray_Value + (x - picGrayBias.Image.Width / 2) / picGrayBias.Image.Width * 64, 0, 255)
                 CurColor = Color.FromArgb(N, N, N)
-                toDraw.DrawLine(New Pen(CurColor), x, 0, x, picGrayBias.Image.Height)
+                Using LinePen As New Pen(CurColor)
+                    toDraw.DrawLine(LinePen, x, 0, x, picGrayBias.Image.Height)
+                End Using
             Next x
             toDraw.Dispose()
         End If
@@ -148,7 +159,9 @@ Public Class pagGray
             For x = 0 To picGrayGradient.Image.Width
                 Dim N As Integer = x / picGrayGradient.Image.Width * 255
                 CurColor = Color.FromArgb(N, N, N)
-                toDraw.DrawLine(New Pen(CurColor), x, 0, x, picGrayGradient.Image.Height)
+                Using LinePen As New Pen(CurColor)
+                    toDraw.DrawLine(LinePen, x, 0, x, picGrayGradient.Image.Height)
+                End Using
             Next x
 
             toDraw.Dispose()
