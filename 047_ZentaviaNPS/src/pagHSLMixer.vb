@@ -88,7 +88,9 @@ Public Class pagHSLMixer
             End If
 
             'Draw
-            grpHue.DrawLine(New Pen(grad_clr), i, 0, i, picHSL_H.Height)
+            Using grad_pen As New Pen(grad_clr)
+                grpHue.DrawLine(grad_pen, i, 0, i, picHSL_H.Height)
+            End Using
         Next
 
         Dim grpSat As Graphics = Graphics.FromImage(picHSL_S.Image)
@@ -103,7 +105,9 @@ Public Class pagHSLMixer
             End If
 
             'Draw
-            grpSat.DrawLine(New Pen(grad_clr), i, 0, i, picHSL_S.Height)
+            Using grad_pen As New Pen(grad_clr)
+                grpSat.DrawLine(grad_pen, i, 0, i, picHSL_S.Height)
+            End Using
         Next
 
         Dim grpLum As Graphics = Graphics.FromImage(picHSL_L.Image)
@@ -118,9 +122,13 @@ Public Class pagHSLMixer
             End If
 
             'Draw
-            grpLum.DrawLine(New Pen(grad_clr), i, 0, i, picHSL_L.Height)
+            Using grad_pen As New Pen(grad_clr)
+                grpLum.DrawLine(grad_pen, i, 0, i, picHSL_L.Height)
+            End Using
         Next
 
+        grpHue.Dispose()
+        grpSat.Dispose()
         grpLum.Dispose()
 
         picHSL_H.Refresh()
