@@ -86,9 +86,12 @@ Public Class pagHSVMixer
                 'Full strength so you never get brown
                 C = Zentavia.NPS.ColorSpaces.HSV.HSVtoColor(HSV_H_Temp, 360, 255)
             End If
-            G.DrawLine(New Pen(C), XP, 0, XP, Me.picHSV_H.Height)
+            Using P As New Pen(C)
+                G.DrawLine(P, XP, 0, XP, Me.picHSV_H.Height)
+            End Using
         Next
 
+        G.Dispose()
         G = Graphics.FromImage(Me.picHSV_S.Image)
         For XP = 0 To Me.picHSV_S.Image.Width
             HSV_S_Temp = XP / Me.picHSV_S.Image.Width * 255
@@ -97,9 +100,12 @@ Public Class pagHSVMixer
             Else
                 C = Zentavia.NPS.ColorSpaces.HSV.HSVtoColor(HSV_H, HSV_S_Temp, 255)
             End If
-            G.DrawLine(New Pen(C), XP, 0, XP, Me.picHSV_S.Height)
+            Using P As New Pen(C)
+                G.DrawLine(P, XP, 0, XP, Me.picHSV_S.Height)
+            End Using
         Next
 
+        G.Dispose()
         G = Graphics.FromImage(Me.picHSV_V.Image)
         For XP = 0 To Me.picHSV_V.Image.Width
             HSV_V_Temp = XP / Me.picHSV_V.Image.Width * 255
@@ -108,7 +114,9 @@ Public Class pagHSVMixer
             Else
                 C = Zentavia.NPS.ColorSpaces.HSV.HSVtoColor(HSV_H, 360, HSV_V_Temp)
             End If
-            G.DrawLine(New Pen(C), XP, 0, XP, Me.picHSV_V.Height)
+            Using P As New Pen(C)
+                G.DrawLine(P, XP, 0, XP, Me.picHSV_V.Height)
+            End Using
         Next
 
         G.Dispose()
