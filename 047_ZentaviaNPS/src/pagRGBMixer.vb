@@ -25,14 +25,14 @@ Public Class pagRGBMixer
         tsSRGBMixer.Renderer = NPSProRenderBorderless
         tsSRGBMixer.LayoutStyle = ToolStripLayoutStyle.Flow
 
-        If NPSSettings.ReadSettingBool("ColorPicker", "RGBMixer_Dynamic", False) Then
-            tsSRGBMixer_Click(tsSRGBMixer_Dynamic, Nothing)
-        End If
-
         picRGB_R.Image = New Bitmap(picRGB_R.Width, picRGB_R.Height)
         picRGB_G.Image = New Bitmap(picRGB_G.Width, picRGB_G.Height)
         picRGB_B.Image = New Bitmap(picRGB_B.Width, picRGB_B.Height)
         picRGB_A.Image = New Bitmap(picRGB_A.Width, picRGB_A.Height)
+
+        If NPSSettings.ReadSettingBool("ColorPicker", "RGBMixer_Dynamic", False) Then
+            tsSRGBMixer_Click(tsSRGBMixer_Dynamic, Nothing)
+        End If
 
         ColorChangedInternal()
     End Sub
