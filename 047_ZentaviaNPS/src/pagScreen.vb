@@ -101,7 +101,9 @@ Public Class pagScreen : Implements IColorPicker, ISkinnable
                 ' slot widths leave uncovered.
                 grSmall.Clear(ScreenSampleHistory(47))
                 For i = 0 To ScreenSampleHistory.Count - 1
-                    grSmall.FillRectangle(New SolidBrush(ScreenSampleHistory(i)), New Rectangle(i * SMALLwidth, 0, SMALLwidth, picScreenSampleHistory.Image.Height))
+                    Using sb As New SolidBrush(ScreenSampleHistory(i))
+                        grSmall.FillRectangle(sb, New Rectangle(i * SMALLwidth, 0, SMALLwidth, picScreenSampleHistory.Image.Height))
+                    End Using
                 Next
 
                 grSmall.Dispose()
@@ -132,7 +134,9 @@ Public Class pagScreen : Implements IColorPicker, ISkinnable
 
         If ScreenButtonHover Then
             ' Width and height minus 1 keep the right and bottom edges inside the client area.
-            e.Graphics.DrawRectangle(New Pen(SkinColorTable.ButtonSelectedHighlightBorder), New Rectangle(Me.cmdScreenPick.ClientRectangle.Left, Me.cmdScreenPick.ClientRectangle.Top, Me.cmdScreenPick.ClientRectangle.Width - 1, Me.cmdScreenPick.ClientRectangle.Height - 1))
+            Using p As New Pen(SkinColorTable.ButtonSelectedHighlightBorder)
+                e.Graphics.DrawRectangle(p, New Rectangle(Me.cmdScreenPick.ClientRectangle.Left, Me.cmdScreenPick.ClientRectangle.Top, Me.cmdScreenPick.ClientRectangle.Width - 1, Me.cmdScreenPick.ClientRectangle.Height - 1))
+            End Using
         End If
 
     End Sub
