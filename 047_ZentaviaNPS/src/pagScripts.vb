@@ -45,17 +45,17 @@ Public Class pagScripts
         Dim dirs As List(Of DirectoryInfo) = GetSubdirs("Scripts" & subdir)
         Dim files As List(Of FileInfo) = GetFiles("Scripts" & subdir, False)
         For Each d As DirectoryInfo In dirs
-            cboScriptFolder.Items.Add(LastFromEnd(d.Name, PathSeparator))
+            cboScriptFolder.Items.Add((subdir & "\" & d.Name).Substring(1))
             ' The subfolder name goes after a backslash, so "Scripts" & "\Tools" gives
             ' "Scripts\Tools".
-            LoadScripts("\" & d.Name)
+            LoadScripts(subdir & "\" & d.Name)
         Next
         For Each f As FileInfo In files
             Dim it As New ListViewItem
             it.Text = Path.GetFileNameWithoutExtension(f.Name)
 
             If subdir <> "" Then
-                it.SubItems.Add(LastFromEnd(Path.GetDirectoryName(f.FullName), PathSeparator))
+                it.SubItems.Add(subdir.Substring(1))
             Else
                 it.SubItems.Add("")
             End If
@@ -113,11 +113,16 @@ Public Class pagScripts
         Dim filePath As String = GetUserFilePath("Scripts\My Scripts", ans & ".npss", False, False, False)
         Directory.CreateDirectory(Path.GetDirectoryName(filePath))
         ' CreateNew throws if a script with this name already exists in My Scripts.
-        Using s As FileStream = New FileStream(filePath, FileMode.CreateNew, FileAccess.Write)
-            Using sw As StreamWriter = New StreamWriter(s)
-                sw.WriteLine()
+        Try
+            Using s As FileStream = New FileStream(filePath, FileMode.CreateNew, FileAccess.Write)
+                Using sw As StreamWriter = New StreamWriter(s)
+                    sw.WriteLine()
+                End Using
             End Using
-        End Using
+        Catch ex As IOException
+            MsgBoxEx("", "Error creating script " & ans, ex.Message, Me.Text, Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Nothing)
+            Return
+        End Try
 
         MarkScriptsModified()
 
@@ -158,7 +163,7 @@ Public Class pagScripts
         dlg.FileName = Path.GetFileName(pathd)
         If dlg.ShowDialog() <> DialogResult.OK Then Return
 
-        My.Computer.FileSystem.CopyFile(GetUserFilePath(Path.Combine("Scripts", Path.GetDirectoryName(pathd)), Path.GetFileName(pathd), True, False, False), dlg.FileName)
+        My.Computer.FileSystem.CopyFile(GetUserFilePath(Path.Combine("Scripts", Path.GetDirectoryName(pathd)), Path.GetFileName(pathd), True, False, False), dlg.FileName, True)
     End Sub
 
     Private Sub lvwScripts_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs) Handles lvwScripts.ItemSelectionChanged
@@ -213,7 +218,7 @@ Public Class pagScripts
         MarkScriptsModified()
         ' The row is updated in place rather than reloaded, so the selection stays.
         lvwScripts.SelectedItems(0).SubItems(1).Text = cboScriptFolder.Text
-        lvwScripts.SelectedItems(0).SubItems(lvwScripts.SelectedItems(0).SubItems.Count - 1).Text = dest
+        lvwScripts.SelectedItems(0).SubItems(lvwScripts.SelectedItems(0).SubItems.Count - 1).Text = Path.Combine(cboScriptFolder.Text, Path.GetFileName(pathd))
     End Sub
 
     Private Sub cmdScriptsNewFolder_Click(sender As Object, e As EventArgs) Handles cmdScriptsNewFolder.Click

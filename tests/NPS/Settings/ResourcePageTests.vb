@@ -5,7 +5,7 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace ShellTests
-''' <summary>Options pages whose OK the program acts on: Browser, Brushes, the configuration editor.</summary>
+''' <summary>Options pages whose OK the program acts on: Browser, Brushes, Scripts, the configuration editor.</summary>
 Public Class ResourcePageTests
     Implements IDisposable
 
@@ -82,6 +82,28 @@ Public Class ResourcePageTests
         End Using
         Assert.True(File.Exists(dir & "Brushes/Shapes/dot.bru"))
         Assert.False(File.Exists(dir & "Brushes/My Brushes/dot.bru"))
+    End Sub
+
+    <Fact>
+    Public Sub ScriptsPageListsNestedScriptsAndMovesAScriptTwice()
+        Dim dir = UseTempSettings()
+        Directory.CreateDirectory(dir & "Scripts/Tools/Deep")
+        File.WriteAllText(dir & "Scripts/Tools/Deep/grey.npss", "Deselect")
+        File.WriteAllText(dir & "Scripts/fit.npss", "SelectAll")
+        Using dlg As New NPSSimpleConfigurationDialog("pagScripts", "Script Manager") With {.ShowInTaskbar = False}
+            Dim pag = CType(dlg.CurPage, pagScripts)
+            dlg.Show()
+            Dim row = Function(n As String) pag.lvwScripts.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = n)
+            row("grey").Selected = True
+            pag.cboScriptFolder.SelectedItem = ""
+            row("grey").Selected = False
+            row("fit").Selected = True
+            pag.cboScriptFolder.SelectedItem = "Tools"
+            pag.cboScriptFolder.SelectedItem = "Tools\Deep"
+            dlg.cmdCancel.PerformClick()
+        End Using
+        Assert.True(File.Exists(dir & "Scripts/grey.npss"))
+        Assert.True(File.Exists(dir & "Scripts/Tools/Deep/fit.npss"))
     End Sub
 
     <Fact>
