@@ -10,6 +10,7 @@ Public Class pagScrolling
         ' Value must stay within the control's 1-999 range, or NumericUpDown throws.
         txtScrollPixels.Value = NPSSettings.ReadSetting(Of Integer)("Scrolling.WheelDelta", 40)
         chkScrollingAutoScroll.Checked = NPSSettings.ReadSettingBool("Scrolling", "AutoScroll", True)
+        chkScrollingAutoHorizontal.Checked = NPSSettings.ReadSettingBool("Scrolling", "AutoHorizontal", chkScrollingAutoHorizontal.Checked)
         ' The selected index is stored as is, so the item order in each combo is the saved format.
         ' Ctrl has indices 0-6 and Alt and Shift have 0-5. A stored value outside that range
         ' throws.
