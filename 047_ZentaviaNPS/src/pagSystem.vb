@@ -61,8 +61,12 @@ Public Class pagSystem
                         NewBitmap = New Bitmap(32, 32)
                         NewGraphics = Graphics.FromImage(NewBitmap)
                         NewGraphics.Clear(Color.Transparent)
-                        NewGraphics.FillRectangle(New SolidBrush(NewColor), 0, Y, 32, 32)
-                        NewGraphics.DrawRectangle(New Pen(Color.Black), 0, Y, 31, 31 - Y)
+                        Using SwatchBrush As New SolidBrush(NewColor)
+                            NewGraphics.FillRectangle(SwatchBrush, 0, Y, 32, 32)
+                        End Using
+                        Using BorderPen As New Pen(Color.Black)
+                            NewGraphics.DrawRectangle(BorderPen, 0, Y, 31, 31 - Y)
+                        End Using
                         NewGraphics.Dispose()
 
                         SystemColorImageList.Images.Add(NewBitmap)
