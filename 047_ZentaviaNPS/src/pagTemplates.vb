@@ -190,12 +190,13 @@ Public Class pagTemplates
         ' Restore file
         If cmdTemplateDelete.Text = "&Restore" Then
             ' In Restore mode the file at the user path for this name is removed. The method
-            ' returns without asking for confirmation and without queuing a reload.
+            ' returns without asking for confirmation.
             Dim f1 As String = GetUserFilePath(Path.Combine("Templates", Path.GetDirectoryName(s)), CreateValidFilename(System.IO.Path.GetFileName(s), "_"c), False, False, False)
 
             If File.Exists(f1) Then
                 File.Delete(f1)
                 LoadTemplates()
+                MarkTemplatesModified()
             End If
             Exit Sub
         Else
@@ -298,7 +299,7 @@ Public Class pagTemplates
         f.FileName = Path.GetFileNameWithoutExtension(s) & ".npst"
         If f.ShowDialog = DialogResult.OK Then
             Dim s2 As String = GetUserFilePath(Path.Combine("Templates", Path.GetDirectoryName(s)), Path.GetFileName(s), True, False, False)
-            My.Computer.FileSystem.CopyFile(s2, f.FileName)
+            My.Computer.FileSystem.CopyFile(s2, f.FileName, True)
         End If
 
     End Sub
