@@ -74,6 +74,7 @@ Public Class pagTextures : Inherits DialogPage : Implements IConfigurationEditor
 
     Private Sub cmdTextureNew_Click(sender As Object, e As EventArgs) Handles cmdTextureNew.Click
         Dim Name = InputBoxEx("Please enter a name for the new texture.", Me.Text, "Brush01", False, False, False, "", "", Nothing)
+        If Name = "" Then Exit Sub
         ' This local named Path hides System.IO.Path for the rest of the method, so the next line
         ' must spell out the full namespace.
         Dim Path = mdlAppCore.GetUserFilePath("Textures", Name & ".png", False, False, False)
@@ -91,7 +92,7 @@ Public Class pagTextures : Inherits DialogPage : Implements IConfigurationEditor
         If ofd.ShowDialog = DialogResult.OK Then
             Dim fnOnly = System.IO.Path.GetFileNameWithoutExtension(ofd.FileName)
             Dim ext = System.IO.Path.GetExtension(ofd.FileName)
-            If My.Computer.FileSystem.FileExists(GetUserFilePath("Textures", ofd.FileName, False, False, False)) Then
+            If My.Computer.FileSystem.FileExists(GetUserFilePath("Textures", fnOnly & ext, False, False, False)) Then
                 Randomize()
                 ' The suffix is a whole number from 0 to 99998. For example, "wood.png" with
                 ' "4521" becomes "wood4521.png".
@@ -118,7 +119,7 @@ Public Class pagTextures : Inherits DialogPage : Implements IConfigurationEditor
         Dim itPath = GetPathFromItem(lvwTextures.SelectedItems(0))
         sfd.FileName = System.IO.Path.GetFileName(itPath)
         If sfd.ShowDialog = DialogResult.OK Then
-            My.Computer.FileSystem.CopyFile(GetUserFilePath("Textures", Path.GetFileName(itPath), True, False, False), sfd.FileName)
+            My.Computer.FileSystem.CopyFile(GetUserFilePath("Textures", Path.GetFileName(itPath), True, False, False), sfd.FileName, True)
         End If
     End Sub
 
@@ -139,7 +140,9 @@ Public Class pagTextures : Inherits DialogPage : Implements IConfigurationEditor
                 ' The source is disposed only after the brush that reads it. The new bitmap is
                 ' kept because the picture box shows it.
                 tb.Dispose() : tb = Nothing
+                Dim oldImage = picBrushPreview.Image
                 picBrushPreview.Image = b
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Catch ex As Exception
                 MsgBox("error happen: " & ex.Message & vbNewLine & vbNewLine & ex.ToString)
             Finally

@@ -107,6 +107,18 @@ Public Class ResourcePageTests
     End Sub
 
     <Fact>
+    Public Sub TexturesPageMakesNoTextureWhenTheNameIsCancelled()
+        UseTempSettings()
+        OnForm(Of frmInputBox)(Timers, Sub(f) f.cmdCancel.PerformClick())
+        Using dlg As New NPSSimpleConfigurationDialog("pagTextures", "Textures") With {.ShowInTaskbar = False}
+            dlg.Show()
+            CType(dlg.CurPage, pagTextures).cmdTextureNew.PerformClick()
+            dlg.cmdCancel.PerformClick()
+        End Using
+        Assert.False(File.Exists(GetUserFilePath("Textures", ".png", False, False, False)))
+    End Sub
+
+    <Fact>
     Public Sub BrushCreatedOnTheBrushesPageIsDrawnInTheCustomBrushToolByItsName()
         Using nps As New ExtensionsTests.RunningNPS()
             OnForm(Of frmInputBox)(Timers, Sub(f)
