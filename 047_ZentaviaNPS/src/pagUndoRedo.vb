@@ -133,6 +133,11 @@ Public Class pagUndoRedo
             ' Save images (PNG)
             Dim PNGTime As Integer = SaveImages(TestImages, NPSImageFormat.PNG)
 
+            ' Release test images
+            For Each TestImage As Bitmap In TestImages
+                TestImage.Dispose()
+            Next
+
             ' Populate message
             Dim IsFaster As Boolean = (RawTime > PNGTime And cboUndoRedoFormat.SelectedIndex = 0) _
                 Or (RawTime < PNGTime And cboUndoRedoFormat.SelectedIndex = 1)
