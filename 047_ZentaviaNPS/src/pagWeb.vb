@@ -81,10 +81,14 @@ Public Class pagWeb
                     Dim g As Graphics = Graphics.FromImage(bmpColor)
                     Dim j% = 0
                     g.Clear(Color.Transparent)
-                    g.FillRectangle(New SolidBrush(newColor), 0, j, 60, 13)
+                    Using swatchBrush As New SolidBrush(newColor)
+                        g.FillRectangle(swatchBrush, 0, j, 60, 13)
+                    End Using
                     ' A 59x12 outline covers pixels 0 to 59 and 0 to 12, so it stays inside the
                     ' 60x13 bitmap.
-                    g.DrawRectangle(New Pen(Color.Black), 0, j, 59, 12 - j)
+                    Using outlinePen As New Pen(Color.Black)
+                        g.DrawRectangle(outlinePen, 0, j, 59, 12 - j)
+                    End Using
                     g.Dispose()
 
                     newImageList.Images.Add(bmpColor)
