@@ -136,8 +136,11 @@ Public Class pagYUV
             ' MouseMove.
             clr = ColorSpaces.YUV.YUVtoColor((picYUV_Y.Image.Height - y) / picYUV_Y.Image.Height * 255, TmpU, TmpV)
             clr = Host.QuantizeToCurrentMode(clr)
-            g.DrawLine(New Pen(clr), 0, y, picYUV_Y.Width, y)
+            Using p As New Pen(clr)
+                g.DrawLine(p, 0, y, picYUV_Y.Width, y)
+            End Using
         Next
+        g.Dispose()
 
         ' Draw U
         g = Graphics.FromImage(picYUV_U.Image)
@@ -147,8 +150,11 @@ Public Class pagYUV
             ' Now, convert this to the RGB values (using the actual color's Y and V and the temporary U variable)
             clr = ColorSpaces.YUV.YUVtoColor(TmpY, TmpUVariable, TmpV)
             clr = Host.QuantizeToCurrentMode(clr)
-            g.DrawLine(New Pen(clr), 0, y, picYUV_U.Width, y)
+            Using p As New Pen(clr)
+                g.DrawLine(p, 0, y, picYUV_U.Width, y)
+            End Using
         Next
+        g.Dispose()
 
         ' Draw V
         g = Graphics.FromImage(picYUV_V.Image)
@@ -158,8 +164,11 @@ Public Class pagYUV
             ' Now, convert this to the RGB values (using the actual color's Y and U and the temporary V variable)
             clr = ColorSpaces.YUV.YUVtoColor(TmpY, TmpU, TmpVVariable)
             clr = Host.QuantizeToCurrentMode(clr)
-            g.DrawLine(New Pen(clr), 0, y, picYUV_V.Width, y)
+            Using p As New Pen(clr)
+                g.DrawLine(p, 0, y, picYUV_V.Width, y)
+            End Using
         Next
+        g.Dispose()
     End Sub
 
     Private Sub picYUV_MouseDown(sender As Object, e As MouseEventArgs) Handles picYUV_Y.MouseDown, picYUV_U.MouseDown, picYUV_V.MouseDown ' Cursor click
@@ -284,9 +293,9 @@ Public Class pagYUV
             YUVIsInc = True ' If the arrow is used
             ' This value is provisional, because the MouseDown call below recomputes YUV_Y from
             ' the indicator position in MouseMove.
-            YUV_Y = txtYUV_Y.Value / (txtYUV_Y.Maximum - txtYUV_Y.Minimum) * 255
+            YUV_Y = (txtYUV_Y.Value - txtYUV_Y.Minimum) / (txtYUV_Y.Maximum - txtYUV_Y.Minimum) * 255
             txtYUV_Y.Refresh()
-            picYUV_MouseDown(picYUV_Y, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_Y + txtYUV_Y.Minimum) / 255 * picYUV_Y.Height, 0))
+            picYUV_MouseDown(picYUV_Y, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_Y) / 255 * picYUV_Y.Height, 0))
             ' MouseDown left YUVIsDown True, and plain mouse moves would otherwise keep dragging
             ' the slider.
             YUVIsDown = False
@@ -297,9 +306,9 @@ Public Class pagYUV
     Private Sub txtYUV_U_ValueChanged(sender As Object, e As EventArgs) Handles txtYUV_U.ValueChanged
         If YUVIsDown = False Then
             YUVIsInc = True
-            YUV_U = txtYUV_U.Value / (txtYUV_U.Maximum - txtYUV_U.Minimum) * 255
+            YUV_U = (txtYUV_U.Value - txtYUV_U.Minimum) / (txtYUV_U.Maximum - txtYUV_U.Minimum) * 255
             txtYUV_U.Refresh()
-            picYUV_MouseDown(picYUV_U, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_U + txtYUV_U.Minimum) / 255 * picYUV_U.Height, 0))
+            picYUV_MouseDown(picYUV_U, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_U) / 255 * picYUV_U.Height, 0))
             YUVIsDown = False
             YUVIsInc = False
         End If
@@ -308,9 +317,9 @@ Public Class pagYUV
     Private Sub txtYUV_V_ValueChanged(sender As Object, e As EventArgs) Handles txtYUV_V.ValueChanged
         If YUVIsDown = False Then
             YUVIsInc = True
-            YUV_V = txtYUV_V.Value / (txtYUV_V.Maximum - txtYUV_V.Minimum) * 255
+            YUV_V = (txtYUV_V.Value - txtYUV_V.Minimum) / (txtYUV_V.Maximum - txtYUV_V.Minimum) * 255
             txtYUV_V.Refresh()
-            picYUV_MouseDown(picYUV_V, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_V + txtYUV_V.Minimum) / 255 * picYUV_V.Height, 0))
+            picYUV_MouseDown(picYUV_V, New MouseEventArgs(MouseButtons.Left, 1, 1, (255 - YUV_V) / 255 * picYUV_V.Height, 0))
             YUVIsDown = False
             YUVIsInc = False
         End If

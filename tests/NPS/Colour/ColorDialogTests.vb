@@ -98,6 +98,26 @@ Public Class ColorDialogTests
     End Sub
 
     <Fact>
+    Public Sub YuvLumaFieldAtItsMinimumGivesTheColourOfTheSlidersBottom()
+        Dim bottom, typed As Color
+        OnForm(Of frmColor)(Timers, AddressOf Loaded,
+            Sub(f)
+                Call_(f, "LoadSelectorByName", "pagYUV")
+                Dim pag = f.Controls.Find("pagYUV", True).OfType(Of pagYUV).First
+                For Each kind In {"Down", "Up"}
+                    GetType(Control).GetMethod("OnMouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pag.picYUV_Y, {New MouseEventArgs(MouseButtons.Left, 1, 1, pag.picYUV_Y.Height, 0)})
+                Next
+                bottom = f.CurColor
+                pag.txtYUV_Y.Value = pag.txtYUV_Y.Minimum + 1
+                pag.txtYUV_Y.Value = pag.txtYUV_Y.Minimum
+                typed = f.CurColor
+                f.cmdOK2.PerformClick()
+            End Sub)
+        mdlColorPicker.ShowColorDialog(Start, Nothing, mdlColorPicker.NPSColorDialogType.NPS)
+        Assert.Equal(bottom, typed)
+    End Sub
+
+    <Fact>
     Public Sub SystemDialogAndQuickEvaluator()
         ' The system dialog keeps the colour's alpha (it has none of its own). Only the modal dialog is answered:
         ' windows other tests left open are Forms too.
