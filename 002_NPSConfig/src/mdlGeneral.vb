@@ -10,7 +10,7 @@ Public Module mdlGeneral
             If DoEvents Then
                 Application.DoEvents()
             End If
-        Loop Until Math.Round((Now.ToOADate - TargetTime) * 100000000) >= Milliseconds
+        Loop Until Math.Round((Now.ToOADate - TargetTime) * 86400000) >= Milliseconds
     End Sub
 
     Public Function StringToBool(ByVal Text As String) As Boolean
