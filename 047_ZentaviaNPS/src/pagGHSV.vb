@@ -48,6 +48,7 @@ Public Class pagGHSV
 
         ' The plane bitmap must exist before the simulated hue click below, because that click
         ' locks and repaints it.
+        If picGHSVGradient.Image IsNot Nothing Then picGHSVGradient.Image.Dispose()
         picGHSVGradient.Image = New Bitmap(picGHSVGradient.Width, picGHSVGradient.Height)
 
         ' Replays a hue click: this moves the arrows, redraws the plane, then re-picks at the
