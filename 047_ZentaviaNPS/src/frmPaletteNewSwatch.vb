@@ -19,6 +19,7 @@ Public Class frmPaletteNewSwatch
   End Function
 
   Private Sub UpdateColor()
+    Dim OldStatusImage As Image = picEvalStatus.Image
     If txtColorExpression.Text.Trim = "" Then
       picEvalStatus.Image = Nothing
       cmdOK.Enabled = False
@@ -36,6 +37,7 @@ Public Class frmPaletteNewSwatch
         cmdOK.Enabled = False
       End If
     End If
+    If OldStatusImage IsNot Nothing Then OldStatusImage.Dispose()
     picEvalStatus.Refresh()
 
     ' Read from the swatch, not the expression, so an empty or invalid expression leaves the
