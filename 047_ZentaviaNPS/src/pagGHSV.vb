@@ -210,8 +210,8 @@ Public Class pagGHSV
         Dim Y As Integer = GHSVPosY
         Dim W As Integer = GHSVSelectorWidth
         ' A white ring inside a black one keeps the marker visible on both light and dark areas.
-        e.Graphics.DrawEllipse(New Pen(Color.White), New Rectangle(CInt(X - (W / 2)), CInt(Y - (W / 2)), W, W))
+        e.Graphics.DrawEllipse(Pens.White, New Rectangle(CInt(X - (W / 2)), CInt(Y - (W / 2)), W, W))
         W = W + 2
-        e.Graphics.DrawEllipse(New Pen(Color.Black), New Rectangle(CInt(X - (W / 2)), CInt(Y - (W / 2)), W, W))
+        e.Graphics.DrawEllipse(Pens.Black, New Rectangle(CInt(X - (W / 2)), CInt(Y - (W / 2)), W, W))
     End Sub
 End Class
