@@ -29,9 +29,12 @@ Public Class Eyedropper
     Private Sub lblEyedropperColor_Paint(sender As Object, e As PaintEventArgs) Handles lblEyedropperColor.Paint
         ' Checkerboard first, then the color on top, so a translucent color shows the pattern
         ' through it.
-        Dim lblPaintBackTextureBrush As New System.Drawing.TextureBrush(My.Resources.transparency_back)
-        e.Graphics.FillRectangle(lblPaintBackTextureBrush, e.ClipRectangle)
-        e.Graphics.FillRectangle(New SolidBrush(lblEyedropperColor.BackColor), e.ClipRectangle)
+        Using back As Bitmap = My.Resources.transparency_back, lblPaintBackTextureBrush As New System.Drawing.TextureBrush(back)
+            e.Graphics.FillRectangle(lblPaintBackTextureBrush, e.ClipRectangle)
+        End Using
+        Using colorBrush As New SolidBrush(lblEyedropperColor.BackColor)
+            e.Graphics.FillRectangle(colorBrush, e.ClipRectangle)
+        End Using
     End Sub
 
     Private Sub tbEyedropperScope_Click(sender As Object, e As EventArgs) Handles tbEyedropperScopeLayer.Click, tbEyedropperScopeAll.Click, tbEyedropperScopeScreen.Click
