@@ -539,7 +539,7 @@ Public Class NPSSwatchPalette
 
             e.Graphics.Clear(SkinColorTable.WindowBase)
 
-            Using NewBrush As New TextureBrush(My.Resources.transparency_back)
+            Using Back As Bitmap = My.Resources.transparency_back, NewBrush As New TextureBrush(Back)
                 e.Graphics.FillRectangle(NewBrush, r)
             End Using
 
@@ -550,7 +550,7 @@ Public Class NPSSwatchPalette
             e.Graphics.DrawRectangle(p, r)
             p.Dispose()
         Else
-            Using NewBrush As New TextureBrush(My.Resources.transparency_back)
+            Using Back As Bitmap = My.Resources.transparency_back, NewBrush As New TextureBrush(Back)
                 e.Graphics.FillRectangle(NewBrush, sw.ClientRectangle)
             End Using
 
