@@ -186,7 +186,7 @@ Public Class frmScriptEditor
         AddScriptCommand(Command, "Abort", "")
         AddScriptCommand(Command, "Alert", "Alert ""Message goes here""")
         AddScriptCommand(Command, "Alert (complex)", "Alert ""Title goes here"" ""Message goes here""")
-        AddScriptCommand(Command, "ExecScript", """C:\Path\To\File""")
+        AddScriptCommand(Command, "ExecScript", "ExecScript ""C:\Path\To\File""")
         AddScriptCommand(Command, "Log", "Log ""Message goes here""")
         AddScriptCommand(Command, "PromptAction", "")
         AddScriptCommandParamList(Command, "ExplainTool", GetValueList(Of NPSDrawingTool)())
@@ -268,7 +268,7 @@ Public Class frmScriptEditor
         AddScriptCommandParamList(Command, "RefineSelection", GetValueList(Of mdlPaintForm.NPSSelectionRefineType)())
         AddScriptCommand(Command, "Resize", "Resize <X> <Y>")
         AddScriptCommand(Command, "Select", "Select <X> <Y> <Width> <Height>")
-        AddScriptCommand(Command, "SelectCopy", "Select <X> <Y> <Width> <Height>")
+        AddScriptCommand(Command, "SelectCopy", "SelectCopy <X> <Y> <Width> <Height>")
         AddScriptCommand(Command, "SelectAll", "")
         AddScriptCommand(Command, "SelectAllContent", "")
 
