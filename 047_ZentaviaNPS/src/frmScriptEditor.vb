@@ -452,6 +452,7 @@ Public Class frmScriptEditor
 
     Public Sub LoadScriptLines(Lines() As String)
         NewScript()
+        If HasChanges Then Exit Sub
         ' The lines are assigned after NewScript, so TextChanged leaves them marked as unsaved.
         txtScript.Lines = Lines
     End Sub
