@@ -555,6 +555,7 @@ Public Class frmScriptEditor
                 PaintForm.LoadScriptMenus("", Nothing)
             Catch ex As Exception
                 MsgBoxEx("", "An error occurred while deleting the script", ex.Message, "Delete Script", Enums.NPSDialogButtonFlags.Okay, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                Exit Sub
             End Try
         Else
             If MsgBoxEx("", "This script is not part of the script library", "Please delete it manually from the file system. Would you like to clear all lines instead?", "Delete Script", Enums.NPSDialogButtonFlags.No Or Enums.NPSDialogButtonFlags.Yes, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Yes Then Exit Sub
