@@ -743,11 +743,13 @@ Public Class frmScriptEditor
             dlg.Filter = "NPS Image Editor Script (*.npss)|*.npss|Text (*.txt)|*.txt|All files (*.*)|*"
             dlg.InitialDirectory = NPSDir("Scripts", False, False)
             dlg.Multiselect = False
-            If dlg.ShowDialog = DialogResult.OK Then
+            If dlg.ShowDialog = DialogResult.OK AndAlso PromptSave() Then
                 mnuScript.Text = Path.GetFileNameWithoutExtension(dlg.FileName)
                 ' The imported text raises TextChanged, so it counts as unsaved until it is saved
                 ' to the library.
                 txtScript.Text = File.ReadAllText(dlg.FileName)
+                ScriptName = ""
+                ScriptCategory = ""
             End If
         End Using
     End Sub
