@@ -187,7 +187,7 @@ Public Class pagBrushes
         Dim brushPath As String = GetPathFromItem(lvwBrushes.SelectedItems(0))
         sfd.FileName = Path.GetFileName(brushPath)
         If sfd.ShowDialog() = DialogResult.OK Then
-            My.Computer.FileSystem.CopyFile(GetUserFilePath("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True, False, False), sfd.FileName)
+            My.Computer.FileSystem.CopyFile(GetUserFilePath("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True, False, False), sfd.FileName, True)
         End If
     End Sub
 
