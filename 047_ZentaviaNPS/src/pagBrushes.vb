@@ -49,7 +49,7 @@ Public Class pagBrushes
         Dim files As List(Of FileInfo) = GetFiles("Brushes" + subdir, False)
         For Each dir As DirectoryInfo In subdirs
             cboBrushFolder.Items.Add(LastFromEnd(dir.Name, PathSeparator))
-            LoadBrushes("\" + dir.Name)
+            LoadBrushes(subdir + "\" + dir.Name)
         Next
         For Each file As FileInfo In files
             Dim item As New ListViewItem()
