@@ -121,6 +121,7 @@ Public Class pagBrushes
         BrushInfo.BrushInfoHeader.AnimationMode = NPSBrushAnimationMode.None
         BrushInfo.BrushInfoHeader.ColorMode = NPSBrushColorMode.Monochrome
         Dim name As String = InputBoxEx("Please enter a name for the new brush.", Text, "Brush01", False, False, False, "", "", Nothing)
+        If name = "" Then Exit Sub
         BrushInfo.BrushInfoHeader.BrushName = name
         ' Characters that are invalid in file names become "_".
         name = CreateValidFilename(name, "_"c)
