@@ -251,7 +251,9 @@ Public Class pagBrushes
 
 
                 gDraw.Dispose()
+                Dim oldImage = picBrushPreview.Image
                 picBrushPreview.Image = bmpDraw
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Catch ex As Exception
                 MsgBox("error happen: " & ex.Message & vbNewLine & vbNewLine & ex.ToString)
             Finally
