@@ -113,8 +113,11 @@ Public Class pagGHSV
         For iY = 0 To picGHSVPrimary.Image.Height - 1
             ' Row to hue: on a 296-pixel strip, row 148 gives hue 180.
             rgbRGB = ColorSpaces.HSV.HSVtoColor(CInt(iY / picGHSVPrimary.Image.Height * 360), 255, 255)
-            g.DrawLine(New Pen(rgbRGB), 0, iY, picGHSVPrimary.Image.Width, iY)
+            Using p As New Pen(rgbRGB)
+                g.DrawLine(p, 0, iY, picGHSVPrimary.Image.Width, iY)
+            End Using
         Next
+        g.Dispose()
         picGHSVPrimary.Refresh()
     End Sub
 
