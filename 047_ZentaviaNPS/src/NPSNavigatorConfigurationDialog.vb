@@ -438,7 +438,9 @@ Public Class NPSNavigatorConfigurationDialog
     Private Sub GenericPanelGradientPaintHandler(sender As Object, e As PaintEventArgs)
         On Error Resume Next
         mdlSkin.DrawPanelGradient(ToolStripContainer.ContentPanel, e.Graphics, LinearGradientMode.Vertical)
-        e.Graphics.DrawLine(New Pen(mdlSkin.SkinColorTable.PanelBorder), 0, sender.height - 1, sender.width, sender.height - 1)
+        Using p As New Pen(mdlSkin.SkinColorTable.PanelBorder)
+            e.Graphics.DrawLine(p, 0, sender.height - 1, sender.width, sender.height - 1)
+        End Using
     End Sub
 
     Private Sub tv_AfterSelect(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles tv.AfterSelect
