@@ -355,7 +355,9 @@ Partial Public Class NPSCanvas
         If TransparentBackgroundColor.A <> 255 Then
             e.Graphics.FillRectangle(TransBackBrush, e.ClipRectangle)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(TransparentBackgroundColor), e.ClipRectangle)
+            Using b As New SolidBrush(TransparentBackgroundColor)
+                e.Graphics.FillRectangle(b, e.ClipRectangle)
+            End Using
         End If
 
         e.Graphics.DrawImage(ActiveLayer.ImageData, New Rectangle(0, 0, picText.Width, picText.Height), New Rectangle(Math.Floor(picText.Left / ZoomLevel) - ActiveLayer.Location.X, Math.Floor(picText.Top / ZoomLevel) - ActiveLayer.Location.Y, Math.Floor(picText.Width / ZoomLevel), Math.Floor(picText.Height / ZoomLevel)), GraphicsUnit.Pixel)
