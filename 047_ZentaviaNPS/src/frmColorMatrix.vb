@@ -101,7 +101,9 @@ Public Class frmColorMatrix
 
     Private Sub UpdatePreview()
         If SourceThumbnail Is Nothing Then Return
+        Dim oldImage As Image = picPreview.Image
         picPreview.Image = ApplyColorMatrix(SourceThumbnail, GetMatrix())
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
 End Class
