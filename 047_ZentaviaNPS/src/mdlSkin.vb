@@ -1269,8 +1269,8 @@ Public Module mdlSkin
                         DirectCast(ctl, Button).ForeColor = SkinColorTable.FlatButtonText
                         DirectCast(ctl, Button).FlatAppearance.BorderColor = SkinColorTable.FlatButtonBorder
                         DirectCast(ctl, Button).FlatAppearance.BorderSize = 1
-                        DirectCast(ctl, Button).FlatAppearance.MouseDownBackColor = SkinColorTable.FlatButtonSelected
-                        DirectCast(ctl, Button).FlatAppearance.MouseOverBackColor = SkinColorTable.FlatButtonPressed
+                        DirectCast(ctl, Button).FlatAppearance.MouseDownBackColor = SkinColorTable.FlatButtonPressed
+                        DirectCast(ctl, Button).FlatAppearance.MouseOverBackColor = SkinColorTable.FlatButtonSelected
                     End If
                 Else
                     DirectCast(ctl, Button).FlatStyle = FlatStyle.Popup
