@@ -1806,6 +1806,8 @@ Public Module mdlSkin
         sw.Close()
         Exit Sub
 ErrorHandler:
+        If sr IsNot Nothing Then sr.Close()
+        If sw IsNot Nothing Then sw.Close()
         MsgBox("error happen!" & Err.Description & " " & Err.Number)
     End Sub
 
