@@ -78,8 +78,7 @@ Public Module mdlCustomBrushes
 
             Dim itm As NPSCustomBrush
 
-            ' FileName is the path relative to Brushes. Only depths 0-2 are built, so files three
-            ' or more folders down keep an empty FileName.
+            ' FileName is the path relative to Brushes, built from the file's folders up to Brushes.
             Select Case DirLevel
                 Case 0
                     ResultStr = f.Name
@@ -87,6 +86,13 @@ Public Module mdlCustomBrushes
                     ResultStr = f.Directory.Name & PathSeparator & f.Name
                 Case 2
                     ResultStr = f.Directory.Parent.Name & PathSeparator & f.Directory.Name & PathSeparator & f.Name
+                Case Else
+                    ResultStr = f.Name
+                    Dim PathDir As IO.DirectoryInfo = f.Directory
+                    For lvl As Integer = 1 To DirLevel
+                        ResultStr = PathDir.Name & PathSeparator & ResultStr
+                        PathDir = PathDir.Parent
+                    Next
             End Select
 
             ' File name without its extension, e.g. "star.png" becomes "star". An Obsidian header
