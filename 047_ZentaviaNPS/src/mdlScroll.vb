@@ -12,9 +12,7 @@ Module mdlScroll
             client.Connect("!27.0.0.1", 59243)
             Using writer As New StreamWriter(client.GetStream())
                 writer.WriteLine(data)
-                writer.Flush()
             End Using
-            client.Close()
         End Using
     End Sub
 End Module

@@ -43,8 +43,6 @@ Public Class pagBackupRestore
                 Using swConfig As New IO.StreamWriter(sfd.FileName, False)
 
                     swConfig.Write(srConfig.ReadToEnd)
-                    srConfig.Close()
-                    swConfig.Close()
                 End Using
             End Using
         End If
@@ -66,8 +64,6 @@ Public Class pagBackupRestore
                     Using swConfig As New IO.StreamWriter(NPSSettingsMain.FileName, False)
 
                         swConfig.Write(srConfig.ReadToEnd)
-                        srConfig.Close()
-                        swConfig.Close()
                     End Using
                 End Using
 
