@@ -105,8 +105,8 @@ Public Class frmRotateCustom
                 Dim rotated = RotateImage(Me.picPreviewSource.Image, CType(IIf(Me.optClockwise.Checked = True, Me.txtAngle.Value, -Me.txtAngle.Value), Double), Color.Transparent, IIf(Me.chkGrow.Checked = True, NPSResizeMode.AutomaticEnlarge, NPSResizeMode.Crop), GetInterpolationMode(Me.cboInterpolationMode.SelectedIndex))
                 Dim oldImage As Image = Me.picSample.Image
                 Me.picSample.Image = ResizeImage(rotated, FormScaleFactor)
-                If rotated IsNot Nothing AndAlso rotated IsNot Me.picSample.Image AndAlso rotated IsNot Me.picPreviewSource.Image Then rotated.Dispose()
-                If oldImage IsNot Nothing AndAlso oldImage IsNot Me.picSample.Image AndAlso oldImage IsNot Me.picPreviewSource.Image Then oldImage.Dispose()
+                If rotated IsNot Nothing Then rotated.Dispose()
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 Me.picSample.Refresh()
             End If
         End If

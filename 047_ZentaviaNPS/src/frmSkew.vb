@@ -100,12 +100,8 @@ Public Class frmSkew
                 Dim skewed As Image = SkewImage(picPreviewSource.Image, p0, p1, p2, Color.Transparent, IIf(chkGrow.Checked, NPSResizeMode.Canvas, NPSResizeMode.ImageOnly), GetInterpolationMode(cboInterpolationMode.SelectedIndex))
                 Dim oldImage As Image = picSample.Image
                 picSample.Image = ResizeImage(skewed, FormScaleFactor)
-                If skewed IsNot Nothing AndAlso skewed IsNot picSample.Image AndAlso skewed IsNot picPreviewSource.Image Then
-                    skewed.Dispose()
-                End If
-                If oldImage IsNot Nothing AndAlso oldImage IsNot picSample.Image AndAlso oldImage IsNot picPreviewSource.Image Then
-                    oldImage.Dispose()
-                End If
+                skewed.Dispose()
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 picSample.Refresh()
             End If
 
