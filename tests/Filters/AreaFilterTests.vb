@@ -2,7 +2,7 @@ Imports Xunit
 
 Namespace Filters
 
-''' <summary>Filters that read neighbouring pixels (001, 008, 011, 012, 015, 017, 020); pixels are {B, G, R, A}.</summary>
+''' <summary>Filters that read neighbouring pixels (DiffractionBlur, Sharpen, FrostedGlass, Waves, Swirl, EdgeWork, AverageBlur); pixels are {B, G, R, A}.</summary>
 Public Class AreaFilterTests
     Private Shared Function Dot() As Byte(,,)
         Return Img(3, 3, {0, 0, 0, 255}, {0, 0, 0, 255}, {0, 0, 0, 255}, {0, 0, 0, 255}, {90, 90, 90, 255}, {0, 0, 0, 255}, {0, 0, 0, 255}, {0, 0, 0, 255}, {0, 0, 0, 255})

@@ -2,7 +2,7 @@ Imports Xunit
 
 Namespace Filters
 
-''' <summary>Per-pixel colour filters (003, 004, 005, 009, 010, 013, 014, 016, 018, 022); pixels are {B, G, R, A}.</summary>
+''' <summary>Per-pixel colour filters (XYZMixer, Alpha, ArtsyColorize, Colorize, ColorExtraction, InvertColors, Sepia, Grayscale, ColorTemp, Threshold); pixels are {B, G, R, A}.</summary>
 Public Class ColorFilterTests
     <Fact>
     Public Sub XYZMixerSetsAbsoluteZeroAsBlackAndKeepsAlpha()

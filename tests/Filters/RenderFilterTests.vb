@@ -3,7 +3,7 @@ Imports Zentavia.NPS.ExtensionModel
 
 Namespace Filters
 
-''' <summary>Render and noise filters (006, 019, 021, 023), then cancelling and progress; pixels are {B, G, R, A}.</summary>
+''' <summary>Render and noise filters (RenderWatermark, RenderNoise, RandomBitFlip, RenderGridlines), then cancelling and progress; pixels are {B, G, R, A}.</summary>
 Public Class RenderFilterTests
     Private Shared Function Fill(w As Integer, h As Integer, ParamArray p As Integer()) As Byte(,,)
         Return Img(w, h, Enumerable.Repeat(p, w * h).ToArray)

@@ -4,7 +4,7 @@ Imports Zentavia.NPS.ExtensionModel
 
 Namespace FiltersB
 ''' <summary>
-''' Pixel arrays as the host hands them to a filter (047 FilterIOs.vb): (x, y, channel), channels B, G, R, A.
+''' Pixel arrays as the host hands them to a filter (NPS FilterIOs.vb): (x, y, channel), channels B, G, R, A.
 ''' </summary>
 Public Module FilterKit
     ''' <summary>Row-major pixels given as &amp;HAARRGGBB; the last one repeats to fill the image.</summary>

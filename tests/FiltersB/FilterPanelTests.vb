@@ -4,7 +4,7 @@ Imports Xunit
 Imports Zentavia.NPS
 
 Namespace FiltersB
-''' <summary>The WinForms panels of 031 (gradient) and 041 (variations), as frmPyriteFilter hosts them.</summary>
+''' <summary>The WinForms panels of RenderGradient and Variations, as frmPyriteFilter hosts them.</summary>
 Public Class FiltersBPanelTests
     <Fact>
     Public Sub GradientPanel_ShowsAParameterAndSendsItsEditsBack()

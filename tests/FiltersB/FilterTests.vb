@@ -3,7 +3,7 @@ Imports Zentavia.NPS.ExtensionModel
 
 Namespace FiltersB
 ''' <summary>
-''' Filter plug-ins 024–046, each through its own ApplyFilter on a small image; expected pixels worked out by hand
+''' Filter plug-ins Colorblind to Subpixels, each through its own ApplyFilter on a small image; expected pixels worked out by hand
 ''' from the filter's formula (pixels written &amp;HAARRGGBB).
 ''' </summary>
 Public Class FiltersBTests

@@ -3,7 +3,7 @@ Imports NPSConfig
 Imports Xunit
 
 Namespace NPSConfigTests
-' NPSConfig.exe (002_NPSConfig): its command-line jobs run as the program (mono out/NPSConfig.exe ...),
+' NPSConfig.exe (src/NPSConfig): its command-line jobs run as the program (mono out/NPSConfig.exe ...),
 ' the start window and the update installer in this process. Scripts stand in for NPS and its installer.
 Public Class NPSConfigTests
     Private Shared ReadOnly ConfigExe As String = Path.Combine(OutputFolderTests.OutDir, "NPSConfig.exe")

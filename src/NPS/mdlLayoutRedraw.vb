@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Stops and restarts the redrawing of a window while many child controls are added or moved
-''' (as 002's mdlAPIUnmanaged does). Where user32 is not there (Mono), the control's own
+''' (as NPSConfig's mdlAPIUnmanaged does). Where user32 is not there (Mono), the control's own
 ''' SuspendLayout/ResumeLayout do the work.
 ''' </summary>
 Module mdlLayoutRedraw

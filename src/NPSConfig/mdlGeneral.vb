@@ -1,5 +1,5 @@
 ''' <summary>
-''' The members of NPS's mdlGeneral (047_ZentaviaNPS/src/mdlGeneral.vb) that NPSConfig calls.
+''' The members of NPS's mdlGeneral (src/NPS/mdlGeneral.vb) that NPSConfig calls.
 ''' </summary>
 Public Module mdlGeneral
     Public Sub Wait(ByVal Milliseconds As Long, Optional ByVal DoEvents As Boolean = True)
