@@ -394,8 +394,8 @@ Partial Public Class NPSCanvas
         Dim newImageWidth, newImageHeight As Integer
         Select Case ResizeUnits
             Case NPSImageUnits.Pixels
-                newImageWidth = CInt(ResizeWidth)
-                newImageHeight = CInt(ResizeHeight)
+                newImageWidth = ResizeWidth
+                newImageHeight = ResizeHeight
             Case NPSImageUnits.Percent
                 ' Percent is relative to the document, for example 150 on a 400 px width gives
                 ' 600.

@@ -22,7 +22,7 @@ Partial Public Class NPSCanvas
         Using sel
             ' When the user cancels, the paste is dropped. Using still disposes sel.
             If sel.img Is Nothing Then Exit Sub
-            If Not PromptResizeCanvasOnPaste(CType(sel.img, Bitmap)) Then Exit Sub
+            If Not PromptResizeCanvasOnPaste(sel.img) Then Exit Sub
             Dim img2 As Bitmap
             ' Indexed layers get the image quantized to the current palette before it floats.
             If GetCurrentColorMode() = NPSLayerColorMode.Indexed Then

@@ -147,7 +147,7 @@ Partial Public Class NPSCanvas
                 pts = TranslatePointsToOrigin(pts)
 
                 For i As Integer = 0 To pts.Length - 1
-                    pts(i) = New Point(ToBounds(pts(i).X, 1, CInt(picSelection.Width)) * ZoomLevel, ToBounds(pts(i).Y, 1, CInt(picSelection.Height)) * ZoomLevel)
+                    pts(i) = New Point(ToBounds(pts(i).X, 1, picSelection.Width) * ZoomLevel, ToBounds(pts(i).Y, 1, picSelection.Height) * ZoomLevel)
                 Next
 
                 ' A solid white line under a black 4-on, 4-off dash gives the alternating ants.
@@ -231,7 +231,7 @@ Partial Public Class NPSCanvas
                     End If
                 Else
                     If state <> prevState Then
-                        g.FillRectangle(BrushDash, New Rectangle(offset.X + CInt(i - 1), offset.Y + CInt(j), 1, 1))
+                        g.FillRectangle(BrushDash, New Rectangle(offset.X + (i - 1), offset.Y + j, 1, 1))
                     Else
                         'ignore
                     End If
