@@ -423,8 +423,7 @@ Partial Public Class NPSCanvas
                             ' A round brush keeps only pixels closer than LineWidth/2 to the
                             ' centre.
                             If DrawShape = NPSDrawingShape.Square OrElse (x - sX) ^ 2 + (y - sY) ^ 2 < (LineWidth / 2) ^ 2 Then
-                                Dim c As Color = qBitmap.GetPixel(qx, qy)
-                                ActiveLayer.ImageData.SetPixel(x, y, c)
+                                ActiveLayer.ImageData.SetPixel(x, y, qBitmap.GetPixel(qx, qy))
                             End If
                         End If
                     End If

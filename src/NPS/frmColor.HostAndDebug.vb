@@ -285,8 +285,7 @@ Partial Public Class frmColor
     End Sub
 
     Private Sub mnuHelpUpdateSettings_Click(sender As Object, e As EventArgs) Handles mnuHelpUpdateSettings.Click, mnuUpdateSettings.Click
-        Dim nfm = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
-        nfm.ShowDialog()
+        GetSimpleConfigurationDialog("pagUpdate", "Update Options", False).ShowDialog()
     End Sub
 
     Private Sub mnuPRFeedback_Click(sender As Object, e As EventArgs) Handles mnuPRFeedback.Click

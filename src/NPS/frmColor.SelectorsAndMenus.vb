@@ -395,8 +395,7 @@ Partial Public Class frmColor
     End Sub
 
     Private Sub mnuCopyColors_Click(sender As Object, e As EventArgs)
-        Dim Color As String = DirectCast(sender, ToolStripMenuItem).ShortcutKeyDisplayString
-        CopyToClipboard(Color)
+        CopyToClipboard(DirectCast(sender, ToolStripMenuItem).ShortcutKeyDisplayString)
     End Sub
 
     Private Sub CopyToClipboard(Text As String)

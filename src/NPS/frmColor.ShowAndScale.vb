@@ -136,8 +136,7 @@ Partial Public Class frmColor
         ' Controls with no recorded bounds keep whatever size they currently have.
         If InitialControlSizes.ContainsKey(ctl.Name) AndAlso ctl.Name <> "frmColor" Then
             DebMsg("Restoring control bounds: " & ctl.Name & InitialControlSizes.Item(ctl.Name).ToString, NPSDebugMessageType.PlainText)
-            Dim r As Rectangle = InitialControlSizes.Item(ctl.Name)
-            PositionControlScaled(ctl, r)
+            PositionControlScaled(ctl, InitialControlSizes.Item(ctl.Name))
         End If
         If ctl.Controls IsNot Nothing AndAlso ctl.Controls.Count > 0 Then
             For Each c As Control In ctl.Controls

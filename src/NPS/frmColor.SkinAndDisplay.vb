@@ -118,8 +118,7 @@ Partial Public Class frmColor
         colSafeLightGray.Click, colSafeGray.Click,
         colSafeWhite.Click
         ' Every swatch must be a Label. Its BackColor, alpha included, becomes the current color.
-        Dim c = CType(sender, Label).BackColor
-        CurColor = c
+        CurColor = CType(sender, Label).BackColor
         UpdateColorDisplay()
     End Sub
 

@@ -65,8 +65,7 @@ Partial Public Module mdlColor
 
     Public Function GetXPHoverColor(ByVal SelColor As Color, Optional Pressed As Boolean = False) As Color
         ' The background follows the current Windows window color.
-        Dim BackColor As Color = SystemColors.Window
-        Return GetXPHoverColorEx(SelColor, BackColor, Pressed)
+        Return GetXPHoverColorEx(SelColor, SystemColors.Window, Pressed)
     End Function
 
     Public Function GetXPHoverColorEx(ByVal SelColor As Color, ByVal BackgroundColor As Color,
