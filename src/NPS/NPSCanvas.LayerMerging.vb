@@ -489,20 +489,20 @@ Partial Public Class NPSCanvas
         ' copy.
         For x = 0 To l_r.ImageDataPixels.Length - 4 Step 4
 
-            l_r.ImageDataPixels(x + 0) = l.ImageDataPixels(x + 2)
-            l_r.ImageDataPixels(x + 1) = l.ImageDataPixels(x + 2)
-            l_r.ImageDataPixels(x + 2) = l.ImageDataPixels(x + 2)
-            l_r.ImageDataPixels(x + 3) = l.ImageDataPixels(x + 3)
+            l_r.ImageDataPixels(x + ImgFmt.BLUE) = l.ImageDataPixels(x + ImgFmt.RED)
+            l_r.ImageDataPixels(x + ImgFmt.GREEN) = l.ImageDataPixels(x + ImgFmt.RED)
+            l_r.ImageDataPixels(x + ImgFmt.RED) = l.ImageDataPixels(x + ImgFmt.RED)
+            l_r.ImageDataPixels(x + ImgFmt.ALPHA) = l.ImageDataPixels(x + ImgFmt.ALPHA)
 
-            l_g.ImageDataPixels(x + 0) = l.ImageDataPixels(x + 1)
-            l_g.ImageDataPixels(x + 1) = l.ImageDataPixels(x + 1)
-            l_g.ImageDataPixels(x + 2) = l.ImageDataPixels(x + 1)
-            l_g.ImageDataPixels(x + 3) = l.ImageDataPixels(x + 3)
+            l_g.ImageDataPixels(x + ImgFmt.BLUE) = l.ImageDataPixels(x + ImgFmt.GREEN)
+            l_g.ImageDataPixels(x + ImgFmt.GREEN) = l.ImageDataPixels(x + ImgFmt.GREEN)
+            l_g.ImageDataPixels(x + ImgFmt.RED) = l.ImageDataPixels(x + ImgFmt.GREEN)
+            l_g.ImageDataPixels(x + ImgFmt.ALPHA) = l.ImageDataPixels(x + ImgFmt.ALPHA)
 
-            l_b.ImageDataPixels(x + 0) = l.ImageDataPixels(x + 0)
-            l_b.ImageDataPixels(x + 1) = l.ImageDataPixels(x + 0)
-            l_b.ImageDataPixels(x + 2) = l.ImageDataPixels(x + 0)
-            l_b.ImageDataPixels(x + 3) = l.ImageDataPixels(x + 3)
+            l_b.ImageDataPixels(x + ImgFmt.BLUE) = l.ImageDataPixels(x + ImgFmt.BLUE)
+            l_b.ImageDataPixels(x + ImgFmt.GREEN) = l.ImageDataPixels(x + ImgFmt.BLUE)
+            l_b.ImageDataPixels(x + ImgFmt.RED) = l.ImageDataPixels(x + ImgFmt.BLUE)
+            l_b.ImageDataPixels(x + ImgFmt.ALPHA) = l.ImageDataPixels(x + ImgFmt.ALPHA)
 
         Next
 
@@ -645,9 +645,9 @@ Partial Public Class NPSCanvas
 
             ' Each channel is the integer average of the grayscale layer's three colour bytes,
             ' e.g. 30, 40, 50 gives 40. Alpha stays as copied from l.
-            l_c.ImageDataPixels(x + 0) = (CInt(b.ImageDataPixels(x + 0)) + b.ImageDataPixels(x + 1) + b.ImageDataPixels(x + 2)) \ 3
-            l_c.ImageDataPixels(x + 1) = (CInt(g.ImageDataPixels(x + 0)) + g.ImageDataPixels(x + 1) + g.ImageDataPixels(x + 2)) \ 3
-            l_c.ImageDataPixels(x + 2) = (CInt(r.ImageDataPixels(x + 0)) + r.ImageDataPixels(x + 1) + r.ImageDataPixels(x + 2)) \ 3
+            l_c.ImageDataPixels(x + ImgFmt.BLUE) = (CInt(b.ImageDataPixels(x + ImgFmt.BLUE)) + b.ImageDataPixels(x + ImgFmt.GREEN) + b.ImageDataPixels(x + ImgFmt.RED)) \ 3
+            l_c.ImageDataPixels(x + ImgFmt.GREEN) = (CInt(g.ImageDataPixels(x + ImgFmt.BLUE)) + g.ImageDataPixels(x + ImgFmt.GREEN) + g.ImageDataPixels(x + ImgFmt.RED)) \ 3
+            l_c.ImageDataPixels(x + ImgFmt.RED) = (CInt(r.ImageDataPixels(x + ImgFmt.BLUE)) + r.ImageDataPixels(x + ImgFmt.GREEN) + r.ImageDataPixels(x + ImgFmt.RED)) \ 3
 
         Next
 

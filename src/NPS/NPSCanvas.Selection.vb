@@ -166,16 +166,16 @@ Partial Public Class NPSCanvas
                                     ' A mask pixel selects when the byte at offset 2 of its 4-byte
                                     ' entry exceeds 128, so values 129 to 255 are cut and values 0
                                     ' to 128 stay untouched.
-                                    If Mask.Pixels((py - OffsetY) * mstride + (px - OffsetX) * 4 + 2) > 128 Then
+                                    If Mask.Pixels((py - OffsetY) * mstride + (px - OffsetX) * 4 + ImgFmt.RED) > 128 Then
                                         ' Each pixel is 4 bytes stored B, G, R, A at offsets 0 to
                                         ' 3. The layer index uses layer coordinates, while the
                                         ' mask index subtracts the offsets. With stride 400, px 3
                                         ' and py 2, the layer pixel starts at byte 2 * 400 + 3 * 4
                                         ' = 812.
-                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + 3) = tA
-                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + 2) = tR2
-                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + 1) = tG2
-                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + 0) = tB2
+                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + ImgFmt.ALPHA) = tA
+                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + ImgFmt.RED) = tR2
+                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + ImgFmt.GREEN) = tG2
+                                        ActiveLayer.ImageDataPixels(py * stride + px * 4 + ImgFmt.BLUE) = tB2
                                     End If
                                 Catch ex As Exception
                                     MsgBox("Borked at " & px & "," & py & vbNewLine &
