@@ -33,32 +33,32 @@ Partial Public Class NPSCanvas
         ' Records the old background as an undo step before it is replaced and disposed further
         ' down.
         SetUndoStep("Canvas Size", 0, NPSUndoAction.ImageData, CurrentDocument.BackgroundLayer.ImageData, False)
-        Dim tmpData1 As Bitmap = CurrentDocument.BackgroundLayer.ImageData
+        Dim oldBackground As Bitmap = CurrentDocument.BackgroundLayer.ImageData
         ' The new background covers the visible client area in image pixels, which is the client
         ' size divided by ZoomLevel.
-        Dim tmpData As New Bitmap(CInt(picPaintArea.ClientRectangle.Width / ZoomLevel), CInt(picPaintArea.ClientRectangle.Height / ZoomLevel))
-        Dim g As Graphics = Graphics.FromImage(tmpData)
+        Dim newBackground As New Bitmap(CInt(picPaintArea.ClientRectangle.Width / ZoomLevel), CInt(picPaintArea.ClientRectangle.Height / ZoomLevel))
+        Dim g As Graphics = Graphics.FromImage(newBackground)
         g.Clear(Color.Transparent)
         ' Fills only the right and bottom strips outside the old image: white in Alpha mode,
         ' PaintBackgroundColor in Keyed mode. Any other mode leaves them transparent.
         If TransparencyEditingMode = mdlGraphics.NPSTransparencyEditingMode.Alpha Then
             Using b As New SolidBrush(Color.White)
-                g.FillRectangle(b, New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
-                g.FillRectangle(b, New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+                g.FillRectangle(b, New Rectangle(oldBackground.Width, 0, newBackground.Size.Width - oldBackground.Width, newBackground.Size.Height))
+                g.FillRectangle(b, New Rectangle(0, oldBackground.Height, newBackground.Size.Width, newBackground.Size.Height - oldBackground.Height))
             End Using
         ElseIf TransparencyEditingMode = mdlGraphics.NPSTransparencyEditingMode.Keyed Then
             Using b As New SolidBrush(PaintBackgroundColor)
-                g.FillRectangle(b, New Rectangle(tmpData1.Width, 0, tmpData.Size.Width - tmpData1.Width, tmpData.Size.Height))
-                g.FillRectangle(b, New Rectangle(0, tmpData1.Height, tmpData.Size.Width, tmpData.Size.Height - tmpData1.Height))
+                g.FillRectangle(b, New Rectangle(oldBackground.Width, 0, newBackground.Size.Width - oldBackground.Width, newBackground.Size.Height))
+                g.FillRectangle(b, New Rectangle(0, oldBackground.Height, newBackground.Size.Width, newBackground.Size.Height - oldBackground.Height))
             End Using
         End If
         ' Must run before the old bitmap is disposed below.
-        g.DrawImage(tmpData1, 0, 0)
+        g.DrawImage(oldBackground, 0, 0)
         g.Dispose()
         picPaintArea.Invalidate()
         CurrentDocument.BackgroundLayer.ImageData.Dispose()
-        tmpData1 = Nothing
-        CurrentDocument.BackgroundLayer.ImageData = tmpData
+        oldBackground = Nothing
+        CurrentDocument.BackgroundLayer.ImageData = newBackground
         IsImageModified = True
         RaiseEvent LayerDataUpdated(Me, New LayerEventArgs(CurrentDocument.BackgroundLayer))
     End Sub

@@ -228,20 +228,20 @@ Partial Public Class NPSCanvas
         DebMsg("New rectangle " & BoundsRect.ToString & " generated from " & New Rectangle(SrcLayer.Location, SrcLayer.ImageData.Size).ToString & " and " & New Rectangle(DestLayer.Location, DestLayer.ImageData.Size).ToString)
 
         'Determine what to do if trying to merge a mask
-        Dim PosttoMerge As NPSLayer = CurrentDocument.ResolveLayer(CurrentDocument.ResolvePosition(l) - 1)
+        Dim LayerBelow As NPSLayer = CurrentDocument.ResolveLayer(CurrentDocument.ResolvePosition(l) - 1)
 
         ' These dialogs run before the undo group opens, so Cancel or a mask merge records nothing
         ' here. Yes converts the layer to a mask instead of merging; No falls through to a normal
         ' merge.
-        If PosttoMerge IsNot Nothing Then
+        If LayerBelow IsNot Nothing Then
 
-            If LayerAboveCanBecomeMask(PosttoMerge) Then
+            If LayerAboveCanBecomeMask(LayerBelow) Then
 
                 Dim Result As MsgBoxResult = MsgBoxEx("MergeDownMask", "You are attempting to merge down a mask", "Would you like to merge it down as a mask or as a regular layer?", "Merge Down", NPSDialogButtonFlags.Yes Or NPSDialogButtonFlags.No Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.Yes, NPSDialogIcon.Question, , True, , , "Always merge as mask", "Merge &Mask", "Merge Regular &Layer", "&Cancel", , , , , , ParentForm)
 
                 If Result = MsgBoxResult.Yes Then
 
-                    SetLayerMaskFromLayerAbove(PosttoMerge)
+                    SetLayerMaskFromLayerAbove(LayerBelow)
 
                     Exit Sub
 

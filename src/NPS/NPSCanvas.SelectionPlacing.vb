@@ -19,8 +19,8 @@ Partial Public Class NPSCanvas
 
     'Selection
 
-    Private gw As Integer
-    Private gx As Integer
+    Private LastTextureStampX As Integer
+    Private LastTextureStampY As Integer
 
 #End Region ' Variables
 
@@ -446,8 +446,8 @@ Partial Public Class NPSCanvas
     Private Sub DrawTextureBrush(drawX As Single, drawY As Single, BeginDraw As Boolean, Optional IsRound As Boolean = False)
 
         If BeginDraw Then
-            gw = drawX
-            gx = drawY
+            LastTextureStampX = drawX
+            LastTextureStampY = drawY
         End If
 
         Dim TempImage As Bitmap
@@ -469,9 +469,9 @@ Partial Public Class NPSCanvas
         End If
         TempBrush.Dispose()
 
-        ' The last stamped position is kept in gw and gx.
-        gw = drawX
-        gx = drawY
+        ' The last stamped position is kept in LastTextureStampX and LastTextureStampY.
+        LastTextureStampX = drawX
+        LastTextureStampY = drawY
 
     End Sub
 

@@ -84,11 +84,11 @@ Partial Public Class frmColor
 
     Public Sub SetThemedIcons()
         Try
-            Dim IS1 = mdlIcons.GetIconSet()
+            Dim SelectedIconSet = mdlIcons.GetIconSet()
             ' With the Legacy icon set, the images already on the controls are left unchanged.
-            If IS1 = mdlIcons.IconSet.Legacy Then Exit Sub
+            If SelectedIconSet = mdlIcons.IconSet.Legacy Then Exit Sub
             Dim Dark = mdlSkin.IsDarkTheme()
-            Dim Colorful = IS1 = mdlIcons.IconSet.Colorful
+            Dim Colorful = SelectedIconSet = mdlIcons.IconSet.Colorful
 
             ' At a scale factor of 1.25 this is 20x20.
             Dim IconSize = New Size(16 * FormScaleFactor.Width, 16 * FormScaleFactor.Height)
