@@ -392,13 +392,13 @@ Partial Public Class frmColor
 End Class
 
 Partial Public Class frmColor
+    ''' <summary>Set while LoadSelectorByName shows a page, before the page has the dialog's colour.</summary>
+    Private IsShowingSelector As Boolean
+
     ''' <summary>
     ''' Joins frmColor_DpiChanged. Kept apart from the constructor so that the event's types are
     ''' only loaded where Windows Forms has them (not on Mono).
     ''' </summary>
-    ''' <summary>Set while LoadSelectorByName shows a page, before the page has the dialog's colour.</summary>
-    Private IsShowingSelector As Boolean
-
     Private Sub HookDpiChanged()
         AddHandler Me.DpiChanged, AddressOf frmColor_DpiChanged
     End Sub
