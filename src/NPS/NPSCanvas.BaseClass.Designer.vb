@@ -1,4 +1,0 @@
-Partial Class NPSCanvas
-    Inherits System.Windows.Forms.UserControl
-
-End Class
