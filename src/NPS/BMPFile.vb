@@ -323,12 +323,12 @@ Public Class BMPFile
             Me.ImageData(i + 3) = rgbValues(BUFPX + 3)
         Next
 
-        DirectCast(Me.DIBHeader, BITMAPINFOHEADER).HeaderSize = 40
+        DirectCast(Me.DIBHeader, BITMAPINFOHEADER).HeaderSize = DIB_HS_BITMAPINFOHEADER
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).ImageWidth = bm.Width
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).ImageHeight = bm.Height
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).Planes = 1
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel = 32
-        DirectCast(Me.DIBHeader, BITMAPINFOHEADER).Compression = 0
+        DirectCast(Me.DIBHeader, BITMAPINFOHEADER).Compression = BI_RGB
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).ImageSize = 0
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).XPixelsPerMeter = 0
         DirectCast(Me.DIBHeader, BITMAPINFOHEADER).YPixelsPerMeter = 0
@@ -351,13 +351,13 @@ Public Class BMPFile
 
         Dim temp As UInteger = br.ReadUInt32() 'Determine the version of DIB header bitmapinfoheader...
         Select Case temp
-            Case 12 : Me.DIBHeader = New BITMAPCOREHEADER
-            Case 64 : MsgBox("BITMAPCOREHEADER2 64 bytes NOT SUPPORT") : Exit Sub
-            Case 40 : Me.DIBHeader = New BITMAPINFOHEADER
-            Case 52 : Me.DIBHeader = New BITMAPV2INFOHEADER
-            Case 56 : Me.DIBHeader = New BITMAPV3INFOHEADER
-            Case 108 : Me.DIBHeader = New BITMAPV4HEADER
-            Case 124 : Me.DIBHeader = New BITMAPV5HEADER
+            Case DIB_HS_BITMAPCOREHEADER : Me.DIBHeader = New BITMAPCOREHEADER
+            Case DIB_HS_BITMAPCOREHEADER2 : MsgBox("BITMAPCOREHEADER2 64 bytes NOT SUPPORT") : Exit Sub
+            Case DIB_HS_BITMAPINFOHEADER : Me.DIBHeader = New BITMAPINFOHEADER
+            Case DIB_HS_BITMAPV2INFOHEADER : Me.DIBHeader = New BITMAPV2INFOHEADER
+            Case DIB_HS_BITMAPV3INFOHEADER : Me.DIBHeader = New BITMAPV3INFOHEADER
+            Case DIB_HS_BITMAPV4HEADER : Me.DIBHeader = New BITMAPV4HEADER
+            Case DIB_HS_BITMAPV5HEADER : Me.DIBHeader = New BITMAPV5HEADER
             Case Else
                 MsgBox("Unknown Header " & temp & " bytes")
                 Me.DIBHeader = New BITMAPV5HEADER
@@ -367,7 +367,7 @@ Public Class BMPFile
         Me.DIBHeader.HeaderSize = temp
 
         Dim colors As Integer
-        If Me.DIBHeader.HeaderSize >= 40 AndAlso
+        If Me.DIBHeader.HeaderSize >= DIB_HS_BITMAPINFOHEADER AndAlso
             DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel <= 8 Then
             colors = DirectCast(Me.DIBHeader, BITMAPINFOHEADER).ColorCount
             If colors = 0 Then colors = 2 ^ (DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel)
@@ -408,7 +408,7 @@ Public Class BMPFile
         DIBHeader.ToBinaryStream(fs)
 
         Dim colors As Integer
-        If Me.DIBHeader.HeaderSize >= 40 AndAlso DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel <= 8 Then
+        If Me.DIBHeader.HeaderSize >= DIB_HS_BITMAPINFOHEADER AndAlso DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel <= 8 Then
             colors = DirectCast(Me.DIBHeader, BITMAPINFOHEADER).ColorCount
             If colors = 0 Then colors = 2 ^ (DirectCast(Me.DIBHeader, BITMAPINFOHEADER).BitsPerPixel)
         End If
@@ -726,13 +726,13 @@ Public Class BMPFile
     Public Function GetDIBHeaderName(Optional ByVal HeaderSize As Integer = -1) As String
         If HeaderSize = -1 Then HeaderSize = DIBHeader.HeaderSize
         Select Case HeaderSize
-            Case 12 : Return "BITMAPCOREHEADER"
-            Case 64 : Return "BITMAPCOREHEADER2"
-            Case 40 : Return "BITMAPINFOHEADER"
-            Case 52 : Return "BITMAPV2INFOHEADER"
-            Case 56 : Return "BITMAPV3INFOHEADER"
-            Case 108 : Return "BITMAPV4HEADER"
-            Case 124 : Return "BITMAPV5HEADER"
+            Case DIB_HS_BITMAPCOREHEADER : Return "BITMAPCOREHEADER"
+            Case DIB_HS_BITMAPCOREHEADER2 : Return "BITMAPCOREHEADER2"
+            Case DIB_HS_BITMAPINFOHEADER : Return "BITMAPINFOHEADER"
+            Case DIB_HS_BITMAPV2INFOHEADER : Return "BITMAPV2INFOHEADER"
+            Case DIB_HS_BITMAPV3INFOHEADER : Return "BITMAPV3INFOHEADER"
+            Case DIB_HS_BITMAPV4HEADER : Return "BITMAPV4HEADER"
+            Case DIB_HS_BITMAPV5HEADER : Return "BITMAPV5HEADER"
             Case Else : Return "UNKNOWN"
         End Select
     End Function

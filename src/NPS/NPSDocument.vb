@@ -125,7 +125,7 @@ Public Class NPSDocument : Implements IDisposable
                     Dim binarystream As Integer = 0
                     ReDim animdelays(intFrames - 1)
                     For i = 0 To intFrames - 1
-                        animdelays(i) = BitConverter.ToInt32(ImageData.GetPropertyItem(&H5100).Value, binarystream) * 10
+                        animdelays(i) = BitConverter.ToInt32(ImageData.GetPropertyItem(PropertyTags.PropertyTagFrameDelay).Value, binarystream) * 10
                         binarystream += 4
                     Next
                     Me.SupportsAnimation = True
@@ -133,7 +133,7 @@ Public Class NPSDocument : Implements IDisposable
 
                 End Try
                 Try
-                    If ImageData.GetPropertyItem(&H5102) IsNot Nothing Then
+                    If ImageData.GetPropertyItem(PropertyTags.PropertyTagGlobalPalette) IsNot Nothing Then
                         Me.GlobalColorMode = True
                     End If
                 Catch ex As Exception
@@ -225,8 +225,8 @@ Public Class NPSDocument : Implements IDisposable
         'Try to parse the orientation tag
         Try
             Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipNone
-            If ImageData.PropertyIdList.Contains(&H112) Then
-                Dim orientation As Integer = BitConverter.ToUInt16(ImageData.GetPropertyItem(&H112).Value, 0)
+            If ImageData.PropertyIdList.Contains(PropertyTags.PropertyTagOrientation) Then
+                Dim orientation As Integer = BitConverter.ToUInt16(ImageData.GetPropertyItem(PropertyTags.PropertyTagOrientation).Value, 0)
                 Select Case orientation
                     Case 2 'flip horizontal
                         Me.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipX

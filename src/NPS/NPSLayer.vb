@@ -185,9 +185,9 @@ Public Class NPSLayer
 
     Public Sub New(ImageData As Bitmap)
         NewLayerDefaults()
-        ' The 0x10000 bit is the GDI+ Indexed flag, so every indexed format takes this branch and
-        ' ends up as a 32-bit image holding palette indices.
-        If (ImageData.PixelFormat And &H10000) Then
+        ' Every indexed format carries the Indexed flag, so it takes this branch and ends up as a
+        ' 32-bit image holding palette indices.
+        If (ImageData.PixelFormat And Imaging.PixelFormat.Indexed) Then
             Dim sw As Stopwatch = New Stopwatch()
             sw.Start()
             Me.ImageData = New Bitmap(ImageData.Width, ImageData.Height)

@@ -1166,7 +1166,7 @@ Public Class NPSLayerList
         ' From the alpha modes the offer is to convert the transparent colour to alpha, and from
         ' transparent colour mode it is the reverse. Both need a palette quantizer that has a
         ' transparent colour.
-        If Canvas.ActiveLayer.TransparencyMode = 0 OrElse Canvas.ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaBit Then
+        If Canvas.ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaChannel OrElse Canvas.ActiveLayer.TransparencyMode = NPSLayerTransparencyMode.AlphaBit Then
 
             mnuContextTransparencyMode.DropDownItems.Add(New ToolStripSeparator)
 
