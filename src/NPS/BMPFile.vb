@@ -349,8 +349,8 @@ Public Class BMPFile
         Me.FileHeader = New BitmapFileHeader 'Read file header
         Me.FileHeader.FromBinaryStream(br)
 
-        Dim temp As UInteger = br.ReadUInt32() 'Determine the version of DIB header bitmapinfoheader...
-        Select Case temp
+        Dim DIBHeaderSize As UInteger = br.ReadUInt32() 'Determine the version of DIB header bitmapinfoheader...
+        Select Case DIBHeaderSize
             Case DIB_HS_BITMAPCOREHEADER : Me.DIBHeader = New BITMAPCOREHEADER
             Case DIB_HS_BITMAPCOREHEADER2 : MsgBox("BITMAPCOREHEADER2 64 bytes NOT SUPPORT") : Exit Sub
             Case DIB_HS_BITMAPINFOHEADER : Me.DIBHeader = New BITMAPINFOHEADER
@@ -359,12 +359,12 @@ Public Class BMPFile
             Case DIB_HS_BITMAPV4HEADER : Me.DIBHeader = New BITMAPV4HEADER
             Case DIB_HS_BITMAPV5HEADER : Me.DIBHeader = New BITMAPV5HEADER
             Case Else
-                MsgBox("Unknown Header " & temp & " bytes")
+                MsgBox("Unknown Header " & DIBHeaderSize & " bytes")
                 Me.DIBHeader = New BITMAPV5HEADER
         End Select
 
         Me.DIBHeader.FromBinaryStream(br, True)
-        Me.DIBHeader.HeaderSize = temp
+        Me.DIBHeader.HeaderSize = DIBHeaderSize
 
         Dim colors As Integer
         If Me.DIBHeader.HeaderSize >= DIB_HS_BITMAPINFOHEADER AndAlso

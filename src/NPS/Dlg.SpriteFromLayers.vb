@@ -6,7 +6,7 @@ Public Class frmSpriteFromLayers
     Public LayerCount As Integer
     Public DefaultItemsPerRow As Integer = 1
 
-    Private Sub frmResize_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSpriteFromLayers_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mdlStartup.HybridInstancingInitializeForm(Me, False)
         SetSkinColors()
         mdlUI.SetSkinnedButtonsRecursive(Me)
@@ -19,7 +19,7 @@ Public Class frmSpriteFromLayers
         PanelBottomBorder.BackColor = mdlSkin.SkinColorTable.PanelBorder
     End Sub
 
-    Private Sub frmResize_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmSpriteFromLayers_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         mdlStartup.HybridInstancingNotifyClose(Me)
     End Sub
 
@@ -27,11 +27,11 @@ Public Class frmSpriteFromLayers
         mdlSkin.DrawPanelGradient(CType(sender, Panel), e.Graphics, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
     End Sub
 
-    Private Sub txtHeight_GotFocus(sender As Object, e As EventArgs) Handles txtItemsPerColumn.GotFocus
+    Private Sub txtItemsPerColumn_GotFocus(sender As Object, e As EventArgs) Handles txtItemsPerColumn.GotFocus
         txtItemsPerColumn.Select(0, txtItemsPerColumn.Value.ToString.Length)
     End Sub
 
-    Private Sub txtWidth_GotFocus(sender As Object, e As EventArgs) Handles txtItemsPerRow.GotFocus
+    Private Sub txtItemsPerRow_GotFocus(sender As Object, e As EventArgs) Handles txtItemsPerRow.GotFocus
         ' Select the whole number so typing replaces it.
         txtItemsPerRow.Select(0, txtItemsPerRow.Value.ToString.Length)
     End Sub

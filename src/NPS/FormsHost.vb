@@ -78,15 +78,15 @@ Public Class FormsHost
     End Function
 
     Public Function ApplyFilter(Filter As ExtensionModel.INPSFilter, Source As Bitmap) As Bitmap Implements ExtensionModel.INPSFormsHost.ApplyFilter
-        Dim TmpNull As Boolean = False
+        Dim AddedNullNotifier As Boolean = False
         ' The null notifier is added only for the duration of the call and removed afterwards, so
         ' a filter without a notifier is left as it was found.
         If Filter.ProgressNotifier Is Nothing Then
-            TmpNull = True
+            AddedNullNotifier = True
             Filter.ProgressNotifier = New NullProgressNotifier
         End If
         Dim result As Bitmap = PyriteExtensionRunner.ApplyFilter(Filter, Source, False, Nothing, Nothing)
-        If TmpNull Then
+        If AddedNullNotifier Then
             Filter.ProgressNotifier = Nothing
         End If
         Return result

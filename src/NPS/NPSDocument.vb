@@ -122,11 +122,11 @@ Public Class NPSDocument : Implements IDisposable
                 'Load animation metadata, if present
                 Dim animdelays() As Integer = Nothing
                 Try
-                    Dim binarystream As Integer = 0
+                    Dim ByteOffset As Integer = 0
                     ReDim animdelays(intFrames - 1)
                     For i = 0 To intFrames - 1
-                        animdelays(i) = BitConverter.ToInt32(ImageData.GetPropertyItem(PropertyTags.PropertyTagFrameDelay).Value, binarystream) * 10
-                        binarystream += 4
+                        animdelays(i) = BitConverter.ToInt32(ImageData.GetPropertyItem(PropertyTags.PropertyTagFrameDelay).Value, ByteOffset) * 10
+                        ByteOffset += 4
                     Next
                     Me.SupportsAnimation = True
                 Catch ex As Exception

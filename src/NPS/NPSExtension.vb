@@ -32,10 +32,10 @@ Public Class NPSExtension
         If Not TypeOf obj Is NPSExtension Then
             Throw New Exception("Object is not MyObject")
         Else
-            Dim FileObject As NPSExtension = obj
-            Dim result As Integer = -1 * Me.Menu.Location.CompareTo(FileObject.Menu.Location)
+            Dim OtherExtension As NPSExtension = obj
+            Dim result As Integer = -1 * Me.Menu.Location.CompareTo(OtherExtension.Menu.Location)
             If result = 0 Then
-                result = Me.Name.CompareTo(FileObject.Name)
+                result = Me.Name.CompareTo(OtherExtension.Name)
             End If
             Return result
         End If

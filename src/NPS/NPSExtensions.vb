@@ -635,15 +635,15 @@ End Class
         ' When given the index of a MultiEnd action, this function returns the index of it's
         ' corresponding MultiBegin action.
 
-        Dim II As Integer = 0
+        Dim Offset As Integer = 0
         Dim UndoStateCheck As NPSUndoState
         Do
-            UndoStateCheck = UndoHistory(EndBookendIndex - II)
-            II += 1
+            UndoStateCheck = UndoHistory(EndBookendIndex - Offset)
+            Offset += 1
         Loop Until UndoStateCheck.Action = NPSUndoAction.MultiBegin
 
         ' If we loop one too many times, that means we went past the beginning of the list.
-        Return EndBookendIndex - II + 1
+        Return EndBookendIndex - Offset + 1
     End Function
 
     Public ReadOnly Property CurrentRedoState() As NPSUndoState
@@ -659,8 +659,8 @@ End Class
         ' Redo states are indexed from the end of the undo list. For example, Count 5 and
         ' CurUndoStep 3 with nothing skipped gives RedoHistory(1); an index out of range gives
         ' Nothing.
-        Dim II As Integer = UndoHistory.Count - CurUndoStep - SkippedUndoSteps - 1
-        Return If(II >= 0 And II < RedoHistory.Count, RedoHistory(II), Nothing)
+        Dim RedoIndex As Integer = UndoHistory.Count - CurUndoStep - SkippedUndoSteps - 1
+        Return If(RedoIndex >= 0 And RedoIndex < RedoHistory.Count, RedoHistory(RedoIndex), Nothing)
     End Function
 
     Public Overloads Sub SetState(State As NPSUndoState)

@@ -70,7 +70,7 @@ Public Class NPSSwatchPalette
         Dim CurColor As String = ""
         Dim CurName As String = ""
         Dim CurLine As Integer = 0
-        Dim ItemsPerRow As Integer = 16
+        Dim ItemWidth As Integer = 16
         Dim ItemHeight As Integer = 16
         Dim UseBorder As Boolean = True
         ' The width is fixed and the height unbounded, so the FlowLayoutPanel wraps swatches into
@@ -108,7 +108,7 @@ Public Class NPSSwatchPalette
             CurColor = ""
             CurName = ""
             CurLine = 0
-            ItemsPerRow = 16
+            ItemWidth = 16
             ItemHeight = 16
             UseBorder = True
 
@@ -120,7 +120,7 @@ Public Class NPSSwatchPalette
             CurrentPaletteInfo.LastColumn = 0
             CurrentPaletteInfo.LastRow = 0
             CurrentPaletteInfo.ItemsPerRow = 6
-            CurrentPaletteInfo.TileWidth = ItemsPerRow - 2
+            CurrentPaletteInfo.TileWidth = ItemWidth - 2
             CurrentPaletteInfo.TileHeight = ItemHeight - 2
             CurrentPaletteInfo.UseBorder = UseBorder
             CurrentPaletteInfo.Expand = False
@@ -174,15 +174,15 @@ Public Class NPSSwatchPalette
                             ' Each cell's pixel pitch comes from the viewport width. A 94 px width
                             ' with 6 columns gives Floor(15.67) + 1 = 16, so tiles are 14 px after
                             ' the 2 px border allowance.
-                            ItemsPerRow = Math.Floor(pnlSwatchBack.ClientSize.Width / cols) + 1
-                            ItemHeight = ItemsPerRow
+                            ItemWidth = Math.Floor(pnlSwatchBack.ClientSize.Width / cols) + 1
+                            ItemHeight = ItemWidth
 
                             ' Only the width is divided by FormScaleFactor, because AddSwatch
                             ' multiplies it back. The height keeps the unscaled pitch set just
                             ' above.
-                            ItemsPerRow = Math.Floor(ItemsPerRow / FormScaleFactor.Width) - 0
+                            ItemWidth = Math.Floor(ItemWidth / FormScaleFactor.Width) - 0
 
-                            CurrentPaletteInfo.TileWidth = ItemsPerRow - 2
+                            CurrentPaletteInfo.TileWidth = ItemWidth - 2
 
                             CurrentPaletteInfo.TileHeight = ItemHeight - 2
                             CurrentPaletteInfo.ItemsPerRow = cols
@@ -675,11 +675,11 @@ Public Class NPSSwatchPalette
     End Sub
 
     Public Sub SaveCurrentPalette()
-        Dim Alr As Boolean
+        Dim AlreadyExists As Boolean
         ' The file's existence is checked before writing, so only a new palette is added to
         ' NPSPalettes and the menu.
         If My.Computer.FileSystem.FileExists(GetUserFilePath("Colors", CurrentPaletteInfo.FileName, True, False, False)) Then
-            Alr = True
+            AlreadyExists = True
         End If
 
         System.IO.Directory.CreateDirectory(NPSDir("UserColors", False, False))
@@ -704,7 +704,7 @@ Public Class NPSSwatchPalette
 
         Next
 
-        If Not Alr Then
+        If Not AlreadyExists Then
 
             Dim NewPalette As NPSColorPalette
 
@@ -724,7 +724,7 @@ Public Class NPSSwatchPalette
         PItem.Font = New Font(PItem.Font, PItem.Font.Style)
         PItem.Visible = True
 
-        If Not Alr Then
+        If Not AlreadyExists Then
             ColorPalettesMenu.DropDownItems.Add(PItem)
             AddHandler PItem.Click, AddressOf SOGlobalColorPaletteClickHandler
 

@@ -205,11 +205,11 @@ Public Class NPSWebConfigurationDialog
             ' GetZentaviaThemeOverride.
             themedata = IO.File.ReadAllText(Path.Combine(Path.GetDirectoryName(NPSDir("ConfigurationDialogs") & Src), ThemeFilename).ToString)
             themedata = ReplaceCSSVars(themedata)
-            Dim NkSsTh = wb.Document.CreateElement("style")
-            NkSsTh.InnerHtml = themedata
+            Dim ThemeStyle = wb.Document.CreateElement("style")
+            ThemeStyle.InnerHtml = themedata
             ' The style element is appended last in the head, so its rules come after the page's
             ' own styles.
-            head.AppendChild(NkSsTh)
+            head.AppendChild(ThemeStyle)
             mdlSkin.SetTitleBarFromSettings(Me)
         Catch ex As Exception
 

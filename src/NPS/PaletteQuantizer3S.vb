@@ -186,8 +186,8 @@ Public Class PaletteQuantizer3S
                     Dim CurColor As Color = Color.FromArgb(r, g, b)
                     Dim TargetColor = FindNearestColor(CurColor)
 
-                    Dim Int = CurColor.ToArgb
-                    If Not RetDic.ContainsKey(Int) Then RetDic.Add(Int, TargetColor)
+                    Dim ColorArgb = CurColor.ToArgb
+                    If Not RetDic.ContainsKey(ColorArgb) Then RetDic.Add(ColorArgb, TargetColor)
 
                 Next
 
@@ -204,7 +204,7 @@ Public Class PaletteQuantizer3S
         ' distance search.
         If Color.A = 0 AndAlso HasTransparentColor = True Then Return Palette(TransparentIndex)
 
-        Dim Int = Color.ToArgb()
+        Dim ColorArgb = Color.ToArgb()
 
         Dim CurrentColor As Color
         Dim CurrentDistance As Integer

@@ -271,11 +271,11 @@ Public Class PaletteQuantizerH
                         ' hashCol components are bucket starts (0, 16, ... 240), so each step of
                         ' j, k or l moves exactly one bucket. Results outside 0-255 are skipped on
                         ' the next line.
-                        Dim rTho = hashCol.R + j * UNITS_CACHED 'These need to be shadow copied
-                        Dim gTho = hashCol.G + k * UNITS_CACHED
-                        Dim bTho = hashCol.B + l * UNITS_CACHED
-                        If rTho < 0 OrElse gTho < 0 OrElse bTho < 0 OrElse rTho > 255 OrElse gTho > 255 OrElse bTho > 255 Then Continue For
-                        hashCol = Color.FromArgb(rTho, gTho, bTho)
+                        Dim rNeighbor = hashCol.R + j * UNITS_CACHED 'These need to be shadow copied
+                        Dim gNeighbor = hashCol.G + k * UNITS_CACHED
+                        Dim bNeighbor = hashCol.B + l * UNITS_CACHED
+                        If rNeighbor < 0 OrElse gNeighbor < 0 OrElse bNeighbor < 0 OrElse rNeighbor > 255 OrElse gNeighbor > 255 OrElse bNeighbor > 255 Then Continue For
+                        hashCol = Color.FromArgb(rNeighbor, gNeighbor, bNeighbor)
                         Dim NewHash = ColorHash(hashCol)
                         If NewHash = hash Then Continue For 'Do not add this to the palette
 
@@ -515,12 +515,12 @@ Public Class PaletteQuantizerH
     Public Sub DeserializeFullCache(Filename As String)
         _NearestColorCache.Clear()
         Using fs As New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
-            Using bw As New BinaryReader(fs)
+            Using br As New BinaryReader(fs)
                 ' Reads in the same order as SerializeFullCache, so the file must hold exactly one
                 ' Int32 per opaque color. A shorter file throws and leaves the cache partly
                 ' filled.
                 For RGB As Integer = Color.Black.ToArgb To Color.White.ToArgb
-                    Dim col = bw.ReadInt32
+                    Dim col = br.ReadInt32
                     If col <> Integer.MinValue Then _NearestColorCache.Add(RGB, Color.FromArgb(col))
                 Next
             End Using

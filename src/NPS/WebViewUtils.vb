@@ -96,7 +96,7 @@ Module WebViewUtils
         ' ignored.
         Try
             wv.CoreWebView2.Settings.IsReputationCheckingRequired = False
-        Catch tvx As Exception
+        Catch ex As Exception
         End Try
 
         ' With DebugWebControls on, accelerator keys, context menus, status bar and swipe

@@ -208,14 +208,14 @@ Public Class WelcomeScreenWeb
 
 				templates &= t.ToJsonString & "|"
 			ElseIf TypeOf item Is ToolStripMenuItem AndAlso TypeOf item.Tag Is DocumentTemplate Then
-				Dim THold As DocumentTemplate = CType(item.Tag, DocumentTemplate)
+				Dim Template As DocumentTemplate = CType(item.Tag, DocumentTemplate)
 
 				Dim t As New JsonObject
-				t.Add("title", THold.Name)
-				t.Add("width", THold.Size.Width)
-				t.Add("height", THold.Size.Height)
-				t.Add("color", ConvertColor(ResolveColor(THold.BackColor), NPSColorFormat.HTML))
-				t.Add("source", THold.Source)
+				t.Add("title", Template.Name)
+				t.Add("width", Template.Size.Width)
+				t.Add("height", Template.Size.Height)
+				t.Add("color", ConvertColor(ResolveColor(Template.BackColor), NPSColorFormat.HTML))
+				t.Add("source", Template.Source)
 
 				templates &= t.ToJsonString & "|"
 			ElseIf TypeOf item Is ToolStripSeparator Then

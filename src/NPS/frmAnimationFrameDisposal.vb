@@ -50,14 +50,14 @@ Public Class frmAnimationFrameDisposal
 
     End Sub
 
-    Private Sub frmAnimationFrameDelay_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAnimationFrameDisposal_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         HybridInstancingInitializeForm(Me, False)
         SetSkinColors()
 
     End Sub
 
-    Private Sub frmAnimationFrameDelay_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmAnimationFrameDisposal_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
         HybridInstancingNotifyClose(Nothing)
 
