@@ -39,6 +39,6 @@ Public Class frmSpriteFromLayers
     Private Sub txtItemsPerRow_ValueChanged(sender As Object, e As EventArgs) Handles txtItemsPerRow.ValueChanged
         ' Rows round up so a partial last row counts: 10 layers at 3 per row give 4 rows.
         ' LayerCount must be at least 1, since the rows box has a minimum of 1.
-        txtItemsPerColumn.Value = CDec(Math.Ceiling(CDec(LayerCount / txtItemsPerRow.Value)))
+        txtItemsPerColumn.Value = Math.Ceiling(LayerCount / txtItemsPerRow.Value)
     End Sub
 End Class

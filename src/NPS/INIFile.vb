@@ -322,7 +322,7 @@ Public Class INIFile
         ' CStr may format the default with a comma under the current culture. Replacing commas
         ' lets both "1,5" and "1.5" parse as 1.5.
         Try
-            Return CSng(Convert.ToSingle(_GetValue(Key, CStr([Default])).Replace(",", "."), CultureInfo.InvariantCulture))
+            Return Convert.ToSingle(_GetValue(Key, CStr([Default])).Replace(",", "."), CultureInfo.InvariantCulture)
         Catch ex As FormatException
             Return [Default]
         End Try

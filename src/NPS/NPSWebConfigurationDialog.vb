@@ -102,8 +102,8 @@ Public Class NPSWebConfigurationDialog
         ResizeWindowFromSettings()
         ' This centres the spinner in the client area, e.g. 701x534 with a 64-pixel image gives
         ' 318,235.
-        picSpinner.Left = CDbl(Me.ClientSize.Width / 2) - CDbl(picSpinner.Width / 2)
-        picSpinner.Top = CDbl(Me.ClientSize.Height / 2) - CDbl(picSpinner.Height / 2)
+        picSpinner.Left = Me.ClientSize.Width / 2 - picSpinner.Width / 2
+        picSpinner.Top = Me.ClientSize.Height / 2 - picSpinner.Height / 2
         SetSkinColors()
         ' The browser stays hidden behind the spinner until DocumentCompleted sees a non-empty
         ' document.
