@@ -429,10 +429,7 @@ Public Class BMPFile
         'Proportionally changes the bounds of a number so that it matches the maximum value for a given bit depth.
         'Without this, the end result is decimated on the screen.
 
-        Dim returnValue As Double
-        returnValue = ((Input / OldMax) * NewMax)
-
-        Return returnValue
+        Return ((Input / OldMax) * NewMax)
     End Function
 
     Public Function CountBits(ByVal Input As UInteger) As Integer

@@ -22,8 +22,7 @@ Public Class ClassicPalette
     Private Sub pColor_DoubleClick(sender As Object, e As EventArgs) Handles pColor27.DoubleClick, pColor26.DoubleClick, pColor25.DoubleClick, pColor24.DoubleClick, pColor23.DoubleClick, pColor22.DoubleClick, pColor21.DoubleClick, pColor20.DoubleClick, pColor19.DoubleClick, pColor18.DoubleClick, pColor17.DoubleClick, pColor16.DoubleClick, pColor15.DoubleClick, pColor14.DoubleClick, pColor13.DoubleClick, pColor12.DoubleClick, pColor11.DoubleClick, pColor10.DoubleClick, pColor9.DoubleClick, pColor8.DoubleClick, pColor7.DoubleClick, pColor6.DoubleClick, pColor5.DoubleClick, pColor4.DoubleClick, pColor3.DoubleClick, pColor2.DoubleClick, pColor1.DoubleClick, pColor0.DoubleClick
         Dim pb As Control = CType(sender, Label)
         ' The picker always edits in TrueColor, whatever ColorMode is set.
-        Dim c As Color = mdlColorPicker.ShowColorDialog(pb.BackColor, Nothing, mdlColorPicker.NPSColorDialogType.Default, True, mdlColor.NPSColorMode.TrueColor, Nothing, False)
-        pb.BackColor = c
+        pb.BackColor = mdlColorPicker.ShowColorDialog(pb.BackColor, Nothing, mdlColorPicker.NPSColorDialogType.Default, True, mdlColor.NPSColorMode.TrueColor, Nothing, False)
     End Sub
 
     Private Sub pColor_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pColor27.MouseDown, pColor26.MouseDown, pColor25.MouseDown, pColor24.MouseDown, pColor23.MouseDown, pColor22.MouseDown, pColor21.MouseDown, pColor20.MouseDown, pColor19.MouseDown, pColor18.MouseDown, pColor17.MouseDown, pColor16.MouseDown, pColor15.MouseDown, pColor14.MouseDown, pColor13.MouseDown, pColor12.MouseDown, pColor11.MouseDown, pColor10.MouseDown, pColor9.MouseDown, pColor8.MouseDown, pColor7.MouseDown, pColor6.MouseDown, pColor5.MouseDown, pColor4.MouseDown, pColor3.MouseDown, pColor2.MouseDown, pColor1.MouseDown, pColor0.MouseDown

@@ -173,8 +173,7 @@ Public Class FastBitmap
     End Sub
 
     Public Function GetPixel(X As Integer, Y As Integer, Channel As Integer) As Byte
-        Dim xi As Integer = GetPixelIndex(X, Y, Me)
-        Return Pixels(xi + Channel)
+        Return Pixels(GetPixelIndex(X, Y, Me) + Channel)
     End Function
     Public Shared Function GetPixelIndex(x As Integer, y As Integer, bm As FastBitmap) As Integer
         ' This always assumes 4 bytes per pixel. For example, x=3, y=2 and Stride 400 give 812.

@@ -190,11 +190,10 @@ Public Class INIFile
                 ' Backslashes are doubled before \n and \t are inserted, so those escapes are not
                 ' doubled. This is the reverse of the decoding in Load.
                 save_value = save_value.Replace("\", "\\").Replace(vbCrLf, "\n").Replace(vbCr, "\n").Replace(vbLf, "\n").Replace(vbTab, "\t")
-                Dim testinumeric As String = save_value
                 Dim testnumeric_double As Double = 0.0
                 ' Numbers under the current culture, and true, false and null in any case, stay
                 ' bare. Everything else is double-quoted so Load decodes its escapes.
-                If Not Double.TryParse(testinumeric, testnumeric_double) AndAlso save_value.ToLower <> "true" AndAlso save_value.ToLower <> "false" AndAlso save_value.ToLower <> "null" Then
+                If Not Double.TryParse(save_value, testnumeric_double) AndAlso save_value.ToLower <> "true" AndAlso save_value.ToLower <> "false" AndAlso save_value.ToLower <> "null" Then
                     save_value = """" & save_value & """"
                 End If
             End If

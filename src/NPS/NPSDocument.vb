@@ -341,8 +341,7 @@ Public Class NPSDocument : Implements IDisposable
 
         Try
             Const ThisQuery = "/logscrdesc/GlobalColorTableFlag"
-            Dim GlobalColorMode As Object = FirstFrameMetadata.GetQuery(ThisQuery)
-            Me.GlobalColorMode = GlobalColorMode
+            Me.GlobalColorMode = FirstFrameMetadata.GetQuery(ThisQuery)
         Catch ex As Exception
             Me.GlobalColorMode = False
         End Try
@@ -907,8 +906,7 @@ Public Class NPSDocument : Implements IDisposable
             icoinfo.Loader = NPSImageLoader.IconLoader
             icoinfo.ProgressNotifier = ProgressNotifier
 
-            Dim Doc As NPSDocument = New NPSDocument(Frames, icoinfo, False) With {.FrameMode = True, .SupportsAnimation = False}
-            Return Doc
+            Return New NPSDocument(Frames, icoinfo, False) With {.FrameMode = True, .SupportsAnimation = False}
         ElseIf FileFormat = NPSImageFormat.GIF AndAlso NPSExtensionsConfig.GetString("FileFormat.GIF.Loader", "GifBitmapDecoder").ToLower = "gifbitmapdecoder" Then
             'Use the GifBitmapDecoder
             mdlDebug.DebMsg("Loading as animated GIF using GifBitmapDecoder", NPSDebugMessageType.PlainText)

@@ -76,13 +76,10 @@ Public Class NPSScriptInterpreter
                     Throw New Exception("Syntax error: Variable assignment must contain a valid expression on the right hand side of the assignment operator")
                 End If
 
-                Dim Val As String = Vartext
                 Dim undef As Boolean = False
                 Dim eval As Boolean = False
                 ' Quotes are stripped and $name is looked up, with an unknown name giving "".
-                Dim FinalVal = ResolveValue(Val, undef, eval)
-
-                Vartext = FinalVal
+                Vartext = ResolveValue(Vartext, undef, eval)
 
                 Vars(Varname) = Vartext
                 RaiseEvent ValueChanged(Me, New NPSScriptValueChangedArgs(Varname, Vartext))

@@ -108,10 +108,9 @@ Public Class NPSWebConfigurationDialogScriptHandler
 
                 For Each thm In SkinList
                     aid += 1
-                    Dim thmName As String = thm
                     ' Dictionary.Add throws on a duplicate key, so two skins whose names differ
                     ' only in case would fail here.
-                    dict.Add(thmName.ToLower, thmName)
+                    dict.Add(thm.ToLower, thm)
                 Next
             Case "interface.schememode"
                 dict.Add("auto", "Automatic")
@@ -158,8 +157,7 @@ Public Class NPSWebConfigurationDialogScriptHandler
 
             For Each skn In variants
                 aid += 1
-                Dim sknName As String = skn
-                dict.Add(sknName.ToLower, sknName)
+                dict.Add(skn.ToLower, skn)
             Next
 
             Return DictionaryToJSON(dict)

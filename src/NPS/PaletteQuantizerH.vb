@@ -451,11 +451,9 @@ Public Class PaletteQuantizerH
         If R > UNITS_CACHED - 1 OrElse G > UNITS_CACHED - 1 OrElse B > UNITS_CACHED - 1 Then Throw New ArgumentException("Value must be 0-" & UNITS_CACHED - 1)
 
         ' Packs three 4-bit bucket indices into 12 bits, so there are 16^3 = 4096 possible hashes.
-        Dim Hash = R Or
-                   G << BITS_CACHED Or
-                   B << (2 * BITS_CACHED)
-
-        Return Hash
+        Return R Or
+               G << BITS_CACHED Or
+               B << (2 * BITS_CACHED)
     End Function
     Private Sub ColorUnHash(Hash As Integer, ByRef R As Integer, ByRef G As Integer, ByRef B As Integer)
         R = Hash And (UNITS_CACHED - 1)

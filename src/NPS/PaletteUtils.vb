@@ -325,9 +325,7 @@ Module PaletteUtils
     ''' </summary>
     Public Function GenerateFixedPaletteMonochrome() As List(Of Color)
 
-        Dim ColorList As New List(Of Color) From {Color.Black, Color.White}
-
-        Return ColorList
+        Return New List(Of Color) From {Color.Black, Color.White}
 
     End Function
 

@@ -39,8 +39,7 @@ Module SkinUtils
 		Dim n As Integer = 0
 		For Each fi As IO.DirectoryInfo In a.GetDirectories
 			n += 1
-			Dim s = fi.Name
-			Schemes.Add(s)
+			Schemes.Add(fi.Name)
 		Next
 		Return Schemes
 	End Function

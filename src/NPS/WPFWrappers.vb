@@ -4,15 +4,13 @@ Imports System.Windows.Media.Imaging
 Imports System.Windows.Media
 Module WPFWrappers
     Function BitmapFromSourceGIF(bitmapsource As BitmapSource) As Bitmap
-        Dim bmp As Bitmap
         ' The stream stays open: GDI+ reads from it for as long as the bitmap lives.
         Dim outStream As New MemoryStream()
         Dim enc As New GifBitmapEncoder()
         ' GIF encoding yields an indexed bitmap of at most 256 colours.
         enc.Frames.Add(BitmapFrame.Create(bitmapsource))
         enc.Save(outStream)
-        bmp = New Bitmap(outStream)
-        Return bmp
+        Return New Bitmap(outStream)
     End Function
 
     Function BitmapToSourceGIF(bm As Bitmap) As BitmapSource

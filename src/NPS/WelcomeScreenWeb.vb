@@ -161,8 +161,7 @@ Public Class WelcomeScreenWeb
 	Public Event DragModeLeave(sender As Object, e As EventArgs)
 
 	Private Sub NextTip(Optional previous As Boolean = False)
-		Dim tip As String = TipOfTheDay.GetNextTip(previous)
-		PostMessage("showTip", tip)
+		PostMessage("showTip", TipOfTheDay.GetNextTip(previous))
 	End Sub
 
 	Public Sub LoadMRU()

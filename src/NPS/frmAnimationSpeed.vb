@@ -22,9 +22,8 @@ Public Class frmAnimationSpeed
     Private Sub tbScale(sender As Object, e As EventArgs) Handles tb10.Click, tb25.Click, tb50.Click, tb75.Click, tb100.Click, tb125.Click, tb150.Click, tb200.Click, tb400.Click, tb800.Click
         ' Val reads the leading number of the button text, so "25%" gives 25; preset captions must
         ' start with their value.
-        Dim iScale As Integer = CInt(Val(CType(sender, ToolStripItem).Text))
         ' Setting Value raises ValueChanged, which highlights the matching preset.
-        txtScale.Value = iScale
+        txtScale.Value = CInt(Val(CType(sender, ToolStripItem).Text))
     End Sub
 
     'Highlights whatever scale button matches the specified scale.

@@ -166,8 +166,7 @@ Public Class frmAnimationSpin
     ' We need to notify Startup that we're gone on FormClosed, since otherwise the main
     ' MDI form won't appear. Similarly we need to save options here as well.
     Private Sub frmAnimationSpin_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        Dim nullref As Form = Nothing
-        HybridInstancingNotifyClose(nullref)
+        HybridInstancingNotifyClose(Nothing)
         ' FormClosed runs on both OK and Cancel, so cancelled choices are saved as well.
         NPSSettings.WriteSetting("Spin.Duration", Duration)
         NPSSettings.WriteSetting("Spin.FrameCount", FrameCount)
