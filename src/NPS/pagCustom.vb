@@ -17,7 +17,7 @@ Public Class pagCustom
     Private CustomGradientBase As Color = Color.Black
     Private CurColor As Color
 
-    Private Sub pagBasic_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub pagCustom_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'set custom tab controls
         cboCustomGradientBase.SelectedIndex = 0
@@ -29,7 +29,7 @@ Public Class pagCustom
         DrawCustomGradient()
     End Sub
 
-    Private Sub pagRGBMixer_Unload(sender As Object, e As EventArgs) Handles MyBase.Unload
+    Private Sub pagCustom_Unload(sender As Object, e As EventArgs) Handles MyBase.Unload
 
     End Sub
 

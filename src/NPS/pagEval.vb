@@ -14,10 +14,10 @@ Public Class pagEval
         ' status icons are resized with it.
         FormScaleFactor = New SizeF(FormScaleFactor.Width * factor.Width, FormScaleFactor.Height * factor.Height)
     End Sub
-    Private Sub pagRGBMixer_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub pagEval_Load(sender As Object, e As EventArgs) Handles Me.Load
         ColorChangedInternal()
     End Sub
-    Private Sub pagRGBMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagEval_Unload(sender As Object, e As EventArgs) Handles Me.Unload
 
     End Sub
 

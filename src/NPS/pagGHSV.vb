@@ -24,13 +24,13 @@ Public Class pagGHSV
     Private IsUpdating As Boolean
     Private CurColor As Color
 
-    Private Sub pagHSVMixer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub pagGHSV_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         picGHSVPrimary.Image = New Bitmap(picGHSVPrimary.Width, picGHSVPrimary.Height)
         Call DrawGHSVBaseGradient()
         ColorChangedInternal()
     End Sub
 
-    Private Sub pagHSVMixer_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+    Private Sub pagGHSV_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
     End Sub
 
     Public Sub InitializeWithColor(ByVal CurColor As Color) Implements IColorPicker.InitializeWithColor

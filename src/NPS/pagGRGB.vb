@@ -22,7 +22,7 @@ Public Class pagGRGB
     Private IsUpdating As Boolean
     Private CurColor As Color
 
-    Private Sub pagHSVMixer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub pagGRGB_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         tsSGRGB.Renderer = NPSProRenderBorderless
         tsSGRGB.LayoutStyle = ToolStripLayoutStyle.Flow
 
@@ -35,7 +35,7 @@ Public Class pagGRGB
         ColorChangedInternal()
     End Sub
 
-    Private Sub pagHSVMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagGRGB_Unload(sender As Object, e As EventArgs) Handles Me.Unload
         ' Saves which base button is checked, in red, green, blue order.
         NPSSettings.WriteSetting("ColorPicker", "GRGB_Base", FirstTrue(New Boolean() {tsSGRGBBase_R.Checked, tsSGRGBBase_G.Checked, tsSGRGBBase_B.Checked}))
     End Sub
@@ -245,7 +245,7 @@ Public Class pagGRGB
     Private Sub picGRGBGradient_MouseUp(sender As Object, e As MouseEventArgs) Handles picGRGBGradient.MouseUp
         GRGBIsDown = False
     End Sub
-    Private Sub picGRGBradient_Paint(sender As Object, e As PaintEventArgs) Handles picGRGBGradient.Paint
+    Private Sub picGRGBGradient_Paint(sender As Object, e As PaintEventArgs) Handles picGRGBGradient.Paint
         Dim x As Integer, y As Integer, S As Integer
         x = GRGBPosX
         y = GRGBPosY

@@ -86,7 +86,7 @@ Public Class pagGeneralExtensions
     ''' <summary>
     ''' Sets the button state before any row is selected.
     ''' </summary>
-    Private Sub pagFilters_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub pagGeneralExtensions_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         UpdateButtonEnabled()
     End Sub
 

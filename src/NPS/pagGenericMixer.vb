@@ -148,7 +148,7 @@ Public MustInherit Class pagGenericMixer
         End If
     End Sub
 
-    Private Sub pagHSVMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagGenericMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
         If WasLoaded Then
             ' Read back under the same key by LoadSelector.
             NPSSettings.WriteSetting("ColorPicker", PageIdentifier & "_Base", CInt(Base))

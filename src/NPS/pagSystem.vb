@@ -14,12 +14,12 @@ Public Class pagSystem
     Private IsUpdating As Boolean
     Private CurColor As Color
 
-    Private Sub pagWeb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub pagSystem_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadSystemColors()
         ColorChangedInternal()
     End Sub
 
-    Private Sub pagWeb_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagSystem_Unload(sender As Object, e As EventArgs) Handles Me.Unload
 
     End Sub
 

@@ -76,7 +76,7 @@ Public Class pagYUV
         picYUV_VIndicator2.Image = arrowl
     End Sub
 
-    Private Sub pagHSVMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagYUV_Unload(sender As Object, e As EventArgs) Handles Me.Unload
         ' Saved under the same key that Load reads.
         NPSSettings.WriteSetting("ColorPicker", "YUV_Dynamic", tsSYUV_Dynamic.Checked)
     End Sub
