@@ -96,8 +96,8 @@ Partial Public Class frmPaint
 
         'Read in basic drawing settings.
         Canvas.LineWidth = NPSSettings.ReadSettingInt("Drawing", SettingPrefix & "LineWidth", 1)
-        ' The width panel's pp is set from the value the canvas now holds, so both agree.
-        pnlToolsLineWidth.pp = Canvas.LineWidth
+        ' The width panel's DrawWidth is set from the value the canvas now holds, so both agree.
+        pnlToolsLineWidth.DrawWidth = Canvas.LineWidth
         ' When General.RememberPaintSettings is False, SettingPrefix is "Default", so from here on
         ' keys such as "Drawing.DefaultLineShape" are read. SaveSettings writes only the
         ' unprefixed keys, so in that mode each session starts from the "Default" values instead
@@ -145,13 +145,13 @@ Partial Public Class frmPaint
         ' The magic wand tolerance defaults to 32, while the bucket fill tolerance defaults to 0.
         pnlToolsMagicWand.FloodFillTolerance = NPSSettings.ReadSettingInt("Drawing", SettingPrefix & "MagicWandTolerance", 32)
 
-        pnlToolsBrushShape.pn = NPSSettings.ReadSetting(Of mdlPaintForm.NPSBrushShape)("Drawing." & SettingPrefix & "BasicBrushShape", mdlPaintForm.NPSBrushShape.FilledSquare)
+        pnlToolsBrushShape.SelectedBrushShape = NPSSettings.ReadSetting(Of mdlPaintForm.NPSBrushShape)("Drawing." & SettingPrefix & "BasicBrushShape", mdlPaintForm.NPSBrushShape.FilledSquare)
         Try
             ' Same fallback pattern as the airbrush shape: an unreadable filter resets to
             ' BlackAndWhite.
-            pnlToolsFilter.po = NPSSettings.ReadSetting(Of mdlInternalFilters.NPSInternalFilter)("Drawing." & SettingPrefix & "FilterTool", mdlInternalFilters.NPSInternalFilter.BlackAndWhite)
+            pnlToolsFilter.SelectedFilter = NPSSettings.ReadSetting(Of mdlInternalFilters.NPSInternalFilter)("Drawing." & SettingPrefix & "FilterTool", mdlInternalFilters.NPSInternalFilter.BlackAndWhite)
         Catch ex As Exception
-            pnlToolsFilter.po = mdlInternalFilters.NPSInternalFilter.BlackAndWhite
+            pnlToolsFilter.SelectedFilter = mdlInternalFilters.NPSInternalFilter.BlackAndWhite
         End Try
         Try
             ' An unreadable intensity resets to 255, the same as the default.
@@ -283,7 +283,7 @@ Partial Public Class frmPaint
         NPSSettings.WriteSetting("Drawing", "MagicWandTolerance", pnlToolsMagicWand.FloodFillTolerance)
         NPSSettings.WriteSetting("Drawing.BasicBrushShape", Canvas.BrushShape)
         NPSSettings.WriteSetting("Drawing", "EraserIntensity", pnlToolsEraser.Intensity)
-        NPSSettings.WriteSetting("Drawing", "FilterTool", pnlToolsFilter.po)
+        NPSSettings.WriteSetting("Drawing", "FilterTool", pnlToolsFilter.SelectedFilter)
 
         'Save text settings
         NPSSettings.WriteSetting("Text", "FontFamily", Canvas.TextArgs.Font.FontFamily.Name)

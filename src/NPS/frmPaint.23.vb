@@ -557,7 +557,7 @@ ErrHandler:
         If TypeOf sender Is ToolStripMenuItem Then
             ' The menu item's Tag holds the NPSInternalFilter value as an integer. Other senders
             ' are ignored.
-            pnlToolsFilter.po = CType(CInt(CType(sender, ToolStripMenuItem).Tag), NPSInternalFilter)
+            pnlToolsFilter.SelectedFilter = CType(CInt(CType(sender, ToolStripMenuItem).Tag), NPSInternalFilter)
         End If
     End Sub
 

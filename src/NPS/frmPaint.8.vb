@@ -29,7 +29,7 @@ Partial Public Class frmPaint
                     SetAnimationRepeat(StringToBool(e.Value))
                     Exit Select
                 Case "brushshape"
-                    pnlToolsBrushShape.pn = TextToScriptableType(Of NPSBrushShape)(e.Value)
+                    pnlToolsBrushShape.SelectedBrushShape = TextToScriptableType(Of NPSBrushShape)(e.Value)
                     Exit Select
                 Case "bucketfilltransparencyaware"
                     SetBucketFillTransparencyAware(e.Value)

@@ -71,7 +71,7 @@ Public Class BrushShape
         End Select
 
         ' Raised on every call, even when the shape is unchanged, and also when the shape comes
-        ' from the pn property rather than a click.
+        ' from the SelectedBrushShape property rather than a click.
         RaiseEvent BrushShapeChanged(Me, New SingleValueChangedEventArgs(Of mdlPaintForm.NPSBrushShape)(NewBrushShape))
     End Sub
 
@@ -118,7 +118,7 @@ Public Class BrushShape
     ''' <summary>
     ''' Setting this checks the matching button and raises BrushShapeChanged, the same as a click.
     ''' </summary>
-    Public Property pn As mdlPaintForm.NPSBrushShape
+    Public Property SelectedBrushShape As mdlPaintForm.NPSBrushShape
         Get
             ' The checked button is the shape, in the order SetBrushShape checks them.
             Dim buttons() As ToolStripButton = {tbBrushShape1, tbBrushShape2, tbBrushShape3, tbBrushShape4, tbBrushShape5, tbBrushShape6, tbBrushShape7, tbBrushShape8, tbBrushShape9, tbBrushShape10}

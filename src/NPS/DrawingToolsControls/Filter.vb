@@ -14,7 +14,7 @@ Public Class Filter
         End Set
     End Property
 
-    Public Property po As mdlInternalFilters.NPSInternalFilter
+    Public Property SelectedFilter As mdlInternalFilters.NPSInternalFilter
         Get
             Return _Filter
         End Get
@@ -29,7 +29,7 @@ Public Class Filter
 
     Private Sub UpdateFilterToolNameFromFilter()
         For Each Filter As ToolStripItem In InternalFiltersMenu.DropDownItems
-            If TypeOf Filter Is ToolStripMenuItem AndAlso Filter.Tag = po Then
+            If TypeOf Filter Is ToolStripMenuItem AndAlso Filter.Tag = SelectedFilter Then
                 FilterToolName = Filter.Text
                 Return
             End If
@@ -43,7 +43,7 @@ Public Class Filter
         ' The menu is shared, so ticks are reset on each opening to show only this panel's choice.
         For Each Filter As ToolStripItem In InternalFiltersMenu.DropDownItems
             If TypeOf Filter Is ToolStripMenuItem Then
-                If Filter.Tag = po Then
+                If Filter.Tag = SelectedFilter Then
                     CType(Filter, ToolStripMenuItem).Checked = True
                 Else
                     CType(Filter, ToolStripMenuItem).Checked = False

@@ -2,7 +2,7 @@ Namespace DrawingToolsControls
 Public Class LineWidth
 
 #Region "Properties"
-    Public Property pp() As Integer
+    Public Property DrawWidth() As Integer
         Get
             Return Val(cboDrawWidth.Text)
         End Get
@@ -75,7 +75,7 @@ Public Class LineWidth
             cboDrawWidth.Text = Int(cboDrawWidth.Text).ToString
             cboDrawWidth.SelectAll()
         End If
-        RaiseEvent LineWidthChanged(Me, New SingleValueChangedEventArgs(Of Integer)(pp))
+        RaiseEvent LineWidthChanged(Me, New SingleValueChangedEventArgs(Of Integer)(DrawWidth))
     End Sub
 
     Private Sub cboDrawWidth_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _

@@ -58,7 +58,7 @@ Public Class ToolRuleTests
     <Fact>
     Public Sub LineWidth_AKeyAfterAClickBesideTheTextEditsTheText()
         Using f As New Form(), lw As New DrawingToolsControls.LineWidth()
-            f.Controls.Add(lw) : f.Show() : lw.pp = 1 : Application.DoEvents()
+            f.Controls.Add(lw) : f.Show() : lw.DrawWidth = 1 : Application.DoEvents()
             Dim cbo = lw.cboDrawWidth.ComboBox
             Dim tb = DirectCast(GetType(ComboBox).GetField("textbox_ctrl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(cbo), TextBox)
             Dim Send = Sub(c As Control, Msg As Integer, W As Integer, L As Integer) c.GetType().GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {Message.Create(c.Handle, Msg, New IntPtr(W), New IntPtr(L))})
@@ -72,7 +72,7 @@ Public Class ToolRuleTests
             ' The combo box hands its keys to the text box. Cleared, the box reads 1; the 5 follows.
             Send(cbo, &H100, Keys.End, 0) : Send(cbo, &H100, Keys.Back, 0)
             Send(cbo, &H100, Keys.D5, 0) : Send(cbo, &H102, AscW("5"), 0)
-            Assert.Equal(15, lw.pp)
+            Assert.Equal(15, lw.DrawWidth)
         End Using
     End Sub
 
