@@ -136,7 +136,7 @@ Public Class pagWeb
         ' Column 0 holds only swatch images with empty text, so there is nothing to sort by.
         If e.Column = 0 Then Exit Sub
 
-        Dim clickedCol As ColumnHeader = CType(Me.lvwWebColorList.Columns(e.Column), ColumnHeader)
+        Dim clickedCol As ColumnHeader = Me.lvwWebColorList.Columns(e.Column)
 
         Dim SortMode As SortOrder
 
@@ -177,10 +177,10 @@ Public Class pagWeb
         If Me.lvwWebColorList.SelectedItems.Count > 0 Then
             WebIsDown = True
 
-            Dim WebHTMLColor As String = CStr(Me.lvwWebColorList.SelectedItems(0).SubItems(1).Text)
+            Dim WebHTMLColor As String = Me.lvwWebColorList.SelectedItems(0).SubItems(1).Text
             Me.CurColor = ColorFormatters.HTML.HTMLToColor(WebHTMLColor)
             Me.picWebColor.BackColor = CurColor
-            Me.lblWebColorName.Text = CStr(Me.lvwWebColorList.SelectedItems(0).SubItems(2).Text)
+            Me.lblWebColorName.Text = Me.lvwWebColorList.SelectedItems(0).SubItems(2).Text
             If Not WebIsInc Then Me.txtWebColorValue.Text = WebHTMLColor.ToLowerInvariant
             RaiseEvent ColorChanged(Me, New ColorChangeEventArgs(CurColor, False, False, False))
             ColorChangedInternal()

@@ -109,20 +109,20 @@ Public Class Brush
             InvalidatedRectangle.Width = LineWidth
         ElseIf prevX < drawX Then
             InvalidatedRectangle.X = prevX - LineWidth \ 2
-            InvalidatedRectangle.Width = CInt(drawX - prevX + LineWidth)
+            InvalidatedRectangle.Width = drawX - prevX + LineWidth
         Else
             InvalidatedRectangle.X = drawX - LineWidth \ 2
-            InvalidatedRectangle.Width = CInt(prevX - drawX + LineWidth)
+            InvalidatedRectangle.Width = prevX - drawX + LineWidth
         End If
         If prevY = -1 Then
             InvalidatedRectangle.Y = drawY - LineWidth \ 2
             InvalidatedRectangle.Height = LineWidth
         ElseIf prevY < drawY Then
             InvalidatedRectangle.Y = prevY - LineWidth \ 2
-            InvalidatedRectangle.Height = CInt(drawY - prevY + LineWidth)
+            InvalidatedRectangle.Height = drawY - prevY + LineWidth
         Else
             InvalidatedRectangle.Y = drawY - LineWidth \ 2
-            InvalidatedRectangle.Height = CInt(prevY - drawY + LineWidth)
+            InvalidatedRectangle.Height = prevY - drawY + LineWidth
         End If
 
     End Sub

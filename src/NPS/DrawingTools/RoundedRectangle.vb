@@ -66,7 +66,7 @@ Namespace DrawingTools
             If FillStyle = NPSFillStyle.BorderOnly Or FillStyle = NPSFillStyle.BorderFill Then
                 If TwoColorBorderFill Then
                     Using bPen As New Pen(PaintBackgroundColor, LineWidth)
-                        g.DrawRectangle(bPen, DrawRect.X, DrawRect.Y, CType(Math.Abs(DrawRect.Right - DrawRect.X), Integer), CType(Math.Abs(DrawRect.Bottom - DrawRect.Y), Integer))
+                        g.DrawRectangle(bPen, DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y))
                     End Using
                 End If
                 DrawRoundedRectangle(g, PrimaryPen, New Rectangle(DrawRect.X, DrawRect.Y, Math.Abs(DrawRect.Right - DrawRect.X), Math.Abs(DrawRect.Bottom - DrawRect.Y)), 30, Drawing2D.SmoothingMode.HighSpeed)
