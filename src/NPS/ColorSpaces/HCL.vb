@@ -54,7 +54,7 @@ Public Class HCL
   ''' <param name="l">Luminosity target color [0..100]</param>
   Public Shared Sub RGBtoHCL(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByRef h As Integer, ByRef c As Integer, ByRef l As Integer)
     Dim H0, A, B0 As Integer
-    Dim H1, C0 As Double
+    Dim AScaled, BScaled As Double
 
     ' The Lab results land in Integer variables, so a and b lose their fractions before hue and
     ' chroma are derived.
@@ -64,12 +64,12 @@ Public Class HCL
     ' a=-50, b=-50 gives -135, then 225.
     H0 = (Math.Atan2(B0 / 128, A / 128) * (360 / 2 / Math.PI) + 360) Mod 360
 
-    H1 = A / 128
-    C0 = B0 / 128
+    AScaled = A / 128
+    BScaled = B0 / 128
 
     ' Chroma is the radius of (a/128, b/128) times 100. a=b=64 gives about 71, and a=b=128 gives
     ' 141, so it can exceed 100.
-    c = Math.Sqrt(H1 ^ 2 + C0 ^ 2) * 100
+    c = Math.Sqrt(AScaled ^ 2 + BScaled ^ 2) * 100
     h = H0
   End Sub
 
@@ -83,15 +83,15 @@ Public Class HCL
   ''' <param name="g">Green target color [0..255]</param>
   ''' <param name="b">Blue target color [0..255]</param>
   Public Shared Sub HCLtoRGB(ByVal h As Integer, ByVal c As Integer, ByVal l As Integer, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer)
-    Dim a, C1, A1, B1 As Double
+    Dim HueRadians, C1, A1, B1 As Double
 
     C1 = c / 100
 
     ' Degrees to radians for Cos and Sin.
-    a = h * (2 * Math.PI / 360)
+    HueRadians = h * (2 * Math.PI / 360)
 
-    A1 = C1 * Math.Cos(a)
-    B1 = C1 * Math.Sin(a)
+    A1 = C1 * Math.Cos(HueRadians)
+    B1 = C1 * Math.Sin(HueRadians)
 
     ' Rebuilds a and b as C/100*128 along the hue, undoing the scaling in RGBtoHCL. For example
     ' H=90, C=50 gives a≈0, b=64.

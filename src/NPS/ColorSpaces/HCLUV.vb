@@ -53,7 +53,7 @@ Public Class HCLUV
     ''' <param name="l">Luminosity target color [0..100]</param>
     Public Shared Sub RGBtoHCL(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByRef h As Integer, ByRef c As Integer, ByRef l As Integer)
         Dim H0, A, B0 As Integer
-        Dim H1, C0 As Double
+        Dim AScaled, BScaled As Double
 
         ' U and V come back into Integer variables, so their fractions are dropped before the
         ' angle is taken.
@@ -63,11 +63,11 @@ Public Class HCLUV
         ' becomes 270.
         H0 = (Math.Atan2(B0 / 128, A / 128) * (360 / 2 / Math.PI) + 360) Mod 360
 
-        H1 = A / 128
-        C0 = B0 / 128
+        AScaled = A / 128
+        BScaled = B0 / 128
 
         ' Radius of (u/128, v/128) times 100. u=v=128 gives about 141, above the documented 100.
-        c = Math.Sqrt(H1 ^ 2 + C0 ^ 2) * 100
+        c = Math.Sqrt(AScaled ^ 2 + BScaled ^ 2) * 100
         h = H0
     End Sub
 
@@ -81,15 +81,15 @@ Public Class HCLUV
     ''' <param name="g">Green target color [0..255]</param>
     ''' <param name="b">Blue target color [0..255]</param>
     Public Shared Sub HCLtoRGB(ByVal h As Integer, ByVal c As Integer, ByVal l As Integer, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer)
-        Dim a, C1, A1, B1 As Double
+        Dim HueRadians, C1, A1, B1 As Double
 
         C1 = c / 100
 
         ' Hue in degrees to radians.
-        a = h * (2 * Math.PI / 360)
+        HueRadians = h * (2 * Math.PI / 360)
 
-        A1 = C1 * Math.Cos(a)
-        B1 = C1 * Math.Sin(a)
+        A1 = C1 * Math.Cos(HueRadians)
+        B1 = C1 * Math.Sin(HueRadians)
 
         ' u and v are rebuilt with the same /100 and *128 scaling used in RGBtoHCL, so the two
         ' directions mirror each other.

@@ -57,10 +57,10 @@ Public Class HWB
         ' Hue is passed straight through from HSV.
         HSV.RGBtoHSV(Red, Green, Blue, Hue, s, v)
 
-        Dim g As Double = s / 255
+        Dim sat As Double = s / 255
         Dim b As Double = v / 255
         ' Whiteness is (1-S)*V and blackness is 1-V. For example S=128, V=200 gives 39 and 22.
-        Dim w As Double = (1 - g) * b
+        Dim w As Double = (1 - sat) * b
         Dim bl As Double = 1 - b
 
         Whiteness = w * 100
@@ -91,15 +91,15 @@ Public Class HWB
 
         ' When b = 1 the divisor is zero. Double division yields infinity or NaN instead of
         ' throwing, and the next check replaces it with 0.
-        v = 1 - w / (1 - b)
+        s = 1 - w / (1 - b)
 
         If b = 1 Then
-            v = 0
+            s = 0
         End If
 
-        s = 1 - b
+        v = 1 - b
 
-        HSV.HSVtoRGB(Hue, v * 255, s * 255, Red, Green, Blue)
+        HSV.HSVtoRGB(Hue, s * 255, v * 255, Red, Green, Blue)
     End Sub
 End Class
 End Namespace

@@ -41,9 +41,9 @@ Public Class Yxy
     End Sub
 
     Public Shared Sub YxytoRGB(ByVal Ylum As Integer, ByVal x As Integer, ByVal y As Integer, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer)
-        ' x and y arrive as percentages. yy holds x/100 and yx holds y/100.
-        Dim yy As Double = x / 100
-        Dim yx As Double = y / 100
+        ' x and y arrive as percentages and are taken as fractions.
+        Dim xFraction As Double = x / 100
+        Dim yFraction As Double = y / 100
         Dim X1, Y1, Z1 As Double
 
         Y1 = Ylum
@@ -55,8 +55,8 @@ Public Class Yxy
         Else
             ' X = x*Y/y and Z = (1-x-y)*Y/y. For example Y=100, x=31, y=33 gives X≈93.9 and
             ' Z≈109.1, which is then capped.
-            X1 = (yy) * (Ylum / yx)
-            Z1 = (1 - yy - yx) * (Ylum / yx)
+            X1 = (xFraction) * (Ylum / yFraction)
+            Z1 = (1 - xFraction - yFraction) * (Ylum / yFraction)
         End If
         ' Only upper bounds are applied here. XYZtoRGB clamps the final channels.
         If (X1 > 100) Then X1 = 100
