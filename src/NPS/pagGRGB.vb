@@ -158,10 +158,10 @@ Public Class pagGRGB
             ' Format32bppRgb stores each pixel as B, G, R and an unused byte. Its stride is width
             ' * 4, so the loop below can step by 4 across the rows without skipping padding.
             Dim BmpU As Imaging.BitmapData = Bmp.LockBits(New Rectangle(0, 0, Bmp.Width, Bmp.Height), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format32bppRgb)
-            Dim StrideLegth As Integer
-            StrideLegth = BmpU.Stride * BmpU.Height
-            Dim BmpBytes(StrideLegth) As Byte
-            System.Runtime.InteropServices.Marshal.Copy(BmpU.Scan0, BmpBytes, 0, StrideLegth)
+            Dim ByteCount As Integer
+            ByteCount = BmpU.Stride * BmpU.Height
+            Dim BmpBytes(ByteCount) As Byte
+            System.Runtime.InteropServices.Marshal.Copy(BmpU.Scan0, BmpBytes, 0, ByteCount)
             Dim R As Integer, G As Integer, B As Integer
             ' Only the base channel is fixed for the whole plane. The loop sets the other two for
             ' each pixel.
@@ -203,7 +203,7 @@ Public Class pagGRGB
                     ii += 4
                 Next
             Next
-            Runtime.InteropServices.Marshal.Copy(BmpBytes, 0, BmpU.Scan0, StrideLegth)
+            Runtime.InteropServices.Marshal.Copy(BmpBytes, 0, BmpU.Scan0, ByteCount)
             Bmp.UnlockBits(BmpU)
             BmpBytes = Nothing
             BmpU = Nothing

@@ -211,26 +211,26 @@ Public MustInherit Class pagGenericMixer
     End Sub
 
     Private Sub UpdateSliderArrows()
-        Dim PosayA, PosayB, PosayC As Integer
+        Dim ArrowLeftA, ArrowLeftB, ArrowLeftC As Integer
 
         ' Worked example: left 24, client width 326, PosA 0.5 and arrow width 10 give 1 + 24 + 163
         ' - 5 = 183. The 1 accounts for the FixedSingle border.
-        PosayA = 1 + picSliderA.Left + ToBounds(PosA * picSliderA.ClientSize.Width, 0, picSliderA.ClientSize.Width) - (picChannelAArrow.Width / 2)
-        PosayB = 1 + picSliderB.Left + ToBounds(PosB * picSliderB.ClientSize.Width, 0, picSliderB.ClientSize.Width) - (picChannelBArrow.Width / 2)
-        PosayC = 1 + picSliderC.Left + ToBounds(PosC * picSliderC.ClientSize.Width, 0, picSliderC.ClientSize.Width) - (picChannelCArrow.Width / 2)
+        ArrowLeftA = 1 + picSliderA.Left + ToBounds(PosA * picSliderA.ClientSize.Width, 0, picSliderA.ClientSize.Width) - (picChannelAArrow.Width / 2)
+        ArrowLeftB = 1 + picSliderB.Left + ToBounds(PosB * picSliderB.ClientSize.Width, 0, picSliderB.ClientSize.Width) - (picChannelBArrow.Width / 2)
+        ArrowLeftC = 1 + picSliderC.Left + ToBounds(PosC * picSliderC.ClientSize.Width, 0, picSliderC.ClientSize.Width) - (picChannelCArrow.Width / 2)
 
-        If Not PosayA = picChannelAArrow.Left Then
-            picChannelAArrow.Left = PosayA
+        If Not ArrowLeftA = picChannelAArrow.Left Then
+            picChannelAArrow.Left = ArrowLeftA
             picChannelAArrow.Refresh()
         End If
 
-        If Not PosayB = picChannelBArrow.Left Then
-            picChannelBArrow.Left = PosayB
+        If Not ArrowLeftB = picChannelBArrow.Left Then
+            picChannelBArrow.Left = ArrowLeftB
             picChannelBArrow.Refresh()
         End If
 
-        If Not PosayC = picChannelCArrow.Left Then
-            picChannelCArrow.Left = PosayC
+        If Not ArrowLeftC = picChannelCArrow.Left Then
+            picChannelCArrow.Left = ArrowLeftC
             picChannelCArrow.Refresh()
         End If
     End Sub
@@ -299,9 +299,9 @@ Public MustInherit Class pagGenericMixer
 
         ' Worked example: top 8, client height 270, Pos 0.5 and arrow height 10 give 1 + 8 + 135 -
         ' 5 = 139.
-        Dim PosayY As Integer = 1 + picBase.Top + ToBounds((1 - Pos) * picBase.ClientSize.Height, 0, picBase.ClientSize.Height) - (picBaseArrow1.Height / 2)
-        picBaseArrow1.Top = PosayY
-        picBaseArrow2.Top = PosayY
+        Dim ArrowTop As Integer = 1 + picBase.Top + ToBounds((1 - Pos) * picBase.ClientSize.Height, 0, picBase.ClientSize.Height) - (picBaseArrow1.Height / 2)
+        picBaseArrow1.Top = ArrowTop
+        picBaseArrow2.Top = ArrowTop
         picBaseArrow1.Refresh()
         picBaseArrow2.Refresh()
     End Sub

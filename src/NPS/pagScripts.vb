@@ -138,10 +138,10 @@ Public Class pagScripts
             If My.Computer.FileSystem.FileExists(GetUserFilePath("Scripts", dest & ".npss", False, False, False)) Then
                 Randomize()
                 ' The suffix is 0 to 99998, so "foo" becomes, for example, "foo42017.npss".
-                Dim filename2 As String = (Int(Rnd() * 99999)).ToString()
-                If MsgBoxEx("", "A script with an identical filename already exists.", "Do you want NPS to rename it for you? The new filename will be " & dest & filename2 & ".npss", Me.Text,
+                Dim suffix As String = (Int(Rnd() * 99999)).ToString()
+                If MsgBoxEx("", "A script with an identical filename already exists.", "Do you want NPS to rename it for you? The new filename will be " & dest & suffix & ".npss", Me.Text,
                             Enums.NPSDialogButtonFlags.OKCancel, Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Rename it for me", "", "", "", "", Nothing) <> DialogResult.OK Then Return
-                dest = dest & filename2
+                dest = dest & suffix
             End If
             ' CopyFile without the overwrite flag throws if the destination exists.
             My.Computer.FileSystem.CopyFile(dlg.FileName, GetUserFilePath("Scripts", dest & ".npss", False, False, False))

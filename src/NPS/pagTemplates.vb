@@ -71,8 +71,8 @@ Public Class pagTemplates
     Private Sub AddTemplate(ByVal mnu As ToolStripMenuItem)
 
         Dim tp As DocumentTemplate
-        Dim s1 As String = ""
-        Dim s2 As String = ""
+        Dim templateType As String = ""
+        Dim templatePath As String = ""
 
         tp = DirectCast(mnu.Tag, DocumentTemplate)
 
@@ -84,35 +84,35 @@ Public Class pagTemplates
         ' An empty Source means Internal, a .ini Source means Basic, and any other Source means
         ' Full.
         If tp.Source = "" Then
-            s1 = "Internal"
+            templateType = "Internal"
         ElseIf tp.Source.ToLower.EndsWith(".ini") Then
-            s1 = "Basic"
+            templateType = "Basic"
         Else
-            s1 = "Full"
+            templateType = "Full"
         End If
 
-        Dim s3 As String = "Installed"
+        Dim templateStatus As String = "Installed"
 
         ' Attempt to determine if this is a new or updated template
         If Not mnu.Tag Is Nothing Then
-            s2 = DirectCast(mnu.Tag, DocumentTemplate).Source
+            templatePath = DirectCast(mnu.Tag, DocumentTemplate).Source
             ' Internal templates have no file, so a name-derived .ini filename is used to look up
             ' their deleted state. This means internal rows still carry a non-empty path.
-            If s2 = "" Then
-                s2 = mdlFilesystem.CreateValidFilename(tp.Name, "_"c) & ".ini"
+            If templatePath = "" Then
+                templatePath = mdlFilesystem.CreateValidFilename(tp.Name, "_"c) & ".ini"
             End If
 
-            If mdlAppCore.UserFileDeleted("Templates", s2) Then s3 = "Deleted"
+            If mdlAppCore.UserFileDeleted("Templates", templatePath) Then templateStatus = "Deleted"
         End If
 
         Dim itx As ListViewItem = New ListViewItem
 
         itx.Text = mnu.Text
         itx.SubItems.Add("")
-        itx.SubItems.Add(s1)
-        itx.SubItems.Add(s3)
-        itx.SubItems.Add(s2)
-        If s3 = "Deleted" Then itx.ForeColor = Color.Gray
+        itx.SubItems.Add(templateType)
+        itx.SubItems.Add(templateStatus)
+        itx.SubItems.Add(templatePath)
+        If templateStatus = "Deleted" Then itx.ForeColor = Color.Gray
         lvwTemplates.Items.Add(itx)
     End Sub
 

@@ -7,12 +7,12 @@ Public Class pagUpdate : Inherits DialogPage : Implements IConfigurationEditor
     Public Sub LoadSettings() Implements IConfigurationEditor.LoadSettings
 
 
-        Dim an32UpdateMode = NPSSettings.ReadSettingInt("Updater", "Mode", 1)
+        Dim updateMode = NPSSettings.ReadSettingInt("Updater", "Mode", 1)
 
 
         ' Setting these radio buttons raises their CheckedChanged handlers, so loading also queues
         ' a Mode value. Mode runs 0 (off) to 3 (install); the default of 1 is check-only.
-        IntToBools(an32UpdateMode, optUpdateDisable.Checked, optUpdateCheckOnly.Checked, optUpdateDownloadOnly.Checked, optUpdateFullyAuto.Checked)
+        IntToBools(updateMode, optUpdateDisable.Checked, optUpdateCheckOnly.Checked, optUpdateDownloadOnly.Checked, optUpdateFullyAuto.Checked)
 
         Dim scheduleTime = NPSSettings.ReadSettingInt("Updater", "Frequency", 7)
         ' Only -1, 0, 7 and 30 map to an entry; any other stored value leaves the schedule box
