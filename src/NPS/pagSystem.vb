@@ -113,10 +113,9 @@ Public Class pagSystem
         ' Changing selection can raise this event with nothing selected; that case is ignored, so
         ' CurColor keeps the last pick.
         If lvwSystemColors.SelectedItems.Count > 0 Then
-            Dim SelectedItemName = lvwSystemColors.SelectedItems(0).Text
             ' CurColor is rebuilt from the item's name, so it stays a named system colour rather
             ' than a plain ARGB value.
-            CurColor = Color.FromName(SelectedItemName)
+            CurColor = Color.FromName(lvwSystemColors.SelectedItems(0).Text)
 
             lblSystemCurColor.Text = "Current Selection: " & lvwSystemColors.SelectedItems(0).Text
             RaiseEvent ColorChanged(Me, New ColorChangeEventArgs(CurColor, False, False, False))

@@ -298,8 +298,7 @@ Public Class pagTemplates
         ' The suggested export name keeps the base name and always uses the .npst extension.
         f.FileName = Path.GetFileNameWithoutExtension(s) & ".npst"
         If f.ShowDialog = DialogResult.OK Then
-            Dim s2 As String = GetUserFilePath(Path.Combine("Templates", Path.GetDirectoryName(s)), Path.GetFileName(s), True, False, False)
-            My.Computer.FileSystem.CopyFile(s2, f.FileName, True)
+            My.Computer.FileSystem.CopyFile(GetUserFilePath(Path.Combine("Templates", Path.GetDirectoryName(s)), Path.GetFileName(s), True, False, False), f.FileName, True)
         End If
 
     End Sub

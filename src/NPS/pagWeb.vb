@@ -162,9 +162,7 @@ Public Class pagWeb
             WebSortColumn.Tag = "<"
         End If
 
-        Dim compare = New ListViewComparer(e.Column, SortMode)
-
-        Me.lvwWebColorList.ListViewItemSorter = compare
+        Me.lvwWebColorList.ListViewItemSorter = New ListViewComparer(e.Column, SortMode)
 
         Me.lvwWebColorList.Sort()
 

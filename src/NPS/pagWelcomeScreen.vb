@@ -20,11 +20,8 @@ Public Class pagWelcomeScreen : Inherits DialogPage : Implements IConfigurationE
         ' Cleared first so that loading again does not list each file twice.
         cboWelcomeScreenTipDatabase.Items.Clear()
         Dim tipDir As DirectoryInfo = New DirectoryInfo(NPSDir("Tips", False, False))
-        Dim tmpNum As Integer = 0
         For Each fItm As FileInfo In tipDir.GetFiles()
-            tmpNum += 1
-            Dim tipFileName As String = fItm.Name
-            cboWelcomeScreenTipDatabase.Items.Add(tipFileName)
+            cboWelcomeScreenTipDatabase.Items.Add(fItm.Name)
         Next
         ' With DropDownList, setting Text selects the matching file name; if no file matches,
         ' nothing is selected.
