@@ -7,7 +7,7 @@ Public Class pagUpdate : Inherits DialogPage : Implements IConfigurationEditor
     Public Sub LoadSettings() Implements IConfigurationEditor.LoadSettings
 
 
-        Dim updateMode = NPSSettings.ReadSettingInt("Updater", "Mode", 1)
+        Dim updateMode = NPSSettings.ReadSettingInt("Updater", "Mode", NPSUpdateMode.NotifyWhenAvailable)
 
 
         ' Setting these radio buttons raises their CheckedChanged handlers, so loading also queues
@@ -52,19 +52,19 @@ Public Class pagUpdate : Inherits DialogPage : Implements IConfigurationEditor
 
 
     Private Sub optUpdateDisable_CheckedChanged(sender As Object, e As EventArgs) Handles optUpdateDisable.CheckedChanged
-        SettingsQueue.Add("Updater", "Mode", CStr(0), "NPS")
+        SettingsQueue.Add("Updater", "Mode", CStr(NPSUpdateMode.Disabled), "NPS")
     End Sub
 
     Private Sub optUpdateCheckOnly_CheckedChanged(sender As Object, e As EventArgs) Handles optUpdateCheckOnly.CheckedChanged
-        SettingsQueue.Add("Updater", "Mode", CStr(1), "NPS")
+        SettingsQueue.Add("Updater", "Mode", CStr(NPSUpdateMode.NotifyWhenAvailable), "NPS")
     End Sub
 
     Private Sub optUpdateDownloadOnly_CheckedChanged(sender As Object, e As EventArgs) Handles optUpdateDownloadOnly.CheckedChanged
-        SettingsQueue.Add("Updater", "Mode", CStr(2), "NPS")
+        SettingsQueue.Add("Updater", "Mode", CStr(NPSUpdateMode.DownloadAutomaticallyNoInstall), "NPS")
     End Sub
 
     Private Sub optUpdateFullyAuto_CheckedChanged(sender As Object, e As EventArgs) Handles optUpdateFullyAuto.CheckedChanged
-        SettingsQueue.Add("Updater", "Mode", CStr(3), "NPS")
+        SettingsQueue.Add("Updater", "Mode", CStr(NPSUpdateMode.Automatic), "NPS")
     End Sub
 
     Private Sub cboUpdateSchedule_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboUpdateSchedule.SelectedIndexChanged
