@@ -248,26 +248,26 @@ Public Class Hex
     End Function
 
     Public Shared Function HTMLToColor(ByVal txtHTML As String) As Color
-        Dim A As String
-        Dim B As String, C As String
-        Dim D As Integer, E As Integer
-        A = txtHTML
-        If Len(A) = 3 Then
+        Dim hexText As String
+        Dim greenHex As String, blueHex As String
+        Dim green As Integer, blue As Integer
+        hexText = txtHTML
+        If Len(hexText) = 3 Then
             Dim sR As String, sG As String, sB As String
-            sR = Mid(A, 1, 1)
-            sG = Mid(A, 2, 1)
-            sB = Mid(A, 3, 1)
+            sR = Mid(hexText, 1, 1)
+            sG = Mid(hexText, 2, 1)
+            sB = Mid(hexText, 3, 1)
             ' Each digit is doubled: "F80" becomes "FF8800".
-            A = sR & sR & sG & sG & sB & sB
+            hexText = sR & sR & sG & sG & sB & sB
         End If
         ' The "&H" prefix makes Val read each pair as hex, e.g. "&HFF" gives 255.
-        Dim R As String = "&H" & Mid(A, 1, 2)
-        B = "&H" & Mid(A, 3, 2)
-        C = "&H" & Mid(A, 5, 2)
-        Dim rC As Integer = Val(R)
-        D = Val(B)
-        E = Val(C)
-        Return Color.FromArgb(rC, D, E)
+        Dim redHex As String = "&H" & Mid(hexText, 1, 2)
+        greenHex = "&H" & Mid(hexText, 3, 2)
+        blueHex = "&H" & Mid(hexText, 5, 2)
+        Dim red As Integer = Val(redHex)
+        green = Val(greenHex)
+        blue = Val(blueHex)
+        Return Color.FromArgb(red, green, blue)
     End Function
 
     Public Shared Function ColorToHTML(ByVal Color As Color, Optional ByVal Compact As Boolean = False) As String
@@ -356,28 +356,28 @@ Public Class HTML
     End Function
 
     Public Shared Function HTMLToColor(ByVal txtHTML As String) As Color
-        Dim A As String
-        Dim B As String, C As String
-        Dim D As Integer, E As Integer
-        A = txtHTML
+        Dim hexText As String
+        Dim greenHex As String, blueHex As String
+        Dim green As Integer, blue As Integer
+        hexText = txtHTML
         ' The "#" is stripped so the offsets below work as in Hex.HTMLToColor.
-        If Left(A, 1) = "#" Then
-            A = Right(A, Len(A) - 1)
+        If Left(hexText, 1) = "#" Then
+            hexText = Right(hexText, Len(hexText) - 1)
         End If
-        If Len(A) = 3 Then
+        If Len(hexText) = 3 Then
             Dim sR As String, sG As String, sB As String
-            sR = Mid(A, 1, 1)
-            sG = Mid(A, 2, 1)
-            sB = Mid(A, 3, 1)
-            A = sR & sR & sG & sG & sB & sB
+            sR = Mid(hexText, 1, 1)
+            sG = Mid(hexText, 2, 1)
+            sB = Mid(hexText, 3, 1)
+            hexText = sR & sR & sG & sG & sB & sB
         End If
-        Dim R As String = "&H" & Mid(A, 1, 2)
-        B = "&H" & Mid(A, 3, 2)
-        C = "&H" & Mid(A, 5, 2)
-        Dim rC As Integer = Val(R)
-        D = Val(B)
-        E = Val(C)
-        Return Color.FromArgb(rC, D, E)
+        Dim redHex As String = "&H" & Mid(hexText, 1, 2)
+        greenHex = "&H" & Mid(hexText, 3, 2)
+        blueHex = "&H" & Mid(hexText, 5, 2)
+        Dim red As Integer = Val(redHex)
+        green = Val(greenHex)
+        blue = Val(blueHex)
+        Return Color.FromArgb(red, green, blue)
     End Function
 
     Public Shared Function ColorToHTML(ByVal Color As Color, Optional ByVal Compact As Boolean = False) As String
