@@ -324,10 +324,8 @@ Public Class HSV
     End Property
 
     Public Overrides Function ToString() As String
-        Dim R As String
         Dim C As New ColorSpaces.HSV(cCol)
-        R = "hsv(" & C.Hue & "," & C.Saturation & "," & C.Value & ")"
-        Return R
+        Return "hsv(" & C.Hue & "," & C.Saturation & "," & C.Value & ")"
     End Function
 End Class
 
@@ -408,10 +406,8 @@ Public Class HWB
     End Property
 
     Public Overrides Function ToString() As String
-        Dim R As String
         Dim C As New ColorSpaces.HWB(cCol)
-        R = "hwb(" & C.Hue & "," & C.Whiteness & "," & C.Blackness & ")"
-        Return R
+        Return "hwb(" & C.Hue & "," & C.Whiteness & "," & C.Blackness & ")"
     End Function
 End Class
 
