@@ -63,10 +63,10 @@ Public Class pagGHSL
 
         'Fetch the current color and get the appropriate Hue and Saturation values
 
-        Dim highres As New ColorSpaces.HSL(CurColor)
-        GHSL_H = highres.Hue
-        GHSL_S = highres.Saturation
-        GHSL_L = highres.Lightness
+        Dim curHSL As New ColorSpaces.HSL(CurColor)
+        GHSL_H = curHSL.Hue
+        GHSL_S = curHSL.Saturation
+        GHSL_L = curHSL.Lightness
 
 
         'Set up the selected color position
@@ -75,17 +75,17 @@ Public Class pagGHSL
                 ' Hue (0 to 360) and saturation and lightness (0 to 255) are scaled to pixels. For
                 ' example, hue 180 on a 272-pixel strip gives row 136, and lightness 255 gives the
                 ' top row.
-                GHSLPosZ = highres.Hue / 360 * picGHSLGradient.Height
-                GHSLPosX = highres.Saturation / 255 * picGHSLGradient.Width
-                GHSLPosY = (1 - highres.Lightness / 255) * picGHSLGradient.Height
+                GHSLPosZ = curHSL.Hue / 360 * picGHSLGradient.Height
+                GHSLPosX = curHSL.Saturation / 255 * picGHSLGradient.Width
+                GHSLPosY = (1 - curHSL.Lightness / 255) * picGHSLGradient.Height
             Case 1
-                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Width
-                GHSLPosY = (1 - highres.Lightness / 255) * picGHSLGradient.Height
-                GHSLPosZ = (1 - highres.Saturation / 255) * picGHSLGradient.Height
+                GHSLPosX = curHSL.Hue / 360 * picGHSLGradient.Width
+                GHSLPosY = (1 - curHSL.Lightness / 255) * picGHSLGradient.Height
+                GHSLPosZ = (1 - curHSL.Saturation / 255) * picGHSLGradient.Height
             Case 2
-                GHSLPosX = highres.Hue / 360 * picGHSLGradient.Width
-                GHSLPosY = (1 - highres.Saturation / 255) * picGHSLGradient.Height
-                GHSLPosZ = (1 - highres.Lightness / 255) * picGHSLGradient.Height
+                GHSLPosX = curHSL.Hue / 360 * picGHSLGradient.Width
+                GHSLPosY = (1 - curHSL.Saturation / 255) * picGHSLGradient.Height
+                GHSLPosZ = (1 - curHSL.Lightness / 255) * picGHSLGradient.Height
         End Select
 
         DrawGHSLBaseGradient()
@@ -262,10 +262,10 @@ Public Class pagGHSL
                 ' The strip is drawn row by row in one color, so column 1 stands for the whole
                 ' row. The color is then split as HSV, not HSL.
                 CurColor = CType(picGHSLPrimary.Image, Bitmap).GetPixel(1, newpos)
-                Dim highres As New ColorSpaces.HSV(CurColor)
-                GHSL_H = highres.Hue
-                GHSL_S = highres.Saturation
-                GHSL_L = highres.Value
+                Dim curHSV As New ColorSpaces.HSV(CurColor)
+                GHSL_H = curHSV.Hue
+                GHSL_S = curHSV.Saturation
+                GHSL_L = curHSV.Value
                 ColorChangedInternal()
 
             End If
@@ -298,10 +298,10 @@ Public Class pagGHSL
             If GHSLBase = 0 Then 'original, highly optimized implementation that uses hve value
                 'Hue
                 CurColor = CType(picGHSLGradient.Image, Bitmap).GetPixel(newposX, newposY)
-                Dim highres As New ColorSpaces.HSV(CurColor)
-                GHSL_H = highres.Hue
-                GHSL_S = highres.Saturation
-                GHSL_L = highres.Value
+                Dim curHSV As New ColorSpaces.HSV(CurColor)
+                GHSL_H = curHSV.Hue
+                GHSL_S = curHSV.Saturation
+                GHSL_L = curHSV.Value
                 ColorChangedInternal()
             Else
                 DrawGHSLBaseGradient()
