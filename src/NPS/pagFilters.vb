@@ -152,7 +152,7 @@ Public Class pagFilters
         End If
     End Sub
 
-    Private Sub cmdFilterDelete_Click(sender As Object, e As EventArgs) Handles cmdFilterDisable.Click
+    Private Sub cmdFilterDisable_Click(sender As Object, e As EventArgs) Handles cmdFilterDisable.Click
         If (Me.lvwFilters.SelectedItems.Count > 0) Then
             If (Me.lvwFilters.SelectedItems(0).SubItems(2).Text.ToLower = "disabled") Then
                 NPSExtensionsConfig.WriteBoolean("DisabledExtensions", Me.lvwFilters.SelectedItems(0).SubItems(4).Text, False)

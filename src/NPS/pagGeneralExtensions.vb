@@ -100,7 +100,7 @@ Public Class pagGeneralExtensions
         Index
     End Enum
 
-    Private Sub CmdFilterAbout_Click(sender As Object, e As EventArgs) Handles cmdAbout.Click
+    Private Sub cmdAbout_Click(sender As Object, e As EventArgs) Handles cmdAbout.Click
         If lvwFilters.SelectedItems.Count > 0 Then
             Dim x As String = GetUserFilePath("Extensions", lvwFilters.SelectedItems(0).SubItems.Item(3).Text & "\" & lvwFilters.SelectedItems(0).SubItems.Item(4).Text, True, False, False)
             If x.ToLower.EndsWith(".exe") Then
@@ -134,7 +134,7 @@ Public Class pagGeneralExtensions
         End If
     End Sub
 
-    Private Sub cmdFilterDelete_Click(sender As Object, e As EventArgs) Handles cmdDisable.Click
+    Private Sub cmdDisable_Click(sender As Object, e As EventArgs) Handles cmdDisable.Click
         If Not lvwFilters.SelectedItems.Count > 0 Then
             Exit Sub
         End If
@@ -142,7 +142,7 @@ Public Class pagGeneralExtensions
         MsgBoxEx("Are you sure you want to delete " & lvwFilters.SelectedItems(0).Text, MsgBoxStyle.YesNo, "Delete Extension")
     End Sub
 
-    Private Sub CmdFilterClearSettings_Click(sender As Object, e As EventArgs) Handles cmdClearSettings.Click
+    Private Sub cmdClearSettings_Click(sender As Object, e As EventArgs) Handles cmdClearSettings.Click
         If Not lvwFilters.SelectedItems.Count > 0 Then
             Exit Sub
         End If

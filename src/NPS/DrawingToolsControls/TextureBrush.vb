@@ -33,14 +33,14 @@ Public Class TextureBrush
         End If
     End Sub
 
-    Private Sub tsSTextureBrushBrushes_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsSTextureBrushTextures.DropDownClosed
+    Private Sub tsSTextureBrushTextures_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsSTextureBrushTextures.DropDownClosed
         ' The "From Selection..." entry was appended after the shared items, so it is last;
         ' removing it first leaves only shared items when they are unloaded.
         tsSTextureBrushTextures.DropDownItems.RemoveAt(tsSTextureBrushTextures.DropDownItems.Count - 1)
         UnloadSharedMenuItems(tsSTextureBrushTextures, mdlTextureBrush.TextureBrushesMenu)
     End Sub
 
-    Private Sub tsSTextureBrushBrushes_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsSTextureBrushTextures.DropDownOpening
+    Private Sub tsSTextureBrushTextures_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsSTextureBrushTextures.DropDownOpening
         LoadSharedMenuItems(tsSTextureBrushTextures, mdlTextureBrush.TextureBrushesMenu, CType(Me.ParentForm, frmPaint), False, False, "")
         Dim tsmiFromSelection As New ToolStripMenuItem With {.Text = "From Selection...", .ForeColor = SkinColorTable.MenuText}
         tsSTextureBrushTextures.DropDownItems.Add(tsmiFromSelection)
