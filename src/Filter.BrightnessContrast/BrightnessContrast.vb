@@ -9,27 +9,27 @@ Public Class BrightnessContrast
     Implements INPSFilter
 
     ''' <summary>
-    ''' Implements the Parameters property of the INPSFltr interface
+    ''' Implements the Parameters property of the INPSFilter interface
     ''' </summary>
     ''' <remarks></remarks>
     Public Property Parameters() As Dictionary(Of String, String) Implements INPSFilter.Parameters
     ''' <summary>
-    ''' Implements the DisplayName property of the INPSFltr interface
+    ''' Implements the DisplayName property of the INPSFilter interface
     ''' </summary>
     ''' <remarks></remarks>
     Public Property DisplayName As String Implements INPSFilter.DisplayName
     ''' <summary>
-    ''' Implements the InternalName property of the INPSFltr interface
+    ''' Implements the InternalName property of the INPSFilter interface
     ''' </summary>
     ''' <remarks></remarks>
     Public Property InternalName As String Implements INPSFilter.InternalName
     ''' <summary>
-    ''' Implements the ProgressNotifier property of the INPSFltr interface
+    ''' Implements the ProgressNotifier property of the INPSFilter interface
     ''' </summary>
     ''' <remarks></remarks>
     Public Property ProgressNotifier As IProgressNotifier Implements INPSFilter.ProgressNotifier
     ''' <summary>
-    ''' Implements the CancelFilter property of the INPSFltr interface
+    ''' Implements the CancelFilter property of the INPSFilter interface
     ''' </summary>
     ''' <remarks></remarks>
     Public Property CancelFilter As Boolean = False Implements INPSFilter.CancelFilter
@@ -80,7 +80,7 @@ Public Class BrightnessContrast
     End Sub
 
     ''' <summary>
-    ''' Implements the ApplyFilter Function of the INPSFltr interface. Access information containted in Parameters for parameters.
+    ''' Implements the ApplyFilter Function of the INPSFilter interface. Access information containted in Parameters for parameters.
     ''' </summary>
     ''' <remarks></remarks>
     Public Function ApplyFilter(source As Byte(,,), dest As Byte(,,), srcSize As Size, fullSize As Size, clipRegion As Rectangle) As Boolean Implements INPSFilter.ApplyFilter
