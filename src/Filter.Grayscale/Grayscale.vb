@@ -27,9 +27,9 @@ Public Class Grayscale
     Public Function ApplyFilter(ByVal source(,,) As Byte, ByVal dest(,,) As Byte, ByVal srcSize As Size, fullSize As Size, clipRegion As Rectangle) As Boolean Implements INPSFilter.ApplyFilter
         Dim gray As Integer
 
-        Dim R As Integer
-        Dim G As Integer
         Dim B As Integer
+        Dim G As Integer
+        Dim R As Integer
         Dim A As Integer
 
         ' The enum is stored as its numeric string, such as "0". Text that is not a number
@@ -41,54 +41,54 @@ Public Class Grayscale
 
             For X As Integer = 0 To srcSize.Width - 1
 
-                R = source(X, Y, 0)
+                B = source(X, Y, 0)
                 G = source(X, Y, 1)
-                B = source(X, Y, 2)
+                R = source(X, Y, 2)
                 A = source(X, Y, 3)
 
                 Select Case method
                     Case GrayscaleFormula.StandardAverage
                         ' Integer division truncates: (200 + 100 + 50) \ 3 = 116.
-                        gray = (R + G + B) \ 3
+                        gray = (B + G + R) \ 3
                     Case GrayscaleFormula.RedOnly
-                        gray = B
+                        gray = R
                     Case GrayscaleFormula.GreenOnly
                         gray = G
                     Case GrayscaleFormula.BlueOnly
-                        gray = R
+                        gray = B
                     Case GrayscaleFormula.WeightedAverage
                         ' "/" gives a Double that is rounded on assignment: 170 / 9 = 18.89
                         ' becomes 19.
-                        gray = (3 * B + 4 * R + 2 * G) / 9
+                        gray = (3 * R + 4 * B + 2 * G) / 9
                     Case GrayscaleFormula.HalfPerChannel
                         ' Weights sum to 1.5, so white gives 382.5. The clamp below caps it at
                         ' 255.
-                        gray = 0.5 * B + 0.5 * G + 0.5 * R
+                        gray = 0.5 * R + 0.5 * G + 0.5 * B
                     Case GrayscaleFormula.NTSC
-                        gray = 0.299 * B + 0.587 * G + 0.114 * R
+                        gray = 0.299 * R + 0.587 * G + 0.114 * B
                     Case GrayscaleFormula.CCIRRec709
-                        gray = 0.2125 * B + 0.7154 * G + 0.0721 * R
+                        gray = 0.2125 * R + 0.7154 * G + 0.0721 * B
                     Case GrayscaleFormula.ColorCorrected
-                        gray = 0.3 * B + 0.59 * G + 0.11 * R
+                        gray = 0.3 * R + 0.59 * G + 0.11 * B
                     Case GrayscaleFormula.LuminanceVector
-                        gray = 0.3086 * B + 0.6094 * G + 0.082 * R
+                        gray = 0.3086 * R + 0.6094 * G + 0.082 * B
                     Case GrayscaleFormula.Desaturation
                         ' Halves round to even: 3 / 2 = 1.5 gives 2, and 5 / 2 = 2.5 gives 2.
-                        gray = (Max(B, G, R) + Min(B, G, R)) / 2
+                        gray = (Max(R, G, B) + Min(R, G, B)) / 2
                     Case GrayscaleFormula.MaxDecomposition
-                        gray = Max(B, G, R)
+                        gray = Max(R, G, B)
                     Case GrayscaleFormula.MinDecomposition
-                        gray = Min(B, G, R)
+                        gray = Min(R, G, B)
                 End Select
 
                 If gray > 255 Then gray = 255
                 If gray < 0 Then gray = 0
 
-                B = gray : G = gray : R = gray
+                R = gray : G = gray : B = gray
 
-                dest(X, Y, 0) = If(R < 0, 0, If(R > 255, 255, R))
+                dest(X, Y, 0) = If(B < 0, 0, If(B > 255, 255, B))
                 dest(X, Y, 1) = If(G < 0, 0, If(G > 255, 255, G))
-                dest(X, Y, 2) = If(B < 0, 0, If(B > 255, 255, B))
+                dest(X, Y, 2) = If(R < 0, 0, If(R > 255, 255, R))
                 dest(X, Y, 3) = If(A < 0, 0, If(A > 255, 255, A))
 
             Next
