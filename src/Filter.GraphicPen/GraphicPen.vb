@@ -31,16 +31,16 @@ Public Class GraphicPen
         'declare variables
         Dim gray As Integer
 
-        Dim r As Integer
-        Dim g As Integer
         Dim b As Integer
+        Dim g As Integer
+        Dim r As Integer
         Dim a As Integer
         For y As Integer = 0 To srcSize.Height - 1
 
             For x As Integer = 0 To srcSize.Width - 1
-                r = source(x, y, 0)
+                b = source(x, y, 0)
                 g = source(x, y, 1)
-                b = source(x, y, 2)
+                r = source(x, y, 2)
                 a = source(x, y, 3)
                 ' Rnd returns a value in [0, 1), so the grain runs from 0 to 255 after CInt
                 ' rounding.
@@ -48,22 +48,22 @@ Public Class GraphicPen
 
                 ' Pixel blend weights are 255 - Jitter for the colour and Jitter for the grain.
                 ' With Jitter 30, b = 200 and grain 0, the result is (200*225 + 0*30)\255 = 176.
-                b = ((b * jitter) + (grained * (255 - jitter))) \ 255
-                g = ((g * jitter) + (grained * (255 - jitter))) \ 255
                 r = ((r * jitter) + (grained * (255 - jitter))) \ 255
+                g = ((g * jitter) + (grained * (255 - jitter))) \ 255
+                b = ((b * jitter) + (grained * (255 - jitter))) \ 255
 
-                gray = (b + g + r) \ 3
+                gray = (r + g + b) \ 3
 
                 ' Gray above 127 maps to 255 and anything else to 0.
-                If RedChan Then b = CInt(IIf(gray > 127, 255, 0))
+                If RedChan Then r = CInt(IIf(gray > 127, 255, 0))
                 If GreenChan Then g = CInt(IIf(gray > 127, 255, 0))
-                If BlueChan Then r = CInt(IIf(gray > 127, 255, 0))
+                If BlueChan Then b = CInt(IIf(gray > 127, 255, 0))
                 If AlphaChan Then a = CInt(IIf(gray > 127, 255, 0))
 
                 ' CByte raises OverflowException outside 0 to 255, so each value is clamped first.
-                dest(x, y, 0) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
+                dest(x, y, 0) = CByte(If(b < 0, 0, If(b > 255, 255, b)))
                 dest(x, y, 1) = CByte(If(g < 0, 0, If(g > 255, 255, g)))
-                dest(x, y, 2) = CByte(If(b < 0, 0, If(b > 255, 255, b)))
+                dest(x, y, 2) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
                 dest(x, y, 3) = CByte(If(a < 0, 0, If(a > 255, 255, a)))
             Next
             ' Progress and cancellation are checked every 16 rows. For example, y = 32 of 128
