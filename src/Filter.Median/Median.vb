@@ -44,9 +44,9 @@ Public Class Median
         For y = 0 To srcSize.Height - 1
             For x = 0 To srcSize.Width - 1
 
-                newRed = source(x, y, 0)
+                newBlue = source(x, y, 0)
                 newGreen = source(x, y, 1)
-                newBlue = source(x, y, 2)
+                newRed = source(x, y, 2)
                 newAlpha = source(x, y, 3)
 
                 count = 0
