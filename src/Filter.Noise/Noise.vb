@@ -57,15 +57,15 @@ Public Class Noise
         Dim B As Boolean = Parameters("Channels.Blue")
         Dim A As Boolean = Parameters("Channels.Alpha")
 
-        Dim R2, G2, B2, A2 As Integer
+        Dim B2, G2, R2, A2 As Integer
 
         For y As Integer = 0 To srcSize.Height - 1
             For x As Integer = 0 To srcSize.Width - 1
-                ' Despite the names, R2 holds channel 0 and B2 holds channel 2. FromArgb(A2, B2,
-                ' G2, R2) passes channel 2 as red and channel 0 as blue.
-                R2 = source(x, y, 0)
+                ' B2 holds channel 0 and R2 holds channel 2, so FromArgb(A2, R2, G2, B2) passes
+                ' channel 2 as red and channel 0 as blue.
+                B2 = source(x, y, 0)
                 G2 = source(x, y, 1)
-                B2 = source(x, y, 2)
+                R2 = source(x, y, 2)
                 A2 = source(x, y, 3)
 
                 Dim v1 As Integer
@@ -77,21 +77,21 @@ Public Class Noise
                     ' v1 is red and v3 is blue in every model, matching the order of FromArgb's
                     ' colour arguments.
                     Case NPSColorSpace.RGB
-                        v1 = B2
+                        v1 = R2
                         v2 = G2
-                        v3 = R2
+                        v3 = B2
                     Case NPSColorSpace.HSV
-                        Dim Data As HSVDATA = ColorToHSV(System.Drawing.Color.FromArgb(A2, B2, G2, R2))
+                        Dim Data As HSVDATA = ColorToHSV(System.Drawing.Color.FromArgb(A2, R2, G2, B2))
                         v1 = Data.Hue
                         v2 = Data.Saturation
                         v3 = Data.Value
                     Case NPSColorSpace.HSL
-                        Dim Data As HSLDATA = ColorToHSL(System.Drawing.Color.FromArgb(A2, B2, G2, R2))
+                        Dim Data As HSLDATA = ColorToHSL(System.Drawing.Color.FromArgb(A2, R2, G2, B2))
                         v1 = Data.Hue
                         v2 = Data.Saturation
                         v3 = Data.Lightness
                     Case NPSColorSpace.YUV
-                        Dim Data As YUVDATA = ColorToYUV(System.Drawing.Color.FromArgb(A2, B2, G2, R2))
+                        Dim Data As YUVDATA = ColorToYUV(System.Drawing.Color.FromArgb(A2, R2, G2, B2))
                         v1 = Data.Y
                         v2 = Data.U
                         v3 = Data.V
@@ -118,32 +118,32 @@ Public Class Noise
                 ' otherwise left as read.
                 Select Case CS
                     Case NPSColorSpace.RGB
-                        ' The Red flag governs v1, the red component, which is stored in B2 for
+                        ' The Red flag governs v1, the red component, which is stored in R2 for
                         ' channel 2.
-                        If R Then B2 = ToByte(v1)
+                        If R Then R2 = ToByte(v1)
                         If G Then G2 = ToByte(v2)
-                        If B Then R2 = ToByte(v3)
+                        If B Then B2 = ToByte(v3)
                         If A Then A2 = ToByte(v4)
                     Case NPSColorSpace.HSV
                         Dim Data As Color = HSV(v1, v2, v3)
-                        If R Then B2 = Data.R
+                        If R Then R2 = Data.R
                         If G Then G2 = Data.G
-                        If B Then R2 = Data.B
+                        If B Then B2 = Data.B
                     Case NPSColorSpace.HSL
                         Dim Data As Color = HSL(v1, v2, v3)
-                        If R Then B2 = Data.R
+                        If R Then R2 = Data.R
                         If G Then G2 = Data.G
-                        If B Then R2 = Data.B
+                        If B Then B2 = Data.B
                     Case NPSColorSpace.YUV
                         Dim Data As Color = YUV(v1, v2, v3)
-                        If R Then B2 = Data.R
+                        If R Then R2 = Data.R
                         If G Then G2 = Data.G
-                        If B Then R2 = Data.B
+                        If B Then B2 = Data.B
                 End Select
 
-                dest(x, y, 0) = If(R2 < 0, 0, If(R2 > 255, 255, CInt(R2)))
+                dest(x, y, 0) = If(B2 < 0, 0, If(B2 > 255, 255, CInt(B2)))
                 dest(x, y, 1) = If(G2 < 0, 0, If(G2 > 255, 255, CInt(G2)))
-                dest(x, y, 2) = If(B2 < 0, 0, If(B2 > 255, 255, CInt(B2)))
+                dest(x, y, 2) = If(R2 < 0, 0, If(R2 > 255, 255, CInt(R2)))
                 dest(x, y, 3) = If(A2 < 0, 0, If(A2 > 255, 255, CInt(A2)))
             Next
 
