@@ -60,7 +60,7 @@ Public Class Pixelize
         Array.Copy(source, dest, source.Length)
 
         Dim i, j, k, l, m As Integer
-        Dim r, g, b, a As Integer
+        Dim b, g, r, a As Integer
 
         Dim TargetX, TargetY As Integer
 
@@ -70,9 +70,9 @@ Public Class Pixelize
             For x As Integer = 0 To (srcSize.Width - 1) \ Radius
 
 
-                r = source(x, y, 0)
+                b = source(x, y, 0)
                 g = source(x, y, 1)
-                b = source(x, y, 2)
+                r = source(x, y, 2)
                 a = source(x, y, 3)
 
 
@@ -113,9 +113,9 @@ Public Class Pixelize
                                 ' Multiplying by 1.0 makes the sum Double, so the average is
                                 ' rounded rather than truncated. For example, corners 10, 11,
                                 ' 11, 11 give 10.75, which becomes 11.
-                                r = (source(x1, y1, 0) * 1.0 + source(x1, y2, 0) + source(x2, y1, 0) + source(x2, y2, 0)) / 4
+                                b = (source(x1, y1, 0) * 1.0 + source(x1, y2, 0) + source(x2, y1, 0) + source(x2, y2, 0)) / 4
                                 g = (source(x1, y1, 1) * 1.0 + source(x1, y2, 1) + source(x2, y1, 1) + source(x2, y2, 1)) / 4
-                                b = (source(x1, y1, 2) * 1.0 + source(x1, y2, 2) + source(x2, y1, 2) + source(x2, y2, 2)) / 4
+                                r = (source(x1, y1, 2) * 1.0 + source(x1, y2, 2) + source(x2, y1, 2) + source(x2, y2, 2)) / 4
                                 a = (source(x1, y1, 3) * 1.0 + source(x1, y2, 3) + source(x2, y1, 3) + source(x2, y2, 3)) / 4
                             End If
                         Catch ex As Exception
@@ -135,9 +135,9 @@ Public Class Pixelize
                         If y1 > (srcSize.Height - 1) Then y1 = srcSize.Height - 1
                         If y2 > (srcSize.Height - 1) Then y2 = srcSize.Height - 1
 
-                        r = 0
-                        g = 0
                         b = 0
+                        g = 0
+                        r = 0
                         a = 0
 
                         ' m counts the summed pixels. x1 <= x2 and y1 <= y2 hold after
@@ -145,9 +145,9 @@ Public Class Pixelize
                         m = 0
                         For i = x1 To x2
                             For j = y1 To y2
-                                r += source(i, j, 0)
+                                b += source(i, j, 0)
                                 g += source(i, j, 1)
-                                b += source(i, j, 2)
+                                r += source(i, j, 2)
                                 a += source(i, j, 3)
                                 m += 1
                             Next
@@ -155,9 +155,9 @@ Public Class Pixelize
 
 
                         ' Integer division truncates the average; ToByte keeps it in 0..255.
-                        r = ToByte(r \ m)
-                        g = ToByte(g \ m)
                         b = ToByte(b \ m)
+                        g = ToByte(g \ m)
+                        r = ToByte(r \ m)
                         a = ToByte(a \ m)
 
                     Case NPSPixelizeSourceMode.Random
@@ -174,9 +174,9 @@ Public Class Pixelize
                     If TargetY > (srcSize.Height - 1) Then TargetY = srcSize.Height - 1
 
                     If TargetX < srcSize.Width And TargetY < srcSize.Height Then
-                        r = source(TargetX, TargetY, 0)
+                        b = source(TargetX, TargetY, 0)
                         g = source(TargetX, TargetY, 1)
-                        b = source(TargetX, TargetY, 2)
+                        r = source(TargetX, TargetY, 2)
                         a = source(TargetX, TargetY, 3)
                     End If
                 End If
@@ -187,13 +187,13 @@ Public Class Pixelize
                         ' skipped.
                         If x * Radius + j < srcSize.Width AndAlso y * Radius + i < srcSize.Height Then
                             ' Each flag gates one channel index: Channels.Blue gates index 0
-                            ' and Channels.Red gates index 2, and r and b hold the index 0 and
+                            ' and Channels.Red gates index 2, and b and r hold the index 0 and
                             ' 2 samples.
-                            If ChanBlue Then dest(x * Radius + j, y * Radius + i, 0) = r
+                            If ChanBlue Then dest(x * Radius + j, y * Radius + i, 0) = b
 
                             If ChanGreen Then dest(x * Radius + j, y * Radius + i, 1) = g
 
-                            If ChanRed Then dest(x * Radius + j, y * Radius + i, 2) = b
+                            If ChanRed Then dest(x * Radius + j, y * Radius + i, 2) = r
 
                             If ChanAlpha Then dest(x * Radius + j, y * Radius + i, 3) = a
                         End If
