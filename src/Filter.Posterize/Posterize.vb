@@ -34,32 +34,32 @@ Public Class Posterize
         Dim b As Boolean = CBool(Parameters("Channels.Blue"))
         Dim a As Boolean = CBool(Parameters("Channels.Alpha"))
 
-        Dim pixel_R, pixel_G, pixel_B, pixel_A As Integer
+        Dim pixel_B, pixel_G, pixel_R, pixel_A As Integer
         For Y As Integer = 0 To srcSize.Height - 1
             For X As Integer = 0 To srcSize.Width - 1
 
                 'get pixels for processing
-                pixel_R = source(X, Y, 0)
+                pixel_B = source(X, Y, 0)
                 pixel_G = source(X, Y, 1)
-                pixel_B = source(X, Y, 2)
+                pixel_R = source(X, Y, 2)
                 pixel_A = source(X, Y, 3)
 
                 If r = True Then
-                    pixel_B = ProsterizeValue(CByte(pixel_B), CByte(gamma))
+                    pixel_R = ProsterizeValue(CByte(pixel_R), CByte(gamma))
                 End If
                 If g = True Then
                     pixel_G = ProsterizeValue(CByte(pixel_G), CByte(gamma))
                 End If
                 If b = True Then
-                    pixel_R = ProsterizeValue(CByte(pixel_R), CByte(gamma))
+                    pixel_B = ProsterizeValue(CByte(pixel_B), CByte(gamma))
                 End If
                 If a = True Then
                     pixel_A = ProsterizeValue(CByte(pixel_A), CByte(gamma))
                 End If
 
-                dest(X, Y, 0) = ToByte(pixel_R)
+                dest(X, Y, 0) = ToByte(pixel_B)
                 dest(X, Y, 1) = ToByte(pixel_G)
-                dest(X, Y, 2) = ToByte(pixel_B)
+                dest(X, Y, 2) = ToByte(pixel_R)
                 dest(X, Y, 3) = ToByte(pixel_A)
             Next
             ' Progress and cancellation are checked every 16 rows, starting at row 0. For example,
