@@ -27,21 +27,21 @@ Public Class RGBMixer
         Dim absR As Boolean = Parameters("AbsoluteRed")
         Dim absG As Boolean = Parameters("AbsoluteGreen")
         Dim absB As Boolean = Parameters("AbsoluteBlue")
-        Dim red, green, blue, Opacity As Integer
+        Dim blue, green, red, Opacity As Integer
         For j = 0 To srcSize.Height - 1
             For i = 0 To srcSize.Width - 1
-                red = source(i, j, 0)
+                blue = source(i, j, 0)
                 green = source(i, j, 1)
-                blue = source(i, j, 2)
+                red = source(i, j, 2)
                 ' Alpha is copied through unchanged.
                 Opacity = source(i, j, 3)
                 If absR Then
-                    blue = Rside
+                    red = Rside
                 Else
                     If ajmethod = ChannelAdjustmentMethod.Proportional Then
-                        blue = (blue / 255) * ((Rside + 255) / 255) * 255
+                        red = (red / 255) * ((Rside + 255) / 255) * 255
                     Else
-                        blue = blue + Rside
+                        red = red + Rside
                     End If
                 End If
 
@@ -59,29 +59,29 @@ Public Class RGBMixer
                 End If
 
                 If absB Then
-                    red = Bside
+                    blue = Bside
                 Else
                     If ajmethod = ChannelAdjustmentMethod.Proportional Then
-                        red = (red / 255) * ((Bside + 255) / 255) * 255
+                        blue = (blue / 255) * ((Bside + 255) / 255) * 255
                     Else
-                        red = red + Bside
+                        blue = blue + Bside
                     End If
                 End If
 
                 ' Additive and absolute values can fall outside 0 to 255. A Byte cannot hold them,
                 ' so they are clamped first.
-                If blue < 0 Then blue = 0
-                If blue > 255 Then blue = 255
+                If red < 0 Then red = 0
+                If red > 255 Then red = 255
 
                 If green < 0 Then green = 0
                 If green > 255 Then green = 255
 
-                If red < 0 Then red = 0
-                If red > 255 Then red = 255
+                If blue < 0 Then blue = 0
+                If blue > 255 Then blue = 255
 
-                dest(i, j, 0) = If(red < 0, 0, If(red > 255, 255, red))
+                dest(i, j, 0) = If(blue < 0, 0, If(blue > 255, 255, blue))
                 dest(i, j, 1) = If(green < 0, 0, If(green > 255, 255, green))
-                dest(i, j, 2) = If(blue < 0, 0, If(blue > 255, 255, blue))
+                dest(i, j, 2) = If(red < 0, 0, If(red > 255, 255, red))
                 dest(i, j, 3) = If(Opacity < 0, 0, If(Opacity > 255, 255, Opacity))
             Next
             ' Progress and cancellation are checked every 16 rows, starting at row 0. A cancel
