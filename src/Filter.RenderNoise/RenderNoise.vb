@@ -40,45 +40,45 @@ Public Class RenderNoise
         ' copied from source unchanged.
         Dim NoiseMethod = CType(Parameters("NoiseType"), NPSFilterNoiseType)
 
-        Dim rCh As Integer
-        Dim gCh As Integer
         Dim bCh As Integer
+        Dim gCh As Integer
+        Dim rCh As Integer
         Dim aCh As Integer
 
         For y = 0 To srcSize.Height - 1
             For x = 0 To srcSize.Width - 1
-                rCh = source(x, y, 0)
+                bCh = source(x, y, 0)
                 gCh = source(x, y, 1)
-                bCh = source(x, y, 2)
+                rCh = source(x, y, 2)
                 aCh = source(x, y, 3)
 
                 Select Case NoiseMethod
                     Case NPSFilterNoiseType.RandomRGB
                         ' Rnd() * 255 rounds to an Integer from 0 to 255.
-                        rCh = (Rnd() * 255)
-                        gCh = (Rnd() * 255)
                         bCh = (Rnd() * 255)
+                        gCh = (Rnd() * 255)
+                        rCh = (Rnd() * 255)
                         aCh = 255
                     Case NPSFilterNoiseType.RandomARGB
-                        rCh = (Rnd() * 255)
-                        gCh = (Rnd() * 255)
                         bCh = (Rnd() * 255)
+                        gCh = (Rnd() * 255)
+                        rCh = (Rnd() * 255)
                         aCh = (Rnd() * 255)
                     Case NPSFilterNoiseType.Monochrome
-                        rCh = (Rnd() * 255)
-                        gCh = rCh
-                        bCh = rCh
+                        bCh = (Rnd() * 255)
+                        gCh = bCh
+                        rCh = bCh
                         aCh = 255
                     Case NPSFilterNoiseType.AlphaOnly
-                        rCh = 128
-                        gCh = 128
                         bCh = 128
+                        gCh = 128
+                        rCh = 128
                         aCh = (Rnd() * 255)
                 End Select
 
-                dest(x, y, 0) = If(rCh < 0, 0, If(rCh > 255, 255, rCh))
+                dest(x, y, 0) = If(bCh < 0, 0, If(bCh > 255, 255, bCh))
                 dest(x, y, 1) = If(gCh < 0, 0, If(gCh > 255, 255, gCh))
-                dest(x, y, 2) = If(bCh < 0, 0, If(bCh > 255, 255, bCh))
+                dest(x, y, 2) = If(rCh < 0, 0, If(rCh > 255, 255, rCh))
                 dest(x, y, 3) = If(aCh < 0, 0, If(aCh > 255, 255, aCh))
 
             Next
