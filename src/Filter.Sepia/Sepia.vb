@@ -51,32 +51,32 @@ Public Class Sepia
         Dim intensity As Integer = CType(Parameters.Item("Intensity"), Integer)
         Dim temp As Integer = CType(Parameters.Item("Temperature"), Integer)
         Dim grain As Integer = CType(Parameters.Item("Grain"), Integer)
-        Dim rSrc, gSrc, bSrc, aSrc, ggg As Integer
+        Dim bSrc, gSrc, rSrc, aSrc, ggg As Integer
         For y = 0 To srcSize.Height - 1
             For x = 0 To srcSize.Width - 1
 
-                rSrc = source(x, y, 0)
+                bSrc = source(x, y, 0)
                 gSrc = source(x, y, 1)
-                bSrc = source(x, y, 2)
+                rSrc = source(x, y, 2)
                 aSrc = source(x, y, 3)
                 ' Average of the three channels plus noise in [-grain/2, grain/2), rounded to
                 ' Integer on assignment. With grain 0, channels 100, 120 and 140 give 120.
-                ggg = ((bSrc + gSrc + rSrc) \ 3) + Rnd() * grain - grain / 2
+                ggg = ((rSrc + gSrc + bSrc) \ 3) + Rnd() * grain - grain / 2
                 ' With the defaults 64 and 0, gray 120 becomes 184, 152 and 120 in channels 2, 1
                 ' and 0. A positive temperature widens the gap between channel 2 and channel 0.
-                bSrc = ggg + (intensity + temp)
+                rSrc = ggg + (intensity + temp)
                 gSrc = ggg + ((intensity - temp) / 2)
-                rSrc = ggg - temp / 2
+                bSrc = ggg - temp / 2
                 aSrc = aSrc
-                If bSrc < 0 Then bSrc = 0
-                If gSrc < 0 Then gSrc = 0
                 If rSrc < 0 Then rSrc = 0
-                If bSrc > 255 Then bSrc = 255
-                If gSrc > 255 Then gSrc = 255
+                If gSrc < 0 Then gSrc = 0
+                If bSrc < 0 Then bSrc = 0
                 If rSrc > 255 Then rSrc = 255
-                dest(x, y, 0) = CByte(If(rSrc < 0, 0, If(rSrc > 255, 255, rSrc)))
+                If gSrc > 255 Then gSrc = 255
+                If bSrc > 255 Then bSrc = 255
+                dest(x, y, 0) = CByte(If(bSrc < 0, 0, If(bSrc > 255, 255, bSrc)))
                 dest(x, y, 1) = CByte(If(gSrc < 0, 0, If(gSrc > 255, 255, gSrc)))
-                dest(x, y, 2) = CByte(If(bSrc < 0, 0, If(bSrc > 255, 255, bSrc)))
+                dest(x, y, 2) = CByte(If(rSrc < 0, 0, If(rSrc > 255, 255, rSrc)))
                 dest(x, y, 3) = CByte(If(aSrc < 0, 0, If(aSrc > 255, 255, aSrc)))
             Next
 
