@@ -51,7 +51,7 @@ Public Class Sepia
         Dim intensity As Integer = CType(Parameters.Item("Intensity"), Integer)
         Dim temp As Integer = CType(Parameters.Item("Temperature"), Integer)
         Dim grain As Integer = CType(Parameters.Item("Grain"), Integer)
-        Dim bSrc, gSrc, rSrc, aSrc, ggg As Integer
+        Dim bSrc, gSrc, rSrc, aSrc, gray As Integer
         For y = 0 To srcSize.Height - 1
             For x = 0 To srcSize.Width - 1
 
@@ -61,12 +61,12 @@ Public Class Sepia
                 aSrc = source(x, y, 3)
                 ' Average of the three channels plus noise in [-grain/2, grain/2), rounded to
                 ' Integer on assignment. With grain 0, channels 100, 120 and 140 give 120.
-                ggg = ((rSrc + gSrc + bSrc) \ 3) + Rnd() * grain - grain / 2
+                gray = ((rSrc + gSrc + bSrc) \ 3) + Rnd() * grain - grain / 2
                 ' With the defaults 64 and 0, gray 120 becomes 184, 152 and 120 in channels 2, 1
                 ' and 0. A positive temperature widens the gap between channel 2 and channel 0.
-                rSrc = ggg + (intensity + temp)
-                gSrc = ggg + ((intensity - temp) / 2)
-                bSrc = ggg - temp / 2
+                rSrc = gray + (intensity + temp)
+                gSrc = gray + ((intensity - temp) / 2)
+                bSrc = gray - temp / 2
                 aSrc = aSrc
                 If rSrc < 0 Then rSrc = 0
                 If gSrc < 0 Then gSrc = 0
