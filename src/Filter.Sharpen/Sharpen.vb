@@ -21,13 +21,13 @@ Public Class Sharpen
         Dim effB As Boolean = Me.Parameters("Channels.Blue")
         Dim effA As Boolean = Me.Parameters("Channels.Alpha")
 
-        Dim r, g, b, a As Integer
+        Dim b, g, r, a As Integer
 
         For y As Integer = 0 To srcSize.Height - 1
             For x As Integer = 0 To srcSize.Width - 1
-                r = source(x, y, 0)
+                b = source(x, y, 0)
                 g = source(x, y, 1)
-                b = source(x, y, 2)
+                r = source(x, y, 2)
                 a = source(x, y, 3)
 
                 ' The first row and first column have no upper-left neighbour, so those pixels are
@@ -37,13 +37,13 @@ Public Class Sharpen
                         ' The CInt makes the subtraction use Integer arithmetic, so a negative
                         ' difference is allowed. Example: a value of 200 with a neighbour of 100
                         ' at amount 0.48 gives 200 + 48 = 248.
-                        r = CInt(source(x, y, 0) + amt * (CInt(source(x, y, 0)) - source(x - 1, y - 1, 0)))
+                        b = CInt(source(x, y, 0) + amt * (CInt(source(x, y, 0)) - source(x - 1, y - 1, 0)))
                     End If
                     If effG = True Then
                         g = CInt(source(x, y, 1) + amt * (CInt(source(x, y, 1)) - source(x - 1, y - 1, 1)))
                     End If
                     If effR = True Then
-                        b = CInt(source(x, y, 2) + amt * (CInt(source(x, y, 2)) - source(x - 1, y - 1, 2)))
+                        r = CInt(source(x, y, 2) + amt * (CInt(source(x, y, 2)) - source(x - 1, y - 1, 2)))
                     End If
                     If effA = True Then
                         a = CInt(source(x, y, 3) + amt * (CInt(source(x, y, 3)) - source(x - 1, y - 1, 3)))
@@ -52,9 +52,9 @@ Public Class Sharpen
 
                 ' Sharpening can overshoot in either direction, so each result is clamped to
                 ' 0..255 before being stored as a byte.
-                dest(x, y, 0) = If(r < 0, 0, If(r > 255, 255, r))
+                dest(x, y, 0) = If(b < 0, 0, If(b > 255, 255, b))
                 dest(x, y, 1) = If(g < 0, 0, If(g > 255, 255, g))
-                dest(x, y, 2) = If(b < 0, 0, If(b > 255, 255, b))
+                dest(x, y, 2) = If(r < 0, 0, If(r > 255, 255, r))
                 dest(x, y, 3) = If(a < 0, 0, If(a > 255, 255, a))
             Next
 
