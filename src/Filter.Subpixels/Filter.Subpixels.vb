@@ -50,7 +50,7 @@ Public Class Subpixels
         End Select
 
         Dim showGridInt% = If(showGrid, 1, 0)
-        Dim rr As Integer, gg As Integer, bb As Integer
+        Dim bb As Integer, gg As Integer, rr As Integer
         ' With the grid on, each step skips one extra row and column, which is left black. For
         ' example, order 3 steps by 4.
         For y = 0 To srcSize.Height - order - showGridInt Step order + showGridInt
@@ -61,21 +61,21 @@ Public Class Subpixels
                 If CancelFilter Then Return False
             End If
             For x = 0 To srcSize.Width - order - showGridInt Step order + showGridInt
-                rr = 0
-                gg = 0
                 bb = 0
+                gg = 0
+                rr = 0
                 For xx = 0 To order - 1
                     For yy = 0 To order - 1
-                        rr += source(x + xx, y + yy, 0)
+                        bb += source(x + xx, y + yy, 0)
                         gg += source(x + xx, y + yy, 1)
-                        bb += source(x + xx, y + yy, 2)
+                        rr += source(x + xx, y + yy, 2)
                     Next
                 Next
                 ' Integer average of the block. For example, reds 10, 20, 30 and 40 give 100 \ 4 =
                 ' 25.
-                rr \= order * order
-                gg \= order * order
                 bb \= order * order
+                gg \= order * order
+                rr \= order * order
 
                 ' Clears the cell and its gap to opaque black, so subpixels that are not lit stay
                 ' dark.
@@ -91,53 +91,53 @@ Public Class Subpixels
                 Select Case layout
                     Case SubpixelLayout.RGBVertical
                         For c = 0 To order - 1
-                            dest(x + 2, y + c, 0) = rr
+                            dest(x + 2, y + c, 0) = bb
                             dest(x + 1, y + c, 1) = gg
-                            dest(x + 0, y + c, 2) = bb
+                            dest(x + 0, y + c, 2) = rr
                         Next
                     Case SubpixelLayout.RGBHorizontal
                         For c = 0 To order - 1
-                            dest(x + c, y + 2, 0) = rr
+                            dest(x + c, y + 2, 0) = bb
                             dest(x + c, y + 1, 1) = gg
-                            dest(x + c, y + 0, 2) = bb
+                            dest(x + c, y + 0, 2) = rr
                         Next
                     Case SubpixelLayout.RGBGQuads
-                        dest(x + 0, y + 0, 2) = bb
+                        dest(x + 0, y + 0, 2) = rr
                         ' Green is split over two subpixels. Each gets at most 255 / 1.5 = 170,
                         ' which fits a Byte.
                         dest(x + 1, y + 0, 1) = gg / 1.5
                         dest(x + 0, y + 1, 1) = gg / 1.5
-                        dest(x + 1, y + 1, 0) = rr
+                        dest(x + 1, y + 1, 0) = bb
                     Case SubpixelLayout.RGBWQuads
                         ' White shows the part all three channels share. For example, (200, 150,
                         ' 90) gives 90.
-                        savgrx = Math.Min(Math.Min(bb, gg), rr)
+                        savgrx = Math.Min(Math.Min(rr, gg), bb)
 
-                        dest(x + 0, y + 0, 2) = bb
+                        dest(x + 0, y + 0, 2) = rr
                         dest(x + 1, y + 0, 1) = gg
-                        dest(x + 0, y + 1, 0) = rr
+                        dest(x + 0, y + 1, 0) = bb
                         dest(x + 1, y + 1, 2) = savgrx
                         dest(x + 1, y + 1, 1) = savgrx
                         dest(x + 1, y + 1, 0) = savgrx
                     Case SubpixelLayout.RGBYQuads
-                        savgrx = Math.Min(bb, gg)
+                        savgrx = Math.Min(rr, gg)
 
-                        ' The shared amount is at most bb and gg, so these results never go below
+                        ' The shared amount is at most rr and gg, so these results never go below
                         ' zero.
-                        dest(x + 0, y + 0, 2) = bb - (savgrx \ 2)
+                        dest(x + 0, y + 0, 2) = rr - (savgrx \ 2)
                         dest(x + 1, y + 0, 1) = gg - (savgrx \ 2)
-                        dest(x + 0, y + 1, 0) = rr
+                        dest(x + 0, y + 1, 0) = bb
                         dest(x + 1, y + 1, 2) = Clamp(savgrx * 1)
                         dest(x + 1, y + 1, 1) = Clamp(savgrx * 1)
                     Case SubpixelLayout.PenTile
                         For xx = 0 To order - 1
                             ' Alternate cells light blue or red. Green is always lit.
                             If ((x \ order) Mod 2 = 0) Then
-                                dest(x + 2, y + xx, 2) = bb
-                                dest(x + 1, y + xx, 2) = bb
+                                dest(x + 2, y + xx, 2) = rr
+                                dest(x + 1, y + xx, 2) = rr
                             Else
-                                dest(x + 2, y + xx, 0) = rr
-                                dest(x + 1, y + xx, 0) = rr
+                                dest(x + 2, y + xx, 0) = bb
+                                dest(x + 1, y + xx, 0) = bb
                             End If
                             dest(x + 0, y + xx, 1) = gg
                         Next
