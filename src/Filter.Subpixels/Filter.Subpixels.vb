@@ -30,7 +30,7 @@ Public Class Subpixels
         Dim layout As SubpixelLayout = CType(Parameters("Layout"), Integer)
         Dim showGrid As Boolean = Parameters("ShowGrid")
 
-        Dim savgrx As Integer, savgry As Integer, order As Integer
+        Dim sharedPart As Integer, savgry As Integer, order As Integer
         Dim sr As Integer, sg As Integer, sb As Integer, c As Integer
 
         ' Block edge in pixels: 3x3 for stripes and PenTile, 2x2 for the quad layouts.
@@ -111,24 +111,24 @@ Public Class Subpixels
                     Case SubpixelLayout.RGBWQuads
                         ' White shows the part all three channels share. For example, (200, 150,
                         ' 90) gives 90.
-                        savgrx = Math.Min(Math.Min(rr, gg), bb)
+                        sharedPart = Math.Min(Math.Min(rr, gg), bb)
 
                         dest(x + 0, y + 0, 2) = rr
                         dest(x + 1, y + 0, 1) = gg
                         dest(x + 0, y + 1, 0) = bb
-                        dest(x + 1, y + 1, 2) = savgrx
-                        dest(x + 1, y + 1, 1) = savgrx
-                        dest(x + 1, y + 1, 0) = savgrx
+                        dest(x + 1, y + 1, 2) = sharedPart
+                        dest(x + 1, y + 1, 1) = sharedPart
+                        dest(x + 1, y + 1, 0) = sharedPart
                     Case SubpixelLayout.RGBYQuads
-                        savgrx = Math.Min(rr, gg)
+                        sharedPart = Math.Min(rr, gg)
 
                         ' The shared amount is at most rr and gg, so these results never go below
                         ' zero.
-                        dest(x + 0, y + 0, 2) = rr - (savgrx \ 2)
-                        dest(x + 1, y + 0, 1) = gg - (savgrx \ 2)
+                        dest(x + 0, y + 0, 2) = rr - (sharedPart \ 2)
+                        dest(x + 1, y + 0, 1) = gg - (sharedPart \ 2)
                         dest(x + 0, y + 1, 0) = bb
-                        dest(x + 1, y + 1, 2) = Clamp(savgrx * 1)
-                        dest(x + 1, y + 1, 1) = Clamp(savgrx * 1)
+                        dest(x + 1, y + 1, 2) = Clamp(sharedPart * 1)
+                        dest(x + 1, y + 1, 1) = Clamp(sharedPart * 1)
                     Case SubpixelLayout.PenTile
                         For xx = 0 To order - 1
                             ' Alternate cells light blue or red. Green is always lit.
