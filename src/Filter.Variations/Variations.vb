@@ -18,22 +18,22 @@ Public Class Variations
         Dim vR As Integer = CInt(Parameters("Red"))
         Dim vG As Integer = CInt(Parameters("Green"))
         Dim vB As Integer = CInt(Parameters("Blue"))
-        Dim r, g, b, a As Integer
+        Dim b, g, r, a As Integer
         For y As Integer = 0 To srcSize.Height - 1
             For x As Integer = 0 To srcSize.Width - 1
-                r = source(x, y, 0)
+                b = source(x, y, 0)
                 g = source(x, y, 1)
-                b = source(x, y, 2)
+                r = source(x, y, 2)
                 ' Alpha is copied through unchanged.
                 a = source(x, y, 3)
-                b = b + (vR * 10)
+                r = r + (vR * 10)
                 g = g + (vG * 10)
-                r = r + (vB * 10)
+                b = b + (vB * 10)
                 ' Clamping first keeps CByte from overflowing. For example, 230 + 50 = 280 is
                 ' stored as 255.
-                dest(x, y, 0) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
+                dest(x, y, 0) = CByte(If(b < 0, 0, If(b > 255, 255, b)))
                 dest(x, y, 1) = CByte(If(g < 0, 0, If(g > 255, 255, g)))
-                dest(x, y, 2) = CByte(If(b < 0, 0, If(b > 255, 255, b)))
+                dest(x, y, 2) = CByte(If(r < 0, 0, If(r > 255, 255, r)))
                 dest(x, y, 3) = CByte(If(a < 0, 0, If(a > 255, 255, a)))
             Next
             ' Progress and cancellation are checked only every 16 rows. With a height of 100,
