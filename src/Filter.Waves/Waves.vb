@@ -61,9 +61,9 @@ Public Class Waves
 		Dim DoProcessAlphaChannel As Boolean
 		Dim SourceX As Integer
 		Dim SourceY As Integer
-		Dim ScaledRegionRed As Integer
-		Dim ScaledRegionGreen As Integer
 		Dim ScaledRegionBlue As Integer
+		Dim ScaledRegionGreen As Integer
+		Dim ScaledRegionRed As Integer
 		Dim ScaledRegionAlpha As Integer
 
 		' A preview smaller than the image gets the wave scaled to match. For 200x100 against
@@ -87,9 +87,9 @@ Public Class Waves
 
 				' These start as the pixel's own values, so Transparency mode keeps this pixel's
 				' colour and only changes alpha.
-				ScaledRegionRed = source(PX, PY, 0)
+				ScaledRegionBlue = source(PX, PY, 0)
 				ScaledRegionGreen = source(PX, PY, 1)
-				ScaledRegionBlue = source(PX, PY, 2)
+				ScaledRegionRed = source(PX, PY, 2)
 				ScaledRegionAlpha = source(PX, PY, 3)
 
 				SourceX = PX
@@ -106,23 +106,23 @@ Public Class Waves
 				' Only sources inside the image, border rows and columns included, are read directly.
 				' Anything outside goes to the edge fill.
 				If (SourceY >= 0) AndAlso (SourceY <= srcSize.Height - 1) AndAlso (SourceX >= 0) AndAlso (SourceX <= srcSize.Width - 1) Then
-					ScaledRegionRed = source(SourceX, SourceY, 0)
+					ScaledRegionBlue = source(SourceX, SourceY, 0)
 					ScaledRegionGreen = source(SourceX, SourceY, 1)
-					ScaledRegionBlue = source(SourceX, SourceY, 2)
+					ScaledRegionRed = source(SourceX, SourceY, 2)
 					ScaledRegionAlpha = source(SourceX, SourceY, 3)
 				Else
 					Select Case EdgeFillMode
 						Case NPSWaveEdgeFillMode.IgnoreEdges
-							ScaledRegionRed = source(PX, PY, 0)
+							ScaledRegionBlue = source(PX, PY, 0)
 							ScaledRegionGreen = source(PX, PY, 1)
-							ScaledRegionBlue = source(PX, PY, 2)
+							ScaledRegionRed = source(PX, PY, 2)
 							ScaledRegionAlpha = source(PX, PY, 3)
 						Case NPSWaveEdgeFillMode.Transparency
 							ScaledRegionAlpha = 0
 						Case NPSWaveEdgeFillMode.OutermostColor
-							ScaledRegionRed = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 0)
+							ScaledRegionBlue = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 0)
 							ScaledRegionGreen = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 1)
-							ScaledRegionBlue = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 2)
+							ScaledRegionRed = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 2)
 							ScaledRegionAlpha = source(ToBounds(SourceX, 0, srcSize.Width - 1), ToBounds(SourceY, 0, srcSize.Height - 1), 3)
 					End Select
 				End If
@@ -130,7 +130,7 @@ Public Class Waves
 				If DoProcessBlueChannel = False Then
 					dest(PX, PY, 0) = source(PX, PY, 0)
 				Else
-					dest(PX, PY, 0) = CByte(If(ScaledRegionRed < 0, 0, If(ScaledRegionRed > 255, 255, ScaledRegionRed)))
+					dest(PX, PY, 0) = CByte(If(ScaledRegionBlue < 0, 0, If(ScaledRegionBlue > 255, 255, ScaledRegionBlue)))
 				End If
 
 				If DoProcessGreenChannel = False Then
@@ -142,7 +142,7 @@ Public Class Waves
 				If DoProcessRedChannel = False Then
 					dest(PX, PY, 2) = source(PX, PY, 2)
 				Else
-					dest(PX, PY, 2) = CByte(If(ScaledRegionBlue < 0, 0, If(ScaledRegionBlue > 255, 255, ScaledRegionBlue)))
+					dest(PX, PY, 2) = CByte(If(ScaledRegionRed < 0, 0, If(ScaledRegionRed > 255, 255, ScaledRegionRed)))
 				End If
 
 				' Edge transparency is written even when the alpha channel is switched off.
