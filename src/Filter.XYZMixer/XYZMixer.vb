@@ -49,17 +49,17 @@ Public Class XYZMixer
         ' These are Integers, so the XYZ values are rounded to whole units before they are
         ' adjusted.
         Dim c1 As Integer, c2 As Integer, c3 As Integer
-        Dim cr As Integer, cg As Integer, cb As Integer, ca As Integer
+        Dim cb As Integer, cg As Integer, cr As Integer, ca As Integer
 
         For y As Integer = 0 To srcSize.Height - 1
             For x As Integer = 0 To srcSize.Width - 1
-                cr = source(x, y, 0)
+                cb = source(x, y, 0)
                 cg = source(x, y, 1)
-                cb = source(x, y, 2)
+                cr = source(x, y, 2)
                 ca = source(x, y, 3)
-                ' Channel 0 goes in as blue, and the conversion back writes blue into cr
+                ' Channel 0 goes in as blue, and the conversion back writes blue into cb
                 ' again, so the output channel order matches the input.
-                ColorSpaces.XYZ.RGBtoXYZ(cb, cg, cr, c1, c2, c3)
+                ColorSpaces.XYZ.RGBtoXYZ(cr, cg, cb, c1, c2, c3)
 
                 If absx Then
                     c1 = ax
@@ -95,13 +95,13 @@ Public Class XYZMixer
                     End If
                 End If
 
-                ColorSpaces.XYZ.XYZtoRGB(c1, c2, c3, cb, cg, cr)
+                ColorSpaces.XYZ.XYZtoRGB(c1, c2, c3, cr, cg, cb)
 
                 ' Alpha is copied through unchanged. The other channels are already limited to
                 ' 0 to 255 by XYZtoRGB.
-                dest(x, y, 0) = If(cr < 0, 0, If(cr > 255, 255, cr))
+                dest(x, y, 0) = If(cb < 0, 0, If(cb > 255, 255, cb))
                 dest(x, y, 1) = If(cg < 0, 0, If(cg > 255, 255, cg))
-                dest(x, y, 2) = If(cb < 0, 0, If(cb > 255, 255, cb))
+                dest(x, y, 2) = If(cr < 0, 0, If(cr > 255, 255, cr))
                 dest(x, y, 3) = If(ca < 0, 0, If(ca > 255, 255, ca))
             Next
             ' Progress and cancellation are checked every 16 rows. Returning False leaves the
