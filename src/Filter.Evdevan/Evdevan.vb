@@ -43,64 +43,64 @@ Public Class Evdevan
         Dim applyBlue As Boolean = CBool(Parameters("Channels.Blue"))
         Dim applyAlpha As Boolean = CBool(Parameters("Channels.Alpha"))
 
-        Dim x As Integer = 0
-        Dim y As Integer = 0
-        Dim n As Integer = 0
-        Dim o As Integer = 0
-        Dim p As Integer = 0
-        Dim q As Integer = 0
-        Dim r As Integer = 0
-        Dim s As Integer = 0
-        Dim te As Integer = 0
-        Dim u As Integer = 0
+        Dim srcRed As Integer = 0
+        Dim srcGreen As Integer = 0
+        Dim srcBlue As Integer = 0
+        Dim offsetRed As Integer = 0
+        Dim offsetGreen As Integer = 0
+        Dim offsetBlue As Integer = 0
+        Dim blue As Integer = 0
+        Dim green As Integer = 0
+        Dim red As Integer = 0
+        Dim alpha As Integer = 0
 
-        For b = 0 To srcSize.Height - 1
-            ' Index a is the column and b the row. Channel 0 is handled as blue, 2 as red and 3 as
+        For y = 0 To srcSize.Height - 1
+            ' Index x is the column and y the row. Channel 0 is handled as blue, 2 as red and 3 as
             ' alpha.
-            For a = 0 To srcSize.Width - 1
+            For x = 0 To srcSize.Width - 1
                 ' First pass
-                n = source(a, b, 0)
-                y = source(a, b, 1)
-                x = source(a, b, 2)
+                srcBlue = source(x, y, 0)
+                srcGreen = source(x, y, 1)
+                srcRed = source(x, y, 2)
 
                 ' Integer division truncates toward zero, so with the defaults red gets (-127 -
                 ' 235) \ 2 = -181.
-                o = (level - firstRed) \ 2
-                p = (level - firstGreen) \ 2
-                q = (level - firstBlue) \ 2
+                offsetRed = (level - firstRed) \ 2
+                offsetGreen = (level - firstGreen) \ 2
+                offsetBlue = (level - firstBlue) \ 2
 
                 ' Abs folds a negative sum back upward instead of clipping it. With the defaults,
                 ' red 100 becomes |100 - 181| = 81, and red 200 becomes 19, which the second pass
                 ' turns into |19 - 255| = 236.
-                te = Math.Abs(x + o)
-                s = Math.Abs(y + p)
-                r = Math.Abs(n + q)
+                red = Math.Abs(srcRed + offsetRed)
+                green = Math.Abs(srcGreen + offsetGreen)
+                blue = Math.Abs(srcBlue + offsetBlue)
 
 
                 ' Second pass
-                te = Math.Abs(te - secondRed)
-                s = Math.Abs(s - secondGreen)
-                r = Math.Abs(r - secondBlue)
+                red = Math.Abs(red - secondRed)
+                green = Math.Abs(green - secondGreen)
+                blue = Math.Abs(blue - secondBlue)
 
                 ' A disabled channel keeps its source value and ignores both passes.
-                If Not applyRed Then te = x
-                If Not applyGreen Then s = y
-                If Not applyBlue Then r = n
+                If Not applyRed Then red = srcRed
+                If Not applyGreen Then green = srcGreen
+                If Not applyBlue Then blue = srcBlue
 
-                u = source(a, b, 3)
+                alpha = source(x, y, 3)
 
                 ' The clamp keeps results from out-of-range parameters within a byte.
-                dest(a, b, 0) = If(r < 0, 0, If(r > 255, 255, r))
-                dest(a, b, 1) = If(s < 0, 0, If(s > 255, 255, s))
-                dest(a, b, 2) = If(te < 0, 0, If(te > 255, 255, te))
-                dest(a, b, 3) = If(u < 0, 0, If(u > 255, 255, u))
+                dest(x, y, 0) = If(blue < 0, 0, If(blue > 255, 255, blue))
+                dest(x, y, 1) = If(green < 0, 0, If(green > 255, 255, green))
+                dest(x, y, 2) = If(red < 0, 0, If(red > 255, 255, red))
+                dest(x, y, 3) = If(alpha < 0, 0, If(alpha > 255, 255, alpha))
             Next
 
             ' Cancel is only checked every sixteenth row, so up to fifteen more rows are written
             ' after it is set, and dest is left partly filled when False is returned. Row 0
             ' reports 0, and the last report stays below 100.
-            If (b Mod 16) = 0 Then
-                ProgressNotifier.Progress = CInt(CDbl(b) / srcSize.Height * 100.0)
+            If (y Mod 16) = 0 Then
+                ProgressNotifier.Progress = CInt(CDbl(y) / srcSize.Height * 100.0)
                 If CancelFilter Then
                     Return False
                 End If
