@@ -68,7 +68,7 @@ Public Class Emboss
         Dim channelBlue As Boolean = CBool(Parameters("Channels.Blue"))
         Dim channelAlpha As Boolean = CBool(Parameters("Channels.Alpha"))
 
-        Dim colB, colG, colR, colA, ispr As Integer
+        Dim colB, colG, colR, colA, gray As Integer
 
         For j As Integer = 0 To srcSize.Height - 1    'j = row  ( relates to vertical axis => y value)
             For i As Integer = 0 To srcSize.Width - 1   'i = pixel in row
@@ -96,12 +96,12 @@ Public Class Emboss
                     colA = source(i, j, 3)
                 End If
 
-                ispr = (colR + colG + colB) \ 3
+                gray = (colR + colG + colB) \ 3
                 If monochrome = True Then
-                    ispr = (colR + colG + colB) \ 3
-                    colR = ispr
-                    colG = ispr
-                    colB = ispr
+                    gray = (colR + colG + colB) \ 3
+                    colR = gray
+                    colG = gray
+                    colB = gray
                 End If
 
                 ' Disabled channels revert to the source after the monochrome step, so monochrome
