@@ -47,12 +47,11 @@ Namespace ColorSpaces
       Dim A As Single = C1 * Cos(H1)
       Dim B1 As Single = C1 * Sin(H1)
 
-      ' CInt rounds to the nearest integer. L3 carries the a component and A3 the b component, in
-      ' that argument order.
-      Dim L3 As Integer = CInt((A * 128))
-      Dim A3 As Integer = CInt((B1 * 128))
+      ' CInt rounds to the nearest integer.
+      Dim LabA As Integer = CInt((A * 128))
+      Dim LabB As Integer = CInt((B1 * 128))
 
-      Lab.LabToRGB(l, L3, A3, r, g, b)
+      Lab.LabToRGB(l, LabA, LabB, r, g, b)
     End Sub
   End Class
   ''' <summary>

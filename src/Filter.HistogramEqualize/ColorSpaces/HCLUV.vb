@@ -37,16 +37,16 @@ Namespace ColorSpaces
 		End Function
 
 		Public Shared Sub RGBtoHCL(r As Integer, g As Integer, b As Integer, ByRef h As Integer, ByRef c As Integer, ByRef l As Integer)
-			Dim L3 As Integer
-			Dim A3 As Integer
+			Dim LuvV As Integer
+			Dim LuvU As Integer
 			Dim H1 As Double
 			Dim C1 As Double
 
-			' The arguments are in the order L, U, V. A3 receives U and L3 receives V.
-			LUV.RGBToLUV(r, g, b, l, A3, L3)
+			' The arguments are in the order L, U, V.
+			LUV.RGBToLUV(r, g, b, l, LuvU, LuvV)
 			' Dividing by 128 makes a radius of 128 correspond to chroma 100.
-			Dim A1 As Double = A3 / 128
-			Dim B1 As Double = L3 / 128
+			Dim A1 As Double = LuvU / 128
+			Dim B1 As Double = LuvV / 128
 
 			C1 = Sqrt(A1 ^ 2 + B1 ^ 2)
 			H1 = Atan2(B1, A1)
@@ -63,11 +63,11 @@ Namespace ColorSpaces
 			Dim A As Double = C1 * Cos(H1)
 			Dim B1 As Double = C1 * Sin(H1)
 
-			' For example, h = 90 and c = 50 give L3 = 0 and A3 = 64.
-			Dim L3 As Integer = CInt((A * 128))
-			Dim A3 As Integer = CInt((B1 * 128))
+			' For example, h = 90 and c = 50 give LuvU = 0 and LuvV = 64.
+			Dim LuvU As Integer = CInt((A * 128))
+			Dim LuvV As Integer = CInt((B1 * 128))
 
-			LUV.LUVToRGB(l, L3, A3, r, g, b)
+			LUV.LUVToRGB(l, LuvU, LuvV, r, g, b)
 		End Sub
 	End Class
 	''' <summary>
@@ -105,14 +105,14 @@ Namespace ColorSpaces
 		End Function
 
 		Public Shared Sub RGBtoHCL(r As Integer, g As Integer, b As Integer, ByRef h As Integer, ByRef c As Integer, ByRef l As Integer)
-			Dim L3 As Integer
-			Dim A3 As Integer
+			Dim LabB As Integer
+			Dim LabA As Integer
 			Dim H1 As Double
 			Dim C1 As Double
 
-			Lab.RGBToLab(r, g, b, l, A3, L3)
-			Dim A1 As Double = A3 / 128
-			Dim B1 As Double = L3 / 128
+			Lab.RGBToLab(r, g, b, l, LabA, LabB)
+			Dim A1 As Double = LabA / 128
+			Dim B1 As Double = LabB / 128
 
 			C1 = Sqrt(A1 ^ 2 + B1 ^ 2)
 			H1 = Atan2(B1, A1)
@@ -127,10 +127,10 @@ Namespace ColorSpaces
 			Dim A As Double = C1 * Cos(H1)
 			Dim B1 As Double = C1 * Sin(H1)
 
-			Dim L3 As Integer = CInt((A * 128))
-			Dim A3 As Integer = CInt((B1 * 128))
+			Dim LabA As Integer = CInt((A * 128))
+			Dim LabB As Integer = CInt((B1 * 128))
 
-			Lab.LabToRGB(l, L3, A3, r, g, b)
+			Lab.LabToRGB(l, LabA, LabB, r, g, b)
 		End Sub
 	End Class
 	''' <summary>
