@@ -149,13 +149,13 @@ Public Class UI
     ''' </summary>
     Private Function GenerateVariant(Source As Bitmap, Red As Integer, Green As Integer, Blue As Integer) As Bitmap
         If Source Is Nothing Then Return Nothing
-        Dim vvv As New Variations
-        vvv.SetDefaultParams()
-        vvv.Parameters("Red") = CDbl(FormsHost.Filter.Parameters("Red")) + Red
-        vvv.Parameters("Green") = CDbl(FormsHost.Filter.Parameters("Green")) + Green
-        vvv.Parameters("Blue") = CDbl(FormsHost.Filter.Parameters("Blue")) + Blue
+        Dim variantFilter As New Variations
+        variantFilter.SetDefaultParams()
+        variantFilter.Parameters("Red") = CDbl(FormsHost.Filter.Parameters("Red")) + Red
+        variantFilter.Parameters("Green") = CDbl(FormsHost.Filter.Parameters("Green")) + Green
+        variantFilter.Parameters("Blue") = CDbl(FormsHost.Filter.Parameters("Blue")) + Blue
 
-        Return FormsHost.ApplyFilter(vvv, Source)
+        Return FormsHost.ApplyFilter(variantFilter, Source)
     End Function
 
     ''' <summary>
