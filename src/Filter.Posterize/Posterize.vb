@@ -28,7 +28,7 @@ Public Class Posterize
     ''' once every row is done.
     ''' </summary>
     Public Function ApplyFilter(source(,,) As Byte, dest(,,) As Byte, srcSize As Size, fullSize As Size, clipRegion As Rectangle) As Boolean Implements INPSFilter.ApplyFilter
-        Dim gamma As Integer = CInt(Parameters("BitDepth"))
+        Dim bitDepth As Integer = CInt(Parameters("BitDepth"))
         Dim r As Boolean = CBool(Parameters("Channels.Red"))
         Dim g As Boolean = CBool(Parameters("Channels.Green"))
         Dim b As Boolean = CBool(Parameters("Channels.Blue"))
@@ -45,16 +45,16 @@ Public Class Posterize
                 pixel_A = source(X, Y, 3)
 
                 If r = True Then
-                    pixel_R = ProsterizeValue(CByte(pixel_R), CByte(gamma))
+                    pixel_R = PosterizeValue(CByte(pixel_R), CByte(bitDepth))
                 End If
                 If g = True Then
-                    pixel_G = ProsterizeValue(CByte(pixel_G), CByte(gamma))
+                    pixel_G = PosterizeValue(CByte(pixel_G), CByte(bitDepth))
                 End If
                 If b = True Then
-                    pixel_B = ProsterizeValue(CByte(pixel_B), CByte(gamma))
+                    pixel_B = PosterizeValue(CByte(pixel_B), CByte(bitDepth))
                 End If
                 If a = True Then
-                    pixel_A = ProsterizeValue(CByte(pixel_A), CByte(gamma))
+                    pixel_A = PosterizeValue(CByte(pixel_A), CByte(bitDepth))
                 End If
 
                 dest(X, Y, 0) = ToByte(pixel_B)
@@ -75,7 +75,7 @@ Public Class Posterize
 
     End Function
 
-    Private Function ProsterizeValue(Input As Byte, bitdepth As Byte) As Byte
+    Private Function PosterizeValue(Input As Byte, bitdepth As Byte) As Byte
         Dim level As Integer
         Dim intv As Integer = 8 - CInt(bitdepth)
         ' The divisor is 2^(8 - bitdepth), so bit depth 1 gives 128 and bit depth 8 gives 1.
