@@ -148,13 +148,13 @@ Module mdlFunctions
     Function Max(ByVal ParamArray Numbers() As Object) As Integer
         Dim i As Integer
         Dim j As Integer
-        Dim tMax As Integer = -1
-        tMax = LBound(Numbers)
-        If tMax = -1 Then Return 0
+        Dim LBnd As Integer = -1
+        LBnd = LBound(Numbers)
+        If LBnd = -1 Then Return 0
         j = UBound(Numbers)
-        Max = Numbers(tMax)
+        Max = Numbers(LBnd)
         Dim tNumber As Integer
-        For i = tMax To j
+        For i = LBnd To j
             tNumber = Numbers(i)
             If tNumber > Max Then Max = tNumber
         Next
@@ -165,13 +165,13 @@ Module mdlFunctions
     Function Max(ByVal ParamArray Numbers() As Double) As Double
         Dim i As Integer
         Dim j As Integer
-        Dim tMax As Integer = -1
-        tMax = LBound(Numbers)
-        If tMax = -1 Then Return 0
+        Dim LBnd As Integer = -1
+        LBnd = LBound(Numbers)
+        If LBnd = -1 Then Return 0
         j = UBound(Numbers)
-        Max = Numbers(tMax)
+        Max = Numbers(LBnd)
         Dim tNumber As Double
-        For i = tMax To j
+        For i = LBnd To j
             tNumber = Numbers(i)
             If tNumber > Max Then Max = tNumber
         Next
@@ -180,13 +180,13 @@ Module mdlFunctions
     Function Min(ByVal ParamArray Numbers() As Integer) As Integer
         Dim i As Integer
         Dim j As Integer
-        Dim tMin As Integer = -1
-        tMin = LBound(Numbers)
-        If tMin = -1 Then Return 0
+        Dim LBnd As Integer = -1
+        LBnd = LBound(Numbers)
+        If LBnd = -1 Then Return 0
         j = UBound(Numbers)
-        Min = Numbers(tMin)
+        Min = Numbers(LBnd)
         Dim tNumber As Integer
-        For i = tMin To j
+        For i = LBnd To j
             tNumber = Numbers(i)
             If tNumber < Min Then Min = tNumber
         Next
@@ -194,13 +194,13 @@ Module mdlFunctions
     Function Min(ByVal ParamArray Numbers() As Double) As Double
         Dim i As Integer
         Dim j As Integer
-        Dim tMin As Integer = -1
-        tMin = LBound(Numbers)
-        If tMin = -1 Then Return 0
+        Dim LBnd As Integer = -1
+        LBnd = LBound(Numbers)
+        If LBnd = -1 Then Return 0
         j = UBound(Numbers)
-        Min = Numbers(tMin)
+        Min = Numbers(LBnd)
         Dim tNumber As Double
-        For i = tMin To j
+        For i = LBnd To j
             tNumber = Numbers(i)
             If tNumber < Min Then Min = tNumber
         Next
