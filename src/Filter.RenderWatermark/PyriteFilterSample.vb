@@ -56,9 +56,9 @@ Public Class PyriteFilterSample
         ' 0.5, 100 gives 1.0 and 150 gives (50*3+100)/100 = 2.5. IIf evaluates both branches,
         ' so both must convert from the stored string.
         Dim dScaleFactor As Double = IIf(Parameters("ScaleFactor") > 100, (((Parameters("ScaleFactor") - 100) * 3) + 100) / 100, Parameters("ScaleFactor") / 100)
-        Dim iFontFace As String = Parameters("FontFace")
-        Dim iFontStyle As FontStyle = Parameters("FontStyle")
-        Dim iText As String = Parameters("Text")
+        Dim fontFace As String = Parameters("FontFace")
+        Dim textStyle As FontStyle = Parameters("FontStyle")
+        Dim watermarkText As String = Parameters("Text")
 
         ' The canvas is a square as wide as the image diagonal times the scale, so text at any
         ' angle still covers the image. For example, 300x400 at scale 1 gives 500.
@@ -67,10 +67,10 @@ Public Class PyriteFilterSample
         Dim tmpWatermark As New Bitmap(bmpSize, bmpSize)
         Dim NewGraphic As Graphics = Graphics.FromImage(tmpWatermark)
         Dim iFontSize As Integer = 1
-        Dim positionFont As New Drawing.Font(iFontFace, iFontSize, iFontStyle, GraphicsUnit.Pixel, 0)
+        Dim positionFont As New Drawing.Font(fontFace, iFontSize, textStyle, GraphicsUnit.Pixel, 0)
 
         ' calculating scale factor for the font
-        Dim stringSize As SizeF = NewGraphic.MeasureString(" " & iText & " ", positionFont, bmpSize, Drawing.StringFormat.GenericDefault)
+        Dim stringSize As SizeF = NewGraphic.MeasureString(" " & watermarkText & " ", positionFont, bmpSize, Drawing.StringFormat.GenericDefault)
         ' The text is measured at 1 pixel and scaled so that it, padded with a space on each
         ' side, spans 90% of the canvas width.
         Dim ScaleFactor As Double = ((tmpWatermark.Width / stringSize.Width) * 0.9)
@@ -84,13 +84,13 @@ Public Class PyriteFilterSample
         ' SingleBitPerPixel leaves text edges unblended, so pixels are either mark or
         ' background.
         NewGraphic.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixel
-        Dim sizeF As SizeF = NewGraphic.MeasureString(iText, positionFont, bmpSize, Drawing.StringFormat.GenericDefault)
+        Dim sizeF As SizeF = NewGraphic.MeasureString(watermarkText, positionFont, bmpSize, Drawing.StringFormat.GenericDefault)
 
         ' Alpha is the opacity and all three colour channels are the lightness, giving grey.
         ' Each must lie in 0 to 255 or FromArgb throws. The text is centred on the square
         ' canvas.
         Using textBrush As New SolidBrush(Color.FromArgb(iOpacity, iLightness, iLightness, iLightness))
-            NewGraphic.DrawString(iText, positionFont, textBrush, CSng(bmpSize / 2 - (sizeF.Width / 2)), CSng(bmpSize / 2 - (sizeF.Height / 2)))
+            NewGraphic.DrawString(watermarkText, positionFont, textBrush, CSng(bmpSize / 2 - (sizeF.Width / 2)), CSng(bmpSize / 2 - (sizeF.Height / 2)))
         End Using
         positionFont.Dispose()
         NewGraphic.Dispose()
