@@ -100,17 +100,17 @@ Public Class frmStart
 
     Private Sub cmdRunOffline_Click(sender As Object, e As EventArgs) Handles cmdRunOffline.Click
         If Not IsRunAsAdmin() Then
-            Dim proc As New ProcessStartInfo
-            proc.UseShellExecute = True
-            proc.WorkingDirectory = Environment.CurrentDirectory
-            proc.FileName = Application.ExecutablePath
-            proc.Verb = "runas"
+            Dim startInfo As New ProcessStartInfo
+            startInfo.UseShellExecute = True
+            startInfo.WorkingDirectory = Environment.CurrentDirectory
+            startInfo.FileName = Application.ExecutablePath
+            startInfo.Verb = "runas"
             ' frmStart_Load parses this format back, e.g. "/offline:2 /exe:"app.exe"
             ' /startafter:True"; the Boolean prints as True/False, which CBool reads back.
-            proc.Arguments = "/offline:" & cboOffline.SelectedIndex & " /exe:""" & cboExecutable.Text & """ /startafter:" & chkOfflineStart.Checked
+            startInfo.Arguments = "/offline:" & cboOffline.SelectedIndex & " /exe:""" & cboExecutable.Text & """ /startafter:" & chkOfflineStart.Checked
 
             Try
-                Process.Start(proc)
+                Process.Start(startInfo)
 
             Catch 'The user canceled the UAC prompt
                 ' A cancelled elevation prompt makes Process.Start throw; this instance then stays

@@ -11,14 +11,14 @@ Module mdlUpdate
     Public Sub InstallUpdates()
         Dim updateDir As String = Environment.CurrentDirectory
         UpdateProgress("Preparing to install update...")
-        Dim ui As New IniFile(Path.Combine(updateDir, "update.ini"), False)
-        Dim fileName As String = ui.GetString("Update", "Filename", "")
+        Dim updateIni As New IniFile(Path.Combine(updateDir, "update.ini"), False)
+        Dim fileName As String = updateIni.GetString("Update", "Filename", "")
         If fileName = "" Then Throw New Exception("No update payloads are available for installation")
         Dim payload As String = Path.Combine(updateDir, fileName)
         frmSplash.UpdateProgressSmall(fileName)
 
         Using md5 As MD5 = MD5.Create(), fs As FileStream = File.OpenRead(payload)
-            If BitConverter.ToString(md5.ComputeHash(fs)).Replace("-", "").ToLower <> ui.GetString("Update", "Hash", "").ToLower Then
+            If BitConverter.ToString(md5.ComputeHash(fs)).Replace("-", "").ToLower <> updateIni.GetString("Update", "Hash", "").ToLower Then
                 Throw New Exception("File verification failed. The downloaded file may be corrupt. Please try to download again.")
             End If
         End Using
@@ -37,8 +37,8 @@ Module mdlUpdate
             End If
         Next
 
-        UpdateProgress("Installing update " & ui.GetString("Update", "Version", ""))
-        Dim setup As Process = Process.Start(New ProcessStartInfo With {.UseShellExecute = True, .WorkingDirectory = updateDir, .FileName = payload, .Arguments = ui.GetString("Update", "SetupCommandLineArgs", "")})
+        UpdateProgress("Installing update " & updateIni.GetString("Update", "Version", ""))
+        Dim setup As Process = Process.Start(New ProcessStartInfo With {.UseShellExecute = True, .WorkingDirectory = updateDir, .FileName = payload, .Arguments = updateIni.GetString("Update", "SetupCommandLineArgs", "")})
         Do Until setup.WaitForExit(100)
             Application.DoEvents()
         Loop
