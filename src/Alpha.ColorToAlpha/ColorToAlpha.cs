@@ -49,16 +49,16 @@ public class ColorToAlpha : INPSFilter, INPSHostedExtension
         checked
         {
             int lastRow = srcSize.Height - 1;
-            for (int i = 0; i <= lastRow; i++)
+            for (int y = 0; y <= lastRow; y++)
             {
                 int lastColumn = srcSize.Width - 1;
-                for (int j = 0; j <= lastColumn; j++)
+                for (int x = 0; x <= lastColumn; x++)
                 {
                     // Arrays are indexed [x, y, channel] with channels in B, G, R, A order.
-                    blue = source[j, i, 0];
-                    green = source[j, i, 1];
-                    red = source[j, i, 2];
-                    alpha = source[j, i, 3];
+                    blue = source[x, y, 0];
+                    green = source[x, y, 1];
+                    red = source[x, y, 2];
+                    alpha = source[x, y, 3];
                     // Opacity is the largest per-channel distance from the key colour, so the
                     // source alpha read above is discarded. With a white key, a grey of 128 gives
                     // alpha 127.
@@ -89,17 +89,17 @@ public class ColorToAlpha : INPSFilter, INPSHostedExtension
 
                     // Un-blending can fall outside 0..255, so each channel is clamped before the
                     // byte cast.
-                    dest[j, i, 0] = (byte)((blue < 0) ? 0 : ((blue > byte.MaxValue) ? 255 : ((byte)blue)));
-                    dest[j, i, 1] = (byte)((green < 0) ? 0 : ((green > byte.MaxValue) ? 255 : ((byte)green)));
-                    dest[j, i, 2] = (byte)((red < 0) ? 0 : ((red > byte.MaxValue) ? 255 : ((byte)red)));
-                    dest[j, i, 3] = (byte)((alpha < 0) ? 0 : ((alpha > byte.MaxValue) ? 255 : ((byte)alpha)));
+                    dest[x, y, 0] = (byte)((blue < 0) ? 0 : ((blue > byte.MaxValue) ? 255 : ((byte)blue)));
+                    dest[x, y, 1] = (byte)((green < 0) ? 0 : ((green > byte.MaxValue) ? 255 : ((byte)green)));
+                    dest[x, y, 2] = (byte)((red < 0) ? 0 : ((red > byte.MaxValue) ? 255 : ((byte)red)));
+                    dest[x, y, 3] = (byte)((alpha < 0) ? 0 : ((alpha > byte.MaxValue) ? 255 : ((byte)alpha)));
                 }
 
                 // Progress and cancellation are checked only every 16 rows. A cancel returns false
                 // with dest only partly written.
-                if (i % 16 == 0)
+                if (y % 16 == 0)
                 {
-                    ProgressNotifier.Progress = (int)Math.Round((double)i / (double)srcSize.Height * 100.0);
+                    ProgressNotifier.Progress = (int)Math.Round((double)y / (double)srcSize.Height * 100.0);
                     if (CancelFilter)
                     {
                         return false;
