@@ -44,7 +44,7 @@ Friend Class UtilityFunctions
             s = 0
         Else
             d = maxValue - minValue
-            s = CType(If(l > 0.5, d / (2 - maxValue - minValue), d / (maxValue + minValue)), Double)
+            s = If(l > 0.5, d / (2 - maxValue - minValue), d / (maxValue + minValue))
             Select Case maxValue
                 ' When red is the maximum and g < b the raw sector is negative, so adding 6 keeps
                 ' hue in 0..1 after the division by 6.
@@ -80,7 +80,7 @@ Friend Class UtilityFunctions
             b = l
         Else
             ' Example: l = 0.5 and s = 1 give q = 1 and p = 0, a fully saturated colour.
-            Dim q As Double = CType(If(l < 0.5, l * (1 + s), l + s - l * s), Double)
+            Dim q As Double = If(l < 0.5, l * (1 + s), l + s - l * s)
             Dim p As Double = 2 * l - q
             r = hue2rgb(p, q, h + 1.0 / 3)
             g = hue2rgb(p, q, h)
@@ -135,7 +135,7 @@ Friend Class UtilityFunctions
         NewValue /= OldMax
         NewValue *= (NewMax - NewMin)
         NewValue += NewMin
-        NewValue = CType(Math.Round(NewValue), Double)
+        NewValue = Math.Round(NewValue)
         Return NewValue
     End Function
 

@@ -60,10 +60,10 @@ Public Class ChannelMapper
         Parameters("SourceC") = CInt(NPSFilterSourceChannel.Blue)
         Parameters("SourceAlpha") = CInt(NPSFilterSourceChannel.Alpha)
 
-        Parameters("InvertA") = CBool(False)
-        Parameters("InvertB") = CBool(False)
-        Parameters("InvertC") = CBool(False)
-        Parameters("InvertAlpha") = CBool(False)
+        Parameters("InvertA") = False
+        Parameters("InvertB") = False
+        Parameters("InvertC") = False
+        Parameters("InvertAlpha") = False
     End Sub
     Public Property Parameters As Dictionary(Of String, String) Implements INPSFilter.Parameters
     ''' <summary>

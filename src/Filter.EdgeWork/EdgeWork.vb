@@ -123,7 +123,7 @@ Public Class EdgeWork : Implements INPSFilter
                 A = ToByte(A)
 
                 ' convert to black and white
-                Average = CType(R + G + B, Integer) \ 3
+                Average = (R + G + B) \ 3
                 ' Flat areas give Lightness in every channel, so the default of 128 turns them
                 ' white. Alpha is never thresholded here.
                 If (Average >= 128) Then

@@ -141,10 +141,10 @@ Public Class Noise
                         If B Then B2 = Data.B
                 End Select
 
-                dest(x, y, 0) = If(B2 < 0, 0, If(B2 > 255, 255, CInt(B2)))
-                dest(x, y, 1) = If(G2 < 0, 0, If(G2 > 255, 255, CInt(G2)))
-                dest(x, y, 2) = If(R2 < 0, 0, If(R2 > 255, 255, CInt(R2)))
-                dest(x, y, 3) = If(A2 < 0, 0, If(A2 > 255, 255, CInt(A2)))
+                dest(x, y, 0) = If(B2 < 0, 0, If(B2 > 255, 255, B2))
+                dest(x, y, 1) = If(G2 < 0, 0, If(G2 > 255, 255, G2))
+                dest(x, y, 2) = If(R2 < 0, 0, If(R2 > 255, 255, R2))
+                dest(x, y, 3) = If(A2 < 0, 0, If(A2 > 255, 255, A2))
             Next
 
             ' Progress is reported every 16 rows starting with row 0, so it stays below 100 within
@@ -171,7 +171,7 @@ Public Class Noise
         ElseIf Value > 255 Then
             Return 255
         Else
-            Return CInt(Value)
+            Return Value
         End If
     End Function
 End Class

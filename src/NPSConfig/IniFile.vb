@@ -159,7 +159,7 @@ Public Class IniFile
     Private Function _GetValue(Section As String, Key As String, [Default] As String) As String
         Dim ExtKey As String = If(Section = "", Key, Section & "." & Key)
         If s_cache.ContainsKey(ExtKey) Then
-            Return CStr(s_cache(ExtKey))
+            Return s_cache(ExtKey)
         Else
             Return [Default]
         End If

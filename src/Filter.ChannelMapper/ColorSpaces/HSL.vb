@@ -135,9 +135,9 @@ Namespace ColorSpaces
             End If
 
             ' Final clamp keeps each channel within Color.FromArgb's 0..255 range.
-            Red = CInt(mdlColor.ToBounds(CInt(cR * 255), 0, 255))
-            Green = CInt(mdlColor.ToBounds(CInt(cG * 255), 0, 255))
-            Blue = CInt(mdlColor.ToBounds(CInt(cB * 255), 0, 255))
+            Red = mdlColor.ToBounds(CInt(cR * 255), 0, 255)
+            Green = mdlColor.ToBounds(CInt(cG * 255), 0, 255)
+            Blue = mdlColor.ToBounds(CInt(cB * 255), 0, 255)
         End Sub
 
         ''' <summary>

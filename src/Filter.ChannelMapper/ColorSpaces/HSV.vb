@@ -56,11 +56,11 @@ Namespace ColorSpaces
             ElseIf Max = r Then
                 ' Adding 360 and taking Mod 360 folds negative red-sector hues up. Example:
                 ' 255,0,255 gives -60 + 360 = 300.
-                h = CInt((60 * (CDbl((g - b) / (Max - Min))) + 360) Mod 360)
+                h = CInt((60 * ((g - b) / (Max - Min)) + 360) Mod 360)
             ElseIf Max = g Then
-                h = CInt((60 * (CDbl((b - r) / (Max - Min))) + 120))
+                h = CInt((60 * ((b - r) / (Max - Min)) + 120))
             ElseIf Max = b Then
-                h = CInt((60 * (CDbl((r - g) / (Max - Min))) + 240))
+                h = CInt((60 * ((r - g) / (Max - Min)) + 240))
             End If
 
             ' Black would divide by zero, so its saturation is forced to 0.
@@ -88,12 +88,12 @@ Namespace ColorSpaces
             Dim f As Double
             Dim ss As Double
 
-            ss = CDbl(s / 255)
+            ss = s / 255
 
             ' Mod 6 folds h = 360 back into sector 0.
-            hi = CInt(Math.Floor(CDbl(h / 60)) Mod 6)
+            hi = CInt(Math.Floor(h / 60) Mod 6)
             ' f is the position inside the 60° sector, in 0..1.
-            f = CDbl(h / 60) - Math.Floor(CDbl(h / 60))
+            f = h / 60 - Math.Floor(h / 60)
 
             ' Example: h = 300, s = 255, v = 255 gives hi 5, f 0, p 0 and q 255, which is magenta
             ' 255,0,255.
