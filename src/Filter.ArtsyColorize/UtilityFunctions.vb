@@ -89,10 +89,9 @@ Friend Class UtilityFunctions
 
         ' Color.FromArgb throws ArgumentException for components outside 0..255, so each channel
         ' is clamped first.
-        Dim result As Drawing.Color = Color.FromArgb(ToBounds(CType(r * 255, Integer), 0, 255), _
+        Return Color.FromArgb(ToBounds(CType(r * 255, Integer), 0, 255), _
                     ToBounds(CType(g * 255, Integer), 0, 255), _
                     ToBounds(CType(b * 255, Integer), 0, 255))
-        Return result
 
     End Function
 

@@ -98,8 +98,7 @@ Friend Module mdlFunctions
         If G > 255 Then G = 255
         If B > 255 Then B = 255
 
-        Dim Output As Color = Color.FromArgb(R, G, B)
-        Return Output
+        Return Color.FromArgb(R, G, B)
     End Function
     Function ToBounds(ByVal Value As Integer, ByVal Min As Integer, ByVal Max As Integer) As Integer
         If Value < Min Then Return Min

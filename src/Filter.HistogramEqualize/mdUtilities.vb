@@ -82,9 +82,7 @@ Module mdUtilities
         Dim r3 As Integer = (Ag * BlendAmount + Bg * (255 - BlendAmount)) / 255
         Dim r4 As Integer = (Ab * BlendAmount + Bb * (255 - BlendAmount)) / 255
 
-        Dim BlendedColor As Color = Color.FromArgb(r1, r2, r3, r4)
-
-        Return BlendedColor
+        Return Color.FromArgb(r1, r2, r3, r4)
     End Function
 
     ''' <summary>

@@ -85,8 +85,7 @@ Module mdlFunctions
             g = hue2rgb(tP, tQ, H)
             b = hue2rgb(tP, tQ, H - (1 / 3))
         End If
-        Dim tColor As Color = Color.FromArgb(ToBounds(r * 255, 0, 255), ToBounds(g * 255, 0, 255), ToBounds(b * 255, 0, 255))
-        Return tColor
+        Return Color.FromArgb(ToBounds(r * 255, 0, 255), ToBounds(g * 255, 0, 255), ToBounds(b * 255, 0, 255))
     End Function
     ''' <summary>
     ''' T is wrapped only once, so it must already lie within -1..2.

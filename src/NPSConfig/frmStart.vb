@@ -21,14 +21,10 @@ Public Class frmStart
 
         ' Feature indexes match Commands order, because LoadFeatureList fills the combo box from
         ' it.
-        Dim command As String = CommandList(cboFeature.SelectedIndex)
-
-        args.Add(command)
+        args.Add(CommandList(cboFeature.SelectedIndex))
 
         ' Debug and safe modes give "/debug /safe " followed by the feature command.
-        Dim commandLine As String = Join(args.ToArray, " ")
-
-        txtCommandLine.Text = commandLine
+        txtCommandLine.Text = Join(args.ToArray, " ")
     End Sub
 
     Private Sub LoadFeatureList()
@@ -53,8 +49,7 @@ Public Class frmStart
         Call SetUACShieldIcon(cmdRunOffline)
 
         Dim di As New IO.DirectoryInfo(My.Application.Info.DirectoryPath)
-        Dim aryFi As IO.FileInfo() = di.GetFiles()
-        For Each fi As IO.FileInfo In aryFi
+        For Each fi As IO.FileInfo In di.GetFiles()
             If fi.Extension.ToLower = ".exe" Or fi.Extension.ToLower = ".bin" Then
                 ' The launcher's own executable is left out of the list.
                 If (fi.Name.ToLower <> My.Application.Info.AssemblyName.ToLower + ".exe") Then
