@@ -10,7 +10,7 @@ Public Class AverageBlur
 
     Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("BlurRadius") = 2
-        Parameters("EdgeFillMode") = 0
+        Parameters("EdgeFillMode") = NPSExtensionEdgeFillMode.Ignore
         Parameters("Channels.Red") = True
         Parameters("Channels.Green") = True
         Parameters("Channels.Blue") = True

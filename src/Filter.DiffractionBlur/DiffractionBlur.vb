@@ -31,7 +31,7 @@ Public Class DiffractionBlur
     ''' </summary>
     Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("BlurRadius") = 2
-        Parameters("EdgeFillMode") = 0 'Ignore
+        Parameters("EdgeFillMode") = NPSExtensionEdgeFillMode.Ignore
         Parameters("Channels.Red") = True
         Parameters("Channels.Green") = True
         Parameters("Channels.Blue") = True

@@ -20,7 +20,7 @@ Public Class HSLMixer
         Parameters("Hue") = 0
         Parameters("Saturation") = 0
         Parameters("Value") = 0
-        Parameters("AdjustmentMethod") = 0
+        Parameters("AdjustmentMethod") = ChannelAdjustmentMethod.Proportional
         Parameters("AbsoluteHue") = False
         Parameters("AbsoluteSaturation") = False
         Parameters("AbsoluteValue") = False

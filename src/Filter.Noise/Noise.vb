@@ -36,7 +36,7 @@ Public Class Noise
     ''' </summary>
     Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Intensity") = 0
-        Parameters("ColorSpace") = 0
+        Parameters("ColorSpace") = NPSColorSpace.RGB
         Parameters("Monochrome") = False
         Parameters("Channels.Red") = True
         Parameters("Channels.Green") = True

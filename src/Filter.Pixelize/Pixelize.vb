@@ -31,9 +31,8 @@ Public Class Pixelize
     End Enum
     Public Sub SetDefaultParams() Implements INPSFilter.SetDefaultParams
         Parameters("Radius") = 8
-        ' 4 selects FullBlend by enum order.
-        Parameters("SourceMode") = 4
-        Parameters("Grid") = 0
+        Parameters("SourceMode") = NPSPixelizeSourceMode.FullBlend
+        Parameters("Grid") = NPSPixelizeGridMode.None
         Parameters("Channels.Red") = True
         Parameters("Channels.Green") = True
         Parameters("Channels.Blue") = True

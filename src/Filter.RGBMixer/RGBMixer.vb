@@ -11,8 +11,7 @@ Public Class RGBMixer
         Parameters("Red") = 0
         Parameters("Green") = 0
         Parameters("Blue") = 0
-        ' 0 selects Proportional.
-        Parameters("AdjustmentMethod") = 0
+        Parameters("AdjustmentMethod") = ChannelAdjustmentMethod.Proportional
         Parameters("AbsoluteRed") = False
         Parameters("AbsoluteGreen") = False
         Parameters("AbsoluteBlue") = False

@@ -24,7 +24,7 @@ Public Class RenderGridlines
         Parameters("LockSliders") = True
         Parameters("LineThickness") = 1
         Parameters("Offset") = False
-        Parameters("ColorMode") = 0
+        Parameters("ColorMode") = NPSColorBlendMode01.Blend
         Parameters("Invert") = False
         Parameters("ExcludeIntersections") = False
         If ExtensionHost IsNot Nothing Then

@@ -34,9 +34,8 @@ Public Class PyriteFilterSample
 
     Public Sub SetDefaultParams() Implements Zentavia.NPS.ExtensionModel.INPSFilter.SetDefaultParams
         ' The dictionary holds strings, so these values are read back through conversion.
-        ' ColorMode 0 is Overlay.
         Parameters("Angle") = 0
-        Parameters("ColorMode") = 0
+        Parameters("ColorMode") = NPSGradientColorMode.Overlay
         Parameters("Lightness") = 128
         Parameters("Opacity") = 128
         Parameters("ScaleFactor") = 100

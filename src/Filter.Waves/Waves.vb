@@ -30,7 +30,7 @@ Public Class Waves
 
 		Parameters("Amplitude") = CStr(4I)
 		Parameters("Frequency") = CStr(90I)
-		Parameters("EdgeFillMode") = CStr(0)
+		Parameters("EdgeFillMode") = CStr(NPSWaveEdgeFillMode.IgnoreEdges)
 		Parameters("Horizontal") = CStr(False)
 		Parameters("Vertical") = CStr(True)
 
