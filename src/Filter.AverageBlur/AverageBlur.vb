@@ -83,18 +83,18 @@ Public Class AverageBlur
     Private Sub BlurPixel(ByRef dest(,,) As Byte, ByRef source(,,) As Byte, x As Integer, y As Integer, srcSize As Size, isVertical As Boolean, Channel_Blue As Boolean, Channel_Green As Boolean, Channel_Red As Boolean, Channel_Alpha As Boolean, BlurRadius As Integer, EdgeFillMode As NPSExtensionEdgeFillMode, weights As Double())
         'get original pixel color
 
-        Dim blue As Byte = source(x, y, 0)
-        Dim green As Byte = source(x, y, 1)
-        Dim red As Byte = source(x, y, 2)
-        Dim alpha As Byte = source(x, y, 3)
+        Dim blue As Byte = source(x, y, CH_B)
+        Dim green As Byte = source(x, y, CH_G)
+        Dim red As Byte = source(x, y, CH_R)
+        Dim alpha As Byte = source(x, y, CH_A)
 
 
         ' A radius of 0 or below copies the pixel unchanged.
         If BlurRadius <= 0 Then
-            dest(x, y, 0) = blue
-            dest(x, y, 1) = green
-            dest(x, y, 2) = red
-            dest(x, y, 3) = alpha
+            dest(x, y, CH_B) = blue
+            dest(x, y, CH_G) = green
+            dest(x, y, CH_R) = red
+            dest(x, y, CH_A) = alpha
             Return
         End If
 
@@ -127,10 +127,10 @@ Public Class AverageBlur
 
             If (isVertical AndAlso (iy >= 0 And iy < srcSize.Height)) OrElse (Not isVertical AndAlso (iy >= 0 And iy < srcSize.Width)) Then
                 'pixel is regular
-                ba += source(currentPoint.X, currentPoint.Y, 0)
-                ga += source(currentPoint.X, currentPoint.Y, 1)
-                ra += source(currentPoint.X, currentPoint.Y, 2)
-                aa += source(currentPoint.X, currentPoint.Y, 3)
+                ba += source(currentPoint.X, currentPoint.Y, CH_B)
+                ga += source(currentPoint.X, currentPoint.Y, CH_G)
+                ra += source(currentPoint.X, currentPoint.Y, CH_R)
+                aa += source(currentPoint.X, currentPoint.Y, CH_A)
                 blurRadiusSum += 1
             Else
                 'invalid pixel, use edge fill mode
@@ -160,10 +160,10 @@ Public Class AverageBlur
                             currentPoint2 = New Point(srcy, y)
                         End If
 
-                        ba += source(currentPoint2.X, currentPoint2.Y, 0)
-                        ga += source(currentPoint2.X, currentPoint2.Y, 1)
-                        ra += source(currentPoint2.X, currentPoint2.Y, 2)
-                        aa += source(currentPoint2.X, currentPoint2.Y, 3)
+                        ba += source(currentPoint2.X, currentPoint2.Y, CH_B)
+                        ga += source(currentPoint2.X, currentPoint2.Y, CH_G)
+                        ra += source(currentPoint2.X, currentPoint2.Y, CH_R)
+                        aa += source(currentPoint2.X, currentPoint2.Y, CH_A)
                         blurRadiusSum += 1
                     ''' <summary>
                     ''' Invalid pixels are replaced with reflections of valid ones
@@ -195,10 +195,10 @@ Public Class AverageBlur
                             currentPoint2 = New Point(srcy, y)
                         End If
 
-                        ba += source(currentPoint2.X, currentPoint2.Y, 0)
-                        ga += source(currentPoint2.X, currentPoint2.Y, 1)
-                        ra += source(currentPoint2.X, currentPoint2.Y, 2)
-                        aa += source(currentPoint2.X, currentPoint2.Y, 3)
+                        ba += source(currentPoint2.X, currentPoint2.Y, CH_B)
+                        ga += source(currentPoint2.X, currentPoint2.Y, CH_G)
+                        ra += source(currentPoint2.X, currentPoint2.Y, CH_R)
+                        aa += source(currentPoint2.X, currentPoint2.Y, CH_A)
                         blurRadiusSum += 1
                     ''' <summary>
                     ''' Invalid pixels have a zero alpha value
@@ -225,10 +225,10 @@ Public Class AverageBlur
 
         ' Unselected channels keep the source value, and both passes skip them, so they pass
         ' through unchanged.
-        dest(x, y, 0) = blue
-        dest(x, y, 1) = green
-        dest(x, y, 2) = red
-        dest(x, y, 3) = alpha
+        dest(x, y, CH_B) = blue
+        dest(x, y, CH_G) = green
+        dest(x, y, CH_R) = red
+        dest(x, y, CH_A) = alpha
     End Sub
 
     ''' <summary>
