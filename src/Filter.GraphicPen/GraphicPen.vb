@@ -21,7 +21,7 @@ Public Class GraphicPen
 
     Public Function ApplyFilter(source As Byte(,,), dest As Byte(,,), srcSize As Size, fullSize As Size, clipRegion As Rectangle) As Boolean Implements INPSFilter.ApplyFilter
         'Changes vars to params
-        Dim jitter As Integer = CInt(255 - CDbl(Parameters("Jitter")))
+        Dim colorWeight As Integer = CInt(255 - CDbl(Parameters("Jitter")))
         Dim RedChan As Boolean = CBool(Parameters("Channels.Red"))
         Dim GreenChan As Boolean = CBool(Parameters("Channels.Green"))
         Dim BlueChan As Boolean = CBool(Parameters("Channels.Blue"))
@@ -48,9 +48,9 @@ Public Class GraphicPen
 
                 ' Pixel blend weights are 255 - Jitter for the colour and Jitter for the grain.
                 ' With Jitter 30, b = 200 and grain 0, the result is (200*225 + 0*30)\255 = 176.
-                r = ((r * jitter) + (grained * (255 - jitter))) \ 255
-                g = ((g * jitter) + (grained * (255 - jitter))) \ 255
-                b = ((b * jitter) + (grained * (255 - jitter))) \ 255
+                r = ((r * colorWeight) + (grained * (255 - colorWeight))) \ 255
+                g = ((g * colorWeight) + (grained * (255 - colorWeight))) \ 255
+                b = ((b * colorWeight) + (grained * (255 - colorWeight))) \ 255
 
                 gray = (r + g + b) \ 3
 
