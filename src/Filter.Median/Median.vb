@@ -57,10 +57,10 @@ Public Class Median
                         ' Samples outside the image are skipped, so edge pixels take the
                         ' median of fewer values.
                         If (x + i >= 0) AndAlso (y + j >= 0) AndAlso (x + i < srcSize.Width) AndAlso (y + j < srcSize.Height) Then
-                            If blues Then HistogramChannel(0, count, medianValue, source, x, y, i, j)
-                            If greens Then HistogramChannel(1, count, medianValue, source, x, y, i, j)
-                            If reds Then HistogramChannel(2, count, medianValue, source, x, y, i, j)
-                            If alphas Then HistogramChannel(3, count, medianValue, source, x, y, i, j)
+                            If blues Then InsertSorted(0, count, medianValue, source, x, y, i, j)
+                            If greens Then InsertSorted(1, count, medianValue, source, x, y, i, j)
+                            If reds Then InsertSorted(2, count, medianValue, source, x, y, i, j)
+                            If alphas Then InsertSorted(3, count, medianValue, source, x, y, i, j)
                             ' Every selected column has received this sample, so all columns
                             ' hold count sorted values.
                             count += 1
@@ -101,7 +101,7 @@ Public Class Median
     ''' <summary>
     ''' Inserts one sample so the first count entries of the column stay sorted ascending.
     ''' </summary>
-    Private Sub HistogramChannel(ByVal Channel As Integer, ByVal count As Integer, ByRef values As Byte(,), ByRef source As Byte(,,), ByVal x As Integer, ByVal y As Integer, ByVal i As Integer, ByVal j As Integer)
+    Private Sub InsertSorted(ByVal Channel As Integer, ByVal count As Integer, ByRef values As Byte(,), ByRef source As Byte(,,), ByVal x As Integer, ByVal y As Integer, ByVal i As Integer, ByVal j As Integer)
         ' An empty column, or a value above the current maximum, is appended without scanning.
         If (count = 0) OrElse (values(count - 1, Channel) < source(x + i, y + j, Channel)) Then
             values(count, Channel) = source(x + i, y + j, Channel)
