@@ -285,8 +285,8 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
         Dim ActualRotated() As System.Drawing.Point = _
             {RotatedMin + NewCenter, RotatedMax + NewCenter, RotatedMax2 + NewCenter}
 
-        Dim RHS As New Bitmap(Width, Height)
-        Dim g As Graphics = Graphics.FromImage(RHS)
+        Dim rotatedImage As New Bitmap(Width, Height)
+        Dim g As Graphics = Graphics.FromImage(rotatedImage)
 
         g.InterpolationMode = rotateargs.InterpolationMode
         g.Clear(rotateargs.FillColor)
@@ -294,7 +294,7 @@ Public Class RenderGradient : Implements INPSFilter, INPSHostedExtension, INPSFo
         g.DrawImage(pBitmap, ActualRotated)
         g.Dispose()
 
-        Return RHS
+        Return rotatedImage
     End Function
 
     Public Function RotatePoint(ByVal p As Point, ByVal angle As Double) As Point
