@@ -46,7 +46,7 @@ Public Class Swirl
 
         ' Swirl radius in pixels scales with image width, e.g. Size 100 on a 1000-wide image gives
         ' 200.
-        Dim size2 As Double = ((Size / 500) * srcSize.Width)
+        Dim swirlRadius As Double = ((Size / 500) * srcSize.Width)
         halfW = srcSize.Width \ 2
         halfH = srcSize.Height \ 2
 
@@ -63,7 +63,7 @@ Public Class Swirl
                 OffsetY = Y - halfH
 
                 ' apply the swirl
-                Distance = amount * Math.Exp(-(OffsetX * OffsetX + OffsetY * OffsetY) / (size2 * size2))
+                Distance = amount * Math.Exp(-(OffsetX * OffsetX + OffsetY * OffsetY) / (swirlRadius * swirlRadius))
                 MappedX = CInt(Math.Cos(Distance) * OffsetX + Math.Sin(Distance) * OffsetY) + halfW
                 MappedY = CInt(-Math.Sin(Distance) * OffsetX + Math.Cos(Distance) * OffsetY) + halfH
 
