@@ -36,10 +36,9 @@ Namespace ExtensionModel
 		Function InputBoxEx(Prompt As String, Optional DialogTitle As String = "", Optional DefaultText As String = "", Optional AllowExpand As Boolean = False, Optional MultiLine As Boolean = False, Optional AllowBlankText As Boolean = False, Optional AcceptButtonText As String = "", Optional CancelButtonText As String = "") As String
 
 		''' <summary>
-		''' DefaultButton defaults to zero cast to the flags type, so no button flag is set unless
-		''' the caller passes one.
+		''' DefaultButton defaults to None, so no button flag is set unless the caller passes one.
 		''' </summary>
-		Function MsgBoxEx(DialogIdentifier As String, MessageTitle As String, MessageText As String, Optional DialogTitle As String = "", Optional Buttons As NPSDialogButtonFlags = NPSDialogButtonFlags.OK, Optional DefaultButton As NPSDialogButtonFlags = CType(0, NPSDialogButtonFlags), Optional IconIndex As NPSDialogIcon = NPSDialogIcon.None, Optional CustomIcon As Object = Nothing, Optional CanDisable As Boolean = False, Optional DisableDefaultState As Boolean = False, Optional HelpTopic As String = "", Optional DoNotShowText As String = "", Optional YesText As String = "", Optional NoText As String = "", Optional CancelText As String = "", Optional OKText As String = "", Optional AbortText As String = "", Optional RetryText As String = "", Optional IgnoreText As String = "", Optional HelpText As String = "", Optional Owner As IWin32Window = Nothing) As DialogResult
+		Function MsgBoxEx(DialogIdentifier As String, MessageTitle As String, MessageText As String, Optional DialogTitle As String = "", Optional Buttons As NPSDialogButtonFlags = NPSDialogButtonFlags.OK, Optional DefaultButton As NPSDialogButtonFlags = NPSDialogButtonFlags.None, Optional IconIndex As NPSDialogIcon = NPSDialogIcon.None, Optional CustomIcon As Object = Nothing, Optional CanDisable As Boolean = False, Optional DisableDefaultState As Boolean = False, Optional HelpTopic As String = "", Optional DoNotShowText As String = "", Optional YesText As String = "", Optional NoText As String = "", Optional CancelText As String = "", Optional OKText As String = "", Optional AbortText As String = "", Optional RetryText As String = "", Optional IgnoreText As String = "", Optional HelpText As String = "", Optional Owner As IWin32Window = Nothing) As DialogResult
 
 	End Interface
 
