@@ -122,8 +122,7 @@ Public Class ValueSlider
         Dim str_value As String = sldValue.Value.ToString
         If ValueDecimals > 0 Then
             Dim dbl_tmpvalue As Double = sldValue.Value / (10 ^ ValueDecimals)
-            Dim str_tmpformat As String = "0." & New String("0"c, ValueDecimals)
-            str_value = String.Format("{0:" & str_tmpformat & "}", dbl_tmpvalue)
+            str_value = String.Format("{0:0." & New String("0"c, ValueDecimals) & "}", dbl_tmpvalue)
         End If
         lblValue.Text = ValuePrefix & str_value & ValueSuffix
         ' This forces an immediate repaint instead of waiting for the message queue.
