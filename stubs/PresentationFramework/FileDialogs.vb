@@ -1,5 +1,5 @@
 ' Stand-in for WPF's PresentationFramework file dialogs (Microsoft.Win32.OpenFileDialog and
-' SaveFileDialog), which Mono lacks. Only the members NPS.exe calls (frmPaint.10.vb, frmPaint.28.vb);
+' SaveFileDialog), which Mono lacks. Only the members NPS.exe calls (frmPaint.ScriptRunnerAndLoad.vb, frmPaint.ValidationAndDebug.vb);
 ' they show the Windows Forms dialogs and return a nullable Boolean as WPF does.
 Namespace Microsoft.Win32
     Public MustInherit Class FileDialog
