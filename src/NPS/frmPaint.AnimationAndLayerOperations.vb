@@ -52,8 +52,7 @@ Partial Public Class frmPaint
         Dim s As New frmAnimationFrameDelay
         s.FrameDelay = Canvas.ActiveLayer.AnimationFrameDelay
         If s.ShowDialog(Me) = DialogResult.OK Then
-            Dim delay As Integer = s.FrameDelay
-            SetAllFrameDelay(delay)
+            SetAllFrameDelay(s.FrameDelay)
         End If
     End Sub
 
@@ -82,8 +81,7 @@ Partial Public Class frmPaint
         Dim s As New frmAnimationFrameDisposal()
         s.FrameDisposalMethod = Canvas.ActiveLayer.AnimationFrameDisposal
         If s.ShowDialog = DialogResult.OK Then
-            Dim disposal As NPSLayerFrameDisposalMethod = s.FrameDisposalMethod
-            SetAllFrameDisposal(disposal)
+            SetAllFrameDisposal(s.FrameDisposalMethod)
         End If
     End Sub
 
@@ -233,8 +231,7 @@ Partial Public Class frmPaint
             If reverse Then
                 angle = 360 - angle
             End If
-            Dim rotated As Bitmap = RotateImage(bm, angle, background, NPSResizeMode.None, interpolation)
-            Dim thisLayer As NPSLayer = Canvas.AddLayer(rotated, "", True)
+            Dim thisLayer As NPSLayer = Canvas.AddLayer(RotateImage(bm, angle, background, NPSResizeMode.None, interpolation), "", True)
             thisLayer.AnimationFrameDelay = perFrame
             thisLayer.AnimationFrameDisposal = NPSLayerFrameDisposalMethod.Previous
             thisLayer.ColorMode = sourceLayer.ColorMode

@@ -424,8 +424,7 @@ Partial Public Class frmPaint
 
     Private Sub mnuColorColorMode_DropDownOpening(sender As Object, e As EventArgs) Handles mnuColorColorMode.DropDownOpening
         mnuColorColorMode.DropDownItems.Clear()
-        Dim colorModes = GetLayerColorModes()
-        For Each cm In colorModes
+        For Each cm In GetLayerColorModes()
             Dim mi As New ToolStripMenuItem
             mi.Text = cm.Value
             mi.ForeColor = SkinColorTable.MenuText
@@ -444,8 +443,7 @@ Partial Public Class frmPaint
 
     Private Sub mnuColorTransparencyMode_DropDownOpening(sender As Object, e As EventArgs) Handles mnuColorTransparencyMode.DropDownOpening
         mnuColorTransparencyMode.DropDownItems.Clear()
-        Dim tml = GetLayerTransparencyModes()
-        For Each tm In tml
+        For Each tm In GetLayerTransparencyModes()
             Dim mi As New ToolStripMenuItem
             mi.Text = tm.Value
             mi.ForeColor = SkinColorTable.MenuText

@@ -225,8 +225,7 @@ Partial Public Class frmPaint
         ' A zoom level of 1.5 gives "150%" and 0.33333 gives "33.3%". Double.ToString uses the
         ' current culture, so some locales produce a comma, as in "33,3%". CheckZoomLevelMenu
         ' receives that exact string.
-        Dim ZoomStr As String = (Math.Round(e.ZoomLevel * 100, 1)).ToString() + "%"
-        CheckZoomLevelMenu(ZoomStr)
+        CheckZoomLevelMenu((Math.Round(e.ZoomLevel * 100, 1)).ToString() + "%")
     End Sub
 
     Private Sub Canvas_DocumentAnimationEnabledChanged(sender As Object, e As AnimationEnabledEventArgs) Handles Canvas.DocumentAnimationEnabledChanged
@@ -542,8 +541,7 @@ Partial Public Class frmPaint
     Private Sub OpenValidationPlaceholder(Optional IndexedLayer As Boolean = False)
         OpenDocument("npsres://pyrite_icon_32", True, False, False)
 
-        Dim arrow As Bitmap = My.Resources.arrowd
-        Canvas.AddLayer(arrow, "Validation", False, False)
+        Canvas.AddLayer(My.Resources.arrowd, "Validation", False, False)
         ' The added layer is addressed as Layers(1), which holds only while the opened document
         ' has a single layer before AddLayer.
         Canvas.SetLayerLocation(Canvas.CurrentDocument.Layers(1), New Point(4, 4))

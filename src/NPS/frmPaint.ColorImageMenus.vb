@@ -17,8 +17,7 @@ Partial Public Class frmPaint
 #Region "General UI - Colors"
     Private Sub UiColorBackground()
         UpdateStatus("Loading NPS Color Picker...", NPSStatusPanel.Main)
-        Dim PaintResult As Color = ShowColorDialog(picFillColor.BackColor, Me, NPSColorDialogType.None, True, Canvas.GetCurrentColorModeForColorPicker, Canvas.GetCurrentPaletteQuantizer, False)
-        Canvas.SetPaintColor(PaintResult, True, False, False)
+        Canvas.SetPaintColor(ShowColorDialog(picFillColor.BackColor, Me, NPSColorDialogType.None, True, Canvas.GetCurrentColorModeForColorPicker, Canvas.GetCurrentPaletteQuantizer, False), True, False, False)
         UpdateStatus("Ready", NPSStatusPanel.Main)
     End Sub
     Public Sub SetPaintColorDisplay(Color As Color, Optional IsBackground As Boolean = False, Optional InternalOnly As Boolean = False, Optional TransparentBack As Boolean = False)
@@ -260,8 +259,7 @@ End Sub
             Else
                 'selection
                 If Result.DialogResult = Windows.Forms.DialogResult.OK Then
-                    Dim FinalResult As Bitmap = mdlGraphics.ApplyColorMatrix(Canvas.SelectionImage, Result.ColorMatrix)
-                    Canvas.ReplaceSelection(FinalResult)
+                    Canvas.ReplaceSelection(mdlGraphics.ApplyColorMatrix(Canvas.SelectionImage, Result.ColorMatrix))
                 End If
             End If
         End If
@@ -320,8 +318,7 @@ End Sub
                 If Result.DialogResult = Windows.Forms.DialogResult.OK Then
                     'apply offset
                     UpdateStatus("Offsetting image, please wait...", NPSStatusPanel.Main)
-                    Dim FinalResult As Bitmap = Zentavia.NPS.mdlGraphics.OffsetImage(Canvas.ActiveLayer.ImageData, Result)
-                    Canvas.ReplaceActiveLayer(FinalResult, "Offset")
+                    Canvas.ReplaceActiveLayer(Zentavia.NPS.mdlGraphics.OffsetImage(Canvas.ActiveLayer.ImageData, Result), "Offset")
                     UpdateStatus("Ready", NPSStatusPanel.Main)
                 End If
             Else
@@ -347,8 +344,7 @@ End Sub
                 If Result.DialogResult = Windows.Forms.DialogResult.OK Then
                     'apply tile
                     UpdateStatus("Tiling image, please wait...", NPSStatusPanel.Main)
-                    Dim FinalResult As Bitmap = Zentavia.NPS.mdlGraphics.TileImage(Canvas.ActiveLayer.ImageData, Result)
-                    Canvas.ReplaceActiveLayer(FinalResult, "Tile")
+                    Canvas.ReplaceActiveLayer(Zentavia.NPS.mdlGraphics.TileImage(Canvas.ActiveLayer.ImageData, Result), "Tile")
                     UpdateStatus("Ready", NPSStatusPanel.Main)
                 End If
             Else
@@ -546,8 +542,7 @@ End Sub
     Private Function PromptModifyBackground() As DialogResult
         'warns the user that resizing the background layer of a multi-layer image resizes the canvas
         If Canvas.CurrentDocument.HasMultipleLayers AndAlso Canvas.CurrentDocument.BackgroundLayer Is Canvas.ActiveLayer Then
-            Dim Result As DialogResult = MsgBoxEx("PromptModifyBackground", "Resizing the background layer will resize the canvas.", "", "", NPSDialogButtonFlags.btnOK, NPSDialogButtonFlags.btnNone, NPSDialogIcon.None, Nothing, True, False, "", "", "", "", "", "", "", "", "", "", Me)
-            Return Result
+            Return MsgBoxEx("PromptModifyBackground", "Resizing the background layer will resize the canvas.", "", "", NPSDialogButtonFlags.btnOK, NPSDialogButtonFlags.btnNone, NPSDialogIcon.None, Nothing, True, False, "", "", "", "", "", "", "", "", "", "", Me)
         End If
     End Function
 

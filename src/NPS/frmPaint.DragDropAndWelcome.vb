@@ -189,8 +189,7 @@ Partial Public Class frmPaint
         Dim tmpPen As Pen
         ' The text is measured at 24pt and shrunk only by width. For example, a 400px string in a
         ' 300px button becomes 24*300/400 = 18pt. Height is not checked.
-        Dim tmpWidth As SizeF = e.Graphics.MeasureString(ctl.Text, New Font(ctl.Font.FontFamily, FontSize))
-        ptWidth = tmpWidth.Width
+        ptWidth = e.Graphics.MeasureString(ctl.Text, New Font(ctl.Font.FontFamily, FontSize)).Width
         If ptWidth > ctl.Width Then
             FontSize = FontSize * ctl.Width / ptWidth
         End If
@@ -301,8 +300,7 @@ Partial Public Class frmPaint
                 Else
                     If DragDropAction = NPSDragDropAction.CreateLayer Then
                         If f.ToLower.EndsWith("npsd") = False AndAlso f.ToLower.EndsWith("bru") = False Then
-                            Dim b As Bitmap = LoadFromFile(f)
-                            Canvas.AddLayer(b, IO.Path.GetFileName(f), False, False)
+                            Canvas.AddLayer(LoadFromFile(f), IO.Path.GetFileName(f), False, False)
                         Else
                             'open the image in a new instance of NPS.
                             DebMsg("Opening a new instance of NPS to load the file...", NPSDebugMessageType.PlainText)

@@ -60,8 +60,7 @@ Partial Public Class frmPaint
                     MainMenuStrip.Items.Add(mnu)
                 Else
                     'Add to the parent sub menu.
-                    Dim nGroupIndex As Integer = GetMenuGroupIndex(mnuTop, CStr(ParentParams.Item(i).Group), CInt(ParentParams.Item(i).Location))
-                    mnuTop.DropDownItems.Insert(nGroupIndex, mnu)
+                    mnuTop.DropDownItems.Insert(GetMenuGroupIndex(mnuTop, CStr(ParentParams.Item(i).Group), CInt(ParentParams.Item(i).Location)), mnu)
                     CreateMenuSeparators(mnuTop, mnu, CBool(ParentParams.Item(i).BeginsGroup), CBool(ParentParams.Item(i).EndsGroup))
                 End If
             End If

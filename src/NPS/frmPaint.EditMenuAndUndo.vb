@@ -219,8 +219,7 @@ Partial Public Class frmPaint
             .FilterIndex = IndexFromImageFormat(ImageFormatFromString(NPSSettings.ReadSettingString("Image", "Format", "PNG")))
             .OverwritePrompt = True
             .Title = "Copy To..."
-            Dim result As DialogResult = .ShowDialog
-            If result = DialogResult.OK Then
+            If .ShowDialog = DialogResult.OK Then
                 ' The filter index is cast straight to NPSImageFormat. The list from
                 ' GetImageFormatFilterString must therefore stay in enum order, matching
                 ' IndexFromImageFormat.
@@ -250,8 +249,7 @@ ErrHandler:
         dlgOpen.Title = "Paste From..."
         dlgOpen.Filter = GetImageFormatFilterString(True)
 
-        Dim result As DialogResult = dlgOpen.ShowDialog
-        If result = DialogResult.OK Then
+        If dlgOpen.ShowDialog = DialogResult.OK Then
 
             Dim b As Bitmap = LoadFromFile(dlgOpen.FileName)
             If Canvas.PromptResizeCanvasOnPaste(b) Then
@@ -610,8 +608,7 @@ ErrHandler:
                 End If
             End If
 
-            Dim GroupIndex As Integer = GetMenuGroupIndex(ParentMenu, extension.Menu.Group, extension.Menu.Location)
-            ParentMenu.DropDownItems.Insert(GroupIndex, NewOption)
+            ParentMenu.DropDownItems.Insert(GetMenuGroupIndex(ParentMenu, extension.Menu.Group, extension.Menu.Location), NewOption)
 
             AddHandler NewOption.Click, AddressOf ExtensionMenuHandler
 

@@ -59,8 +59,7 @@ Partial Public Class frmPaint
         If FullPath <> "" Then
             extensionpath = AddSeparator(FullPath)
         End If
-        Dim inipath As String = extensionpath & "extension.ini"
-        Dim inifile As New INIFile(inipath, True)
+        Dim inifile As New INIFile(extensionpath & "extension.ini", True)
         executablename = inifile.GetString("General.ExecutableName", "")
         DebMsg("Executable name = " & executablename, NPSDebugMessageType.PlainText)
         libraryname = inifile.GetString("General.ClassName", "")
@@ -213,8 +212,7 @@ Partial Public Class frmPaint
                 ' When UI.Type is missing, a UI.Definition implies "Simple" and no definition
                 ' implies "None". "None" runs the filter without showing a dialog.
                 If uitype = "" Then
-                    Dim suit As String = inifile.GetString("UI.Definition", "")
-                    If suit <> "" Then
+                    If inifile.GetString("UI.Definition", "") <> "" Then
                         uitype = "Simple"
                     Else
                         uitype = "None"
@@ -663,8 +661,7 @@ Partial Public Class frmPaint
                                 ' Only whole-layer replacement honors SetUndo, which defaults to
                                 ' True. False passes an empty name; selection replacement ignores
                                 ' it.
-                                Dim setUndo As Boolean = StringToBool(cfgf.GetString("Return", "SetUndo", "True"))
-                                Canvas.ReplaceActiveLayer(indexedOutput, IIf(setUndo, displayname, ""))
+                                Canvas.ReplaceActiveLayer(indexedOutput, IIf(StringToBool(cfgf.GetString("Return", "SetUndo", "True")), displayname, ""))
                             End If
                         End If
                     End If

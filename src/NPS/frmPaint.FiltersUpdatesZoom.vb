@@ -150,8 +150,7 @@ Partial Public Class frmPaint
 
     'Auto update
     Private Sub mnuHelpUpdateSettings_Click(sender As Object, e As EventArgs) Handles mnuHelpUpdateSettings.Click
-        Dim nfm As NPSConfigurationDialog = GetSimpleConfigurationDialog("pagUpdate", "Update Options", False)
-        nfm.ShowDialog()
+        GetSimpleConfigurationDialog("pagUpdate", "Update Options", False).ShowDialog()
     End Sub
 
     Private Sub mnuHelpCheckUpdates_Click(sender As Object, e As EventArgs) Handles mnuHelpCheckUpdates.Click
@@ -265,8 +264,7 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub LoadZoomMenus()
-        Dim intZoomLevels As Integer = Canvas.ZoomLevels.Length - 1
-        For i As Integer = 0 To intZoomLevels
+        For i As Integer = 0 To Canvas.ZoomLevels.Length - 1
             ' A zoom level of 0.5 gives "50" and a menu text of "50%".
             Dim sZoom As String = (Canvas.ZoomLevels(i) * 100).ToString
             Dim nmnuItem As New ToolStripMenuItem
@@ -474,8 +472,7 @@ Partial Public Class frmPaint
                     Case NPSLayerColorMode.TrueColor
                         ' For true color, the first layer's transparency mode decides between ARGB
                         ' and RGB.
-                        Dim CurLayerAlphaTypes As NPSLayerTransparencyMode = Canvas.CurrentDocument.Layers(0).TransparencyMode
-                        Select Case CurLayerAlphaTypes
+                        Select Case Canvas.CurrentDocument.Layers(0).TransparencyMode
                             Case NPSLayerTransparencyMode.AlphaChannel, NPSLayerTransparencyMode.AlphaBit
                                 CurLayerTypes = "ARGB"
                             Case Else

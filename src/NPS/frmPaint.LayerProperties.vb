@@ -502,8 +502,7 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub MnuDebugDumpUndoHistory_Click(sender As Object, e As EventArgs)
-        Dim Info As String = "Undo history: Current step " & Canvas.UndoManager.Position & " out of " & Canvas.UndoManager.Count
-        MsgBoxEx("", Info, Canvas.UndoManager.DumpDebugInfo(), "", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Nothing)
+        MsgBoxEx("", "Undo history: Current step " & Canvas.UndoManager.Position & " out of " & Canvas.UndoManager.Count, Canvas.UndoManager.DumpDebugInfo(), "", Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Nothing)
     End Sub
 
     Private Sub MnuDebugEndMultiUndoStep_Click(sender As Object, e As EventArgs)

@@ -180,8 +180,7 @@ Partial Public Class frmPaint
     ''' </summary>
     Private Sub OpenDocument_RotateEXIF()
         If Canvas.CurrentDocument Is Nothing Then Exit Sub
-        Dim newData As Bitmap = RotateFlipImage(Canvas.ActiveLayer.ImageData, Canvas.CurrentDocument.ImageInfo.Orientation)
-        Canvas.ReplaceActiveLayer(newData, "Render EXIF Orientation")
+        Canvas.ReplaceActiveLayer(RotateFlipImage(Canvas.ActiveLayer.ImageData, Canvas.CurrentDocument.ImageInfo.Orientation), "Render EXIF Orientation")
         Canvas.CurrentDocument.ImageInfo.Orientation = RotateFlipType.RotateNoneFlipNone
         CloseDialogStrip()
     End Sub
@@ -328,8 +327,7 @@ Partial Public Class frmPaint
                 ContainsImage = False
             End Try
             If ContainsImage Then Exit Do
-            Dim Confirm As DialogResult = MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, 32 + 2, 0, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
-            If Confirm <> DialogResult.Retry Then
+            If MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, 32 + 2, 0, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Retry Then
                 UpdateEditMenu(True)
                 Exit Sub
             End If
@@ -442,8 +440,7 @@ ErrorHandler:
             MsgBoxEx("", "Cannot revert to the last saved version of the file.", "No file is currently open for editing. Please open a file first by clicking File > Open or pressing Ctrl+O.", "Revert To Last Saved", 1, 0, 3, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             Exit Sub
         End If
-        Dim Answer As DialogResult = MsgBoxEx("", "Are you sure you want to revert to the last saved version of the file?", "If you revert your changes, you will lose them permanently.", "Revert To Last Saved", 12, 8, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
-        If Answer <> DialogResult.Yes Then Exit Sub
+        If MsgBoxEx("", "Are you sure you want to revert to the last saved version of the file?", "If you revert your changes, you will lose them permanently.", "Revert To Last Saved", 12, 8, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Yes Then Exit Sub
         ' Reloads from disk and discards in-memory changes without a save prompt. The confirmation
         ' above is the only guard.
         OpenDocument(strFileName, False, False, False)

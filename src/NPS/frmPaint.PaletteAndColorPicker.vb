@@ -298,11 +298,9 @@ Partial Public Class frmPaint
         ' SourceControl tells which color box opened the context menu. Any other source does
         ' nothing.
         If DirectCast(menu.Owner, ContextMenuStrip).SourceControl Is picForeColor Then
-            Dim col As Color = ShowColorDialog(Canvas.PaintForegroundColor, Me, Type, True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer())
-            Canvas.SetPaintColor(col)
+            Canvas.SetPaintColor(ShowColorDialog(Canvas.PaintForegroundColor, Me, Type, True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer()))
         ElseIf DirectCast(menu.Owner, ContextMenuStrip).SourceControl Is picFillColor Then
-            Dim col As Color = ShowColorDialog(Canvas.PaintBackgroundColor, Me, Type, True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer())
-            Canvas.SetPaintColor(col, True)
+            Canvas.SetPaintColor(ShowColorDialog(Canvas.PaintBackgroundColor, Me, Type, True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer()), True)
         End If
     End Sub
 
@@ -420,8 +418,7 @@ Partial Public Class frmPaint
         UpdateStatus("Loading NPS Color Picker...")
         ' The dialog starts from the box's shown color. It uses the default dialog type because
         ' the type argument is omitted.
-        Dim col As Color = ShowColorDialog(picForeColor.BackColor, Me, , True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer())
-        Canvas.SetPaintColor(col)
+        Canvas.SetPaintColor(ShowColorDialog(picForeColor.BackColor, Me, , True, Canvas.GetCurrentColorModeForColorPicker(), Canvas.GetCurrentPaletteQuantizer()))
         UpdateStatus("Ready")
     End Sub
 

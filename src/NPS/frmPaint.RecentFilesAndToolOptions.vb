@@ -78,8 +78,7 @@ Partial Public Class frmPaint
         mnuFileMRUSeparator2.Visible = False
     End Sub
     Private Sub MRUItemClickHandler(ByVal sender As Object, e As EventArgs)
-        Dim tmp As String = CType(CType(sender, ToolStripMenuItem).Tag, String)
-        OpenDocumentMRU(tmp)
+        OpenDocumentMRU(CType(CType(sender, ToolStripMenuItem).Tag, String))
     End Sub
     Private Sub OpenDocumentMRU(ByVal FileName As String)
         Dim blnSuccess As Boolean = False
@@ -208,8 +207,7 @@ Partial Public Class frmPaint
         Return New DocumentTemplate("Default Size", sz, "White", True)
     End Function
     Private Sub NewDocumentTemplateClickHandler(sender As Object, e As EventArgs)
-        Dim dt As DocumentTemplate = CType(CType(sender, ToolStripMenuItem).Tag, DocumentTemplate)
-        LaunchTemplate(dt)
+        LaunchTemplate(CType(CType(sender, ToolStripMenuItem).Tag, DocumentTemplate))
     End Sub
     Private Sub LaunchTemplate(dt As DocumentTemplate)
         ' An empty Source marks a built-in size, which is created directly.

@@ -424,8 +424,7 @@ Partial Public Class frmPaint
                 Case "uisetallframedisposal"
                     UiSetAllFrameDisposal()
                 Case "uishowconfigdialogsingle"
-                    Dim cdlg = GetSimpleConfigurationDialog(e.Params(0), "Settings", False)
-                    cdlg.ShowDialog()
+                    GetSimpleConfigurationDialog(e.Params(0), "Settings", False).ShowDialog()
                 Case "uishowreleasenotes"
                     ShowReleaseNotesUI()
                 Case "uitogglefullscreen"

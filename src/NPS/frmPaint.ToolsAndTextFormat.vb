@@ -251,8 +251,7 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub tbButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbRectangularSelect.Click, tbPencil.Click, tbLine.Click, tbWarp.Click, tbHand.Click, tbFreeformSelect.Click, tbZoom.Click, tbMagicWand.Click, tbGradient.Click, tbEyedropper.Click, tbFill.Click, tbEraser.Click, tbAirbrush.Click, tbFilterTool.Click, tbBasicRectangle.Click, tbRoundedRectangle.Click, tbEllipse.Click, tbPolygon.Click, tbText.Click, tbBezier.Click, tbClone.Click, tbTextureBrush.Click, tbBrush.Click, tbCustomBrush.Click, tbMove.Click, tbPointer.Click
-        Dim tbCurrentButton As ToolStripButton = CType(sender, ToolStripButton)
-        LoadToolByName(tbCurrentButton.Name)
+        LoadToolByName(CType(sender, ToolStripButton).Name)
     End Sub
 
     Private Sub LoadToolByName(ToolName As String)
@@ -557,9 +556,7 @@ Partial Public Class frmPaint
 
     Private Sub mnuColorTransCol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuColorTransCol.Click
         ' The dialog starts from the colour currently shown in picTBack.
-        Dim NewTransCol As Color = ShowColorDialog(picTBack.BackColor)
-
-        SetTransparentColor(NewTransCol)
+        SetTransparentColor(ShowColorDialog(picTBack.BackColor))
     End Sub
 
     ''' <summary>

@@ -224,9 +224,8 @@ Partial Public Class frmPaint
         LayerList.Top = tsSSidebar.Top + tsSSidebar.Height + (4 * FactorMulti)
         ' The layer list fills what remains of the right panel. It is floored at 16 px so a short
         ' window never gives it a zero or negative height.
-        Dim iTemp As Integer = RightPanel.Height - LayerList.Top - 4
         ' The floor applies when the right panel is shorter than the list's top plus 4.
-        LayerList.Height = Math.Max(iTemp, 16)
+        LayerList.Height = Math.Max(RightPanel.Height - LayerList.Top - 4, 16)
         cmdShowLayers.Top = RightPanel.ClientRectangle.Height - cmdShowLayers.Height - 1
 
         ' This runs last so the minimum size sees every final size.
