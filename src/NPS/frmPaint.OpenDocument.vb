@@ -32,7 +32,7 @@ Partial Public Class frmPaint
                 If Not ForceSameFile Then AsNewDocument = True
             End If
             If LastFromEnd(FileName, ".").ToLower = "npl" Then
-                If MsgBoxEx("ErrorPaletteFile", "Color palettes cannot be opened directly.", "To view or modify a color palette, please use Component Manager to import it." + vbNewLine + vbNewLine + FileName, "", 3, 0, 2, Nothing, False, False, "", "", "", "", "", "Open Palette Editor", "", "", "", "", Me) = DialogResult.OK Then
+                If MsgBoxEx("ErrorPaletteFile", "Color palettes cannot be opened directly.", "To view or modify a color palette, please use Component Manager to import it." + vbNewLine + vbNewLine + FileName, "", NPSDialogButtonFlags.OKCancel, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Open Palette Editor", "", "", "", "", Me) = DialogResult.OK Then
                     Dim pgColorPalette As NPSConfigurationDialog = GetSimpleConfigurationDialog("pagColorPalettes", "Color Palettes", False)
                     If TypeOf pgColorPalette Is NPSSimpleConfigurationDialog Then
                         If TypeOf pgColorPalette.CurPage Is pagColorPalettes Then
@@ -61,12 +61,12 @@ Partial Public Class frmPaint
             Try
                 NewDocument = NPSDocument.FromFile(FileName, GetGenericProgressNotifier(), ForceMultiframe)
             Catch ex As Ionic.Zip.BadPasswordException
-                MsgBoxEx("", "This document is password protected", "This version of " + GetAppTitle("", True, "") + " cannot open password-protected files. Please remove the password and try again.", "Open Document", 1, 0, 1, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                MsgBoxEx("", "This document is password protected", "This version of " + GetAppTitle("", True, "") + " cannot open password-protected files. Please remove the password and try again.", "Open Document", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             Catch ex As NPSImageFormatException
-                MsgBoxEx("ErrorFileOpen", GetAppTitle("", True, "") + " cannot open the file '" + LastFromEnd(FileName, PathSeparator) + "'.", ex.Message + vbNewLine + vbNewLine + "The file is not in a format supported by NPS. Make sure the file you are trying to open is a valid " + GetSupportedFormatString() + " file.", "", 1, 0, 1, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                MsgBoxEx("ErrorFileOpen", GetAppTitle("", True, "") + " cannot open the file '" + LastFromEnd(FileName, PathSeparator) + "'.", ex.Message + vbNewLine + vbNewLine + "The file is not in a format supported by NPS. Make sure the file you are trying to open is a valid " + GetSupportedFormatString() + " file.", "", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             Catch ex As OutOfMemoryException
                 ' Handled like an unsupported format, but the exception text is not shown.
-                MsgBoxEx("ErrorFileOpen", GetAppTitle("", True, "") + " cannot open the file '" + LastFromEnd(FileName, PathSeparator) + "'.", "The file is not in a format supported by NPS. Make sure the file you are trying to open is a valid " + GetSupportedFormatString() + " file.", "", 1, 0, 1, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                MsgBoxEx("ErrorFileOpen", GetAppTitle("", True, "") + " cannot open the file '" + LastFromEnd(FileName, PathSeparator) + "'.", "The file is not in a format supported by NPS. Make sure the file you are trying to open is a valid " + GetSupportedFormatString() + " file.", "", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             End Try
 
             If NewDocument Is Nothing Then
@@ -150,7 +150,7 @@ Partial Public Class frmPaint
     End Sub
 
     Private Sub OpenDocument_NPSDVersionWarning(sender As Object, e As EventArgs)
-        MsgBoxEx("", "The image was created using a newer version of " + GetAppTitle("", True, "") + ".", "You may not see all content and will lose that data if you save. It is strongly recommended that you save a separate copy of the file if you want to work on it." + vbNewLine + vbNewLine + "Details:" + vbNewLine + Canvas.CurrentDocument.ErrorList.Aggregate(Function(i, j) i + vbNewLine + j), "Open", 1, 0, 2, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+        MsgBoxEx("", "The image was created using a newer version of " + GetAppTitle("", True, "") + ".", "You may not see all content and will lose that data if you save. It is strongly recommended that you save a separate copy of the file if you want to work on it." + vbNewLine + vbNewLine + "Details:" + vbNewLine + Canvas.CurrentDocument.ErrorList.Aggregate(Function(i, j) i + vbNewLine + j), "Open", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
     End Sub
 
     ''' <summary>
@@ -158,11 +158,11 @@ Partial Public Class frmPaint
     ''' &gt; 0, which Aggregate needs.
     ''' </summary>
     Private Sub OpenDocument_NPSDWarning(sender As Object, e As EventArgs)
-        MsgBoxEx("", "The document contains information that " + GetAppTitle("", True, "") + " does not recognize.", "You may not see all content and will lose that data if you save. It is strongly recommended that you save a separate copy of the file if you want to work on it." + vbNewLine + vbNewLine + "Details:" + vbNewLine + Canvas.CurrentDocument.ErrorList.Aggregate(Function(i, j) i + vbNewLine + j), "Open", 1, 0, 2, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+        MsgBoxEx("", "The document contains information that " + GetAppTitle("", True, "") + " does not recognize.", "You may not see all content and will lose that data if you save. It is strongly recommended that you save a separate copy of the file if you want to work on it." + vbNewLine + vbNewLine + "Details:" + vbNewLine + Canvas.CurrentDocument.ErrorList.Aggregate(Function(i, j) i + vbNewLine + j), "Open", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
     End Sub
 
     Private Sub OpenDocument_SemiTransPaletteWarning(sender As Object, e As EventArgs)
-        MsgBoxEx("", GetAppTitle("", True, "") + " does not fully support editing palettes with semitransparent colors.", "You may continue to edit the image in Indexed mode but drawing tools may not correctly find the semitransparent colors and not all formats support saving images like this." + vbNewLine + vbNewLine + "It is recommended that you convert the image to True Color mode for unrestricted editing.", "Open", 1, 0, 2, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+        MsgBoxEx("", GetAppTitle("", True, "") + " does not fully support editing palettes with semitransparent colors.", "You may continue to edit the image in Indexed mode but drawing tools may not correctly find the semitransparent colors and not all formats support saving images like this." + vbNewLine + vbNewLine + "It is recommended that you convert the image to True Color mode for unrestricted editing.", "Open", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
     End Sub
 
     ''' <summary>
@@ -327,7 +327,7 @@ Partial Public Class frmPaint
                 ContainsImage = False
             End Try
             If ContainsImage Then Exit Do
-            If MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, 32 + 2, 0, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Retry Then
+            If MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, NPSDialogButtonFlags.Retry Or NPSDialogButtonFlags.Cancel, NPSDialogButtonFlags.None, NPSDialogIcon.Question, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Retry Then
                 UpdateEditMenu(True)
                 Exit Sub
             End If
@@ -344,7 +344,7 @@ Partial Public Class frmPaint
         End If
         Dim clp As Bitmap = NPSClipboard.GetImage()
         If clp Is Nothing Then
-            MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, 1, 0, 2, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+            MsgBoxEx("", "There is no image in the clipboard.", "Please make sure that a valid image has been copied to the clipboard." + vbNewLine + vbNewLine + "Copy an image to the clipboard and try again.", Text, NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             Exit Sub
         End If
         ' A non-empty clipboard title becomes the document's Title metadata.
@@ -437,10 +437,10 @@ ErrorHandler:
         ' Only file-bound documents can be reverted. New, pasted, template and recovered documents
         ' have an empty strFileName.
         If strFileName = "" Then
-            MsgBoxEx("", "Cannot revert to the last saved version of the file.", "No file is currently open for editing. Please open a file first by clicking File > Open or pressing Ctrl+O.", "Revert To Last Saved", 1, 0, 3, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+            MsgBoxEx("", "Cannot revert to the last saved version of the file.", "No file is currently open for editing. Please open a file first by clicking File > Open or pressing Ctrl+O.", "Revert To Last Saved", NPSDialogButtonFlags.OK, NPSDialogButtonFlags.None, NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             Exit Sub
         End If
-        If MsgBoxEx("", "Are you sure you want to revert to the last saved version of the file?", "If you revert your changes, you will lose them permanently.", "Revert To Last Saved", 12, 8, 4, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Yes Then Exit Sub
+        If MsgBoxEx("", "Are you sure you want to revert to the last saved version of the file?", "If you revert your changes, you will lose them permanently.", "Revert To Last Saved", NPSDialogButtonFlags.YesNo, NPSDialogButtonFlags.No, NPSDialogIcon.Question, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me) <> DialogResult.Yes Then Exit Sub
         ' Reloads from disk and discards in-memory changes without a save prompt. The confirmation
         ' above is the only guard.
         OpenDocument(strFileName, False, False, False)

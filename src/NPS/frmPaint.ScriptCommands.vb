@@ -33,7 +33,7 @@ Partial Public Class frmPaint
                 Case "alert"
                     ' The second parameter is optional. Without it, the dialog shows "Click OK to
                     ' continue."
-                    MsgBoxEx("", e.Params(0), If(e.Params.Length > 1, e.Params(1), "Click OK to continue."), "NPS Scripting", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                    MsgBoxEx("", e.Params(0), If(e.Params.Length > 1, e.Params(1), "Click OK to continue."), "NPS Scripting", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                 Case "animationnextframe"
                     Canvas.AnimationNextFrame(False)
                 Case "animationprevframe"
@@ -207,7 +207,7 @@ Partial Public Class frmPaint
                     ' existence. The message quotes the argument as given, not the resolved path.
                     ' Exit Sub here skips the status reset.
                     If strScriptPath = "" OrElse Not System.IO.File.Exists(strScriptPath) Then
-                        MsgBoxEx("", "The script '" & e.Params(0) & "' does not exist", "Please specify a valid script", "NPS Scripting", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                        MsgBoxEx("", "The script '" & e.Params(0) & "' does not exist", "Please specify a valid script", "NPS Scripting", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                         Exit Sub
                     End If
 
@@ -255,7 +255,7 @@ Partial Public Class frmPaint
                         If Canvas.CurrentTool = NPSDrawingTool.Move Then
                             Canvas.MoveLayer(Canvas.ActiveLayer, TextToScriptableType(Of NPSObjectMoveType)(e.Params(0)))
                         Else
-                            MsgBoxEx("", "Nothing to move", "Please create a movable object or select the Move tool", "", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                            MsgBoxEx("", "Nothing to move", "Please create a movable object or select the Move tool", "", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                         End If
                     End If
                 Case "newdocument"
@@ -271,7 +271,7 @@ Partial Public Class frmPaint
                             If NPSClipboard.ContainsImage Then
                                 newTemplate = New DocumentTemplate("clipboard", NPSClipboard.GetImage.Size, "white", True)
                             Else
-                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                                MsgBoxEx("", "The clipboard does not contain an image", "The default size will be used instead.", "New", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Information, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                                 newTemplate = GetDefaultDocumentTemplate()
                             End If
                         ElseIf e.Params(0).ToLower.EndsWith(".npst") Then
@@ -438,10 +438,10 @@ Partial Public Class frmPaint
             End Select
             UpdateStatus("Ready", NPSStatusPanel.Main)
         Catch ex As IndexOutOfRangeException
-            MsgBoxEx("", "Missing parameter for action """ & e.MethodName & """", "This command requires additional parameters.", "NPS Scripting", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Close", "", "", "", "", Me)
+            MsgBoxEx("", "Missing parameter for action """ & e.MethodName & """", "This command requires additional parameters.", "NPS Scripting", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "Close", "", "", "", "", Me)
             UpdateStatus("Ready", NPSStatusPanel.Main)
         Catch ex As Exception
-            MsgBoxEx("", "Error when executing action " & e.MethodName, ex.Message, "NPS Scripting", NPSDialogButtonFlags.Right, 0, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+            MsgBoxEx("", "Error when executing action " & e.MethodName, ex.Message, "NPS Scripting", NPSDialogButtonFlags.Right, NPSDialogButtonFlags.None, NPSDialogIcon.Error, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
             UpdateStatus("Ready", NPSStatusPanel.Main)
         End Try
         ' This runs after a normal finish and after either handled exception. Only the Exit Sub
