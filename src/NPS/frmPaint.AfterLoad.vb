@@ -193,7 +193,7 @@ Partial Class frmPaint
             tmpDocName = Canvas.GetDocumentTitle()
             If tmpDocName = "" Then
                 If strFileName = "" Then
-                    tmpDocName = NeWImageFilename()
+                    tmpDocName = NewImageFilename()
                 Else
                     tmpDocName = My.Computer.FileSystem.GetName(strFileName)
                 End If
@@ -202,7 +202,7 @@ Partial Class frmPaint
         Return tmpDocName
     End Function
 
-    Private Function NeWImageFilename() As String
+    Private Function NewImageFilename() As String
         If NewDocumentCount > 0 Then
             ' A count of 3 gives "Untitled-3". With a count of 0 the name stays empty.
             Return "Untitled-" & CStr(NewDocumentCount)

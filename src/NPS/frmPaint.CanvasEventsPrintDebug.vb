@@ -338,9 +338,9 @@ Partial Public Class frmPaint
     Private Function PreparePrintDocument() As System.Drawing.Printing.PrintDocument
         Dim doc As New System.Drawing.Printing.PrintDocument
         Dim thisfile As String = LastFromEnd(strFileName, PathSeparator)
-        ' If LastFromEnd yields an empty string, NeWImageFilename supplies the name. A path ending
+        ' If LastFromEnd yields an empty string, NewImageFilename supplies the name. A path ending
         ' in "cat.png" gives the job name "NPS - cat.png".
-        If thisfile = "" Then thisfile = NeWImageFilename()
+        If thisfile = "" Then thisfile = NewImageFilename()
         doc.DocumentName = "NPS - " + thisfile
         doc.PrinterSettings = PrintSettings
         doc.DefaultPageSettings = PageSettings

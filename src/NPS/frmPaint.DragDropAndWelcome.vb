@@ -69,12 +69,12 @@ Partial Public Class frmPaint
         End If
 
         ' The margin scales with the form's DPI factor. For an 800x600 panel at factor 1, Margin
-        ' is 16, qtrw is 400 and qtrh is 300. Each button is then 368x268, and the second column
+        ' is 16, halfWidth is 400 and halfHeight is 300. Each button is then 368x268, and the second column
         ' starts at 16+368+32=416.
         Dim Margin As Integer = 16 * FormScaleFactor.Width
 
-        Dim qtrw As Integer = pnlDragon.Width \ 2
-        Dim qtrh As Integer = pnlDragon.Height \ 2
+        Dim halfWidth As Integer = pnlDragon.Width \ 2
+        Dim halfHeight As Integer = pnlDragon.Height \ 2
 
         If Window = 1 Then
             cmdFileDropCurrentWindow.Width = pnlDragon.Width - Margin * 2
@@ -83,36 +83,36 @@ Partial Public Class frmPaint
             cmdFileDropCurrentWindow.Top = Margin
 
         ElseIf Window = 2 Then
-            cmdFileDropCurrentWindow.Width = qtrw - Margin * 2
-            cmdFileDropCurrentWindow.Height = qtrh - Margin * 2
+            cmdFileDropCurrentWindow.Width = halfWidth - Margin * 2
+            cmdFileDropCurrentWindow.Height = halfHeight - Margin * 2
             cmdFileDropCurrentWindow.Left = Margin
             ' In the two-button layout the buttons are centred vertically: 300-(268\2)=166 for the
             ' example above.
-            cmdFileDropCurrentWindow.Top = qtrh - (cmdFileDropCurrentWindow.Height \ 2)
+            cmdFileDropCurrentWindow.Top = halfHeight - (cmdFileDropCurrentWindow.Height \ 2)
 
-            cmdFileDropNewWindow.Width = qtrw - Margin * 2
-            cmdFileDropNewWindow.Height = qtrh - Margin * 2
+            cmdFileDropNewWindow.Width = halfWidth - Margin * 2
+            cmdFileDropNewWindow.Height = halfHeight - Margin * 2
             cmdFileDropNewWindow.Left = cmdFileDropCurrentWindow.Left + cmdFileDropCurrentWindow.Width + Margin * 2
-            cmdFileDropNewWindow.Top = qtrh - (cmdFileDropNewWindow.Height \ 2)
+            cmdFileDropNewWindow.Top = halfHeight - (cmdFileDropNewWindow.Height \ 2)
 
         ElseIf Window = 4 Then
-            cmdFileDropCurrentWindow.Width = qtrw - Margin * 2
-            cmdFileDropCurrentWindow.Height = qtrh - Margin * 2
+            cmdFileDropCurrentWindow.Width = halfWidth - Margin * 2
+            cmdFileDropCurrentWindow.Height = halfHeight - Margin * 2
             cmdFileDropCurrentWindow.Left = Margin
             cmdFileDropCurrentWindow.Top = Margin
 
-            cmdFileDropNewWindow.Width = qtrw - Margin * 2
-            cmdFileDropNewWindow.Height = qtrh - Margin * 2
+            cmdFileDropNewWindow.Width = halfWidth - Margin * 2
+            cmdFileDropNewWindow.Height = halfHeight - Margin * 2
             cmdFileDropNewWindow.Left = cmdFileDropCurrentWindow.Left + cmdFileDropCurrentWindow.Width + Margin * 2
             cmdFileDropNewWindow.Top = Margin
 
-            cmdFileDropSelection.Width = qtrw - Margin * 2
-            cmdFileDropSelection.Height = qtrh - Margin * 2
+            cmdFileDropSelection.Width = halfWidth - Margin * 2
+            cmdFileDropSelection.Height = halfHeight - Margin * 2
             cmdFileDropSelection.Left = Margin
             cmdFileDropSelection.Top = cmdFileDropCurrentWindow.Top + cmdFileDropCurrentWindow.Height + Margin * 2
 
-            cmdFileDropNewLayer.Width = qtrw - Margin * 2
-            cmdFileDropNewLayer.Height = qtrh - Margin * 2
+            cmdFileDropNewLayer.Width = halfWidth - Margin * 2
+            cmdFileDropNewLayer.Height = halfHeight - Margin * 2
             cmdFileDropNewLayer.Left = cmdFileDropCurrentWindow.Left + cmdFileDropCurrentWindow.Width + Margin * 2
             cmdFileDropNewLayer.Top = cmdFileDropCurrentWindow.Top + cmdFileDropCurrentWindow.Height + Margin * 2
         End If

@@ -358,11 +358,11 @@ Partial Public Class frmPaint
                                 If frm.Filter.Parameters.ContainsKey(p) Then
                                     frm.Filter.Parameters(p) = Parameters(p)
                                 Else
-                                    Dim isp As String = ""
+                                    Dim validParameters As String = ""
                                     For Each s As String In frm.Filter.Parameters.Keys
-                                        isp &= s & vbCrLf
+                                        validParameters &= s & vbCrLf
                                     Next
-                                    MsgBoxEx("", "Invalid parameter specified: " & p, "The parameter " & p & " is not valid for this filter. Valid parameters are: " & vbCrLf & isp, frm.Filter.DisplayName, Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
+                                    MsgBoxEx("", "Invalid parameter specified: " & p, "The parameter " & p & " is not valid for this filter. Valid parameters are: " & vbCrLf & validParameters, frm.Filter.DisplayName, Enums.NPSDialogButtonFlags.OK, Enums.NPSDialogButtonFlags.None, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "", "", "", "", "", Me)
                                 End If
                             Next
                         Catch ex As Exception

@@ -389,12 +389,12 @@ Partial Public Class frmPaint
     End Sub
 
 
-    Dim co As Boolean
+    Dim FlashInProgress As Boolean
     ''' <summary>
     ''' Blocks the caller for 500 ms while fading the item's red background from full to zero alpha.
     ''' Ticks are 100 ns, so dividing by 10000 gives milliseconds; at 250 ms Progress is 0.5 and the
     ''' alpha is about 128. Refresh is called on each pass because the loop does not return to the
-    ''' message loop. The co flag makes any nested call return at once.
+    ''' message loop. The FlashInProgress flag makes any nested call return at once.
     ''' </summary>
     Private Sub FlashButton(btn As ToolStripItem, Optional FlashStatus As Boolean = False)
         Dim CurrentTick As Long
@@ -402,11 +402,11 @@ Partial Public Class frmPaint
         Dim Progress As Double
         Dim TotalDuration As Integer
 
-        If co Then Exit Sub
+        If FlashInProgress Then Exit Sub
 
         CurrentTick = Now.Ticks
         TotalDuration = 500
-        co = True
+        FlashInProgress = True
         Do Until StopTick >= TotalDuration
             StopTick = (Now.Ticks - CurrentTick) / 10000
             If StopTick > TotalDuration Then StopTick = TotalDuration
@@ -421,7 +421,7 @@ Partial Public Class frmPaint
                 StatusBar.Refresh()
             End If
         Loop
-        co = False
+        FlashInProgress = False
         btn.BackColor = Color.Transparent
         If FlashStatus Then StatusBar.BackColor = Color.Transparent
     End Sub

@@ -13,57 +13,57 @@ Partial Public Class frmPaint
         ' This is the only path that returns False. A cancelled dialog is rolled back and still
         ' returns True.
         If Not Canvas.PromptCanEditDocument() Then Return False
-        Dim DialogFake As New frmLayerProperties()
-        AddHandler DialogFake.LayerUpdated, AddressOf RefreshPaintArea
-        DialogFake.AllLayerMode = AllLayers
+        Dim LayerDialog As New frmLayerProperties()
+        AddHandler LayerDialog.LayerUpdated, AddressOf RefreshPaintArea
+        LayerDialog.AllLayerMode = AllLayers
         Dim CurrentLayerIdx As Integer = Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer)
-        DialogFake.Text = Canvas.ActiveLayer.Name
+        LayerDialog.Text = Canvas.ActiveLayer.Name
         ' An empty name falls back to "Background" for index 0, otherwise to the document's
         ' default name. The title becomes "<name> Properties", or "All Layer Properties" in
         ' all-layer mode.
-        If DialogFake.Text = "" Then
+        If LayerDialog.Text = "" Then
             If CurrentLayerIdx = 0 Then
-                DialogFake.Text = "Background"
+                LayerDialog.Text = "Background"
             Else
-                DialogFake.Text = Canvas.CurrentDocument.GetDefaultLayerDisplayName(CurrentLayerIdx)
+                LayerDialog.Text = Canvas.CurrentDocument.GetDefaultLayerDisplayName(CurrentLayerIdx)
             End If
         End If
         If AllLayers Then
-            DialogFake.Text = "All Layer"
+            LayerDialog.Text = "All Layer"
         End If
-        DialogFake.Text &= " Properties"
-        DialogFake.cboBlendingMode.Items.Clear()
+        LayerDialog.Text &= " Properties"
+        LayerDialog.cboBlendingMode.Items.Clear()
         Dim BlendingModes As List(Of NPSLayerBlendingModeInfo) = mdlLayerHelpers.GetBlendingModes(Canvas.ActiveLayer.UnknownBlendingModeKey)
         For Each Item In BlendingModes
-            DialogFake.cboBlendingMode.Items.Add(Item.Title)
+            LayerDialog.cboBlendingMode.Items.Add(Item.Title)
         Next
         ' The item order in each combo must match these lists. The apply code maps SelectedIndex
         ' straight back through BlendingModes, ColorModeKeys and TransparencyModeKeys.
-        DialogFake.BlendingModeList = BlendingModes
-        DialogFake.cboColorMode.Items.Clear()
+        LayerDialog.BlendingModeList = BlendingModes
+        LayerDialog.cboColorMode.Items.Clear()
         Dim ColorModes As List(Of KeyValuePair(Of NPSLayerColorMode, String)) = mdlLayerHelpers.GetLayerColorModes()
         Dim ColorModeKeys As New List(Of NPSLayerColorMode)
         For Each Item In ColorModes
             ColorModeKeys.Add(Item.Key)
-            With DialogFake.cboColorMode
+            With LayerDialog.cboColorMode
                 .Items.Add(Item.Value)
             End With
         Next
-        DialogFake.ColorModeList = ColorModeKeys
-        DialogFake.cboTransparencyMode.Items.Clear()
+        LayerDialog.ColorModeList = ColorModeKeys
+        LayerDialog.cboTransparencyMode.Items.Clear()
         Dim TransparencyModes As List(Of KeyValuePair(Of NPSLayerTransparencyMode, String)) = mdlLayerHelpers.GetLayerTransparencyModes()
         Dim TransparencyModeKeys As New List(Of NPSLayerTransparencyMode)
         For Each Item In TransparencyModes
             TransparencyModeKeys.Add(Item.Key)
-            With DialogFake.cboTransparencyMode
+            With LayerDialog.cboTransparencyMode
                 .Items.Add(Item.Value)
             End With
         Next
-        DialogFake.TransparencyModeList = TransparencyModeKeys
-        DialogFake.txtLayerName.Text = Canvas.CurrentDocument.GetLayerDisplayName(Canvas.ActiveLayer)
-        DialogFake.txtUniqueID.Text = Canvas.ActiveLayer.UniqueID
+        LayerDialog.TransparencyModeList = TransparencyModeKeys
+        LayerDialog.txtLayerName.Text = Canvas.CurrentDocument.GetLayerDisplayName(Canvas.ActiveLayer)
+        LayerDialog.txtUniqueID.Text = Canvas.ActiveLayer.UniqueID
         If Canvas.ActiveLayer Is Canvas.CurrentDocument.BackgroundLayer Then
-            With DialogFake
+            With LayerDialog
                 .txtX.Enabled = False
                 .txtY.Enabled = False
                 .txtZ.Enabled = False
@@ -80,53 +80,53 @@ Partial Public Class frmPaint
                 End If
             End With
         Else
-            DialogFake.txtX.Value = Canvas.ActiveLayer.Location.X
-            DialogFake.txtY.Value = Canvas.ActiveLayer.Location.Y
+            LayerDialog.txtX.Value = Canvas.ActiveLayer.Location.X
+            LayerDialog.txtY.Value = Canvas.ActiveLayer.Location.Y
             ' The maximum is set before Value so the index stays within range. For example, 5
             ' layers gives 0 to 4.
-            DialogFake.txtZ.Maximum = Canvas.CurrentDocument.Layers.Count - 1
-            DialogFake.txtZ.Value = Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer)
+            LayerDialog.txtZ.Maximum = Canvas.CurrentDocument.Layers.Count - 1
+            LayerDialog.txtZ.Value = Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer)
         End If
-        DialogFake.chkVisible.Checked = Canvas.ActiveLayer.Visible
-        DialogFake.chkLocked.Checked = Canvas.ActiveLayer.Locked
-        DialogFake.chkOutline.Checked = Canvas.ActiveLayer.Outline
-        DialogFake.chkMask.Checked = Canvas.ActiveLayer.MaskEnabled
+        LayerDialog.chkVisible.Checked = Canvas.ActiveLayer.Visible
+        LayerDialog.chkLocked.Checked = Canvas.ActiveLayer.Locked
+        LayerDialog.chkOutline.Checked = Canvas.ActiveLayer.Outline
+        LayerDialog.chkMask.Checked = Canvas.ActiveLayer.MaskEnabled
         ' Without a mask the box stays disabled, and the apply code then leaves MaskEnabled alone
         ' on every layer.
-        DialogFake.chkMask.Enabled = Not Canvas.ActiveLayer.Mask Is Nothing
-        With DialogFake.cboBlendingMode
+        LayerDialog.chkMask.Enabled = Not Canvas.ActiveLayer.Mask Is Nothing
+        With LayerDialog.cboBlendingMode
             .SelectedIndex = GetListIndexOfBlendingMode(Canvas.ActiveLayer.BlendingMode, Nothing)
         End With
         If Canvas.CurrentDocument.GlobalColorMode Then
-            DialogFake.lblColorMode.Enabled = False
-            DialogFake.cboColorMode.Enabled = False
-            With DialogFake.cboColorMode
+            LayerDialog.lblColorMode.Enabled = False
+            LayerDialog.cboColorMode.Enabled = False
+            With LayerDialog.cboColorMode
                 .SelectedIndex = GetListIndexOfColorMode(Canvas.GetCurrentColorMode)
             End With
         Else
-            With DialogFake.cboColorMode
+            With LayerDialog.cboColorMode
                 .SelectedIndex = GetListIndexOfColorMode(Canvas.ActiveLayer.ColorMode)
             End With
         End If
-        With DialogFake.cboTransparencyMode
+        With LayerDialog.cboTransparencyMode
             .SelectedIndex = GetListIndexOfTransparencyMode(Canvas.ActiveLayer.TransparencyMode)
         End With
-        DialogFake.sldOpacity.Value = Canvas.ActiveLayer.Opacity
+        LayerDialog.sldOpacity.Value = Canvas.ActiveLayer.Opacity
         If Canvas.CurrentDocument.SupportsAnimation And Not AllLayers Then
-            DialogFake.txtFrameDelay.Value = Canvas.ActiveLayer.AnimationFrameDelay
-            With DialogFake.cboFrameDisposalMethod
+            LayerDialog.txtFrameDelay.Value = Canvas.ActiveLayer.AnimationFrameDelay
+            With LayerDialog.cboFrameDisposalMethod
                 ' The combo index is used directly as the disposal value, so the item order must
                 ' follow the disposal values.
                 .SelectedIndex = Canvas.ActiveLayer.AnimationFrameDisposal
             End With
         Else
-            DialogFake.lblFrameDelay.Enabled = False
-            DialogFake.txtFrameDelay.Enabled = False
-            DialogFake.lblAnimationDelayUnit.Enabled = False
-            DialogFake.lblFrameDisposal.Enabled = False
+            LayerDialog.lblFrameDelay.Enabled = False
+            LayerDialog.txtFrameDelay.Enabled = False
+            LayerDialog.lblAnimationDelayUnit.Enabled = False
+            LayerDialog.lblFrameDisposal.Enabled = False
             ' Disabled combos are skipped when applying, so this placeholder is never written
             ' back.
-            With DialogFake.cboFrameDisposalMethod
+            With LayerDialog.cboFrameDisposalMethod
                 .Enabled = False
                 .Items.Clear()
                 .Items.Add("Not Animated")
@@ -134,19 +134,19 @@ Partial Public Class frmPaint
             End With
         End If
         If Canvas.CurrentDocument.FrameMode Then
-            DialogFake.chkVisible.Enabled = False
-            DialogFake.chkLocked.Enabled = False
-            DialogFake.lblBlendingMode.Enabled = False
-            DialogFake.cboBlendingMode.Enabled = False
-            DialogFake.lblOpacity.Enabled = False
-            DialogFake.lblOpacity0.Enabled = False
-            DialogFake.sldOpacity.Enabled = False
+            LayerDialog.chkVisible.Enabled = False
+            LayerDialog.chkLocked.Enabled = False
+            LayerDialog.lblBlendingMode.Enabled = False
+            LayerDialog.cboBlendingMode.Enabled = False
+            LayerDialog.lblOpacity.Enabled = False
+            LayerDialog.lblOpacity0.Enabled = False
+            LayerDialog.sldOpacity.Enabled = False
         End If
-        With DialogFake.txtComments
+        With LayerDialog.txtComments
             .Text = If(Canvas.ActiveLayer.Metadata.ContainsKey("Comments"), Canvas.ActiveLayer.Metadata("Comments"), "")
         End With
         If AllLayers Then
-            With DialogFake
+            With LayerDialog
                 .lblLayerName.Enabled = False
                 .txtLayerName.Enabled = False
                 .txtLayerName.Text = "(Multiple Layers)"
@@ -184,12 +184,12 @@ Partial Public Class frmPaint
                 End With
             End With
         End If
-        DialogFake.Layer = Canvas.ActiveLayer
+        LayerDialog.Layer = Canvas.ActiveLayer
         ' Snapshot taken before ShowDialog. It serves both as the base for applying the changes
         ' and as the restore point on cancel.
         Dim Rollback As New NPSLayer(Canvas.ActiveLayer)
         CopyProperties(Canvas.ActiveLayer, Rollback)
-        Dim dlgResult As MsgBoxResult = DialogFake.ShowDialog()
+        Dim dlgResult As MsgBoxResult = LayerDialog.ShowDialog()
         If dlgResult = MsgBoxResult.Ok Then
             UpdateStatus("Updating layer properties", NPSStatusPanel.Main)
             ' The dialog was handed the live layer and may have changed it while open, so the
@@ -199,69 +199,69 @@ Partial Public Class frmPaint
             ' Every change up to EndMultiUndoStep is grouped under this one name, for example "All
             ' Layer Properties".
             Canvas.BeginMultiUndoStep(If(AllLayers, "All Layer Properties", "Layer Properties"))
-            If DialogFake.txtLayerName.Enabled Then
-                If Not DialogFake.txtLayerName.Text = Canvas.ActiveLayer.Name Then
-                    Canvas.RenameActiveLayer(DialogFake.txtLayerName.Text)
+            If LayerDialog.txtLayerName.Enabled Then
+                If Not LayerDialog.txtLayerName.Text = Canvas.ActiveLayer.Name Then
+                    Canvas.RenameActiveLayer(LayerDialog.txtLayerName.Text)
                 End If
             End If
             ' X and Y are enabled and disabled together, so X alone gates the pair. A change in
             ' either one moves the layer.
-            If DialogFake.txtX.Enabled AndAlso (DialogFake.txtX.Value <> Canvas.ActiveLayer.Location.X Or DialogFake.txtY.Value <> Canvas.ActiveLayer.Location.Y) Then
-                Canvas.SetActiveLayerLocation(New Point(DialogFake.txtX.Value, DialogFake.txtY.Value))
+            If LayerDialog.txtX.Enabled AndAlso (LayerDialog.txtX.Value <> Canvas.ActiveLayer.Location.X Or LayerDialog.txtY.Value <> Canvas.ActiveLayer.Location.Y) Then
+                Canvas.SetActiveLayerLocation(New Point(LayerDialog.txtX.Value, LayerDialog.txtY.Value))
             End If
-            If (CheckState.Indeterminate <> DialogFake.chkVisible.CheckState) AndAlso (DialogFake.chkVisible.Checked <> Canvas.ActiveLayer.Visible) Then
-                Canvas.SetLayerVisibility(Canvas.ActiveLayer, DialogFake.chkVisible.Checked, False, False)
+            If (CheckState.Indeterminate <> LayerDialog.chkVisible.CheckState) AndAlso (LayerDialog.chkVisible.Checked <> Canvas.ActiveLayer.Visible) Then
+                Canvas.SetLayerVisibility(Canvas.ActiveLayer, LayerDialog.chkVisible.Checked, False, False)
             End If
-            If Not CheckState.Indeterminate = DialogFake.chkLocked.CheckState AndAlso DialogFake.chkLocked.Checked <> Canvas.ActiveLayer.Locked Then
-                Canvas.SetLayerLocked(Canvas.ActiveLayer, DialogFake.chkLocked.Checked, False)
+            If Not CheckState.Indeterminate = LayerDialog.chkLocked.CheckState AndAlso LayerDialog.chkLocked.Checked <> Canvas.ActiveLayer.Locked Then
+                Canvas.SetLayerLocked(Canvas.ActiveLayer, LayerDialog.chkLocked.Checked, False)
             End If
-            If Not CheckState.Indeterminate = DialogFake.chkOutline.CheckState AndAlso DialogFake.chkOutline.Checked <> Canvas.ActiveLayer.Outline Then
-                Canvas.SetLayerOutline(Canvas.ActiveLayer, DialogFake.chkOutline.Checked, False)
+            If Not CheckState.Indeterminate = LayerDialog.chkOutline.CheckState AndAlso LayerDialog.chkOutline.Checked <> Canvas.ActiveLayer.Outline Then
+                Canvas.SetLayerOutline(Canvas.ActiveLayer, LayerDialog.chkOutline.Checked, False)
             End If
-            If DialogFake.chkMask.Enabled AndAlso DialogFake.chkMask.Checked <> Canvas.ActiveLayer.UseMask Then
-                Canvas.SetMaskEnabled(Canvas.ActiveLayer, DialogFake.chkMask.Checked, False)
+            If LayerDialog.chkMask.Enabled AndAlso LayerDialog.chkMask.Checked <> Canvas.ActiveLayer.UseMask Then
+                Canvas.SetMaskEnabled(Canvas.ActiveLayer, LayerDialog.chkMask.Checked, False)
             End If
-            If DialogFake.txtZ.Enabled AndAlso Not Canvas.ActiveLayer Is Canvas.CurrentDocument.BackgroundLayer AndAlso DialogFake.txtZ.Value <> Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer) Then
-                Canvas.MoveLayerTo(Canvas.ActiveLayer, DialogFake.txtZ.Value, False)
+            If LayerDialog.txtZ.Enabled AndAlso Not Canvas.ActiveLayer Is Canvas.CurrentDocument.BackgroundLayer AndAlso LayerDialog.txtZ.Value <> Canvas.CurrentDocument.Layers.IndexOf(Canvas.ActiveLayer) Then
+                Canvas.MoveLayerTo(Canvas.ActiveLayer, LayerDialog.txtZ.Value, False)
             End If
-            If DialogFake.cboBlendingMode.Enabled AndAlso DialogFake.cboBlendingMode.SelectedIndex >= 0 Then
-                Canvas.SetLayerBlendingMode(Canvas.ActiveLayer, BlendingModes(DialogFake.cboBlendingMode.SelectedIndex).BlendingMode, False)
+            If LayerDialog.cboBlendingMode.Enabled AndAlso LayerDialog.cboBlendingMode.SelectedIndex >= 0 Then
+                Canvas.SetLayerBlendingMode(Canvas.ActiveLayer, BlendingModes(LayerDialog.cboBlendingMode.SelectedIndex).BlendingMode, False)
             End If
             ' Opacity has no unchanged state. While the slider is enabled, all-layer mode gives
             ' every layer the slider's value.
-            If DialogFake.sldOpacity.Enabled Then
-                Canvas.SetLayerOpacity(Canvas.ActiveLayer, DialogFake.sldOpacity.Value, False)
+            If LayerDialog.sldOpacity.Enabled Then
+                Canvas.SetLayerOpacity(Canvas.ActiveLayer, LayerDialog.sldOpacity.Value, False)
             End If
             ' This checks GlobalColorMode rather than the combo's Enabled state, because the combo
             ' is disabled exactly when that flag is set.
-            If Not Canvas.CurrentDocument.GlobalColorMode AndAlso DialogFake.cboColorMode.SelectedIndex >= 0 Then
-                If ColorModeNeedsPalette(ColorModeKeys(DialogFake.cboColorMode.SelectedIndex)) Then
+            If Not Canvas.CurrentDocument.GlobalColorMode AndAlso LayerDialog.cboColorMode.SelectedIndex >= 0 Then
+                If ColorModeNeedsPalette(ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex)) Then
                     If Not LayerHasPalette(Canvas.ActiveLayer) Then
                         Dim NewPalette As List(Of Color) = PromptForIndexedPalette(Canvas.ActiveLayer.ImageDataFast, Canvas.CurrentDocument.SupportsSemitransparentPalette, Canvas.GetRelevantAdditionalPalettes, Me)
                         ' If the palette prompt returns Nothing, the layer keeps both its palette
                         ' and its colour mode.
                         If NewPalette IsNot Nothing Then
                             Canvas.SetLayerPalette(Canvas.ActiveLayer, NewPalette, False, "")
-                            Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                            Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                         End If
                     Else
-                        Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                        Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                     End If
                 Else
-                    Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                    Canvas.SetLayerColorMode(Canvas.ActiveLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                 End If
             End If
-            If DialogFake.cboTransparencyMode.Enabled AndAlso DialogFake.cboTransparencyMode.SelectedIndex >= 0 Then
-                Canvas.SetLayerTransparencyMode(Canvas.ActiveLayer, TransparencyModeKeys(DialogFake.cboTransparencyMode.SelectedIndex), False)
+            If LayerDialog.cboTransparencyMode.Enabled AndAlso LayerDialog.cboTransparencyMode.SelectedIndex >= 0 Then
+                Canvas.SetLayerTransparencyMode(Canvas.ActiveLayer, TransparencyModeKeys(LayerDialog.cboTransparencyMode.SelectedIndex), False)
             End If
-            If DialogFake.txtFrameDelay.Enabled AndAlso DialogFake.txtFrameDelay.Value <> Canvas.ActiveLayer.AnimationFrameDelay Then
-                Canvas.SetLayerAnimationFrameDelay(Canvas.ActiveLayer, DialogFake.txtFrameDelay.Value, False)
+            If LayerDialog.txtFrameDelay.Enabled AndAlso LayerDialog.txtFrameDelay.Value <> Canvas.ActiveLayer.AnimationFrameDelay Then
+                Canvas.SetLayerAnimationFrameDelay(Canvas.ActiveLayer, LayerDialog.txtFrameDelay.Value, False)
             End If
-            If DialogFake.cboFrameDisposalMethod.Enabled AndAlso DialogFake.cboFrameDisposalMethod.SelectedIndex <> Canvas.ActiveLayer.AnimationFrameDisposal Then
-                Canvas.SetLayerAnimationFrameDisposal(Canvas.ActiveLayer, DialogFake.cboFrameDisposalMethod.SelectedIndex, False)
+            If LayerDialog.cboFrameDisposalMethod.Enabled AndAlso LayerDialog.cboFrameDisposalMethod.SelectedIndex <> Canvas.ActiveLayer.AnimationFrameDisposal Then
+                Canvas.SetLayerAnimationFrameDisposal(Canvas.ActiveLayer, LayerDialog.cboFrameDisposalMethod.SelectedIndex, False)
             End If
-            If DialogFake.txtComments.Enabled Then
-                Canvas.ActiveLayer.Metadata("Comments") = DialogFake.txtComments.Text
+            If LayerDialog.txtComments.Enabled Then
+                Canvas.ActiveLayer.Metadata("Comments") = LayerDialog.txtComments.Text
             End If
             If AllLayers Then
                 ' Only visibility, lock, outline, mask, blending, opacity, colour mode and
@@ -273,43 +273,43 @@ Partial Public Class frmPaint
                     ' The active layer is skipped because its properties were already applied
                     ' above.
                     If Not CurrentLayer Is Canvas.ActiveLayer Then
-                        If (CheckState.Indeterminate <> DialogFake.chkVisible.CheckState) AndAlso (DialogFake.chkVisible.Checked <> CurrentLayer.Visible) Then
-                            Canvas.SetLayerVisibility(CurrentLayer, DialogFake.chkVisible.Checked, False, False)
+                        If (CheckState.Indeterminate <> LayerDialog.chkVisible.CheckState) AndAlso (LayerDialog.chkVisible.Checked <> CurrentLayer.Visible) Then
+                            Canvas.SetLayerVisibility(CurrentLayer, LayerDialog.chkVisible.Checked, False, False)
                         End If
-                        If Not CheckState.Indeterminate = DialogFake.chkLocked.CheckState AndAlso DialogFake.chkLocked.Checked <> CurrentLayer.Locked Then
-                            Canvas.SetLayerLocked(CurrentLayer, DialogFake.chkLocked.Checked, False)
+                        If Not CheckState.Indeterminate = LayerDialog.chkLocked.CheckState AndAlso LayerDialog.chkLocked.Checked <> CurrentLayer.Locked Then
+                            Canvas.SetLayerLocked(CurrentLayer, LayerDialog.chkLocked.Checked, False)
                         End If
-                        If Not CheckState.Indeterminate = DialogFake.chkOutline.CheckState AndAlso DialogFake.chkOutline.Checked <> CurrentLayer.Outline Then
-                            Canvas.SetLayerOutline(CurrentLayer, DialogFake.chkOutline.Checked, False)
+                        If Not CheckState.Indeterminate = LayerDialog.chkOutline.CheckState AndAlso LayerDialog.chkOutline.Checked <> CurrentLayer.Outline Then
+                            Canvas.SetLayerOutline(CurrentLayer, LayerDialog.chkOutline.Checked, False)
                         End If
-                        If DialogFake.chkMask.Enabled AndAlso DialogFake.chkMask.Checked <> CurrentLayer.UseMask Then
-                            Canvas.SetMaskEnabled(CurrentLayer, DialogFake.chkMask.Checked, False)
+                        If LayerDialog.chkMask.Enabled AndAlso LayerDialog.chkMask.Checked <> CurrentLayer.UseMask Then
+                            Canvas.SetMaskEnabled(CurrentLayer, LayerDialog.chkMask.Checked, False)
                         End If
-                        If DialogFake.cboBlendingMode.Enabled AndAlso DialogFake.cboBlendingMode.SelectedIndex >= 0 Then
-                            Canvas.SetLayerBlendingMode(CurrentLayer, BlendingModes(DialogFake.cboBlendingMode.SelectedIndex).BlendingMode, False)
+                        If LayerDialog.cboBlendingMode.Enabled AndAlso LayerDialog.cboBlendingMode.SelectedIndex >= 0 Then
+                            Canvas.SetLayerBlendingMode(CurrentLayer, BlendingModes(LayerDialog.cboBlendingMode.SelectedIndex).BlendingMode, False)
                         End If
-                        If DialogFake.sldOpacity.Enabled Then
-                            Canvas.SetLayerOpacity(CurrentLayer, DialogFake.sldOpacity.Value, False)
+                        If LayerDialog.sldOpacity.Enabled Then
+                            Canvas.SetLayerOpacity(CurrentLayer, LayerDialog.sldOpacity.Value, False)
                         End If
-                        If Not Canvas.CurrentDocument.GlobalColorMode AndAlso DialogFake.cboColorMode.SelectedIndex >= 0 Then
-                            If ColorModeNeedsPalette(ColorModeKeys(DialogFake.cboColorMode.SelectedIndex)) Then
+                        If Not Canvas.CurrentDocument.GlobalColorMode AndAlso LayerDialog.cboColorMode.SelectedIndex >= 0 Then
+                            If ColorModeNeedsPalette(ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex)) Then
                                 If Not LayerHasPalette(CurrentLayer) Then
                                     ' Uses the active layer's palette, which was set or confirmed
                                     ' in the block above. That is why the active layer is handled
                                     ' before this loop.
                                     If LayerHasPalette(Canvas.ActiveLayer) Then
                                         Canvas.SetLayerPalette(CurrentLayer, Canvas.ActiveLayer.Palette, False, "")
-                                        Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                                        Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                                     End If
                                 Else
-                                    Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                                    Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                                 End If
                             Else
-                                Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(DialogFake.cboColorMode.SelectedIndex), False, True)
+                                Canvas.SetLayerColorMode(CurrentLayer, ColorModeKeys(LayerDialog.cboColorMode.SelectedIndex), False, True)
                             End If
                         End If
-                        If DialogFake.cboTransparencyMode.Enabled AndAlso DialogFake.cboTransparencyMode.SelectedIndex >= 0 Then
-                            Canvas.SetLayerTransparencyMode(CurrentLayer, TransparencyModeKeys(DialogFake.cboTransparencyMode.SelectedIndex), False)
+                        If LayerDialog.cboTransparencyMode.Enabled AndAlso LayerDialog.cboTransparencyMode.SelectedIndex >= 0 Then
+                            Canvas.SetLayerTransparencyMode(CurrentLayer, TransparencyModeKeys(LayerDialog.cboTransparencyMode.SelectedIndex), False)
                         End If
                     End If
                 Next i

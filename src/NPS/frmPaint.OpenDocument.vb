@@ -225,10 +225,10 @@ Partial Public Class frmPaint
         InstanceMonitor = New INIFile(SessionPath, True)
         InstanceID = Cap
 
-        Dim Difference As New NPSDocument()
-        Difference.LoadNPSDFromFolder(NPSDir("Temp", False, False) + Cap + ".rec\", Nothing)
+        Dim RecoveredDocument As New NPSDocument()
+        RecoveredDocument.LoadNPSDFromFolder(NPSDir("Temp", False, False) + Cap + ".rec\", Nothing)
 
-        Canvas.OpenDocument(Difference)
+        Canvas.OpenDocument(RecoveredDocument)
         NewDocumentCount = GetNewImageCount()
         UpdateFormTitle()
         ' A recovered document is unbound and marked dirty, so closing it prompts to save.

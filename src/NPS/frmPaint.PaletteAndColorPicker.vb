@@ -129,8 +129,8 @@ Partial Public Class frmPaint
     Private Sub tbPaletteAddNewSwatch_Click(sender As Object, e As EventArgs) Handles tbPaletteAddNewSwatch.Click
         Try
 
-            Dim frmPaletteNewSwatch As New frmPaletteNewSwatch
-            Dim si As NPSSwatchInfo = frmPaletteNewSwatch.ShowDialog(ConvertColor(Canvas.PaintForegroundColor, NPSColorFormat.ARGB), "", SwatchPalette.CurrentPaletteInfo, Me)
+            Dim NewSwatchDialog As New frmPaletteNewSwatch
+            Dim si As NPSSwatchInfo = NewSwatchDialog.ShowDialog(ConvertColor(Canvas.PaintForegroundColor, NPSColorFormat.ARGB), "", SwatchPalette.CurrentPaletteInfo, Me)
             If si.DialogResult = DialogResult.OK Then
                 SwatchPalette.AddSwatch(si.Color, si.Name)
             End If

@@ -414,15 +414,15 @@ Partial Public Class frmPaint
         End If
         SetFillStyle(CType(sender.Tag, Drawing2D.HatchStyle))
     End Sub
-    Private Sub SetFillStyle(PaintHstchStyle As Drawing2D.HatchStyle)
+    Private Sub SetFillStyle(PaintHatchStyle As Drawing2D.HatchStyle)
         Dim blnHasSetSelection As Boolean
         Dim mnuTarget As ToolStripMenuItem = Nothing
         For Each mnuItem As ToolStripItem In mnuFormatFillStyle.DropDownItems
             If TypeOf mnuItem Is ToolStripMenuItem Then
                 ' The Solid entry's tag is the Integer -1, not a HatchStyle, so both tag types are
-                ' accepted here. The comparison with PaintHstchStyle is late-bound, which lets -1
+                ' accepted here. The comparison with PaintHatchStyle is late-bound, which lets -1
                 ' match Solid.
-                If (TypeOf mnuItem.Tag Is Drawing2D.HatchStyle Or TypeOf mnuItem.Tag Is Integer) AndAlso mnuItem.Tag = PaintHstchStyle Then
+                If (TypeOf mnuItem.Tag Is Drawing2D.HatchStyle Or TypeOf mnuItem.Tag Is Integer) AndAlso mnuItem.Tag = PaintHatchStyle Then
                     CType(mnuItem, ToolStripMenuItem).Checked = True
                     blnHasSetSelection = True
                 ElseIf TypeOf mnuItem.Tag Is String AndAlso mnuItem.Tag = "CUSTOM" Then
@@ -436,7 +436,7 @@ Partial Public Class frmPaint
         ' If no listed style matched, for example a style chosen in the custom dialog, the Custom
         ' entry is checked instead, so one entry always shows as selected.
         If Not blnHasSetSelection And mnuTarget IsNot Nothing Then mnuTarget.Checked = True
-        Canvas.PaintHatchStyle = PaintHstchStyle
+        Canvas.PaintHatchStyle = PaintHatchStyle
         Canvas.UpdateTextTool()
     End Sub
     Private Sub UiSetFillStyleCustom()

@@ -123,7 +123,7 @@ Partial Public Class frmPaint
                 If strFileName <> "" Then
                     .InitialDirectory = My.Computer.FileSystem.GetParentPath(strFileName)
                 Else
-                    .FileName = NeWImageFilename() & "." & ImageFormatToString(Canvas.CurrentDocument.ImageInfo.Format)
+                    .FileName = NewImageFilename() & "." & ImageFormatToString(Canvas.CurrentDocument.ImageInfo.Format)
                 End If
                 If .ShowDialog() = DialogResult.OK Then
                     Dim ImageInfo = New NPSImageInfo(Canvas.CurrentDocument.ImageInfo)

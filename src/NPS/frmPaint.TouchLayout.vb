@@ -129,8 +129,8 @@ Partial Public Class frmPaint
 
         ' Default GripSize 1 at scale 1 gives 5 px compact and 9 px touch. At scale 2 touch it
         ' gives 15 px.
-        Dim sngEdgeRadius As Integer = 3 + (NPSSettings.ReadSettingInt("Interface", "GripSize", 1) * 2 * FormScaleFactor.Width * IIf(TouchFriendly, 3, 1))
-        Canvas.SetGripSizes(sngEdgeRadius)
+        Dim EdgeRadius As Integer = 3 + (NPSSettings.ReadSettingInt("Interface", "GripSize", 1) * 2 * FormScaleFactor.Width * IIf(TouchFriendly, 3, 1))
+        Canvas.SetGripSizes(EdgeRadius)
 
         ' The toolbars stack 1 px apart and read heights set above, so they must stay after the
         ' sizing steps.

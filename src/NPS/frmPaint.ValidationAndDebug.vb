@@ -24,52 +24,52 @@ Partial Public Class frmPaint
             Return "Validation needs to replace the current document. Please save and close it first."
         End If
 
-        ' step8 always names the step now running. Every step assigns it before doing any work, so
+        ' ValidationStep always names the step now running. Every step assigns it before doing any work, so
         ' errors and critical failures point at the right place.
-        Dim step8 As String = Me.SetValidationStep("Initialization")
+        Dim ValidationStep As String = Me.SetValidationStep("Initialization")
 
         Me.ShowDialogStrip("Validation in progress", "NPS will load and save multiple files, then apply filters", "", "", Nothing, "", "", Nothing, "", "", Nothing, False, False)
         Dim validation_errors As New List(Of String)
 
         ' The outer Try catches whatever escapes the per-step handlers, such as the cleanup steps,
-        ' which have no handler of their own. It reports the step held in step8 at that moment.
+        ' which have no handler of their own. It reports the step held in ValidationStep at that moment.
         Try
             Try
-                step8 = Me.SetValidationStep("NPSConfig")
+                ValidationStep = Me.SetValidationStep("NPSConfig")
                 If ValidateNPSConfig() = False Then
                     Throw New Exception("NPSConfig did not return the correct exit code")
                 End If
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             ' Each step has its own Try, so a failing format records an error and the later steps
             ' still run.
             Try
-                step8 = Me.SetValidationStep("NPSD save")
+                ValidationStep = Me.SetValidationStep("NPSD save")
                 Me.OpenValidationPlaceholder(True)
                 Me.Canvas.CurrentDocument.ImageInfo.Format = NPSImageFormat.NPSDocument
                 Me.Canvas.CurrentDocument.Save(NPSDir("Temp", False, False) & "validate_npsd.npsd")
                 Me.CloseDocument()
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             ' This reads the file written by the save step. If that save failed, this step fails
             ' too, and both errors are recorded.
             Try
-                step8 = Me.SetValidationStep("NPSD load")
+                ValidationStep = Me.SetValidationStep("NPSD load")
                 Me.OpenDocument(NPSDir("Temp", False, False) & "validate_npsd.npsd", True, False, False)
                 Me.CloseDocument()
                 ' The temporary file is deleted only after a successful load. If the load throws,
                 ' the file stays in Temp.
                 File.Delete(NPSDir("Temp", False, False) & "validate_npsd.npsd")
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("GIF truecolor save")
+                ValidationStep = Me.SetValidationStep("GIF truecolor save")
                 Me.OpenValidationPlaceholder(False)
                 ' The document is flattened before the truecolor save. The animated step below
                 ' keeps its layers instead.
@@ -81,11 +81,11 @@ Partial Public Class frmPaint
                 ' The truecolor GIF is deleted right after saving, and no step reads it back.
                 File.Delete(NPSDir("Temp", False, False) & "validate_truecolor.gif")
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("GIF animated save")
+                ValidationStep = Me.SetValidationStep("GIF animated save")
                 Me.OpenValidationPlaceholder(True)
                 Me.Canvas.CurrentDocument.SupportsAnimation = True
                 Me.Canvas.CurrentDocument.ImageInfo.Format = NPSImageFormat.GIF
@@ -95,47 +95,47 @@ Partial Public Class frmPaint
                 ' deletes it.
                 Me.CloseDocument()
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("GIF animated load")
+                ValidationStep = Me.SetValidationStep("GIF animated load")
                 Me.OpenDocument(NPSDir("Temp", False, False) & "validate_ani.gif", True, False, False)
                 ' Too few layers is recorded as an error but does not throw, so the file is still
                 ' closed and deleted.
                 If Me.Canvas.CurrentDocument.Layers.Count < 2 Then
-                    AddValidationError(validation_errors, step8, "Animated GIF loaded with less than 2 layers")
+                    AddValidationError(validation_errors, ValidationStep, "Animated GIF loaded with less than 2 layers")
                 End If
                 Me.CloseDocument()
                 File.Delete(NPSDir("Temp", False, False) & "validate_ani.gif")
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("TIF multilayer save")
+                ValidationStep = Me.SetValidationStep("TIF multilayer save")
                 Me.OpenValidationPlaceholder(False)
                 Me.Canvas.CurrentDocument.ImageInfo.Format = NPSImageFormat.TIF
                 Me.Canvas.CurrentDocument.SaveCopy(NPSDir("Temp", False, False) & "validate_multi.tif", Me.Canvas.CurrentDocument.ImageInfo)
                 Me.CloseDocument()
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("TIF multilayer load")
+                ValidationStep = Me.SetValidationStep("TIF multilayer load")
                 Me.OpenDocument(NPSDir("Temp", False, False) & "validate_multi.tif", True, False, False)
                 If Me.Canvas.CurrentDocument.Layers.Count < 2 Then
-                    AddValidationError(validation_errors, step8, "Multipage TIF loaded with less than 2 layers")
+                    AddValidationError(validation_errors, ValidationStep, "Multipage TIF loaded with less than 2 layers")
                 End If
                 Me.CloseDocument()
                 File.Delete(NPSDir("Temp", False, False) & "validate_multi.tif")
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("ICO save")
+                ValidationStep = Me.SetValidationStep("ICO save")
                 OpenDocument("npsres://pyrite_icon", True, False, False)
                 ' The ICO load step requires at least 2 layers from this file, so the variants
                 ' generated here must produce more than one image.
@@ -144,32 +144,32 @@ Partial Public Class frmPaint
                 Canvas.CurrentDocument.SaveCopy(NPSDir("Temp", False, False) & "validate.ico", Canvas.CurrentDocument.ImageInfo)
                 CloseDocument()
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("ICO load")
+                ValidationStep = Me.SetValidationStep("ICO load")
                 OpenDocument(NPSDir("Temp", False, False) & "validate.ico", True, False, False)
                 If Canvas.CurrentDocument.Layers.Count < 2 Then
-                    AddValidationError(validation_errors, step8, "Multiformat ICO loaded with less than 2 layers")
+                    AddValidationError(validation_errors, ValidationStep, "Multiformat ICO loaded with less than 2 layers")
                 End If
                 CloseDocument()
                 File.Delete(NPSDir("Temp", False, False) & "validate.ico")
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             Try
-                step8 = Me.SetValidationStep("Extensions initialize")
+                ValidationStep = Me.SetValidationStep("Extensions initialize")
                 ' This document stays open after the extensions run. It is marked clean and closed
                 ' in the cleanup step.
                 OpenDocument("npsres://pyrite_icon_32", True, False, False)
                 For Each nextext As NPSExtension In NPSExtensions
                     If nextext.Type = NPSExtensionType.Filter OrElse nextext.Type = NPSExtensionType.GeneralAddin Then
-                        ' step8 is set for each extension, so an error or a critical failure names
+                        ' ValidationStep is set for each extension, so an error or a critical failure names
                         ' that extension, even when it is later skipped as disabled or
                         ' incompatible.
-                        step8 = Me.SetValidationStep("Extension " & nextext.Name)
+                        ValidationStep = Me.SetValidationStep("Extension " & nextext.Name)
                         Try
                             ' Disabled and version-incompatible extensions are skipped without
                             ' recording an error.
@@ -182,29 +182,29 @@ Partial Public Class frmPaint
                                 Throw New Exception("Extension failed to complete but no additional information is available. Retry and refer to visible errors in the UI for more details.")
                             End If
                         Catch ex As Exception
-                            AddValidationError(validation_errors, step8, ex.Message)
+                            AddValidationError(validation_errors, ValidationStep, ex.Message)
                         End Try
                     End If
                 Next
                 ' Lets the UI process pending messages after all extensions have run.
                 System.Windows.Forms.Application.DoEvents()
             Catch ex As Exception
-                AddValidationError(validation_errors, step8, ex.Message)
+                AddValidationError(validation_errors, ValidationStep, ex.Message)
             End Try
 
             ' Mark the document as clean (this allows us to close it without prompting)
-            step8 = Me.SetValidationStep("Cleaning up")
+            ValidationStep = Me.SetValidationStep("Cleaning up")
             Me.mnuEditMarkClean_Click(Me, New System.EventArgs)
             Me.UIFileCloseDocument()
 
         Catch ex As Exception
             If Silent = False Then
-                MsgBox("Validation critically failed at step: " & step8 & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Validation")
+                MsgBox("Validation critically failed at step: " & ValidationStep & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Validation")
             End If
             ' The dialog strip shown at the start is closed on every path that returns after it
             ' was shown.
             Me.CloseDialogStrip()
-            Return "Validation critically failed at step: " & step8
+            Return "Validation critically failed at step: " & ValidationStep
         End Try
 
         If validation_errors.Count > 0 Then
