@@ -1,4 +1,0 @@
-Partial Public Class frmPaint
-    Inherits Form
-
-End Class

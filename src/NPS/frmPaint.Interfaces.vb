@@ -1,5 +1,0 @@
-Partial Public Class frmPaint
-    Inherits Form
-    Implements ISkinnable, IWarningDisplay
-
-End Class
