@@ -3,13 +3,13 @@ Public Class frmConfigurationDialogAbout
         Me.Close()
     End Sub
 
-    Private Sub frmConfigurationPanelAbout_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmConfigurationDialogAbout_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
 
         HybridInstancingNotifyClose(Me)
 
     End Sub
 
-    Private Sub frmConfigurationPanelAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub frmConfigurationDialogAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
         HybridInstancingInitializeForm(Me, False)
         ' The designer text holds a %1 placeholder that is replaced by the version here, so edits

@@ -3,11 +3,11 @@ Imports System.Threading
 
 Public Class frmCrash2
     Public cDl As Integer = 0
-    Private Sub frmCrash_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmCrash2_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
     End Sub
 
-    Private Sub frmCrash_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmCrash2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' A failing statement here is skipped and Load carries on with the next one, so a failed
         ' log write or cast still leaves the dialog shown and skinned.
         On Error Resume Next

@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 Public Class frmExtensionAbout
-    Private Sub frmAbout_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmExtensionAbout_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         pnlControls.BackColor = SkinColorTable.WindowBase
 
     End Sub

@@ -1,5 +1,5 @@
 Public Class frmFileFormatGIF
-    Private Sub frmFileFormatNPSD_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmFileFormatGIF_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '加载GIF格式当前设置
         'GIF读取器设置
         Dim vGIFLoader = NPSExtensionsConfig.GetString("FileFormat.GIF.Loader", "GifBitmapDecoder")

@@ -37,7 +37,7 @@ Public Class frmGeneratePalette
     ''' <summary>
     ''' Initializes the form
     ''' </summary>
-    Private Sub frmPaletteGenerator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmGeneratePalette_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'Perform one-time initialization
         mdlStartup.HybridInstancingInitializeForm(Me, False)

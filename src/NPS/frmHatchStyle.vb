@@ -14,11 +14,11 @@ Public Class frmHatchStyle
         Throw New Exception("Cancel was selected")
     End Function
 
-    Private Sub frmImageOffset_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmHatchStyle_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
     End Sub
 
-    Private Sub frmImageOffset_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmHatchStyle_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         HybridInstancingInitializeForm(Me, False)
         SetSkinColors()
         SetSkinnedButtonsRecursive(Me)
@@ -44,7 +44,7 @@ Public Class frmHatchStyle
         PanelBottomBorder.BackColor = SkinColorTable.PanelBorder
     End Sub
 
-    Private Sub Panel1_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
+    Private Sub pnlDialogBody_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
         DrawPanelGradient(CType(sender, Panel), e.Graphics, Drawing2D.LinearGradientMode.Vertical)
     End Sub
 

@@ -312,7 +312,7 @@ Public Class frmHelp
         End If
     End Sub
 
-    Private Sub frmFeedbackWeb_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmHelp_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' This stops the wait loop in LoadForm.
         CloseFormASAP = True
     End Sub

@@ -62,7 +62,7 @@ Public Class frmImageOffset
         pnlControls.BackColor = SkinColorTable.DialogControls
         PanelBottomBorder.BackColor = SkinColorTable.PanelBorder
     End Sub
-    Private Sub Panel1_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
+    Private Sub pnlDialogBody_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
         DrawPanelGradient(CType(sender, Panel), e.Graphics, Drawing2D.LinearGradientMode.Vertical)
     End Sub
     Private Sub cboSizeUnits_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboSizeUnits.SelectedIndexChanged

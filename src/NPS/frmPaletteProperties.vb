@@ -48,11 +48,11 @@ Public Class frmPaletteProperties
         Return pinf
     End Function
 
-    Private Sub frmPaletteNew_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmPaletteProperties_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
     End Sub
 
-    Private Sub frmPaletteNew_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmPaletteProperties_Load(sender As Object, e As EventArgs) Handles Me.Load
         HybridInstancingInitializeForm(Me, False)
     End Sub
 

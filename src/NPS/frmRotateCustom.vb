@@ -87,7 +87,7 @@ Public Class frmRotateCustom
         Return rotateargs
     End Function
 
-    Private Sub frmResizeCanvas_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+    Private Sub frmRotateCustom_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         mdlStartup.HybridInstancingInitializeForm(Me, False)
         SetSkinColors()
         mdlUI.SetSkinnedButtonsRecursive(Me)
@@ -138,7 +138,7 @@ Public Class frmRotateCustom
         Me.PanelBottomBorder.BackColor = SkinColorTable.PanelBorder
     End Sub
 
-    Private Sub frmResizeCanvas_FormClosed(sender As System.Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmRotateCustom_FormClosed(sender As System.Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' Settings are saved only on OK, in the same encodings that ShowDialog reads back.
         If Me.DialogResult = Windows.Forms.DialogResult.OK Then

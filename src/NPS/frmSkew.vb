@@ -130,7 +130,7 @@ Public Class frmSkew
         pnlControls.BackColor = SkinColorTable.DialogControls
         PanelBottomBorder.BackColor = SkinColorTable.PanelBorder
     End Sub
-    Private Sub frmResizeCanvas_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmSkew_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' Choices are remembered only when the dialog is confirmed with OK.
         If DialogResult = Windows.Forms.DialogResult.OK Then
             NPSSettings.WriteSetting("ImageSkew", "AutoSize", chkGrow.Checked)

@@ -36,7 +36,7 @@ Public Class frmSplashN
         If AllowClose = False Then e.Cancel = True
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles tmrIcon.Tick
+    Private Sub tmrIcon_Tick(sender As Object, e As EventArgs) Handles tmrIcon.Tick
         tmrIcon.Stop()
         Me.ShowIcon = False
     End Sub

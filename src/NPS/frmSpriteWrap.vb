@@ -36,11 +36,11 @@ Public Class frmSpriteWrap
         Return offsetargs
     End Function
 
-    Private Sub frmImageOffset_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmSpriteWrap_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
     End Sub
 
-    Private Sub frmImageOffset_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSpriteWrap_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         HybridInstancingInitializeForm(Me, False)
         SetSkinColors()
         SetSkinnedButtonsRecursive(Me)
@@ -53,7 +53,7 @@ Public Class frmSpriteWrap
         Me.PanelBottomBorder.BackColor = SkinColorTable.PanelBorder
     End Sub
 
-    Private Sub Panel1_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
+    Private Sub pnlDialogBody_Paint(sender As Object, e As PaintEventArgs) Handles pnlDialogBody.Paint
         DrawPanelGradient(CType(sender, Panel), e.Graphics, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
     End Sub
 End Class
