@@ -39,42 +39,42 @@ Public Module mdlBucketFill
   Dim k As Integer = 0
   ' Four bytes per pixel, stored B, G, R, A.
   Dim Inc As Integer = 4
-  Dim a As Integer
-  Dim r As Integer
-  Dim g As Integer
   Dim b As Integer
+  Dim g As Integer
+  Dim r As Integer
+  Dim a As Integer
 
   Select Case FillMode
    Case NPSFillMode.All
     'Fill intolerance area with new color
     For j = 0 To bm.Height - 1
      For i = 0 To bm.Width - 1
-      a = bm.Pixels(k + 0)
-      r = bm.Pixels(k + 1)
-      g = bm.Pixels(k + 2)
-      b = bm.Pixels(k + 3)
+      b = bm.Pixels(k + 0)
+      g = bm.Pixels(k + 1)
+      r = bm.Pixels(k + 2)
+      a = bm.Pixels(k + 3)
       ' Each channel matches if it differs by at most Tolerance. For example, with Tolerance 10, a
       ' blue of 100 matches 90 to 110. Alpha is compared only when AlphaAware is set.
       If ((
-       Math.Abs(a - old_color.B) <= Tolerance And
-       Math.Abs(r - old_color.G) <= Tolerance And
-       Math.Abs(g - old_color.R) <= Tolerance
+       Math.Abs(b - old_color.B) <= Tolerance And
+       Math.Abs(g - old_color.G) <= Tolerance And
+       Math.Abs(r - old_color.R) <= Tolerance
       ) And (
-       Not AlphaAware OrElse Math.Abs(b - old_color.A) <= Tolerance
+       Not AlphaAware OrElse Math.Abs(a - old_color.A) <= Tolerance
       )) Then
-       a = new_color.B
-       r = new_color.G
-       g = new_color.R
-       b = new_color.A
+       b = new_color.B
+       g = new_color.G
+       r = new_color.R
+       a = new_color.A
        count += 1
       End If
 
       ' Unmatched pixels are copied unchanged, so a separate destination still receives the whole
       ' image.
-      bmDest.Pixels(k + 0) = a
-      bmDest.Pixels(k + 1) = r
-      bmDest.Pixels(k + 2) = g
-      bmDest.Pixels(k + 3) = b
+      bmDest.Pixels(k + 0) = b
+      bmDest.Pixels(k + 1) = g
+      bmDest.Pixels(k + 2) = r
+      bmDest.Pixels(k + 3) = a
       k += Inc
      Next
     Next
@@ -83,29 +83,29 @@ Public Module mdlBucketFill
     'Fill intolerance area with new color
     For j = 0 To bm.Height - 1
      For i = 0 To bm.Width - 1
-      a = bm.Pixels(k + 0)
-      r = bm.Pixels(k + 1)
-      g = bm.Pixels(k + 2)
-      b = bm.Pixels(k + 3)
+      b = bm.Pixels(k + 0)
+      g = bm.Pixels(k + 1)
+      r = bm.Pixels(k + 2)
+      a = bm.Pixels(k + 3)
       ' This is the exact negation of the test used for All.
       If Not ((
-       Math.Abs(a - old_color.B) <= Tolerance And
-       Math.Abs(r - old_color.G) <= Tolerance And
-       Math.Abs(g - old_color.R) <= Tolerance
+       Math.Abs(b - old_color.B) <= Tolerance And
+       Math.Abs(g - old_color.G) <= Tolerance And
+       Math.Abs(r - old_color.R) <= Tolerance
       ) And (
-       Not AlphaAware OrElse Math.Abs(b - old_color.A) <= Tolerance
+       Not AlphaAware OrElse Math.Abs(a - old_color.A) <= Tolerance
       )) Then
-       a = new_color.B
-       r = new_color.G
-       g = new_color.R
-       b = new_color.A
+       b = new_color.B
+       g = new_color.G
+       r = new_color.R
+       a = new_color.A
        count += 1
       End If
 
-      bmDest.Pixels(k + 0) = a
-      bmDest.Pixels(k + 1) = r
-      bmDest.Pixels(k + 2) = g
-      bmDest.Pixels(k + 3) = b
+      bmDest.Pixels(k + 0) = b
+      bmDest.Pixels(k + 1) = g
+      bmDest.Pixels(k + 2) = r
+      bmDest.Pixels(k + 3) = a
       k += Inc
      Next
     Next
@@ -194,24 +194,24 @@ Public Module mdlBucketFill
   If passed(x, y) Then Exit Sub
 
   Dim k As Integer = stride * y + x * 4
-  Dim a As Integer
-  Dim r As Integer
-  Dim g As Integer
   Dim b As Integer
+  Dim g As Integer
+  Dim r As Integer
+  Dim a As Integer
 
   ' Matching reads the source bytes, never dest.
-  a = bytes(k + 0)
-  r = bytes(k + 1)
-  g = bytes(k + 2)
-  b = bytes(k + 3)
+  b = bytes(k + 0)
+  g = bytes(k + 1)
+  r = bytes(k + 2)
+  a = bytes(k + 3)
 
   If (
    FillMode = NPSFillMode.Contiguous AndAlso
-   Math.Abs(a - old_color.B) <= Tolerance And
-   Math.Abs(r - old_color.G) <= Tolerance And
-   Math.Abs(g - old_color.R) <= Tolerance
+   Math.Abs(b - old_color.B) <= Tolerance And
+   Math.Abs(g - old_color.G) <= Tolerance And
+   Math.Abs(r - old_color.R) <= Tolerance
   ) And (
-   Not AlphaAware OrElse Math.Abs(b - old_color.A) <= Tolerance
+   Not AlphaAware OrElse Math.Abs(a - old_color.A) <= Tolerance
   ) Then
    pts.Push(New Point(x, y))
    ' Only filled pixels are marked, so a rejected pixel may be tested again from another
@@ -225,9 +225,9 @@ Public Module mdlBucketFill
   ElseIf (
    FillMode = NPSFillMode.Bounded AndAlso
    (
-    Math.Abs(a - new_color.B) > Tolerance Or
-    Math.Abs(r - new_color.G) > Tolerance Or
-    Math.Abs(g - new_color.R) > Tolerance
+    Math.Abs(b - new_color.B) > Tolerance Or
+    Math.Abs(g - new_color.G) > Tolerance Or
+    Math.Abs(r - new_color.R) > Tolerance
    )) Then
    ' Bounded spreads into any pixel whose colour differs from new_color by more than Tolerance in
    ' some channel. Pixels near new_color form the boundary, and alpha is ignored.
