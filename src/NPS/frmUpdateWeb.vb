@@ -38,18 +38,18 @@ Public Class frmUpdateWeb
 
             ' Width is scaled by the low word of wParam and height by the high word. For example,
             ' wParam &H00900090 gives 144 DPI on both axes, a factor of 1.5.
-            Dim DPIX As Integer = m.WParam.ToInt32() >> 16
-            Dim DPIY As Integer = m.WParam.ToInt32() And 65535
+            Dim DPIY As Integer = m.WParam.ToInt32() >> 16
+            Dim DPIX As Integer = m.WParam.ToInt32() And 65535
             Dim CurrentSize As Single = Me.Font.Size
 
-            Dim ScaleFactor As New SizeF(DPIY / 96.0, DPIX / 96.0)
+            Dim ScaleFactor As New SizeF(DPIX / 96.0, DPIY / 96.0)
 
             Dim NeededScale As New SizeF(1, 1)
             ' Needed scale is target over current cumulative scale. With FormScaleFactor 1.5 and a
             ' move to 96 DPI this gives 1 / 1.5 × 1 ≈ 0.667, which undoes the earlier scaling
             ' instead of stacking on it.
             NeededScale = New SizeF(NeededScale.Width / FormScaleFactor.Width, NeededScale.Height / FormScaleFactor.Height)
-            NeededScale = New SizeF(NeededScale.Width * (DPIY / 96.0), NeededScale.Height * (DPIX / 96.0))
+            NeededScale = New SizeF(NeededScale.Width * (DPIX / 96.0), NeededScale.Height * (DPIY / 96.0))
             ' Scroll position is captured before rescaling and zooming and restored afterwards, so
             ' the reader stays at the same place.
             Dim scrollPos As New Point(0, 0)

@@ -579,19 +579,18 @@ Public Module mdlCustomBrushes
         ' half-transparent header bytes; the header goes into a plain copy drawn on by nothing.
         dst = dst.Clone(New Rectangle(0, 0, dst.Width, dst.Height), PixelFormat.Format32bppArgb)
 
-        Dim newrow As Integer
         Dim newcol As Integer
+        Dim newrow As Integer
         For i = 0 To bArr.Length - 1 Step 4
             ' Byte i becomes blue, i+1 green, i+2 red and i+3 alpha, the same order
             ' ReadBrushHeader takes them back out.
             Dim newclr As Color = Color.FromArgb(bArr(i + 3), bArr(i + 2), bArr(i + 1), bArr(i + 0))
-            ' Pixel k lands at column k Mod width and row k \ width, whatever the variable names
-            ' say. The reader expects the first four pixels in row 0, so the source must be at
-            ' least four pixels wide.
-            newrow = (i \ 4) Mod iWidth
-            newcol = (i \ 4) \ iWidth
+            ' Pixel k lands at column k Mod width and row k \ width. The reader expects the first
+            ' four pixels in row 0, so the source must be at least four pixels wide.
+            newcol = (i \ 4) Mod iWidth
+            newrow = (i \ 4) \ iWidth
 
-            dst.SetPixel(newrow, newcol, newclr)
+            dst.SetPixel(newcol, newrow, newclr)
 
         Next i
 
