@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Threading
 
 Public Class frmCrash2
-    Public cDl As Integer = 0
+    Public SelectedAction As Integer = 0
     Private Sub frmCrash2_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
     End Sub
@@ -22,9 +22,9 @@ Public Class frmCrash2
         cmdClose.Top = Me.ClientSize.Height - cmdClose.Height - 8
         cmdRestart.Top = Me.ClientSize.Height - cmdRestart.Height - 8
         cmdDontSend.Top = Me.ClientSize.Height - cmdDontSend.Height - 8
-        ' cDl codes the chosen action: 0 restart, 1 close, 2 ignore. Any other value leaves
-        ' optRestart checked as set in the designer.
-        Select Case cDl
+        ' SelectedAction codes the chosen action: 0 restart, 1 close, 2 ignore. Any other value
+        ' leaves optRestart checked as set in the designer.
+        Select Case SelectedAction
             Case 0
                 optRestart.Checked = True
             Case 1
@@ -77,8 +77,9 @@ Public Class frmCrash2
     End Sub
 
     Private Sub cmdDontSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDontSend.Click
-        ' cDl is set before Close so the choice is already recorded when FormClosed runs.
-        cDl = 2
+        ' SelectedAction is set before Close so the choice is already recorded when FormClosed
+        ' runs.
+        SelectedAction = 2
         Me.Close()
     End Sub
 
@@ -87,12 +88,12 @@ Public Class frmCrash2
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        cDl = 1
+        SelectedAction = 1
         Me.Close()
     End Sub
 
     Private Sub cmdRestart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRestart.Click
-        cDl = 0
+        SelectedAction = 0
         Me.Close()
     End Sub
 

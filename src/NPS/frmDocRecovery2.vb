@@ -121,10 +121,10 @@ Public Class frmDocRecovery2
         Next
     End Sub
 
-    Private Sub LaunchRecoveredDocument(InstanceID As String)
+    Private Sub LaunchRecoveredDocument(SessionFilePath As String)
         ' Callers pass the full .session path. The quotes keep it one command-line argument when
         ' the temp path holds spaces.
-        RunNewNPSInstance("""" + InstanceID + """")
+        RunNewNPSInstance("""" + SessionFilePath + """")
     End Sub
 
     Private Sub DiscardDocument(InstanceID As String)

@@ -166,12 +166,12 @@ Public Class frmFeedbackWeb
             Dim newStyleElement = wb.Document.CreateElement("style")
             newStyleElement.InnerHtml = theme_csstext
             head.AppendChild(newStyleElement)
-            Dim bodytages = wb.Document.GetElementsByTagName("body")
-            If bodytages.Count > 0 Then
+            Dim bodyTags = wb.Document.GetElementsByTagName("body")
+            If bodyTags.Count > 0 Then
                 If IsDarkTheme() Then
-                    bodytages(0).SetAttribute("ClassName", "dark")
+                    bodyTags(0).SetAttribute("ClassName", "dark")
                 Else
-                    bodytages(0).SetAttribute("ClassName", "light")
+                    bodyTags(0).SetAttribute("ClassName", "light")
                 End If
             End If
             SetTitleBarFromSettings(Me)
@@ -206,13 +206,13 @@ Public Class frmFeedbackWeb
         Dim NameFirst = ""
         Dim EmailFirst = ""
         Try
-            Dim playername = wb.Document.GetElementById("npsform_success_name")
-            If playername IsNot Nothing Then
-                NameFirst = playername.GetAttribute("value")
+            Dim nameField = wb.Document.GetElementById("npsform_success_name")
+            If nameField IsNot Nothing Then
+                NameFirst = nameField.GetAttribute("value")
             End If
-            Dim playeremail = wb.Document.GetElementById("npsform_success_email")
-            If playeremail IsNot Nothing Then
-                EmailFirst = playeremail.GetAttribute("value")
+            Dim emailField = wb.Document.GetElementById("npsform_success_email")
+            If emailField IsNot Nothing Then
+                EmailFirst = emailField.GetAttribute("value")
             End If
             ' Only non-empty values are written, so previously saved details are never cleared.
             If NameFirst <> "" Then

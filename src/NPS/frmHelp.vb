@@ -212,16 +212,16 @@ Public Class frmHelp
     ''' Any failure here, such as no head element or a failed download, leaves the page unthemed.
     ''' </summary>
     Public Sub SetDocumentTheme()
-        Dim PageFile As String
+        Dim ThemeCss As String
         Try
             Dim HeadElement As HtmlElement = wb.Document.GetElementsByTagName("head")(0)
             Dim ThemeOverride As String = GetZentaviaThemeOverride(HeadElement)
             ' Resolving "." gives the current page's folder; for example, .../help/page.html
             ' becomes .../help/.
-            PageFile = DownloadURL((New Uri(wb.Url, ".").ToString + ThemeOverride).ToString)
-            PageFile = ReplaceCSSVars(PageFile)
+            ThemeCss = DownloadURL((New Uri(wb.Url, ".").ToString + ThemeOverride).ToString)
+            ThemeCss = ReplaceCSSVars(ThemeCss)
             Dim cssElm As HtmlElement = wb.Document.CreateElement("style")
-            cssElm.InnerHtml = PageFile
+            cssElm.InnerHtml = ThemeCss
             HeadElement.AppendChild(cssElm)
             Dim BodyElms = wb.Document.GetElementsByTagName("body")
             If BodyElms.Count > 0 Then
@@ -260,7 +260,7 @@ Public Class frmHelp
 
     Private Sub wb_Navigating(sender As Object, e As WebBrowserNavigatingEventArgs) Handles wb.Navigating
         Dim ThisURL As String = e.Url.ToString
-        Dim FormName As String = ""
+        Dim CommandName As String = ""
         Dim FormParamKey As String = ""
         Dim FormParamValue As String = ""
         ' After the uiredir prefix, the rest is URL-decoded. Http(s) targets open externally, and
@@ -282,12 +282,12 @@ Public Class frmHelp
             Try
                 ' The format is nps:command?key=value; for example, nps:refresh?x=1 gives
                 ' "refresh", "x", "1". Parse failures leave the later parts empty.
-                FormName = ThisURL.Split(":")(1).Split("?")(0)
+                CommandName = ThisURL.Split(":")(1).Split("?")(0)
                 FormParamKey = ThisURL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split("=")(0)
                 FormParamValue = UrlDecode(ThisURL.Split(New Char() {":"c}, 2)(1).Split("?")(1).Split(New Char() {"="c}, 2)(1))
             Catch ex As Exception
             End Try
-            Select Case FormName.ToLower
+            Select Case CommandName.ToLower
                 Case "localhelp"
                     ShowHelp(HelpTopic, HelpNavigator.TableOfContents, Me.Owner, False, True)
                     Me.Close()
@@ -307,7 +307,7 @@ Public Class frmHelp
                 Case "showreleasenotes"
                     ShowReleaseNotesUI()
                 Case Else
-                    MsgBox("Unknown command in this context: " & FormName, MsgBoxStyle.Exclamation, Text)
+                    MsgBox("Unknown command in this context: " & CommandName, MsgBoxStyle.Exclamation, Text)
             End Select
         End If
     End Sub

@@ -49,15 +49,15 @@ Public Class frmLayerProperties
         ' WM_DPICHANGED: the high word of WParam is the new vertical DPI and the low word the
         ' horizontal DPI, relative to the 96 DPI base.
         If m.Msg = &H2E0 Then
-            Dim lp = m.WParam.ToInt32 >> &H10
-            Dim rp = m.WParam.ToInt32 And &HFFFF
+            Dim DPIY = m.WParam.ToInt32 >> &H10
+            Dim DPIX = m.WParam.ToInt32 And &HFFFF
             Dim sz As Single = Me.Font.Size
             Dim cur = New SizeF(1, 1)
             ' Undo the scaling already applied, then apply the new DPI. For example, a factor of
             ' 1.5 and a new DPI of 192 give 1 / 1.5 * 2 = 1.33, so 8.25 pt becomes 11 pt. Only the
             ' horizontal factor sizes the font.
             cur = New SizeF(cur.Width / FormScaleFactor.Width, cur.Height / FormScaleFactor.Height)
-            cur = New SizeF(cur.Width * (rp / 96.0R), cur.Height * (lp / 96.0R))
+            cur = New SizeF(cur.Width * (DPIX / 96.0R), cur.Height * (DPIY / 96.0R))
 
             Me.Font = New Font(Me.Font.FontFamily, sz * cur.Width)
         End If

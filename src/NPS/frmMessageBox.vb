@@ -55,16 +55,16 @@ Public Class frmMessageBox
         'Now we need to set the width of the dialog
         Dim ButtonCount As Integer
         Dim ButtonWidth As Integer
-        Dim ActiveControl As Control
+        Dim PanelControl As Control
 
-        For Each ActiveControl In pnlControls.Controls
+        For Each PanelControl In pnlControls.Controls
             ' Each button's Tag holds its flag value, so only the buttons asked for are counted.
             ' The check box has no Tag and is left out by the type test.
-            If (TypeOf ActiveControl Is Button) And (Buttons And Val(ActiveControl.Tag)) Then
+            If (TypeOf PanelControl Is Button) And (Buttons And Val(PanelControl.Tag)) Then
                 ButtonCount += 1
-                ButtonWidth += ActiveControl.Width + 8
+                ButtonWidth += PanelControl.Width + 8
             End If
-        Next ActiveControl
+        Next PanelControl
         Dim g As Graphics = Graphics.FromHwnd(Handle)
         Dim MaxStringWidth As Integer = Math.Max(TextRenderer.MeasureText(txtMessageTitle.Text, txtMessageTitle.Font).Width, TextRenderer.MeasureText(txtMessageBody.Text, txtMessageBody.Font).Width)
         Dim MinWidth1 As Integer = txtMessageBody.Left + MaxStringWidth + ElementSpacing

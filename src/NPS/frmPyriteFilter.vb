@@ -878,7 +878,7 @@ CancelOnErr:
         ' The pixel-for-pixel thumbnail is at most the size of the box. With a 1000x800 image in a
         ' 200x150 box, the thumbnail is 200x150. A 120x90 image stays 120x90.
         Dim NewThumbnailSize As Rectangle = Rectangle.Intersect(pnlPreviewBox.ClientRectangle, New Rectangle(New Point(0, 0), MainBitmap.Size))
-        Dim NewThumbnailY As Integer
+        Dim RowBytes As Integer
 
         Dim NewBitmap As New Bitmap(NewThumbnailSize.Width, NewThumbnailSize.Height)
 
@@ -891,9 +891,9 @@ CancelOnErr:
         ' (stride 4000) and a 200-pixel box (stride 800), each row copies 800 bytes, which is 200
         ' pixels starting at column leftBuf.
         If MainBMPData.Stride > NewBMPData.Stride Then
-            NewThumbnailY = NewBMPData.Stride
+            RowBytes = NewBMPData.Stride
         Else
-            NewThumbnailY = MainBMPData.Stride
+            RowBytes = MainBMPData.Stride
         End If
 
         Dim srcMemPtr2 As Long = MainBMPData.Scan0.ToInt64 + topBuf * MainBMPData.Stride
@@ -904,7 +904,7 @@ CancelOnErr:
             ' Each pixel is 4 bytes because both bitmaps are locked as 32bpp ARGB. If leftBuf is
             ' 300, the row copy starts 1200 bytes into the source row.
             srcMemPtr = srcMemPtr2 + Y * MainBMPData.Stride + leftBuf * 4
-            CopyMemory(New IntPtr(NewBMPData.Scan0.ToInt64 + Y * NewThumbnailY), New IntPtr(srcMemPtr), NewThumbnailY)
+            CopyMemory(New IntPtr(NewBMPData.Scan0.ToInt64 + Y * RowBytes), New IntPtr(srcMemPtr), RowBytes)
         Next
 
         NewBitmap.UnlockBits(NewBMPData)
@@ -1151,24 +1151,24 @@ MsgBoxErr:
     ''' gives 200x100; a 300x600 source gives 75x150.
     ''' </summary>
     Public Function GetThumbnail(ByVal source_bm As Bitmap, ByVal Width As Integer, ByVal Height As Integer) As Bitmap
-        Dim demominX As Integer
-        Dim demominY As Integer
+        Dim ThumbWidth As Integer
+        Dim ThumbHeight As Integer
 
-        Dim WidthC As Double = source_bm.Width / source_bm.Height
-        Dim HeightC As Double = Width / Height
-        If WidthC > HeightC Then
-            demominX = Width
-            demominY = CInt(Math.Round(CDbl(Width) / WidthC))
-        ElseIf WidthC < HeightC Then
-            demominY = Height
-            demominX = CInt(CDbl(Height) * WidthC)
-        ElseIf WidthC = HeightC Then
-            demominX = Width : demominY = Height
+        Dim SourceAspect As Double = source_bm.Width / source_bm.Height
+        Dim TargetAspect As Double = Width / Height
+        If SourceAspect > TargetAspect Then
+            ThumbWidth = Width
+            ThumbHeight = CInt(Math.Round(CDbl(Width) / SourceAspect))
+        ElseIf SourceAspect < TargetAspect Then
+            ThumbHeight = Height
+            ThumbWidth = CInt(CDbl(Height) * SourceAspect)
+        ElseIf SourceAspect = TargetAspect Then
+            ThumbWidth = Width : ThumbHeight = Height
         End If
 
-        Dim bm As Bitmap = New Bitmap(demominX, demominY)
+        Dim bm As Bitmap = New Bitmap(ThumbWidth, ThumbHeight)
         Dim gr As Graphics = Graphics.FromImage(bm)
-        gr.DrawImage(source_bm, New Rectangle(0, 0, demominX, demominY))
+        gr.DrawImage(source_bm, New Rectangle(0, 0, ThumbWidth, ThumbHeight))
         gr.Dispose()
         Return bm
     End Function

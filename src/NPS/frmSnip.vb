@@ -20,10 +20,10 @@ Public Class frmSnip
         ' The dimmed copy becomes the background, so SourceImage itself stays undimmed for Paint
         ' and for clipping.
         Me.BackgroundImage = New Bitmap(SourceImage)
-        Using blurred As Graphics = Graphics.FromImage(Me.BackgroundImage)
-            blurred.DrawImageUnscaled(SourceImage, New Point(0, 0))
+        Using dimmed As Graphics = Graphics.FromImage(Me.BackgroundImage)
+            dimmed.DrawImageUnscaled(SourceImage, New Point(0, 0))
             ' A 50% alpha grey over the whole client area gives the dimmed look.
-            blurred.FillRectangle(New SolidBrush(Color.FromArgb(128, 128, 128, 128)), Me.ClientRectangle)
+            dimmed.FillRectangle(New SolidBrush(Color.FromArgb(128, 128, 128, 128)), Me.ClientRectangle)
         End Using
 
 

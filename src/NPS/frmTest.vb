@@ -142,16 +142,16 @@ Public Class frmTest
     End Sub
 
     Private Sub cmdTestCRE_Click(sender As Object, e As EventArgs) Handles cmdTestCRE.Click
-        ' The reply is iterations first, then nesting depth: "100 5" gives Iters = 100 and mxSlv =
-        ' 5.
+        ' The reply is iterations first, then nesting depth: "100 5" gives Iters = 100 and
+        ' MaxNesting = 5.
         Dim result() As String = Split(InputBoxEx("Enter the number of iterations and the maximum number of nesting levels, separated by a space.",
                                                   Text, "100 5"), " ")
         If UBound(result) < 1 OrElse Not IsNumeric(result(0)) OrElse Not IsNumeric(result(1)) Then Exit Sub
-        Dim mxSlv As Integer = CInt(result(1)), Iters As Integer = CInt(result(0))
+        Dim MaxNesting As Integer = CInt(result(1)), Iters As Integer = CInt(result(0))
         Dim starttime As Long, timeTaken As Long, query As String
         Dim output As String = ""
-        ' Inclusive bound: mxSlv = 5 gives six rows, and x = 0 is the unnested baseline.
-        For x As Integer = 0 To mxSlv
+        ' Inclusive bound: MaxNesting = 5 gives six rows, and x = 0 is the unnested baseline.
+        For x As Integer = 0 To MaxNesting
             If x > 0 Then
                 ' With x = 2, and str_repeat joining x copies, this builds
                 ' blend(blend(%COL%,%COL%),%COL%).

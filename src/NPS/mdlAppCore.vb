@@ -75,7 +75,7 @@ Module mdlAppCore
     Public Function ShowCrashDialog() As CrashDialogInput
         Try
             frmCrash2.ShowDialog()
-            Dim Response As CrashDialogInput = frmCrash2.cDl
+            Dim Response As CrashDialogInput = frmCrash2.SelectedAction
             Return Response
         Catch ex2 As Exception
             If Not ExceptionArgs Is Nothing Then
