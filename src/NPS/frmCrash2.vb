@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Threading
 
 Public Class frmCrash2
-    Public SelectedAction As Integer = 0
+    Public SelectedAction As Integer = CrashDialogInput.cdRestart
     Private Sub frmCrash2_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
     End Sub
@@ -22,14 +22,14 @@ Public Class frmCrash2
         cmdClose.Top = Me.ClientSize.Height - cmdClose.Height - 8
         cmdRestart.Top = Me.ClientSize.Height - cmdRestart.Height - 8
         cmdDontSend.Top = Me.ClientSize.Height - cmdDontSend.Height - 8
-        ' SelectedAction codes the chosen action: 0 restart, 1 close, 2 ignore. Any other value
-        ' leaves optRestart checked as set in the designer.
+        ' SelectedAction holds a CrashDialogInput value. Any other value leaves optRestart checked
+        ' as set in the designer.
         Select Case SelectedAction
-            Case 0
+            Case CrashDialogInput.cdRestart
                 optRestart.Checked = True
-            Case 1
+            Case CrashDialogInput.cdClose
                 optClose.Checked = True
-            Case 2
+            Case CrashDialogInput.cdIgnore
                 optIgnore.Checked = True
         End Select
         If Not ExceptionArgs Is Nothing Then
@@ -79,7 +79,7 @@ Public Class frmCrash2
     Private Sub cmdDontSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDontSend.Click
         ' SelectedAction is set before Close so the choice is already recorded when FormClosed
         ' runs.
-        SelectedAction = 2
+        SelectedAction = CrashDialogInput.cdIgnore
         Me.Close()
     End Sub
 
@@ -88,12 +88,12 @@ Public Class frmCrash2
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        SelectedAction = 1
+        SelectedAction = CrashDialogInput.cdClose
         Me.Close()
     End Sub
 
     Private Sub cmdRestart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRestart.Click
-        SelectedAction = 0
+        SelectedAction = CrashDialogInput.cdRestart
         Me.Close()
     End Sub
 

@@ -172,7 +172,7 @@ Public Class frmTest
             timeTaken = microtime() - starttime
             output &= "Nesting " & x & " levels for " & Iters & " iterations in " & timeTaken & " ms" & vbCrLf
         Next x
-        Me.Text = "NPS Test Utility"
+        Me.Text = TitleText
         MsgBox(output, , "Color Resolution Engine Performance Results")
     End Sub
     Private Sub cmdTestReadable_Click(sender As System.Object, e As System.EventArgs)

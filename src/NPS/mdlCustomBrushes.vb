@@ -205,12 +205,12 @@ Public Module mdlCustomBrushes
         If img Is Nothing Then Throw New Exception("null reference")
 
         ' Any other value returns False without reading further pixels.
-        If img.GetPixel(0, 0).ToArgb = -559038737 Then
+        If img.GetPixel(0, 0).ToArgb = BrushInfoHeader.MagicWord Then
             Dim W1_Raw = img.GetPixel(2, 0).ToArgb()
             Dim W2_Raw = img.GetPixel(3, 0).ToArgb()
             ' Pixels 2 and 3 hold header bytes 8-15, low byte first, and must spell HeaderDesc.
             ' The size in pixel 1 is not checked here.
-            If Chr(W1_Raw And 255) & Chr((W1_Raw And 65280) >> 8 And 255) & Chr((W1_Raw And 16711680) >> 16 And 255) & Chr((W1_Raw And -16777216) >> 24 And 255) & Chr(W2_Raw And 255) & Chr((W2_Raw And 65280) >> 8 And 255) & Chr((W2_Raw And 16711680) >> 16 And 255) & Chr((W2_Raw And -16777216) >> 24 And 255) = "NPSBRUSH" Then
+            If Chr(W1_Raw And 255) & Chr((W1_Raw And 65280) >> 8 And 255) & Chr((W1_Raw And 16711680) >> 16 And 255) & Chr((W1_Raw And -16777216) >> 24 And 255) & Chr(W2_Raw And 255) & Chr((W2_Raw And 65280) >> 8 And 255) & Chr((W2_Raw And 16711680) >> 16 And 255) & Chr((W2_Raw And -16777216) >> 24 And 255) = BrushInfoHeader.HeaderDesc Then
                 Return True
             Else
                 Return False
@@ -464,7 +464,7 @@ Public Module mdlCustomBrushes
 
         ' Pixel (0,0) must equal this exact ARGB value before any other pixel is read. Any other
         ' value throws, with that pixel shown in hex.
-        If W0_Raw = -559038737 Then
+        If W0_Raw = BrushInfoHeader.MagicWord Then
             ''''''''''This is an Obsidian brush.  Parse the brush header.
 
             ''''''''''-Word 0 (2 Ints)
@@ -482,7 +482,7 @@ Public Module mdlCustomBrushes
             Dim W2_Raw = Img.GetPixel(2, 0).ToArgb()
             Dim W3_Raw = Img.GetPixel(3, 0).ToArgb()
 
-            If Chr(W2_Raw And 255) & Chr((W2_Raw And 65280) >> 8 And 255) & Chr((W2_Raw And 16711680) >> 16 And 255) & Chr((W2_Raw And -16777216) >> 24 And 255) & Chr(W3_Raw And 255) & Chr((W3_Raw And 65280) >> 8 And 255) & Chr((W3_Raw And 16711680) >> 16 And 255) & Chr((W3_Raw And -16777216) >> 24 And 255) = "NPSBRUSH" Then
+            If Chr(W2_Raw And 255) & Chr((W2_Raw And 65280) >> 8 And 255) & Chr((W2_Raw And 16711680) >> 16 And 255) & Chr((W2_Raw And -16777216) >> 24 And 255) & Chr(W3_Raw And 255) & Chr((W3_Raw And 65280) >> 8 And 255) & Chr((W3_Raw And 16711680) >> 16 And 255) & Chr((W3_Raw And -16777216) >> 24 And 255) = BrushInfoHeader.HeaderDesc Then
                 ''''''''''''''Word 7,8,9,10 (8 chars)
                 ' NPSBRUSH
                 ' ~:N: C: Header type
