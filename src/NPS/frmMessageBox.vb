@@ -258,7 +258,7 @@ Public Class frmMessageBox
     End Sub
 
     Private Sub btn_Paint(sender As Button, e As PaintEventArgs) Handles cmdAbort.Paint, cmdCancel.Paint, cmdHelp.Paint, cmdIgnore.Paint, cmdNo.Paint, cmdOK.Paint, cmdRetry.Paint, cmdYes.Paint
-        PaintSkinnedButton(sender, e.Graphics, CBool(sender Is AcceptButton) AndAlso sender.ContainsFocus, sender Is HoveredButton, sender Is PressedButton, sender.ContainsFocus, Nothing, False)
+        PaintSkinnedButton(sender, e.Graphics, sender Is AcceptButton AndAlso sender.ContainsFocus, sender Is HoveredButton, sender Is PressedButton, sender.ContainsFocus, Nothing, False)
     End Sub
 
     Private Sub frmMessageBox_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -263,8 +263,8 @@ Public Class frmResize
 				ElseIf cboSizeUnits.SelectedIndex = 1 Then
 					txtWidth.Minimum = CDec(-99.9)
 					txtHeight.Minimum = CDec(-99.9)
-					txtWidth.Value = CType(txtWidth.Value, Decimal) - CDec(100)
-					txtHeight.Value = CType(txtHeight.Value, Decimal) - CDec(100)
+					txtWidth.Value = txtWidth.Value - CDec(100)
+					txtHeight.Value = txtHeight.Value - CDec(100)
 				End If
 			Else
 				' Offsets are captured before Minimum is raised to 1, because raising Minimum

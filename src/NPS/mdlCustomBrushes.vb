@@ -239,7 +239,7 @@ Public Module mdlCustomBrushes
         ' 32 starts at row 2 + 96 = 98. The product is a Short and throws OverflowException above
         ' 32767.
         If TileNum >= 0 Then
-            PixelOffset += CShort(bi.TileHeight * TileNum)
+            PixelOffset += bi.TileHeight * TileNum
         End If
 
         ' A TileCount of 0 or 1 makes the whole body below the header one tile. A negative TileNum
@@ -275,7 +275,7 @@ Public Module mdlCustomBrushes
         Dim PixelOffset As Integer = 0
 
         If TileNum >= 0 Then
-            PixelOffset += CShort(bih.TileHeight * TileNum)
+            PixelOffset += bih.TileHeight * TileNum
         End If
 
         If TileNum >= 0 Then
