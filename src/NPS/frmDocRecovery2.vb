@@ -189,7 +189,7 @@ Public Class frmDocRecovery2
     Private Function GenerateRow(docInfo As NPSDocumentRecoveryInformation) As String
         ' RemoveRow looks up the id "row-" + InstanceID. The ID is URL-encoded in the links and
         ' decoded again in wb_Navigating.
-        Dim output = "<div class=""recRow"" id=""row-" + docInfo.InstanceID + """>
+        Return "<div class=""recRow"" id=""row-" + docInfo.InstanceID + """>
     <table>
         <tr>
             <td>
@@ -208,8 +208,6 @@ Public Class frmDocRecovery2
     </table>
 </div>
 "
-
-        Return output
     End Function
 
     Private Function GenerateAllActionButtons() As String

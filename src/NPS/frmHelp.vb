@@ -203,9 +203,8 @@ Public Class frmHelp
     End Sub
 
     Private Function GenerateDocument() As String
-        Dim data As String = ""
         'Resort to using an online version of the help for this
-        Return data
+        Return ""
     End Function
 
     ''' <summary>

@@ -75,8 +75,7 @@ Module mdlAppCore
     Public Function ShowCrashDialog() As CrashDialogInput
         Try
             frmCrash2.ShowDialog()
-            Dim Response As CrashDialogInput = frmCrash2.SelectedAction
-            Return Response
+            Return frmCrash2.SelectedAction
         Catch ex2 As Exception
             If Not ExceptionArgs Is Nothing Then
                 If Not ExceptionArgs.Exception Is Nothing Then
@@ -427,11 +426,9 @@ Err_Proc:
         Return RemoveSeparator(ConvertPath(RawCharValue, NPSFilesystemType.Auto))
     End Function
     Public Function GenerateInstanceID() As String
-        Dim g As Guid
-        g = Guid.NewGuid()
         ' A GUID string has 36 characters; removing the four hyphens leaves 32 lower-case hex
         ' digits.
-        Return Replace(g.ToString(), "-", "")
+        Return Replace(Guid.NewGuid().ToString(), "-", "")
     End Function
     Public Sub ResetNPS()
         ' Resume Next lets each deletion be tried even when an earlier file is missing or shares a

@@ -58,8 +58,7 @@ Public Module mdlColorPicker
                 Return c
             Case Else
                 Using dlg As frmColor = NewColorForm(DialogType, AllowAlpha, ColorMode, Quantizer)
-                    Dim c As Color = dlg.ShowDialog(Current, Owner, CancelError)
-                    Return c
+                    Return dlg.ShowDialog(Current, Owner, CancelError)
                 End Using
         End Select
     End Function

@@ -220,12 +220,10 @@ Public Module mdlCustomBrushes
         End If
     End Function
     Public Function GetObsidianBrushImageArray(ByRef img As Bitmap) As List(Of Bitmap)
-        Dim bimg As Bitmap
         Dim lst As New List(Of Bitmap)
         ' TileCount 0 gives an empty list. Each tile re-reads the header from the pixels.
         For n = 0 To ReadBrushHeader(img).TileCount - 1
-            bimg = GetObsidianBrushImage(img, CShort(n))
-            lst.Add(bimg)
+            lst.Add(GetObsidianBrushImage(img, CShort(n)))
         Next
         Return lst
     End Function

@@ -94,8 +94,7 @@ Module mdlDebug
 
         Try
             ' Ticks count 100-nanosecond intervals, so each run gets its own file name.
-            Dim DebugLogFilenamePortion = "NPSDebug-" & Now.Ticks & ".log" ' Build the file name from the current time
-            DebugLogFilename = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, DebugLogFilenamePortion)
+            DebugLogFilename = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "NPSDebug-" & Now.Ticks & ".log")
             ' Opening in append mode adds to a file with the same name instead of overwriting it.
             DebugLogFileStream = New StreamWriter(DebugLogFilename, True)
         Catch ex As Exception
