@@ -5,7 +5,7 @@ Imports Zentavia.NPS.ExtensionModel
 
 Public Class OutputFolderTests
     <Fact>
-    Public Sub ZentavaNPSLibraryShipsInTheOutputFolder()
+    Public Sub ZentaviaNPSLibraryShipsInTheOutputFolder()
         Assert.True(IO.File.Exists(IO.Path.Combine(OutDir, "ZentaviaNPS.dll")))
     End Sub
 
