@@ -1,12 +1,12 @@
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
-Namespace FiltersB
+Namespace MoreFilters
 ''' <summary>
 ''' Filter plug-ins Colorblind to Subpixels, each through its own ApplyFilter on a small image; expected pixels worked out by hand
 ''' from the filter's formula (pixels written &amp;HAARRGGBB).
 ''' </summary>
-Public Class FiltersBTests
+Public Class MoreFilterTests
     Private Const Opaque As Integer = &HFF000000
 
     <Fact>

@@ -2,7 +2,7 @@ Imports Xunit
 Imports System.Drawing.Imaging
 Imports Zentavia.NPS.ExtensionModel
 
-Namespace FiltersB
+Namespace MoreFilters
 ''' <summary>
 ''' Pixel arrays as the host hands them to a filter (NPS FilterIOs.vb): (x, y, channel), channels B, G, R, A.
 ''' </summary>

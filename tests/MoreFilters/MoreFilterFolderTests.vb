@@ -1,16 +1,16 @@
 Imports Xunit
 Imports Zentavia.NPS.ExtensionModel
 
-Namespace FiltersB
+Namespace MoreFilters
 ''' <summary>
 ''' Each plug-in's Extensions/&lt;namespace&gt;/ folder holds what NPS's loader reads (mdlObsidianExtensionModel.LoadExtension,
 ''' frmPaint.ExecExtension): its DLL, extension.ini naming the filter class, and its parameter view.
 ''' </summary>
-Public Class FiltersBExtensionFolderTests
+Public Class MoreFilterFolderTests
     Public Shared ReadOnly Property Folders As TheoryData(Of Type)
         Get
             Dim d As New TheoryData(Of Type) From {GetType(Filter.RenderGradient.RenderGradient)}
-            For Each t In FiltersBTests.Types
+            For Each t In MoreFilterTests.Types
                 d.Add(t)
             Next
             Return d

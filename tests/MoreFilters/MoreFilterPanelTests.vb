@@ -3,9 +3,9 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Zentavia.NPS
 
-Namespace FiltersB
+Namespace MoreFilters
 ''' <summary>The WinForms panels of RenderGradient and Variations, as frmPyriteFilter hosts them.</summary>
-Public Class FiltersBPanelTests
+Public Class MoreFilterPanelTests
     <Fact>
     Public Sub GradientPanel_ShowsAParameterAndSendsItsEditsBack()
         Dim fh As New TestFormsHost
