@@ -10,7 +10,7 @@ Public Class pagBasic
 
     End Sub
 
-    Private Sub pagRGBMixer_Unload(sender As Object, e As EventArgs) Handles MyBase.Unload
+    Private Sub pagBasic_Unload(sender As Object, e As EventArgs) Handles MyBase.Unload
 
 
     End Sub

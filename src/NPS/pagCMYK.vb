@@ -27,7 +27,7 @@ Public Class pagCMYK
 
     Dim CurColor As Color
 
-    Private Sub pagRGBMixer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub pagCMYK_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         DrawGradients()
 
         ColorChangedInternal()
@@ -49,7 +49,7 @@ Public Class pagCMYK
         DrawBasicGradient(picCMYK_K.Image, Color.White, Color.FromArgb(0, 0, 0), False, Host)
     End Sub
 
-    Private Sub pagRGBMixer_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+    Private Sub pagCMYK_Unload(sender As Object, e As EventArgs) Handles Me.Unload
 
     End Sub
 
