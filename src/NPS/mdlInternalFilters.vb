@@ -512,12 +512,9 @@ Public Module mdlInternalFilters
                         Case NPSInternalFilter.ColorToAlpha
                             pAlpha = Math.Max(Math.Abs(pRed - FilterArgs.BackColor.R), Math.Max(Math.Abs(pGreen - FilterArgs.BackColor.G), Math.Abs(pBlue - FilterArgs.BackColor.B)))
 
-                            ' BlueBack holds the green component and GreenBack the blue one. Each
-                            ' colour channel below is paired so that it is still unblended against
-                            ' its own BackColor component.
                             Dim RedBack As Double = FilterArgs.BackColor.R / 255
-                            Dim BlueBack As Double = FilterArgs.BackColor.G / 255
-                            Dim GreenBack As Double = FilterArgs.BackColor.B / 255
+                            Dim GreenBack As Double = FilterArgs.BackColor.G / 255
+                            Dim BlueBack As Double = FilterArgs.BackColor.B / 255
 
                             Dim Alpha As Double = pAlpha / 255
                             Dim Blue, Green, Red As Double
@@ -530,8 +527,8 @@ Public Module mdlInternalFilters
                             ' - 0.502 × 1) / 0.498 = 0, giving black at about 50% opacity.
                             If pAlpha > 0 Then
                                 Red = (Red - (1 - Alpha) * RedBack) / Alpha
-                                Green = (Green - (1 - Alpha) * BlueBack) / Alpha
-                                Blue = (Blue - (1 - Alpha) * GreenBack) / Alpha
+                                Green = (Green - (1 - Alpha) * GreenBack) / Alpha
+                                Blue = (Blue - (1 - Alpha) * BlueBack) / Alpha
 
                                 'Overflow Check
                                 If Red < 0 Then Red = 0
@@ -936,7 +933,7 @@ Public Module mdlInternalFilters
                      Channel_Red As Boolean, Channel_Alpha As Boolean, BlurRadius As Integer,
                      EdgeFillMode As NPSExtensionEdgeFillMode, weights As Double())
 
-        Dim pBacking As Byte = source(x, y, 0)
+        Dim pBlue As Byte = source(x, y, 0)
         Dim pGreen As Byte = source(x, y, 1)
         Dim pRed As Byte = source(x, y, 2)
         Dim pAlpha As Byte = source(x, y, 3)
@@ -944,12 +941,12 @@ Public Module mdlInternalFilters
         'Formulas substantially altered since ver. 2.7 to reduce unwanted artifacts.
         If BlurRadius > 0 Then
             ' With a non-positive radius the source pixel is copied as is.
-            Dim tBacking As Double = 0.0
+            Dim tBlue As Double = 0.0
             Dim tGreen As Double = 0.0
             Dim tRed As Double = 0.0
             Dim tAlpha As Double = 0.0
 
-            tBacking = 0.0
+            tBlue = 0.0
             tGreen = 0.0
             tRed = 0.0
             tAlpha = 0.0
@@ -971,7 +968,7 @@ Public Module mdlInternalFilters
                 ' The centre tap is always in range, so under Ignore the WeightSum is positive
                 ' whenever the centre weight is.
                 If (isVertical AndAlso (mVec >= 0 And mVec < srcSize.Height)) OrElse (Not isVertical AndAlso (mVec >= 0 And mVec < srcSize.Width)) Then
-                    tBacking += source(mPoint.X, mPoint.Y, 0) * weights(Offset)
+                    tBlue += source(mPoint.X, mPoint.Y, 0) * weights(Offset)
                     tGreen += source(mPoint.X, mPoint.Y, 1) * weights(Offset)
                     tRed += source(mPoint.X, mPoint.Y, 2) * weights(Offset)
                     tAlpha += source(mPoint.X, mPoint.Y, 3) * weights(Offset)
@@ -985,7 +982,7 @@ Public Module mdlInternalFilters
                         Case NPSExtensionEdgeFillMode.OutermostColor
                             Dim Vec As Integer = If(mVec <= 0, 0, EdgeMax - 1)
                             Dim Point As New Point(If(isVertical, x, Vec), If(isVertical, Vec, y))
-                            tBacking += source(Point.X, Point.Y, 0) * weights(Offset)
+                            tBlue += source(Point.X, Point.Y, 0) * weights(Offset)
                             tGreen += source(Point.X, Point.Y, 1) * weights(Offset)
                             tRed += source(Point.X, Point.Y, 2) * weights(Offset)
                             tAlpha += source(Point.X, Point.Y, 3) * weights(Offset)
@@ -997,7 +994,7 @@ Public Module mdlInternalFilters
                             ' 9 and 11 reads 8.
                             Dim Vec As Integer = If(mVec <= 0, Math.Abs(mVec), EdgeMax - 1 - Math.Abs(mVec - EdgeMax))
                             Dim Point As New Point(If(isVertical, x, Vec), If(isVertical, Vec, y))
-                            tBacking += source(Point.X, Point.Y, 0) * weights(Offset)
+                            tBlue += source(Point.X, Point.Y, 0) * weights(Offset)
                             tGreen += source(Point.X, Point.Y, 1) * weights(Offset)
                             tRed += source(Point.X, Point.Y, 2) * weights(Offset)
                             tAlpha += source(Point.X, Point.Y, 3) * weights(Offset)
@@ -1007,7 +1004,7 @@ Public Module mdlInternalFilters
                         Case NPSExtensionEdgeFillMode.Transparency
                             ' Out-of-range taps reuse the centre pixel's colour with an alpha
                             ' contribution of 1.
-                            tBacking += pBacking * weights(Offset)
+                            tBlue += pBlue * weights(Offset)
                             tGreen += pGreen * weights(Offset)
                             tRed += pRed * weights(Offset)
                             tAlpha += 1 * weights(Offset)
@@ -1019,14 +1016,14 @@ Public Module mdlInternalFilters
             Next
 
             ' Clamped to 0–255 before the Double is converted to Byte, which rounds.
-            If Channel_Blue Then pBacking = Math.Max(0.0, Math.Min(255.0, tBacking / WeightSum))
+            If Channel_Blue Then pBlue = Math.Max(0.0, Math.Min(255.0, tBlue / WeightSum))
             If Channel_Green Then pGreen = Math.Max(0.0, Math.Min(255.0, tGreen / WeightSum))
             If Channel_Red Then pRed = Math.Max(0.0, Math.Min(255.0, tRed / WeightSum))
             If Channel_Alpha Then pAlpha = Math.Max(0.0, Math.Min(255.0, tAlpha / WeightSum))
 
         End If
 
-        dest(x, y, 0) = pBacking
+        dest(x, y, 0) = pBlue
         dest(x, y, 1) = pGreen
         dest(x, y, 2) = pRed
         dest(x, y, 3) = pAlpha

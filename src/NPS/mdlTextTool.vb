@@ -220,9 +220,9 @@ Public Module mdlTextTool
                     For y = 0 To TextCutoutBMP_Col.Height - 1
                         For x = 0 To TextCutoutBMP_Col.Width - 1
                             Dim PixelStart As Integer
-                            Dim r As Integer
-                            Dim greenEtc As Integer
                             Dim blue As Integer
+                            Dim green As Integer
+                            Dim red As Integer
                             Dim srcAlpha As Integer
                             Dim P As Integer
                             Dim SourceVal As Integer
@@ -231,13 +231,11 @@ Public Module mdlTextTool
                             ' also indexes the cutout. Coverage is recomputed from the untouched
                             ' cutout.
                             PixelStart = y * TextCutoutBMP_Col.Stride + (x * 4)
-                            ' These names do not match the channels. The first variable holds
-                            ' blue, the third red, following the B, G, R, A byte order.
-                            r = TextCutoutBMP.Pixels(PixelStart + 0)
-                            greenEtc = TextCutoutBMP.Pixels(PixelStart + 1)
-                            blue = TextCutoutBMP.Pixels(PixelStart + 2)
+                            blue = TextCutoutBMP.Pixels(PixelStart + 0)
+                            green = TextCutoutBMP.Pixels(PixelStart + 1)
+                            red = TextCutoutBMP.Pixels(PixelStart + 2)
                             srcAlpha = TextCutoutBMP.Pixels(PixelStart + 3)
-                            SourceVal = 255 - CType((r + greenEtc + blue) \ 3, Byte)
+                            SourceVal = 255 - CType((blue + green + red) \ 3, Byte)
                             If TextArgs.Effect = NPSTextEffect.GradientV Then
                                 P = CType((y / TextCutoutBMP_Col.Height) * 256, Integer)
                             Else
@@ -248,13 +246,13 @@ Public Module mdlTextTool
                                 P = CType((x / TextCutoutBMP_Col.Width) * 256, Integer)
                             End If
                             If P > 255 Then P = 255
-                            r = (TextArgs.SecondaryColor.B * P + TextArgs.Color.B * (255 - P)) \ 255
-                            greenEtc = (TextArgs.SecondaryColor.G * P + TextArgs.Color.G * (255 - P)) \ 255
-                            blue = (TextArgs.SecondaryColor.R * P + TextArgs.Color.R * (255 - P)) \ 255
+                            blue = (TextArgs.SecondaryColor.B * P + TextArgs.Color.B * (255 - P)) \ 255
+                            green = (TextArgs.SecondaryColor.G * P + TextArgs.Color.G * (255 - P)) \ 255
+                            red = (TextArgs.SecondaryColor.R * P + TextArgs.Color.R * (255 - P)) \ 255
                             srcAlpha = CType(Math.Round(SourceVal * (TextArgs.Color.A / 255)), Byte)
-                            TextCutoutBMP_Col.Pixels(PixelStart + 0) = CType(r, Byte)
-                            TextCutoutBMP_Col.Pixels(PixelStart + 1) = CType(greenEtc, Byte)
-                            TextCutoutBMP_Col.Pixels(PixelStart + 2) = CType(blue, Byte)
+                            TextCutoutBMP_Col.Pixels(PixelStart + 0) = CType(blue, Byte)
+                            TextCutoutBMP_Col.Pixels(PixelStart + 1) = CType(green, Byte)
+                            TextCutoutBMP_Col.Pixels(PixelStart + 2) = CType(red, Byte)
                             TextCutoutBMP_Col.Pixels(PixelStart + 3) = CType(srcAlpha, Byte)
                         Next
                     Next
