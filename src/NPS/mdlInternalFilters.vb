@@ -301,7 +301,7 @@ Public Module mdlInternalFilters
         Dim x As Integer, y As Integer
         Dim mColor As Color
         Dim pAlpha As Integer, pRed As Integer, pGreen As Integer, pBlue As Integer
-        Dim Path As Boolean
+        Dim PixelMoved As Boolean
 
         ' Reseeds Rnd from the system timer, so random filters differ on every application.
         Randomize()
@@ -339,10 +339,10 @@ Public Module mdlInternalFilters
                     pRed = mColor.R
                     pGreen = mColor.G
                     pBlue = mColor.B
-                    ' Path is set only by Wave, which writes a different pixel. When it is True,
+                    ' PixelMoved is set only by Wave, which writes a different pixel. When it is True,
                     ' the write-back at the end is suppressed so the current pixel keeps its
                     ' colour.
-                    Path = False
+                    PixelMoved = False
 
 #Disable Warning CA1416 ' Platform compatibility
                     Select Case FilterID
@@ -583,7 +583,7 @@ Public Module mdlInternalFilters
                                 Dim tY As Integer = Math.Sin(x) * 1 + y
                                 If tY > 0 And tY < pBitmap.Height - 1 Then
                                     pBitmap.SetPixel(x - 8, tY, tColor)
-                                    Path = True
+                                    PixelMoved = True
                                 End If
                             End If
 
@@ -765,7 +765,7 @@ Public Module mdlInternalFilters
 
                     mColor = Color.FromArgb(pAlpha, pRed, pGreen, pBlue)
 
-                    If Path = False Then pBitmap.SetPixel(x, y, mColor)
+                    If PixelMoved = False Then pBitmap.SetPixel(x, y, mColor)
 
                 Next
             Next
@@ -793,21 +793,21 @@ Public Module mdlInternalFilters
             Kernel(i) = 1 / KernelSize
         Next
 
-        Dim BlurH(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
+        Dim Unblurred(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
         Dim BlurV(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
-        copyBits(fbm.Pointer, fbm.Stride, fbm.Width, fbm.Height, BlurH)
+        copyBits(fbm.Pointer, fbm.Stride, fbm.Width, fbm.Height, Unblurred)
 
-        Dim Squire(fbm.Width - 1, fbm.Height - 1, 5 - 1) As Byte 'Buffer 2
+        Dim BlurH(fbm.Width - 1, fbm.Height - 1, 5 - 1) As Byte 'Buffer 2
         For y As Integer = 0 To fbm.Height - 1
             For x As Integer = 0 To fbm.Width - 1
-                BlurPixel(Squire, BlurH, x, y, fbm.ImageData.Size, False, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
+                BlurPixel(BlurH, Unblurred, x, y, fbm.ImageData.Size, False, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
             Next
         Next
-        ' Must start only after the horizontal pass has filled all of Squire, since each column
+        ' Must start only after the horizontal pass has filled all of BlurH, since each column
         ' reads rows written by that pass.
         For x As Integer = 0 To fbm.Width - 1
             For y As Integer = 0 To fbm.Height - 1
-                BlurPixel(BlurV, Squire, x, y, fbm.ImageData.Size, True, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
+                BlurPixel(BlurV, BlurH, x, y, fbm.ImageData.Size, True, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
             Next
         Next
         ' The bitmap is written back only after both passes, so neither pass ever reads partly
@@ -906,19 +906,19 @@ Public Module mdlInternalFilters
             Kernel(i) = Math.Pow(Math.E, -(Math.PI * Math.Pow((i - BlurRadius) / BlurRadius, 2)))
         Next
 
-        Dim BlurH(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
+        Dim Unblurred(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
         Dim BlurV(fbm.Width - 1, fbm.Height - 1, 4 - 1) As Byte
-        copyBits(fbm.Pointer, fbm.Stride, fbm.Width, fbm.Height, BlurH)
+        copyBits(fbm.Pointer, fbm.Stride, fbm.Width, fbm.Height, Unblurred)
 
-        Dim Squire(fbm.Width - 1, fbm.Height - 1, 5 - 1) As Byte
+        Dim BlurH(fbm.Width - 1, fbm.Height - 1, 5 - 1) As Byte
         For y As Integer = 0 To fbm.Height - 1
             For x As Integer = 0 To fbm.Width - 1
-                BlurPixel(Squire, BlurH, x, y, fbm.ImageData.Size, False, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
+                BlurPixel(BlurH, Unblurred, x, y, fbm.ImageData.Size, False, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
             Next
         Next
         For x As Integer = 0 To fbm.Width - 1
             For y As Integer = 0 To fbm.Height - 1
-                BlurPixel(BlurV, Squire, x, y, fbm.ImageData.Size, True, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
+                BlurPixel(BlurV, BlurH, x, y, fbm.ImageData.Size, True, True, True, True, True, BlurRadius, NPSExtensionEdgeFillMode.Ignore, Kernel)
             Next
         Next
         copyBits(BlurV, fbm.Stride, fbm.Width, fbm.Height, fbm.Pointer)
