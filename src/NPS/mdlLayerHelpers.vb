@@ -487,8 +487,8 @@ Public Module mdlLayerHelpers
         Dim Green As Int32
         Dim Blue As Int32
 
-        ''' Destination values
-        Dim DestAlpha As Integer
+        ''' Source alpha
+        Dim SrcAlpha As Integer
 
         Dim Height As Integer = SrcRect.Height
         Dim Width As Integer = SrcRect.Width
@@ -569,13 +569,13 @@ Public Module mdlLayerHelpers
                 Red = Source(SrcOffset + 2)
 
                 ''' Get the alpha of the top image.
-                DestAlpha = Source(SrcOffset + 3)
+                SrcAlpha = Source(SrcOffset + 3)
 
                 ' Premultiplied buffers (FastBitmap on Mono) are blended as straight colours, and the
                 ' result is written back premultiplied. An opaque pixel reads the same either way, and
                 ' an indexed layer's bytes are palette indices, not colours.
-                If Premultiplied AndAlso DestAlpha < 255 AndAlso ColorMode <> NPSLayerColorMode.Indexed Then
-                    Dim s As Color = FastBitmap.Unpremultiply(Color.FromArgb(DestAlpha, Red, Green, Blue))
+                If Premultiplied AndAlso SrcAlpha < 255 AndAlso ColorMode <> NPSLayerColorMode.Indexed Then
+                    Dim s As Color = FastBitmap.Unpremultiply(Color.FromArgb(SrcAlpha, Red, Green, Blue))
                     Red = s.R : Green = s.G : Blue = s.B
                 End If
 
@@ -587,7 +587,7 @@ Public Module mdlLayerHelpers
                     Case NPSLayerTransparencyMode.AlphaBit
                         ' The threshold is 127: 128..255 becomes opaque and 0..127 becomes fully
                         ' transparent.
-                        DestAlpha = If(DestAlpha > 127, 255, 0)
+                        SrcAlpha = If(SrcAlpha > 127, 255, 0)
                     Case NPSLayerTransparencyMode.TransparentColor
                         'Something should have already set TransparentBackgroundColor
                         If ColorMode = NPSLayerColorMode.Indexed Then
@@ -595,37 +595,37 @@ Public Module mdlLayerHelpers
                                 ' In Indexed mode the green byte holds the palette index, so alpha
                                 ' comes from that palette entry rather than from the pixel's own
                                 ' alpha byte.
-                                DestAlpha = Palette(Source(SrcOffset + 1)).A
+                                SrcAlpha = Palette(Source(SrcOffset + 1)).A
                             Else
-                                If TransparentBackgroundColor.A = 255 AndAlso DestAlpha < 128 Then
+                                If TransparentBackgroundColor.A = 255 AndAlso SrcAlpha < 128 Then
                                     HasTransparentBackgroundColor = True
                                 Else
                                     HasTransparentBackgroundColor = False
                                 End If
-                                DestAlpha = 255
+                                SrcAlpha = 255
                             End If
                         ElseIf ColorMode = NPSLayerColorMode.Palette Then
                             If PalHasTransparent Then
-                                If DestAlpha > 128 Then
-                                    DestAlpha = 255
+                                If SrcAlpha > 128 Then
+                                    SrcAlpha = 255
                                     HasTransparentBackgroundColor = True
                                 Else
-                                    DestAlpha = 0
+                                    SrcAlpha = 0
                                     HasTransparentBackgroundColor = False
                                 End If
                             Else
-                                DestAlpha = 255
+                                SrcAlpha = 255
                                 HasTransparentBackgroundColor = True
                             End If
                         Else
-                            DestAlpha = 255
+                            SrcAlpha = 255
                             HasTransparentBackgroundColor = True
                         End If
                     Case NPSLayerTransparencyMode.None
                         ' In None mode every partly transparent source pixel becomes opaque, and
                         ' it takes the background color if one is set.
-                        If DestAlpha < 255 Then HasTransparentBackgroundColor = True Else HasTransparentBackgroundColor = False
-                        DestAlpha = 255
+                        If SrcAlpha < 255 Then HasTransparentBackgroundColor = True Else HasTransparentBackgroundColor = False
+                        SrcAlpha = 255
                 End Select
 
                 'Process transparent background color
@@ -638,7 +638,7 @@ Public Module mdlLayerHelpers
                 End If
 
                 'Skip drawing if the pixel is transparent
-                If DestAlpha = 0 Then Continue For
+                If SrcAlpha = 0 Then Continue For
 
                 'Respect color mode
                 Select Case ColorMode
@@ -685,7 +685,7 @@ Public Module mdlLayerHelpers
                         ' TransparencyMode None it is instead made opaque and, if a background
                         ' color is set, takes that color.
                         If IndexColor.A < 255 Then
-                            DestAlpha = IndexColor.A
+                            SrcAlpha = IndexColor.A
 
                             If TransparencyMode = NPSLayerTransparencyMode.None Then
                                 If TransparentBackgroundColor.A > 0 Then
@@ -693,10 +693,10 @@ Public Module mdlLayerHelpers
                                     Green = TransparentBackgroundColor.G
                                     Blue = TransparentBackgroundColor.B
                                 End If
-                                DestAlpha = 255
+                                SrcAlpha = 255
                             End If
 
-                            If DestAlpha = 0 Then Continue For
+                            If SrcAlpha = 0 Then Continue For
                         End If
                     Case NPSLayerColorMode.TrueColor
                         'Do nothing
@@ -719,22 +719,22 @@ Public Module mdlLayerHelpers
                         ' 65025 is 255*255, which rescales the product of three 0..255 factors
                         ' back to 0..255. The largest product, 255^3, fits in Int32. Example: 200
                         ' * 128 * 255 \ 65025 = 100.
-                        DestAlpha = DestAlpha * GlobalAlpha * AlphaMask \ 65025
-                        If DestAlpha = 0 Then Continue For
+                        SrcAlpha = SrcAlpha * GlobalAlpha * AlphaMask \ 65025
+                        If SrcAlpha = 0 Then Continue For
                     End If
                 Else
-                    DestAlpha = DestAlpha * GlobalAlpha \ 255
-                    If DestAlpha = 0 Then Continue For
+                    SrcAlpha = SrcAlpha * GlobalAlpha \ 255
+                    If SrcAlpha = 0 Then Continue For
                 End If
 
                 ''' Calculate our alpha components.
                 AlphaDest = Dest(DstOffset + CH_A)
-                ' Here DestAlpha holds the source pixel's effective alpha, and Alpha is how much
-                ' of the existing destination shows through. Example: AlphaDest 200, DestAlpha 100
+                ' SrcAlpha is the source pixel's effective alpha, and Alpha is how much
+                ' of the existing destination shows through. Example: AlphaDest 200, SrcAlpha 100
                 ' gives Alpha = 200*155\255 = 121. ResultAlpha = 200 + 100 - 78 = 222.
-                Alpha = AlphaDest * (255 - DestAlpha) \ 255
+                Alpha = AlphaDest * (255 - SrcAlpha) \ 255
                 ' The result never exceeds 255. Both inputs at 255 give 255 + 255 - 255.
-                ResultAlpha = AlphaDest + DestAlpha - AlphaDest * DestAlpha \ 255
+                ResultAlpha = AlphaDest + SrcAlpha - AlphaDest * SrcAlpha \ 255
 
                 'Sanity check
                 If ResultAlpha > 255 Then Stop
@@ -750,7 +750,7 @@ Public Module mdlLayerHelpers
                         ' A pixel keeps the destination color when a random value in 0..255
                         ' exceeds its alpha. The chance of the source color showing is about
                         ' alpha/255, and the composite below still weights it by alpha.
-                        If Rnd() * 255.0! > DestAlpha Then
+                        If Rnd() * 255.0! > SrcAlpha Then
                             Blue = Dest(DstOffset + CH_B)
                             Green = Dest(DstOffset + CH_G)
                             Red = Dest(DstOffset + CH_R)
@@ -920,9 +920,9 @@ Public Module mdlLayerHelpers
                 ' Alpha = 127 and ResultAlpha = 255, so blue = (200*128 + 100*127) \ 255 = 150.
                 ' Premultiplied, the sum is divided by 255 instead, which multiplies it by ResultAlpha.
                 Dim Divisor As Integer = If(Premultiplied, 255, ResultAlpha)
-                Dest(DstOffset + CH_B) = (Blue * DestAlpha + Dest(DstOffset + CH_B) * Alpha) \ Divisor
-                Dest(DstOffset + CH_G) = (Green * DestAlpha + Dest(DstOffset + CH_G) * Alpha) \ Divisor
-                Dest(DstOffset + CH_R) = (Red * DestAlpha + Dest(DstOffset + CH_R) * Alpha) \ Divisor
+                Dest(DstOffset + CH_B) = (Blue * SrcAlpha + Dest(DstOffset + CH_B) * Alpha) \ Divisor
+                Dest(DstOffset + CH_G) = (Green * SrcAlpha + Dest(DstOffset + CH_G) * Alpha) \ Divisor
+                Dest(DstOffset + CH_R) = (Red * SrcAlpha + Dest(DstOffset + CH_R) * Alpha) \ Divisor
                 Dest(DstOffset + CH_A) = CByte(ResultAlpha)
             Next
         Next
