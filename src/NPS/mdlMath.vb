@@ -326,15 +326,15 @@ Module mdlMath
     ''' </summary>
     Public Function Max(ByVal ParamArray Numbers() As Integer) As Integer
 
-        Dim MaxNum As Integer = -1
+        Dim FirstIndex As Integer = -1
 
-        MaxNum = LBound(Numbers)
+        FirstIndex = LBound(Numbers)
         ' UBound of an empty array is -1. This check must stay before Numbers is indexed.
         If UBound(Numbers) = -1 Then Return 0
 
-        Dim currentMax As Integer = Numbers(MaxNum)
+        Dim currentMax As Integer = Numbers(FirstIndex)
 
-        For i As Integer = MaxNum To UBound(Numbers)
+        For i As Integer = FirstIndex To UBound(Numbers)
             Dim n As Integer = Numbers(i)
             If n > currentMax Then
                 currentMax = n
@@ -350,14 +350,14 @@ Module mdlMath
     ''' </summary>
     Public Function Max(ByVal ParamArray Numbers() As Double) As Double
 
-        Dim MaxNum As Integer = -1
+        Dim FirstIndex As Integer = -1
 
-        MaxNum = LBound(Numbers)
+        FirstIndex = LBound(Numbers)
         If UBound(Numbers) = -1 Then Return 0
 
-        Dim currentMax As Double = Numbers(MaxNum)
+        Dim currentMax As Double = Numbers(FirstIndex)
 
-        For i As Integer = MaxNum To UBound(Numbers)
+        For i As Integer = FirstIndex To UBound(Numbers)
             Dim n As Double = Numbers(i)
             If n > currentMax Then
                 currentMax = n
@@ -373,14 +373,14 @@ Module mdlMath
     ''' </summary>
     Public Function Min(ByVal ParamArray Numbers() As Integer) As Integer
 
-        Dim MinNum As Integer = -1
+        Dim FirstIndex As Integer = -1
 
-        MinNum = LBound(Numbers)
+        FirstIndex = LBound(Numbers)
         If UBound(Numbers) = -1 Then Return 0
 
-        Dim currentMin As Integer = Numbers(MinNum)
+        Dim currentMin As Integer = Numbers(FirstIndex)
 
-        For i As Integer = MinNum To UBound(Numbers)
+        For i As Integer = FirstIndex To UBound(Numbers)
             Dim n As Integer = Numbers(i)
             If n < currentMin Then
                 currentMin = n
@@ -396,14 +396,14 @@ Module mdlMath
     ''' </summary>
     Public Function Min(ByVal ParamArray Numbers() As Double) As Double
 
-        Dim MinNum As Integer = -1
+        Dim FirstIndex As Integer = -1
 
-        MinNum = LBound(Numbers)
+        FirstIndex = LBound(Numbers)
         If UBound(Numbers) = -1 Then Return 0
 
-        Dim currentMin As Double = Numbers(MinNum)
+        Dim currentMin As Double = Numbers(FirstIndex)
 
-        For i As Integer = MinNum To UBound(Numbers)
+        For i As Integer = FirstIndex To UBound(Numbers)
             Dim n As Double = Numbers(i)
             If n < currentMin Then
                 currentMin = n
@@ -717,30 +717,30 @@ Module mdlMath
 
     Public Function GetPerpendicularLine(ByVal a As Point, ByVal b As Point, ByVal Width As Int32) As Tuple(Of Point, Point)
 
-        Dim Y As Int32, dX As Int32
-        Dim Dec As Single, Angle As Single
+        Dim dY As Int32, dX As Int32
+        Dim NormalX As Single, NormalY As Single
         Dim Length As Double
 
         Dim W As Int32 = Width
 
         dX = b.X - a.X
-        Y = b.Y - a.Y
+        dY = b.Y - a.Y
 
         ' a and b must differ, or Length is 0 and the divisions below have no usable result.
-        Length = Math.Sqrt(dX * dX + Y * Y)
+        Length = Math.Sqrt(dX * dX + dY * dY)
 
-        ' Dec and Angle form the normal (-dy, dx) / Length, and the ends lie Width/2 either side
+        ' NormalX and NormalY form the normal (-dy, dx) / Length, and the ends lie Width/2 either side
         ' of a. For example, a (0,0), b (10,0) and Width 4 give (0,2) and (0,-2).
-        Dec = -Y / Length
-        Angle = dX / Length
+        NormalX = -dY / Length
+        NormalY = dX / Length
 
         Dim x1, y1, x2, y2 As Int32
 
-        x1 = a.X + W / 2 * Dec
-        y1 = a.Y + W / 2 * Angle
+        x1 = a.X + W / 2 * NormalX
+        y1 = a.Y + W / 2 * NormalY
 
-        x2 = a.X - W / 2 * Dec
-        y2 = a.Y - W / 2 * Angle
+        x2 = a.X - W / 2 * NormalX
+        y2 = a.Y - W / 2 * NormalY
 
         Return New Tuple(Of Point, Point)(New Point(CInt(x1), CInt(y1)), New Point(CInt(x2), CInt(y2)))
 
