@@ -240,15 +240,15 @@ Public Module mdlGeneral
         End If
         Dim r As Integer, g As Integer, b As Integer
         Dim pc As Double
-        Dim six_percent As Long
+        Dim elapsed_time As Long
         Dim begin_time As Long = Now.Ticks
         Dim max_time As Integer = 500
-        While six_percent < max_time
+        While elapsed_time < max_time
             ' Ticks are 100 ns, so dividing by 10000 gives elapsed milliseconds, capped at
             ' max_time.
-            six_percent = (Now.Ticks - begin_time) / 10000
-            If six_percent > max_time Then six_percent = max_time
-            pc = six_percent / max_time
+            elapsed_time = (Now.Ticks - begin_time) / 10000
+            If elapsed_time > max_time Then elapsed_time = max_time
+            pc = elapsed_time / max_time
             ' pc runs from 0 to 1, so the colour starts at target and ends at source. At 250 ms,
             ' pc = 0.5 gives the midpoint of the two.
             r = CInt((source.R * pc) + (target.R * (1 - pc)))

@@ -32,8 +32,8 @@ Public Module mdlUpdater
         Dim frequency As Integer = NPSSettings.ReadSettingInt("Updater", "Frequency", CStr(7))
         Dim tmpLastCheck As String = NPSSettings.ReadSettingString("Updater", "LastCheck", "")
         Dim tmpLastCheckDate As Date
-        Dim test = Date.TryParseExact(tmpLastCheck, "MM/dd/yyyy", CultureInfo.CurrentCulture, DateTimeStyles.None, tmpLastCheckDate)
-        If Not test Then
+        Dim parsed = Date.TryParseExact(tmpLastCheck, "MM/dd/yyyy", CultureInfo.CurrentCulture, DateTimeStyles.None, tmpLastCheckDate)
+        If Not parsed Then
             tmpLastCheckDate = New Date(0)
         End If
 
@@ -91,7 +91,7 @@ Public Module mdlUpdater
         CheckForUpdates(False)
     End Sub
     Sub CheckForUpdates(Optional ByVal ManualCheck As Boolean = False)
-        Dim updateCheckFrequency As NPSUpdateMode = GetUpdateMode()
+        Dim updateMode As NPSUpdateMode = GetUpdateMode()
 
         ServicePointManager.DefaultConnectionLimit = 10
 
@@ -195,9 +195,9 @@ Public Module mdlUpdater
 
         upd.UpdateAvailable = True
         UpdateNotifier.SetUpdateStatus(NPSUpdateStatus.AvailableToDownload, upd)
-        Dim updateCheckFrequency As NPSUpdateMode = GetUpdateMode()
+        Dim updateMode As NPSUpdateMode = GetUpdateMode()
 
-        If upd.UpdateAvailable AndAlso (updateCheckFrequency = NPSUpdateMode.Automatic Or updateCheckFrequency = NPSUpdateMode.DownloadAutomaticallyNoInstall) AndAlso Not Force Then
+        If upd.UpdateAvailable AndAlso (updateMode = NPSUpdateMode.Automatic Or updateMode = NPSUpdateMode.DownloadAutomaticallyNoInstall) AndAlso Not Force Then
             'do we automatically download the update? do it
             DownloadUpdate()
             Return

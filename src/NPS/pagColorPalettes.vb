@@ -189,11 +189,11 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
     End Sub
 
     Private Sub cmdPaletteExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPaletteExport.Click
-        Dim dlgImportDialog As New SaveFileDialog()
-        dlgImportDialog.Filter = "NPS Image Editor Palette (*.npl)|*.npl"
-        dlgImportDialog.FileName = lvwPalettes.SelectedItems(0).Text & ".npl"
-        If dlgImportDialog.ShowDialog = DialogResult.OK Then
-            My.Computer.FileSystem.CopyFile(lvwPalettes.SelectedItems(0).SubItems(2).Text, dlgImportDialog.FileName, True)
+        Dim dlgExportDialog As New SaveFileDialog()
+        dlgExportDialog.Filter = "NPS Image Editor Palette (*.npl)|*.npl"
+        dlgExportDialog.FileName = lvwPalettes.SelectedItems(0).Text & ".npl"
+        If dlgExportDialog.ShowDialog = DialogResult.OK Then
+            My.Computer.FileSystem.CopyFile(lvwPalettes.SelectedItems(0).SubItems(2).Text, dlgExportDialog.FileName, True)
         End If
     End Sub
 
