@@ -37,21 +37,19 @@ Module mdlPrerelease
         ' These reads return their defaults when the main INI isn't loaded yet, so call this after
         ' LoadConfigurationFiles.
         Dim TitleDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.ExtendedTitle", NPSDebugOption.PrereleaseOnly)
-        Dim DebugDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.DebugMenu", NPSDebugOption.PrereleaseOnly)
+        Dim DebugMenuDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.DebugMenu", NPSDebugOption.PrereleaseOnly)
         ' Only the feedback link tests IsDebugBuild(True), which is always True, so PrereleaseOnly
         ' shows the link. Every other PrereleaseOnly option below stays off.
         Dim FeedbackDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.FeedbackLink", NPSDebugOption.PrereleaseOnly)
         Dim DebugWebUIDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.DebugWebUI", NPSDebugOption.Never)
         Dim DebugWebControlsDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.DebugWebControls", NPSDebugOption.PrereleaseOnly)
         Dim HighlightExtensionsDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.HighlightExtensions", NPSDebugOption.Never)
-        ' This local has the same name as the module field, which is why the assignment below
-        ' qualifies the field with mdlPrerelease.
-        Dim HighlightScriptables As NPSDebugOption = NPSSettings.ReadSetting("Developer.HighlightScriptables", NPSDebugOption.Never)
+        Dim HighlightScriptablesDebug As NPSDebugOption = NPSSettings.ReadSetting("Developer.HighlightScriptables", NPSDebugOption.Never)
 
         'Set whether or not to display a debug title
         UseDebugTitle = (TitleDebug = NPSDebugOption.Always OrElse (TitleDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
         'Set whether or not to display the Paint Debug menu
-        ShowDebugMenu = (DebugDebug = NPSDebugOption.Always OrElse (DebugDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
+        ShowDebugMenu = (DebugMenuDebug = NPSDebugOption.Always OrElse (DebugMenuDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
         'Set whether or not to display the feedback link
         ShowFeedbackLink = (FeedbackDebug = NPSDebugOption.Always OrElse (FeedbackDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild(True)))
         'Set whether or not to display the DebugWebUI
@@ -60,7 +58,7 @@ Module mdlPrerelease
         DebugWebControls = (DebugWebControlsDebug = NPSDebugOption.Always OrElse (DebugWebControlsDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
         HighlightExtensions = (HighlightExtensionsDebug = NPSDebugOption.Always OrElse (HighlightExtensionsDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
         'Set whether colors (and, in future, filepaths) should be highlighted for scriptability in the settings UI
-        mdlPrerelease.HighlightScriptables = (HighlightScriptables = NPSDebugOption.Always OrElse (HighlightScriptables = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
+        HighlightScriptables = (HighlightScriptablesDebug = NPSDebugOption.Always OrElse (HighlightScriptablesDebug = NPSDebugOption.PrereleaseOnly AndAlso IsDebugBuild()))
 
     End Sub
 
