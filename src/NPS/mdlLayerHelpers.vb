@@ -1073,8 +1073,8 @@ Public Module mdlLayerHelpers
     ''' 0.3775, which becomes 96.
     ''' </summary>
     Public Function SoftLight(Base As Integer, Over As Integer) As Integer
-        Dim a As Double = CDbl(Base / 255)
-        Dim b As Double = CDbl(Over / 255)
+        Dim a As Double = Base / 255
+        Dim b As Double = Over / 255
         Dim c As Double = 0
 
         If b <= 0.5 Then

@@ -742,7 +742,7 @@ Module mdlMath
         x2 = a.X - W / 2 * NormalX
         y2 = a.Y - W / 2 * NormalY
 
-        Return New Tuple(Of Point, Point)(New Point(CInt(x1), CInt(y1)), New Point(CInt(x2), CInt(y2)))
+        Return New Tuple(Of Point, Point)(New Point(x1, y1), New Point(x2, y2))
 
     End Function
 

@@ -1323,7 +1323,7 @@ Public Module mdlSkin
     Private Sub SetExtraToolstripColors(ByRef ts As ToolStripItem, SkinColorTable As NPSProfessionalColorTableEx, Optional force As Boolean = False)
         ' TypeOf is False for Nothing, so a Nothing entry is skipped.
         If TypeOf ts Is ToolStripItem Then
-            With DirectCast(ts, ToolStripItem)
+            With ts
                 ' Only items still on the default Control back colour are recoloured. Red and blue
                 ' fore colours are kept as they are.
                 If (.BackColor = SystemColors.Control And (.ForeColor <> Color.Red And .ForeColor <> Color.Blue)) Or force Then

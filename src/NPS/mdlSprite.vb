@@ -53,12 +53,12 @@ Module mdlSprite
         For f0 As Integer = 0 To bm.Width - 1
             IsBlank = True
             For f1 As Integer = 0 To bm.Height - 1
-                If Not CBool(bm.GetPixel(f0, f1).ToArgb = bc.ToArgb) Then
+                If Not (bm.GetPixel(f0, f1).ToArgb = bc.ToArgb) Then
                     IsBlank = False
                     Exit For
                 End If
             Next
-            If Not CBool(IsBlank = BlankState) Then
+            If Not (IsBlank = BlankState) Then
                 If IsBlank Then
                     width += 1
                 End If
@@ -72,12 +72,12 @@ Module mdlSprite
         For f0 As Integer = 0 To bm.Height - 1
             IsBlank = True
             For f1 As Integer = 0 To bm.Width - 1
-                If Not CBool(bm.GetPixel(f1, f0).ToArgb = bc.ToArgb) Then
+                If Not (bm.GetPixel(f1, f0).ToArgb = bc.ToArgb) Then
                     IsBlank = False
                     Exit For
                 End If
             Next
-            If Not CBool(IsBlank = BlankState) Then
+            If Not (IsBlank = BlankState) Then
                 If IsBlank Then
                     height += 1
                 End If
