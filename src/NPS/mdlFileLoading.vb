@@ -341,9 +341,7 @@ Public Module mdlFileLoading
 
                             ' Hide the PNG palette transparency info from the .NET framework
                             ms.Seek(pos + 4, SeekOrigin.Begin)
-                            Dim aaaa(3) As Byte
-                            aaaa = System.Text.Encoding.ASCII.GetBytes("AAAA")
-                            WriteBytes(ms, aaaa)
+                            WriteBytes(ms, System.Text.Encoding.ASCII.GetBytes("AAAA"))
 
                         End If
 
@@ -550,10 +548,7 @@ Public Module mdlFileLoading
     End Sub
 
     Public Sub SaveDotNetImage(ByVal img As Bitmap, ByVal filename As String, ByVal format As NPSImageFormat)
-        Dim fmt As Imaging.ImageFormat
-
-        fmt = mdlFileLoading.ToNETImageFormat(format)
-        img.Save(filename, fmt)
+        img.Save(filename, mdlFileLoading.ToNETImageFormat(format))
 
     End Sub
 
@@ -563,9 +558,7 @@ Public Module mdlFileLoading
         ' bitmap lives.
         Dim fi As New FileInfo(FileName)
         Dim ms = New MemoryStream(File.ReadAllBytes(FileName))
-        Dim bm = CType(Image.FromStream(ms), Bitmap)
-
-        Return bm
+        Return CType(Image.FromStream(ms), Bitmap)
     End Function
 
 

@@ -292,13 +292,9 @@ Module mdlStrings
     ''' <returns>The item in the split array at the specified index, converted to string.</returns>
     Public Function ParseSplit(Text As String, Index As Long, Optional Delimiter As String = "|") As String
 
-        Dim result As String
-
         ' Index is zero-based. An index past the last field throws, since no error handling wraps
         ' this.
-        result = Split(Text, Delimiter)(Index)
-
-        Return result
+        Return Split(Text, Delimiter)(Index)
 
     End Function
 
@@ -308,10 +304,7 @@ Module mdlStrings
     ''' <remarks>Wrapper for LastFromEnd()</remarks>
     Public Function EndValue(Text As String) As String
 
-        Dim result As String
-
-        result = LastFromEnd(Text, ".")
-        Return result
+        Return LastFromEnd(Text, ".")
 
     End Function
 

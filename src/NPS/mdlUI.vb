@@ -274,22 +274,19 @@ Public Class NPSAcrylicColorTable : Inherits ProfessionalColorTable
         Get
             ' Begin, middle and end all return the same colour, so selected toolstrip buttons get
             ' no visible gradient.
-            Dim Color As Color : Color = Hover
-            Return Color
+            Return Hover
         End Get
     End Property
 
     Public Overrides ReadOnly Property ButtonSelectedGradientMiddle() As Color
         Get
-            Dim Color As Color : Color = Hover
-            Return Color
+            Return Hover
         End Get
     End Property
 
     Public Overrides ReadOnly Property ButtonSelectedGradientEnd() As Color
         Get
-            Dim Color As Color : Color = Hover
-            Return Color
+            Return Hover
         End Get
     End Property
 
