@@ -1771,7 +1771,7 @@ Public Module mdlSkin
     ''' Writes only the [ColorTable] section of the active scheme file, with each value resolved to
     ''' a spaced ARGB literal; other sections are dropped.
     ''' </summary>
-    Public Sub SaveResolvedColorScheme(Filename As String, Optional SchemeMode As NPSDarkMode = 0)
+    Public Sub SaveResolvedColorScheme(Filename As String, Optional SchemeMode As NPSDarkMode = NPSDarkMode.Auto)
         On Error GoTo ErrorHandler
         Dim SkinFile As String = NPSSettings.ReadSettingString("Interface", "ColorScheme", "")
         Dim [Variant] As String = NPSSettings.ReadSettingString("Interface", "SchemeVariant", "")

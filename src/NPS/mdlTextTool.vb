@@ -175,7 +175,7 @@ Public Module mdlTextTool
                         ' colour therefore cuts holes through the background.
                         g.CompositingMode = Drawing2D.CompositingMode.SourceCopy
                         ' A HatchStyle of -1 selects a solid fill in SecondaryColor.
-                        If CInt(TextArgs.HatchStyle) = -1 Then
+                        If CInt(TextArgs.HatchStyle) = NPSPaintHatchStyle.None Then
                             TextBrush = New SolidBrush(TextArgs.SecondaryColor)
                         Else
                             TextBrush = New HatchBrush(TextArgs.HatchStyle, TextArgs.SecondaryColor, CType(IIf(TextArgs.TwoColorBorderFill, TextArgs.Color, Color.Transparent), Color))

@@ -77,11 +77,11 @@ Public Module mdlUpdater
     End Sub
 
     Function GetDefaultUpdateChannel()
-        Dim buildType As Integer = 4
+        Dim buildType As Integer = N_ReleaseType
         Select Case buildType
-            Case 4
+            Case N_RELEASE_BETA
                 Return "beta"
-            Case 5, 6
+            Case N_RELEASE_FINAL, N_RELEASE_PATCH
                 Return "release"
             Case Else
                 Return "nightly"
