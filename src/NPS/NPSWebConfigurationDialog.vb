@@ -340,7 +340,7 @@ Public Class NPSWebConfigurationDialog
                         SettingsQueue.Add("SuppressWarnings", key, "", "NPS")
                     Next
                 Case "resetskippedupdates"
-                    UiResetSkuppedUpdates()
+                    UiResetSkippedUpdates()
                 Case "clearupdatedata"
                     UiClearUpdateData()
                 Case "cleardebugauthorizations"

@@ -167,7 +167,7 @@ Module mdlUpdateUIHelper
     End Sub
 
     ''' <summary>Forgets the version the user chose to skip, so the next check offers it again.</summary>
-    Public Sub UiResetSkuppedUpdates()
+    Public Sub UiResetSkippedUpdates()
         SetUpdateSkipVersion("")
     End Sub
 

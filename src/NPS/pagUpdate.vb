@@ -80,7 +80,7 @@ Public Class pagUpdate : Inherits DialogPage : Implements IConfigurationEditor
     End Sub
 
     Private Sub cmdResetSkipped_Click(sender As Object, e As EventArgs) Handles cmdResetSkipped.Click
-        UiResetSkuppedUpdates()
+        UiResetSkippedUpdates()
     End Sub
     Private Sub cmdClearCurrentUpdate_Click(sender As Object, e As EventArgs) Handles cmdClearCurrentUpdate.Click
         UiClearUpdateData()
