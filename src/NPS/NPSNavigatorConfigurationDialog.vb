@@ -190,7 +190,7 @@ Public Class NPSNavigatorConfigurationDialog
         End If
     End Sub
 
-    Private Sub NPSConfigurationDialog_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub NPSNavigatorConfigurationDialog_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         If tv.SelectedNode IsNot Nothing Then
             ' The selected page's name is stored under the form name plus ".LastPage".
             NPSSettings.WriteSetting(Name & ".LastPage", tv.SelectedNode.Name)
@@ -457,7 +457,7 @@ Public Class NPSNavigatorConfigurationDialog
         cmdCancel_Click(sender, e)
     End Sub
 
-    Private Sub NPSConfigurationDialog_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
+    Private Sub NPSNavigatorConfigurationDialog_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
         If MoveCommandsRight Then _
             tsCommands.Left = ToolStripContainer.BottomToolStripPanel.Width - tsCommands.Width
         ' The category button panel is kept at the full client size of its parent.

@@ -87,7 +87,7 @@ Public Class NPSWebConfigurationDialog
         Return "WebDialog_" & DialogID & "." & SettingKey
     End Function
 
-    Private Sub NPSConfigurationDialogWeb_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub NPSWebConfigurationDialog_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         HybridInstancingNotifyClose(Me)
         ' Bounds are stored divided by FormScaleFactor, so they are in 96-DPI units, e.g. a width
         ' of 1275 at factor 1.5 is stored as 850. ResizeWindowFromSettings multiplies them back.
@@ -97,7 +97,7 @@ Public Class NPSWebConfigurationDialog
         NPSSettings.WriteSetting(Of Integer)(DialogConfigKey("Window.Top"), CDbl(Me.Top / FormScaleFactor.Height))
     End Sub
 
-    Private Sub NPSConfigurationDialogWeb_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub NPSWebConfigurationDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
         mdlStartup.HybridInstancingInitializeForm(Me, False)
         ResizeWindowFromSettings()
         ' This centres the spinner in the client area, e.g. 701x534 with a 64-pixel image gives
@@ -370,7 +370,7 @@ Public Class NPSWebConfigurationDialog
 
     End Sub
 
-    Private Sub NPSConfigurationDialogWeb_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub NPSWebConfigurationDialog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         CloseFormASAP = True
     End Sub
 

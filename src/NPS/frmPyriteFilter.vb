@@ -62,7 +62,7 @@ Public Class frmPyriteFilter
         MyBase.ScaleControl(factor, specified)
         FormScaleFactor = New SizeF(FormScaleFactor.Width * factor.Width, FormScaleFactor.Height * factor.Height)
     End Sub
-    Private Sub frmObsidianExtension_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmPyriteFilter_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Text = Filter.DisplayName
         ' DoLoad runs only once, even if a caller ran it before showing the form.
         If Not DidLoad Then
@@ -144,7 +144,7 @@ Public Class frmPyriteFilter
         DidLoad = True
     End Sub
 
-    Private Sub frmObsidianExtension_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmPyriteFilter_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
     End Sub
 
     ''' <summary>
