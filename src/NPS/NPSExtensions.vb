@@ -300,8 +300,8 @@ End Class
     End Sub
 
     ''' <summary>
-    ''' Every action maps to itself except LayerCreate and LayerDelete, which swap, and MaskCreate,
-    ''' which maps to MaskDelete.
+    ''' Every action maps to itself except LayerCreate and LayerDelete, and MaskCreate and
+    ''' MaskDelete, which swap.
     ''' </summary>
     Public Shared Function GetInverseAction(ByVal Action As NPSUndoAction) As NPSUndoAction
 
@@ -346,7 +346,7 @@ End Class
             Case NPSUndoAction.MaskCreate
                 Return NPSUndoAction.MaskDelete
             Case NPSUndoAction.MaskDelete
-                Return NPSUndoAction.MaskEdit
+                Return NPSUndoAction.MaskCreate
             Case NPSUndoAction.MaskEdit
                 Return NPSUndoAction.MaskEdit
             Case NPSUndoAction.MaskVisibility

@@ -35,6 +35,9 @@ Public Class CanvasRuleTests
             Assert.Null(l.Mask)
             c.Redo()
             Assert.NotNull(l.Mask)
+            ' Redoing a mask delete creates the mask again, and redoing a create deletes it.
+            Assert.Equal(NPSUndoAction.MaskCreate, NPSUndoState.GetInverseAction(NPSUndoAction.MaskDelete))
+            Assert.Equal(NPSUndoAction.MaskDelete, NPSUndoState.GetInverseAction(NPSUndoAction.MaskCreate))
         End Using
     End Sub
 
