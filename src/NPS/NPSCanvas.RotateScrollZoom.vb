@@ -622,7 +622,7 @@ Partial Public Class NPSCanvas
     ''' A queue of layer image data pixels, updated to be used for undo/redo.
     ''' </summary>
     ''' <remarks></remarks>
-    Dim UndoImagePixelsList As New Queue(Of KeyValuePair(Of String, Byte()))
+    Dim UndoImagePixelsList As New Queue(Of Tuple(Of String, Byte(), NPSLayer, Size))
     Public CurrentMultiUndoStep As String = ""
     Public CurrentMultiUndoStepFriendlyName As String = ""
 

@@ -123,7 +123,7 @@ Partial Public Class NPSCanvas
             ' A byte copy, so later drawing on the layer does not alter the snapshot.
             ActiveLayer.ImageDataPixels.CopyTo(dat, 0)
 
-            UndoImagePixelsList.Enqueue(New KeyValuePair(Of String, Byte())(Name, dat))
+            UndoImagePixelsList.Enqueue(New Tuple(Of String, Byte(), NPSLayer, Size)(Name, dat, ActiveLayer, ActiveLayer.Size))
             dat = Nothing
             NPSProfiler.EndStep()
             NPSProfiler.DumpPerfToDebug()
@@ -160,12 +160,12 @@ Partial Public Class NPSCanvas
             ' FIFO order, so snapshots reach the undo stack in the order they were taken.
             While UndoImagePixelsList.Count > 0
                 UpdateStatus("Committing undo steps (" & UndoImagePixelsList.Count & " remaining)...")
-                Dim undo As KeyValuePair(Of String, Byte()) = UndoImagePixelsList.Dequeue()
-                ' The queued bytes are copied into a bitmap sized from the active layer's current
-                ' dimensions, and target -2 binds the step to whichever layer is active now.
-                Dim fd As FastBitmap = New FastBitmap(ActiveLayer.ImageData.Width, ActiveLayer.ImageData.Height)
-                undo.Value.CopyTo(fd.Pixels, 0)
-                SetUndoStep(undo.Key, -2, NPSUndoAction.ImageData, fd, True)
+                Dim undo As Tuple(Of String, Byte(), NPSLayer, Size) = UndoImagePixelsList.Dequeue()
+                ' The queued bytes are copied into a bitmap of the size the layer had when they
+                ' were taken, and the step is bound to that layer, whichever layer is active now.
+                Dim fd As FastBitmap = New FastBitmap(undo.Item4.Width, undo.Item4.Height)
+                undo.Item2.CopyTo(fd.Pixels, 0)
+                SetUndoStep(undo.Item1, CurrentDocument.ResolvePosition(undo.Item3), NPSUndoAction.ImageData, fd, True)
                 ' Disposed as soon as SetUndoStep returns, so SetState must keep its own copy of
                 ' the pixels.
                 fd.Dispose()

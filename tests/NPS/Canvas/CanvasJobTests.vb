@@ -39,6 +39,20 @@ Public Class CanvasJobTests
     End Sub
 
     <Fact>
+    Public Sub UndoRedo_QueuedSnapshotUndoesTheLayerItWasTakenFrom()
+        Using c = NewCanvas(8, 8)
+            Dim small = c.AddLayer(New Bitmap(4, 4), "small")
+            c.SetActiveLayer(0)
+            ' A fast-draw snapshot of the background is queued, the background painted, and the smaller layer selected.
+            GetType(NPSCanvas).GetMethod("QueueTempUndoStep", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {"Draw"})
+            Paint(c, New Rectangle(0, 0, 8, 8), Color.Blue)
+            c.SetActiveLayer(small)
+            c.Undo()
+            Assert.Equal(Argb(Color.White), c.BackgroundLayer.ImageDataFast.GetPixel(5, 5).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Selection_RectangleToolThenCropToSelection()
         Using c = NewCanvas(20, 10)
             Paint(c, New Rectangle(5, 3, 1, 1), Color.Blue)
