@@ -309,6 +309,8 @@ Public Class NPSLayer
             End If
             writer.Write(Me.AnimationFrameDelay)
             writer.Write(Me.AnimationFrameDisposal)
+            writer.Write(Me.TransparencyMode)
+            writer.Write(Me.Outline)
         End Using
     End Sub
 
@@ -334,6 +336,8 @@ Public Class NPSLayer
             ' An out-of-range delay in the data throws ArgumentException from the property setter.
             AnimationFrameDelay = reader.ReadInt32()
             AnimationFrameDisposal = CType(reader.ReadInt32(), NPSLayerFrameDisposalMethod)
+            Me.TransparencyMode = CType(reader.ReadInt32(), NPSLayerTransparencyMode)
+            Me.Outline = reader.ReadBoolean()
         End Using
     End Sub
 

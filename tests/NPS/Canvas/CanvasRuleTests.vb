@@ -98,6 +98,20 @@ Public Class CanvasRuleTests
     End Sub
 
     <Fact>
+    Public Sub UndoRedo_DeletedIndexedLayerComesBackWithItsTransparencyAndOutline()
+        Using c = NewCanvas(4, 4)
+            Dim l = c.AddLayer(New Bitmap(4, 4, Imaging.PixelFormat.Format8bppIndexed), "indexed")
+            Assert.Equal(NPSLayerTransparencyMode.TransparentColor, l.TransparencyMode)
+            c.SetLayerOutline(l, True, True)
+            c.DeleteLayer(l)
+            c.Undo()
+            Dim back = c.CurrentDocument.Layers(1)
+            Assert.Equal(NPSLayerTransparencyMode.TransparentColor, back.TransparencyMode)
+            Assert.True(back.Outline)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnimationDisposal_DecidesWhatStays()
         Using c = NewCanvas(4, 4)
             c.AddLayer() : c.AddLayer()
