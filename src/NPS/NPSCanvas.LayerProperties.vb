@@ -295,7 +295,7 @@ Partial Public Class NPSCanvas
             Dim DuplicateLayer As NPSLayer = CurrentDocument.DuplicateLayer(l, True)
 
             'Set the undo step.
-            If NoUndo = False Then SetUndoStep("Duplicate Layer", CurrentDocument.ResolvePosition(l), NPSUndoAction.LayerCreate, DuplicateLayer)
+            If NoUndo = False Then SetUndoStep("Duplicate Layer", CurrentDocument.ResolvePosition(l) + 1, NPSUndoAction.LayerCreate, DuplicateLayer)
 
             'Insert it above the other layer.
             CurrentDocument.Layers.Insert(CurrentDocument.ResolvePosition(l) + 1, DuplicateLayer)

@@ -153,6 +153,16 @@ Public Class CanvasJobTests
     End Sub
 
     <Fact>
+    Public Sub Layers_UndoDuplicateRemovesTheCopy()
+        Using c = NewCanvas(4, 4)
+            Dim back = c.ActiveLayer
+            c.DuplicateLayer(back)
+            c.Undo()
+            Assert.Same(back, c.CurrentDocument.Layers.Single())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Layers_MergeToAverage()
         Using c = NewCanvas(1, 1)
             c.SetActiveLayer(c.AddLayer())
