@@ -45,11 +45,14 @@ Public Class Fill
         End Set
     End Property
 
+    ''' <summary>The last tolerance the TextChanged check accepted and raised.</summary>
+    Private LastFillTolerance As Integer
+
     Public Property FloodFillTolerance As Integer
         Get
-            ' Throws when the text is non-numeric, which the TextChanged check selects but leaves
-            ' in place.
-            Return Integer.Parse(cboFillTolerance.Text)
+            ' Non-numeric text, which the TextChanged check selects but leaves in place, gives the
+            ' last valid tolerance.
+            Return LastFillTolerance
         End Get
         Set(value As Integer)
             ' The Integer becomes text and fires TextChanged, which clamps it and raises the
@@ -124,7 +127,8 @@ Public Class Fill
             cboFillTolerance.Text = Int(cboFillTolerance.Text).ToString()
             cboFillTolerance.SelectAll()
         Else
-            RaiseEvent FloodFillToleranceChanged(Me, New SingleValueChangedEventArgs(Of Integer)(Integer.Parse(cboFillTolerance.Text)))
+            LastFillTolerance = Integer.Parse(cboFillTolerance.Text)
+            RaiseEvent FloodFillToleranceChanged(Me, New SingleValueChangedEventArgs(Of Integer)(LastFillTolerance))
         End If
     End Sub
 

@@ -124,5 +124,16 @@ Public Class ToolRuleTests
             Assert.Equal(99, a.AirbrushIntensity)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Fill_ToleranceClearedOrLettersReadsTheLastValidValue()
+        Using f As New DrawingToolsControls.Fill()
+            f.FloodFillTolerance = 32
+            f.cboFillTolerance.Text = ""
+            Assert.Equal(32, f.FloodFillTolerance)
+            f.cboFillTolerance.Text = "ab"
+            Assert.Equal(32, f.FloodFillTolerance)
+        End Using
+    End Sub
 End Class
 End Namespace
