@@ -22,9 +22,9 @@ Public Class frmBrushEditorBasic
             Throw New Exception("Brush bitmap cannot be null")
         End If
         If MyBase.ShowDialog(owner) = Windows.Forms.DialogResult.OK Then
-            ' Only the fields edited here are filled; the rest of the returned header keeps its
-            ' defaults.
-            Dim oHeader As New BrushInfoHeader
+            ' Only the fields edited here change; the rest of the returned header keeps the values
+            ' of the header passed in.
+            Dim oHeader As BrushInfoHeader = bih
             oHeader.BrushName = txtName.Text
             oHeader.BrushAuthor = txtAuthor.Text
             oHeader.BrushVersion = txtVersion.Text
@@ -91,6 +91,7 @@ Public Class frmBrushEditorBasic
         txtAuthor.Text = bih.BrushAuthor
         txtVersion.Text = bih.BrushVersion
         cboColorMode.SelectedIndex = IIf(bih.ColorMode = NPSBrushColorMode.Monochrome, 0, 1)
+        chkAllowScaling.Checked = bih.AllowScaling
         lblHeaderInfo.Text = "Header Info:" & vbCrLf & "Header height: " & bih.HeaderHeight & vbCrLf & "Header width: " & bih.HeaderWidth
 
         ' Both fields must be set before LoadCurTile, which reads them.

@@ -21,11 +21,15 @@ Public Class ToolBrushTests
                                      editor.DialogResult = Windows.Forms.DialogResult.OK
                                  End Sub
             tmr.Start()
-            Dim h = editor.ShowDialog(New Bitmap(8, 8), New BrushInfoHeader With {.BrushName = "Star", .TileCount = 1})
+            Dim h = editor.ShowDialog(New Bitmap(8, 8), New BrushInfoHeader With {.BrushName = "Star", .TileCount = 1, .TileHeight = 8, .Spacing = 3, .AnimationMode = NPSBrushAnimationMode.Random, .AllowScaling = True})
             Assert.Equal("Star", shownName)
             Assert.Equal("Star", h.BrushName)
             Assert.Equal("Me", h.BrushAuthor)
             Assert.Equal(NPSBrushColorMode.FullColor, h.ColorMode)
+            ' The fields the editor does not show come back as they went in.
+            Assert.Equal({1S, 8S, 3S}, {h.TileCount, h.TileHeight, h.Spacing})
+            Assert.Equal(NPSBrushAnimationMode.Random, h.AnimationMode)
+            Assert.True(h.AllowScaling)
         End Using
     End Sub
 
