@@ -86,7 +86,8 @@ Public Class pagBrushes
     End Function
 
     Private Sub cmdBrushEdit_Click(sender As Object, e As EventArgs) Handles cmdBrushEdit.Click
-        ' Needs a selected item. MultiSelect is off, so there is at most one.
+        ' Does nothing without a selected item. MultiSelect is off, so there is at most one.
+        If lvwBrushes.SelectedItems.Count = 0 Then Return
         Dim brushPath As String = GetPathFromItem(lvwBrushes.SelectedItems(0))
         ' For "\My Brushes\a.bru", GetDirectoryName gives "\My Brushes", which is appended to
         ' "Brushes".
@@ -95,6 +96,7 @@ Public Class pagBrushes
         RunNewNPSInstance(quote(GetUserFilePath("Brushes" + Path.GetDirectoryName(brushPath), Path.GetFileName(brushPath), True, False, False), Chr(34)))
     End Sub
     Private Sub cmdBrushDelete_Click(sender As Object, e As EventArgs) Handles cmdBrushDelete.Click
+        If lvwBrushes.SelectedItems.Count = 0 Then Return
         ' The OK button is relabelled "&Delete", and Cancel is the default so Enter does not
         ' delete.
         If MsgBoxEx("", "Are you sure you want to delete the selected brush?", "You cannot undo the deletion later unless this brush came with " & GetAppTitle("", True, "") & ".", "Delete Brush", Enums.NPSDialogButtonFlags.OKButton Or Enums.NPSDialogButtonFlags.CancelButton, Enums.NPSDialogButtonFlags.CancelButton, Enums.NPSDialogIcon.Warning, Nothing, False, False, "", "", "", "", "", "&Delete", "", "", "", "", Nothing) = DialogResult.OK Then
@@ -183,6 +185,7 @@ Public Class pagBrushes
     End Sub
 
     Private Sub cmdBrushExport_Click(sender As Object, e As EventArgs) Handles cmdBrushExport.Click
+        If lvwBrushes.SelectedItems.Count = 0 Then Return
         Dim sfd As New SaveFileDialog
         sfd.Filter = "NPS Brush (*.bru)|*.bru"
         Dim brushPath As String = GetPathFromItem(lvwBrushes.SelectedItems(0))

@@ -85,6 +85,22 @@ Public Class ResourcePageTests
     End Sub
 
     <Fact>
+    Public Sub BrushesPageEditExportAndDeleteDoNothingWithoutASelection()
+        Dim dir = UseTempSettings()
+        Directory.CreateDirectory(dir & "Brushes/My Brushes")
+        WriteBrushHeader(New Bitmap(6, 2), New BrushInfoHeader With {.TileCount = 1}).Save(dir & "Brushes/My Brushes/bar.bru", Imaging.ImageFormat.Png)
+        Using dlg As New NPSSimpleConfigurationDialog("pagBrushes", "Brushes") With {.ShowInTaskbar = False}
+            Dim pag = CType(dlg.CurPage, pagBrushes)
+            dlg.Show()
+            pag.cmdBrushEdit.PerformClick()
+            pag.cmdBrushExport.PerformClick()
+            pag.cmdBrushDelete.PerformClick()
+            dlg.cmdCancel.PerformClick()
+        End Using
+        Assert.True(File.Exists(dir & "Brushes/My Brushes/bar.bru"))
+    End Sub
+
+    <Fact>
     Public Sub ScriptsPageListsNestedScriptsAndMovesAScriptTwice()
         Dim dir = UseTempSettings()
         Directory.CreateDirectory(dir & "Scripts/Tools/Deep")
