@@ -64,7 +64,7 @@ Public Class pagBrushes
                 item.SubItems.Add(LastFromEnd(Path.GetDirectoryName(file.FullName), PathSeparator))
                 item.SubItems.Add("Obsidian")
                 item.SubItems.Add(IIf(header.ColorMode = NPSBrushColorMode.Monochrome, "Monochrome", "Full Color"))
-                item.SubItems.Add(bitmap.Width & "x" & bitmap.Width - header.HeaderHeight + 1)
+                item.SubItems.Add(bitmap.Width & "x" & bitmap.Height - header.HeaderHeight)
             Else
                 ' This is a legacy brush. Stick to plain old MS Paint brush semantics in this case.
                 item.Text = Path.GetFileNameWithoutExtension(file.FullName)

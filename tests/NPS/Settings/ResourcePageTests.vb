@@ -85,13 +85,14 @@ Public Class ResourcePageTests
     End Sub
 
     <Fact>
-    Public Sub BrushesPageEditExportAndDeleteDoNothingWithoutASelection()
+    Public Sub BrushesPageShowsABrushsSizeAndEditExportAndDeleteDoNothingWithoutASelection()
         Dim dir = UseTempSettings()
         Directory.CreateDirectory(dir & "Brushes/My Brushes")
         WriteBrushHeader(New Bitmap(6, 2), New BrushInfoHeader With {.TileCount = 1}).Save(dir & "Brushes/My Brushes/bar.bru", Imaging.ImageFormat.Png)
         Using dlg As New NPSSimpleConfigurationDialog("pagBrushes", "Brushes") With {.ShowInTaskbar = False}
             Dim pag = CType(dlg.CurPage, pagBrushes)
             dlg.Show()
+            Assert.Equal("6x2", pag.lvwBrushes.Items(0).SubItems(4).Text)
             pag.cmdBrushEdit.PerformClick()
             pag.cmdBrushExport.PerformClick()
             pag.cmdBrushDelete.PerformClick()
