@@ -135,7 +135,8 @@ Public Class pagColorScheme
         Dim ColorScheme As String = cboColorScheme.Text
 
 
-        Dim ColorSchemePath As String = NPSDir("Skins", False, False) & ColorScheme & PathSeparator & SchemeVariant & ".ini"
+        ' The file is found as the running skin finds it: "Fire" may be "Fire.light.ini" or "Fire.dark.ini".
+        Dim ColorSchemePath As String = SkinUtils.GetSkinFilePath(ColorScheme, SchemeVariant, NPSSettings.ReadSetting("Interface.SchemeMode", NPSDarkMode.Auto))
 
         Dim SchemeIni As INIFile = Nothing
 
@@ -151,7 +152,10 @@ Public Class pagColorScheme
             FlatButtons = CBool(SchemeIni.GetString("Options", "FlatButtons", CStr(False)))
         End If
 
-        PreviewSkinColorTable = SkinColorTable
+        ' LoadSkinFromFile clears the module's renderers even for a preview, so the running skin's are put back.
+        Dim LiveRender As ToolStripRenderer = NPSProRender, LiveRenderBorderless As ToolStripRenderer = NPSProRenderBorderless
+        PreviewSkinColorTable = If(SchemeIni Is Nothing, SkinColorTable, LoadSkinFromFile(SchemeIni, ColorScheme, True))
+        NPSProRender = LiveRender : NPSProRenderBorderless = LiveRenderBorderless
 
         Dim SampleRenderer As New ToolStripProfessionalRenderer(New NPSProfessionalColorTable(PreviewSkinColorTable))
         Dim borderlessRender As New ToolStripProfessionalRenderer(New NPSProfessionalColorTableBorderless(PreviewSkinColorTable))
