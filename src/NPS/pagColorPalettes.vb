@@ -207,8 +207,11 @@ Public Class pagColorPalettes : Inherits DialogPage : Implements IConfigurationE
 
     Public Sub ImportPalette(ByVal FileName As String)
         Dim strNewFileName = NPSDir("Colors", False, False) & IO.Path.GetFileName(FileName)
-        ' Without the overwrite flag, CopyFile throws if a palette with this file name already
-        ' exists.
+        ' A file name that is already taken gets "1" appended before its extension until it is
+        ' free, as a copied palette's name does.
+        While My.Computer.FileSystem.FileExists(strNewFileName)
+            strNewFileName = IO.Path.ChangeExtension(strNewFileName, Nothing) & "1" & IO.Path.GetExtension(FileName)
+        End While
         My.Computer.FileSystem.CopyFile(FileName, strNewFileName)
         LoadPalette(strNewFileName)
         SettingsQueue.Add("ColorPalettes", "Reload", True, "$META")

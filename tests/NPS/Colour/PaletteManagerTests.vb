@@ -45,6 +45,9 @@ Public Class PaletteManagerTests
             pag.cmdPaletteAdvanced.PerformClick()
             Assert.Equal("[NPS Palette]", File.ReadAllLines(colors & "Warm.npl")(0))
             Assert.Equal({Color.FromArgb(0, 255, 0).ToArgb, Color.FromArgb(255, 128, 0).ToArgb}, mdlPaletteLoader.LoadResolvedColorsFromFile(colors & "Warm.npl").Select(Function(c) c.ToArgb))
+            ' A palette whose file name is taken is imported under a free one.
+            pag.ImportPalette(src)
+            Assert.True(File.Exists(colors & "Warm1.npl"))
 
         End Using
     End Sub
