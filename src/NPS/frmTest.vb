@@ -120,7 +120,7 @@ Public Class frmTest
                 For i As Integer = 1 To tests
                     Dim copy As New Bitmap(bm)
                     Dim nfi As New NPSImageInfo
-                    nfi.Format = NPSImageFormat.BMP
+                    nfi.Format = NPSImageFormat.BitmapRaw
                     Dim tempfile As String = NPSDir("Temp") & "test_raw_" & CStr(i) & ".bitmap"
                     Text = "Running test " & CStr(tests * 2 + i) & " of " & CStr(tests * 3) & "..."
                     SaveImageToFile(copy, tempfile, nfi)
