@@ -9,7 +9,7 @@ Module mdlScroll
     Private Sub SendRequest(ByVal uri As String, ByVal data As String)
         ' Opens a new connection for every request and closes it after one write.
         Using client As New TcpClient()
-            client.Connect("!27.0.0.1", 59243)
+            client.Connect("127.0.0.1", 59243)
             Using writer As New StreamWriter(client.GetStream())
                 writer.WriteLine(data)
             End Using
