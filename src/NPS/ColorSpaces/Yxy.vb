@@ -58,10 +58,11 @@ Public Class Yxy
             X1 = (xFraction) * (Ylum / yFraction)
             Z1 = (1 - xFraction - yFraction) * (Ylum / yFraction)
         End If
-        ' Only upper bounds are applied here. XYZtoRGB clamps the final channels.
-        If (X1 > 100) Then X1 = 100
+        ' Only upper bounds are applied here, at the D65 white point that XYZtoRGB takes. XYZtoRGB
+        ' clamps the final channels.
+        If (X1 > 95.047) Then X1 = 95.047
         If (Y1 > 100) Then Y1 = 100
-        If (Z1 > 100) Then Z1 = 100
+        If (Z1 > 108.883) Then Z1 = 108.883
         XYZ.XYZtoRGB(X1, Y1, Z1, r, g, b)
     End Sub
 

@@ -42,6 +42,8 @@ Public Class ColorSpaceTests
         ' Pure blue lies on the hue 240 of every hue-based space.
         ColorSpaces.HWB.RGBtoHWB(0, 0, 255, h, s, v)
         Assert.Equal({240, 0, 0}, {h, s, v})
+        ' D65 white in Yxy (x and y taken as whole 31 and 33) has Z of about 109: it comes back near white.
+        AssertNear(Color.White, ColorSpaces.Yxy.YxytoColor(100, 31.27, 32.9), 5, "Yxy")
     End Sub
 End Class
 End Namespace
