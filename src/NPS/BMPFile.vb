@@ -72,12 +72,16 @@ Public Class BMPFile
             If SkipSize = False Then HeaderSize = bs.ReadUInt32
             ImageWidth = bs.ReadUInt16
             ImageHeight = bs.ReadUInt16
+            Planes = bs.ReadUInt16
+            BitsPerPixel = bs.ReadUInt16
         End Sub
 
         Public Overridable Sub ToBinaryStream(ByRef bs As System.IO.BinaryWriter)
             bs.Write(HeaderSize)
             bs.Write(Convert.ToUInt16(ImageWidth))
             bs.Write(Convert.ToUInt16(ImageHeight))
+            bs.Write(Planes)
+            bs.Write(BitsPerPixel)
         End Sub
     End Class
     Public Class BITMAPCOREHEADER2 : Inherits BITMAPCOREHEADER

@@ -625,8 +625,10 @@ NextFormat:
         If bs.ReadByte <> 66 AndAlso bs.ReadByte <> 77 Then Throw New Exception("This is not a valid BMP file")
 
         ' BMP stores the bits-per-pixel field as a little-endian UInt16 at offset 28, after the
-        ' 14-byte file header and 14 bytes of the info header. BinaryReader reads little-endian.
-        bs.Seek(28, SeekOrigin.Begin)
+        ' 14-byte file header and 14 bytes of the info header; in the 12-byte core header it sits
+        ' at offset 24. BinaryReader reads little-endian.
+        bs.Seek(14, SeekOrigin.Begin)
+        bs.Seek(If(br.ReadUInt32 = BMPFile.DIB_HS_BITMAPCOREHEADER, 24, 28), SeekOrigin.Begin)
         Return br.ReadUInt16
 
     End Function

@@ -68,6 +68,38 @@ Public Class FileJobTests
         Assert.Equal(0, Differences(img, back.GetFlattenedImage()))
     End Sub
 
+    <Theory>
+    <InlineData(12, 24, False)>
+    <InlineData(12, 32, False)>
+    Public Sub BmpWithCoreOrTopDownHeader_OpensWithItsPixels(headerSize As Integer, bpp As Integer, topDown As Boolean)
+        ' An OS/2 BMP (12-byte core header) or a top-down one (negative height). The first stored pixel
+        ' and the next byte are 32, 100, 32 and 0, so the bytes at offset 28 read 32 in every case.
+        UseTempSettings()
+        Dim img As New Bitmap(4, 3)
+        For y = 0 To 2
+            For x = 0 To 3
+                img.SetPixel(x, y, If(y Mod 2 = 0, Color.Red, Color.Blue))
+            Next
+        Next
+        img.SetPixel(0, If(topDown, 0, 2), Color.FromArgb(If(bpp = 32, 0, 255), 32, 100, 0))
+        Dim bw As New BinaryWriter(New MemoryStream)
+        bw.Write("BM".ToCharArray()) : bw.Write(14 + headerSize + 12 * bpp \ 8) : bw.Write(0) : bw.Write(14 + headerSize)
+        bw.Write(headerSize)
+        If headerSize = 12 Then bw.Write(4US) : bw.Write(3US) Else bw.Write(4) : bw.Write(If(topDown, -3, 3))
+        bw.Write(1US) : bw.Write(CUShort(bpp))
+        If headerSize = 40 Then bw.Write(New Byte(23) {})
+        For Each y In If(topDown, {0, 1, 2}, {2, 1, 0})
+            For x = 0 To 3
+                Dim c As Color = img.GetPixel(x, y)
+                bw.Write({c.B, c.G, c.R}) : If bpp = 32 Then bw.Write(c.A)
+            Next
+        Next
+        Dim file As String = TempFile(".bmp")
+        System.IO.File.WriteAllBytes(file, DirectCast(bw.BaseStream, MemoryStream).ToArray())
+        Assert.Equal(0, Differences(img, NPSDocument.FromFile(file).GetFlattenedImage()))
+        Assert.Equal(0, Differences(img, New BMPFile(file).GetRenderedImage()))
+    End Sub
+
     <Fact>
     Public Sub Brush_SavedWithItsHeaderOpensAsABrush()
         UseTempSettings()
