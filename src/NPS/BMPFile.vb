@@ -541,7 +541,7 @@ Public Class BMPFile
     Public Function GetRenderedImage32() As System.Drawing.Bitmap
         If DIBHeader.BitsPerPixel <> 32 Then Throw New Exception("Optimized rendered image must be 32 bits per pixel. Use GetRenderedImage instead.")
         Dim rwidth As Integer = If(DIBHeader.ImageWidth Mod 4 = 0, DIBHeader.ImageWidth, DIBHeader.ImageWidth + (4 - (DIBHeader.ImageWidth Mod 4)))
-        Dim img As New System.Drawing.Bitmap(DIBHeader.ImageWidth, DIBHeader.ImageHeight, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        Dim img As New System.Drawing.Bitmap(DIBHeader.ImageWidth, Math.Abs(DIBHeader.ImageHeight), System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
         Dim rect As New Rectangle(0, 0, img.Width, img.Height)
         Dim bmData As BitmapData = img.LockBits(rect, ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
@@ -552,7 +552,7 @@ Public Class BMPFile
         For i As Integer = 0 To length - 4 Step 4
             Dim XPX As Integer = ((i Mod bmData.Stride) \ 4)
             Dim YPX As Integer = i \ bmData.Stride
-            Dim BUFPX As Integer = (XPX * 4) + ((img.Height - YPX - 1) * bmData.Stride)
+            Dim BUFPX As Integer = (XPX * 4) + (If(DIBHeader.ImageHeight < 0, YPX, img.Height - YPX - 1) * bmData.Stride)
 
             If BUFPX >= 0 AndAlso BUFPX + 3 < Me.ImageData.Length Then
                 rgbValues(i + 0) = Me.ImageData(BUFPX + 0)
@@ -581,7 +581,7 @@ Public Class BMPFile
         Dim rwidth As Integer = If(DIBHeader.ImageWidth Mod 4 = 0, DIBHeader.ImageWidth, DIBHeader.ImageWidth + (4 - (DIBHeader.ImageWidth Mod 4)))
 
 
-        For iimg As Integer = 0 To DIBHeader.ImageHeight - 1
+        For iimg As Integer = 0 To Math.Abs(DIBHeader.ImageHeight) - 1
             For ipx As Integer = 0 To DIBHeader.ImageWidth - 1
 
                 Dim ByteP As Integer                'Byte number in buffer.
@@ -712,7 +712,7 @@ Public Class BMPFile
 
                         End If
                 End Select
-                BM.SetPixel(ipx, DIBHeader.ImageHeight - iimg - 1, px)
+                BM.SetPixel(ipx, If(DIBHeader.ImageHeight < 0, iimg, DIBHeader.ImageHeight - iimg - 1), px)
             Next
 
         Next

@@ -71,6 +71,7 @@ Public Class FileJobTests
     <Theory>
     <InlineData(12, 24, False)>
     <InlineData(12, 32, False)>
+    <InlineData(40, 32, True)>
     Public Sub BmpWithCoreOrTopDownHeader_OpensWithItsPixels(headerSize As Integer, bpp As Integer, topDown As Boolean)
         ' An OS/2 BMP (12-byte core header) or a top-down one (negative height). The first stored pixel
         ' and the next byte are 32, 100, 32 and 0, so the bytes at offset 28 read 32 in every case.
