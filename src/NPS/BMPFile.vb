@@ -295,7 +295,7 @@ Public Class BMPFile
         End If
 
         DIBHeader = Header
-        FileHeader.BitmapOffset = 14 + DIBHeader.HeaderSize + ColorTable.Length
+        FileHeader.BitmapOffset = 14 + DIBHeader.HeaderSize + If(ColorTable Is Nothing, 0, ColorTable.Length * 4)
     End Sub
 
     Private Sub LoadFromBitmap(ByVal bm As Bitmap)

@@ -125,6 +125,30 @@ Public Class FileRuleTests
     End Sub
 
     <Fact>
+    Public Sub BmpWithAnotherHeader_IsWrittenAtItsSizeWithItsFieldsAndPalette()
+        ' A BMP made from a 32 bpp image (no colour table) takes a core header.
+        Dim img As Bitmap = FileJobTests.MakeImage()
+        Dim file As String = FileJobTests.TempFile(".bmp")
+        For Each size In {BMPFile.DIB_HS_BITMAPCOREHEADER}
+            Dim bmp As New BMPFile(img)
+            bmp.ReplaceHeaderVersion(size)
+            bmp.WriteFile(file)
+            Dim bytes As Byte() = IO.File.ReadAllBytes(file)
+            Assert.Equal(14 + size + img.Width * img.Height * 4, bytes.Length)
+            Assert.Equal(32US, BitConverter.ToUInt16(bytes, If(size = BMPFile.DIB_HS_BITMAPCOREHEADER, 24, 28)))
+        Next
+
+        ' An 8 bpp BMP keeps its palette and pixels under a V3 header.
+        MakeIndexed(Imaging.PixelFormat.Format8bppIndexed).Save(file, Imaging.ImageFormat.Bmp)
+        Dim indexed As New BMPFile(file)
+        indexed.ReplaceHeaderVersion(BMPFile.DIB_HS_BITMAPV3INFOHEADER)
+        indexed.WriteFile(file)
+        Dim back As New BMPFile(file)
+        Assert.Equal(indexed.ColorTable, back.ColorTable)
+        Assert.Equal(indexed.ImageData, back.ImageData)
+    End Sub
+
+    <Fact>
     Public Sub Autosave_IsRecoverableAndRestoresThePixels()
         Dim dir As String = UseTempSettings()
         Directory.CreateDirectory(NPSDir("Temp", False, False))
