@@ -84,12 +84,14 @@ Public Class BMPFile
             bs.Write(BitsPerPixel)
         End Sub
     End Class
-    Public Class BITMAPCOREHEADER2 : Inherits BITMAPCOREHEADER
+    Public Class BITMAPCOREHEADER2 : Inherits BITMAPINFOHEADER
         Public Overrides Sub FromBinaryStream(ByVal bs As System.IO.BinaryReader, Optional ByVal SkipSize As Boolean = False)
             MyBase.FromBinaryStream(bs, SkipSize)
+            bs.ReadBytes(24) 'The 64-byte header's last 24 bytes are not kept.
         End Sub
         Public Overrides Sub ToBinaryStream(ByRef bs As System.IO.BinaryWriter)
             MyBase.ToBinaryStream(bs)
+            bs.Write(New Byte(23) {})
         End Sub
     End Class
     Public Class BITMAPINFOHEADER : Inherits BITMAPCOREHEADER
@@ -260,7 +262,7 @@ Public Class BMPFile
             Header.BitsPerPixel = DIBHeader.BitsPerPixel
         End If
 
-        If NewHeaderID >= DIB_HS_BITMAPINFOHEADER And DIBHeader.HeaderSize >= DIB_HS_BITMAPINFOHEADER Then
+        If TypeOf Header Is BITMAPINFOHEADER And TypeOf DIBHeader Is BITMAPINFOHEADER Then
             DirectCast(Header, BITMAPINFOHEADER).Compression = DirectCast(DIBHeader, BITMAPINFOHEADER).Compression
             DirectCast(Header, BITMAPINFOHEADER).ImageSize = DirectCast(DIBHeader, BITMAPINFOHEADER).ImageSize
             DirectCast(Header, BITMAPINFOHEADER).XPixelsPerMeter = DirectCast(DIBHeader, BITMAPINFOHEADER).XPixelsPerMeter
@@ -269,17 +271,17 @@ Public Class BMPFile
             DirectCast(Header, BITMAPINFOHEADER).ImportantColorCount = DirectCast(DIBHeader, BITMAPINFOHEADER).ImportantColorCount
         End If
 
-        If NewHeaderID >= DIB_HS_BITMAPV2INFOHEADER And DIBHeader.HeaderSize >= DIB_HS_BITMAPV2INFOHEADER Then
+        If TypeOf Header Is BITMAPV2INFOHEADER And TypeOf DIBHeader Is BITMAPV2INFOHEADER Then
             DirectCast(Header, BITMAPV2INFOHEADER).ChannelMaskRed = DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskRed
             DirectCast(Header, BITMAPV2INFOHEADER).ChannelMaskGreen = DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskGreen
             DirectCast(Header, BITMAPV2INFOHEADER).ChannelMaskBlue = DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskBlue
         End If
 
-        If NewHeaderID >= DIB_HS_BITMAPV3INFOHEADER And DIBHeader.HeaderSize >= DIB_HS_BITMAPV3INFOHEADER Then
+        If TypeOf Header Is BITMAPV3INFOHEADER And TypeOf DIBHeader Is BITMAPV3INFOHEADER Then
             DirectCast(Header, BITMAPV3INFOHEADER).ChannelMaskAlpha = DirectCast(DIBHeader, BITMAPV3INFOHEADER).ChannelMaskAlpha
         End If
 
-        If NewHeaderID >= DIB_HS_BITMAPV4HEADER And DIBHeader.HeaderSize >= DIB_HS_BITMAPV4HEADER Then
+        If TypeOf Header Is BITMAPV4HEADER And TypeOf DIBHeader Is BITMAPV4HEADER Then
             DirectCast(Header, BITMAPV4HEADER).ColorSpaceType = DirectCast(DIBHeader, BITMAPV4HEADER).ColorSpaceType
             DirectCast(Header, BITMAPV4HEADER).ColorSpaceEndpoints = DirectCast(DIBHeader, BITMAPV4HEADER).ColorSpaceEndpoints
             DirectCast(Header, BITMAPV4HEADER).GammaRed = DirectCast(DIBHeader, BITMAPV4HEADER).GammaRed
@@ -287,7 +289,7 @@ Public Class BMPFile
             DirectCast(Header, BITMAPV4HEADER).GammaBlue = DirectCast(DIBHeader, BITMAPV4HEADER).GammaBlue
         End If
 
-        If NewHeaderID >= DIB_HS_BITMAPV5HEADER And DIBHeader.HeaderSize >= DIB_HS_BITMAPV5HEADER Then
+        If TypeOf Header Is BITMAPV5HEADER And TypeOf DIBHeader Is BITMAPV5HEADER Then
             DirectCast(Header, BITMAPV5HEADER).Intent = DirectCast(DIBHeader, BITMAPV5HEADER).Intent
             DirectCast(Header, BITMAPV5HEADER).ICCProfileData = DirectCast(DIBHeader, BITMAPV5HEADER).ICCProfileData
             DirectCast(Header, BITMAPV5HEADER).ICCProfileSize = DirectCast(DIBHeader, BITMAPV5HEADER).ICCProfileSize
@@ -490,13 +492,13 @@ Public Class BMPFile
             msg &= "ImportantColorCount=" & DirectCast(DIBHeader, BITMAPINFOHEADER).ImportantColorCount & vbCrLf
         End If
 
-        If DIBHeader.HeaderSize >= DIB_HS_BITMAPV2INFOHEADER Then
+        If TypeOf DIBHeader Is BITMAPV2INFOHEADER Then
             msg &= "ChannelMaskRed=0x" & mdlStrings.PadZeros(Hex(DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskRed), 8) & vbCrLf
             msg &= "ChannelMaskGreen=0x" & mdlStrings.PadZeros(Hex(DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskGreen), 8) & vbCrLf
             msg &= "ChannelMaskBlue=0x" & mdlStrings.PadZeros(Hex(DirectCast(DIBHeader, BITMAPV2INFOHEADER).ChannelMaskBlue), 8) & vbCrLf
         End If
 
-        If DIBHeader.HeaderSize >= DIB_HS_BITMAPV3INFOHEADER Then
+        If TypeOf DIBHeader Is BITMAPV3INFOHEADER Then
             msg &= "ChannelMaskAlpha=0x" & mdlStrings.PadZeros(Hex(DirectCast(DIBHeader, BITMAPV3INFOHEADER).ChannelMaskAlpha), 8) & vbCrLf
         End If
 
@@ -674,13 +676,13 @@ Public Class BMPFile
                             Dim DecodeB As UInteger = &H1FUI 'filter in order to isolate a single
                             Dim DecodeA As UInteger = &H0UI 'channel inside the color word.
 
-                            If DIBHeader.HeaderSize >= DIB_HS_BITMAPV2INFOHEADER Then
+                            If TypeOf DIBHeader Is BITMAPV2INFOHEADER Then
                                 DecodeR = DirectCast(Me.DIBHeader, BITMAPV2INFOHEADER).ChannelMaskRed
                                 DecodeG = DirectCast(Me.DIBHeader, BITMAPV2INFOHEADER).ChannelMaskGreen
                                 DecodeB = DirectCast(Me.DIBHeader, BITMAPV2INFOHEADER).ChannelMaskBlue
                             End If
 
-                            If DIBHeader.HeaderSize >= DIB_HS_BITMAPV3INFOHEADER Then
+                            If TypeOf DIBHeader Is BITMAPV3INFOHEADER Then
                                 DecodeA = DirectCast(Me.DIBHeader, BITMAPV3INFOHEADER).ChannelMaskAlpha
                             End If
 

@@ -126,10 +126,10 @@ Public Class FileRuleTests
 
     <Fact>
     Public Sub BmpWithAnotherHeader_IsWrittenAtItsSizeWithItsFieldsAndPalette()
-        ' A BMP made from a 32 bpp image (no colour table) takes a core header.
+        ' A BMP made from a 32 bpp image (no colour table) takes a core or 64-byte header.
         Dim img As Bitmap = FileJobTests.MakeImage()
         Dim file As String = FileJobTests.TempFile(".bmp")
-        For Each size In {BMPFile.DIB_HS_BITMAPCOREHEADER}
+        For Each size In {BMPFile.DIB_HS_BITMAPCOREHEADER, BMPFile.DIB_HS_BITMAPCOREHEADER2}
             Dim bmp As New BMPFile(img)
             bmp.ReplaceHeaderVersion(size)
             bmp.WriteFile(file)
