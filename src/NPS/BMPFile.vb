@@ -164,7 +164,7 @@ Public Class BMPFile
     End Class
     Public Class BITMAPV4HEADER : Inherits BITMAPV3INFOHEADER
         Public ColorSpaceType As UInteger
-        Public ColorSpaceEndpoints(36) As Byte
+        Public ColorSpaceEndpoints(35) As Byte
         Public GammaRed As UInteger
         Public GammaGreen As UInteger
         Public GammaBlue As UInteger

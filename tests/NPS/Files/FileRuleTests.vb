@@ -126,17 +126,19 @@ Public Class FileRuleTests
 
     <Fact>
     Public Sub BmpWithAnotherHeader_IsWrittenAtItsSizeWithItsFieldsAndPalette()
-        ' A BMP made from a 32 bpp image (no colour table) takes a core or 64-byte header.
+        ' A BMP made from a 32 bpp image (no colour table) takes a core, 64-byte or V5 header.
         Dim img As Bitmap = FileJobTests.MakeImage()
         Dim file As String = FileJobTests.TempFile(".bmp")
-        For Each size In {BMPFile.DIB_HS_BITMAPCOREHEADER, BMPFile.DIB_HS_BITMAPCOREHEADER2}
+        For Each size In {BMPFile.DIB_HS_BITMAPCOREHEADER, BMPFile.DIB_HS_BITMAPCOREHEADER2, BMPFile.DIB_HS_BITMAPV5HEADER}
             Dim bmp As New BMPFile(img)
             bmp.ReplaceHeaderVersion(size)
+            If size = BMPFile.DIB_HS_BITMAPV5HEADER Then DirectCast(bmp.DIBHeader, BMPFile.BITMAPV5HEADER).Intent = 4
             bmp.WriteFile(file)
             Dim bytes As Byte() = IO.File.ReadAllBytes(file)
             Assert.Equal(14 + size + img.Width * img.Height * 4, bytes.Length)
             Assert.Equal(32US, BitConverter.ToUInt16(bytes, If(size = BMPFile.DIB_HS_BITMAPCOREHEADER, 24, 28)))
         Next
+        Assert.Equal(4UI, DirectCast(New BMPFile(file).DIBHeader, BMPFile.BITMAPV5HEADER).Intent)
 
         ' An 8 bpp BMP keeps its palette and pixels under a V3 header.
         MakeIndexed(Imaging.PixelFormat.Format8bppIndexed).Save(file, Imaging.ImageFormat.Bmp)
