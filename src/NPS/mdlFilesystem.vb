@@ -210,7 +210,7 @@ Module mdlFilesystem
         Return Join(AReturn, mdlCrossPlatform.PathSeparator)
     End Function
 
-    Function GetFileSize(Path As String) As Integer
+    Function GetFileSize(Path As String) As Long
         Dim objFI = New FileInfo(Path)
         Return objFI.Length
     End Function

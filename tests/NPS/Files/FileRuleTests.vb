@@ -151,6 +151,19 @@ Public Class FileRuleTests
     End Sub
 
     <Fact>
+    Public Sub FileOver2GB_GivesItsSize()
+        Dim file As String = FileJobTests.TempFile(".bin")
+        Using fs As New FileStream(file, FileMode.Create)
+            fs.SetLength(3L << 30)
+        End Using
+        Try
+            Assert.Equal(3L << 30, GetFileSize(file))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Autosave_IsRecoverableAndRestoresThePixels()
         Dim dir As String = UseTempSettings()
         Directory.CreateDirectory(NPSDir("Temp", False, False))
