@@ -1563,7 +1563,8 @@ Public Module mdlSkin
     ''' <summary>
     ''' Besides returning the colour table, this replaces the module's renderers and
     ''' ToolStripManager.Renderer on the safe-mode and special-name paths, and it sets the module's
-    ''' panel and flat-button flags. All of this happens even when the call is for a preview.
+    ''' panel and flat-button flags. All of this happens even when the call is for a preview, but a
+    ''' preview leaves the renderers that the file-based path would clear.
     ''' SkinCfg is read only on the file-based path, so it may be Nothing otherwise.
     ''' </summary>
     Public Function LoadSkinFromFile(SkinCfg As INIFile, SchemeName As String, Optional ForPreview As Boolean = False) As NPSProfessionalColorTableEx
@@ -1591,10 +1592,13 @@ Public Module mdlSkin
             SchemeName = "(professional)"
         End If
 
-        ' The renderers are cleared first. A scheme name other than the two special ones leaves
-        ' both Nothing here, and LoadSkinSettings builds them once the table has been stored.
-        NPSProRender = Nothing
-        NPSProRenderBorderless = Nothing
+        ' The renderers are cleared first, unless for a preview. A scheme name other than the two
+        ' special ones leaves both Nothing here, and LoadSkinSettings builds them once the table
+        ' has been stored.
+        If Not ForPreview Then
+            NPSProRender = Nothing
+            NPSProRenderBorderless = Nothing
+        End If
 
         If SchemeName = "(system)" Then
             NPSProRender = New ToolStripSystemRenderer

@@ -152,10 +152,7 @@ Public Class pagColorScheme
             FlatButtons = CBool(SchemeIni.GetString("Options", "FlatButtons", CStr(False)))
         End If
 
-        ' LoadSkinFromFile clears the module's renderers even for a preview, so the running skin's are put back.
-        Dim LiveRender As ToolStripRenderer = NPSProRender, LiveRenderBorderless As ToolStripRenderer = NPSProRenderBorderless
         PreviewSkinColorTable = If(SchemeIni Is Nothing, SkinColorTable, LoadSkinFromFile(SchemeIni, ColorScheme, True))
-        NPSProRender = LiveRender : NPSProRenderBorderless = LiveRenderBorderless
 
         Dim SampleRenderer As New ToolStripProfessionalRenderer(New NPSProfessionalColorTable(PreviewSkinColorTable))
         Dim borderlessRender As New ToolStripProfessionalRenderer(New NPSProfessionalColorTableBorderless(PreviewSkinColorTable))
